@@ -1,0 +1,4 @@
+Partial Class frmAyarlar
+    Inherits System.Windows.Forms.Form
+
+End Class

@@ -1,0 +1,44 @@
+Partial Class frmMesaj
+
+    'Form overrides dispose to clean up the component list.
+    Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the Windows Form Designer
+    Friend WithEvents lblWait As System.Windows.Forms.Label
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.lblWait = New System.Windows.Forms.Label
+        Me.SuspendLayout()
+        '
+        'lblWait
+        '
+        Me.lblWait.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Bold)
+        Me.lblWait.ForeColor = System.Drawing.Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer))
+        Me.lblWait.Location = New System.Drawing.Point(66, 86)
+        Me.lblWait.Name = "lblWait"
+        Me.lblWait.Size = New System.Drawing.Size(102, 60)
+        Me.lblWait.Text = "Lütfen bekleyiniz.."
+        Me.lblWait.TextAlign = System.Drawing.ContentAlignment.TopCenter
+        '
+        'frmMesaj
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
+        Me.BackColor = System.Drawing.Color.White
+        Me.ClientSize = New System.Drawing.Size(234, 275)
+        Me.ControlBox = False
+        Me.Controls.Add(Me.lblWait)
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.Name = "frmMesaj"
+        Me.Text = "Mesaj"
+        Me.ResumeLayout(False)
+
+    End Sub
+
+End Class

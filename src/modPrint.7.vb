@@ -1,0 +1,54 @@
+Option Strict Off
+Option Explicit On
+
+Imports System.Data.SqlServerCe
+
+Partial Module modPrint
+
+#Region "PrintIrsaliye"
+    Public Sub PrintIrsaliye(ByVal FATFISREFNO As Long)
+        ' Any failure lands at hata and is shown to the user, not raised to the caller.
+        On Error GoTo hata
+        Dim CMD As New SqlCeCommand
+        Dim dr As SqlCeDataReader
+        Dim printPre As frmPrintPreview
+        Dim isPreview As Boolean = False
+        CMD.Connection = dbConnCE
+        CMD.CommandText = GetRptIrsaliyeQuery(FATFISREFNO)
+        If glb_bRptIrsaliyeSorulsun = 1 Then
+            Dim PrintDesigner As New frmPrintDesigners
+            With PrintDesigner
+                .FormShow(FisTipi.Irsaliye)
+                If .Result = MsgBoxResult.Ok Then
+                    ' On cancel the previous layout stays in use; a chosen one persists for later
+                    ' prints.
+                    glb_RptIrsaliye = .ReportName
+                End If
+            End With
+        End If
+        ' Opened after the dialog, so no reader stays open while the user chooses.
+        dr = CMD.ExecuteReader
+        printPre = New frmPrintPreview
+        With printPre
+            If glb_bPrintPreview = 1 Then
+                isPreview = True
+            Else
+                isPreview = False
+            End If
+            .FormPrint(glb_RptIrsaliye, dr, True, False, isPreview)
+            .Dispose()
+        End With
+        dr.Close()
+        dr.Dispose()
+        CMD.Dispose()
+        Exit Sub
+hata:
+        ' dr is Nothing if the failure came before ExecuteReader.
+        If Not dr Is Nothing Then
+            dr.Close()
+        End If
+        MsgBox("(PrintIrsaliye) Hata:" & Err.Number & "-" & Err.Description)
+    End Sub
+#End Region
+
+End Module

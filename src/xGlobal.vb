@@ -1,0 +1,28 @@
+Option Strict On
+Option Explicit On
+
+''' <summary>
+''' The private constructor prevents instances. Only the shared members are used.
+''' </summary>
+Public Class xGlobal
+    Private Sub New()
+    End Sub
+
+    Public Shared Function LoadImage(ByVal imageName As String) As Bitmap
+        Dim asm As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly()
+        ' Manifest resource names carry the "PocketSignature." prefix. An unknown name yields no
+        ' stream, and the Bitmap constructor then throws.
+        Return New Bitmap(asm.GetManifestResourceStream("PocketSignature." & imageName))
+    End Function
+
+    Public Class ConstValues
+        Public Const EmptyAddress As String = "0.0.0.0"
+    End Class
+
+    Private Shared _settings As Settings = New Settings(SettingDefaults.Values)
+    Public Shared ReadOnly Property Settings() As Settings
+        Get
+            Return _settings
+        End Get
+    End Property
+End Class
