@@ -1,6 +1,6 @@
 Imports System.Data.SqlServerCe
 
-Module modPrint
+Partial Module modPrint
 
 #Region "Transfer Listesi Yazdırma"
 

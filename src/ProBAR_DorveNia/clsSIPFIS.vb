@@ -2,7 +2,6 @@ Imports PrilaLio
 Imports System.Data.SqlClient
 Imports System.Data.SqlServerCe
 
-Namespace Global.ProBAR_DorveNia
 Partial Public Class clsSIPFIS
 
 
@@ -289,4 +288,4 @@ Partial Public Class clsSIPFIS
     End Function
 
 End Class
-End Namespace
+

@@ -1,0 +1,86 @@
+Imports System.Reflection
+Imports System.Threading
+Imports System.Collections.Concurrent
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Runs test bodies on one UI thread, as the program runs on one. Message boxes the program shows are recorded in
+''' Messages and answered: with the next entry of Answers, else with their first button. Other forms that block the
+''' body (ShowDialog) are given to FormHandler; a body still blocked after its time limit has every form closed and
+''' fails, so an open box fails the run instead of hanging it.
+''' </summary>
+Public Module Ui
+    Public ReadOnly Messages As New List(Of String)
+    Public ReadOnly Answers As New Queue(Of DialogResult)
+    Public FormHandler As Func(Of Form, Boolean)
+
+    Private ReadOnly Work As New BlockingCollection(Of Action)
+    Private UiThread As Thread
+    Private Deadline As Date = Date.MaxValue
+
+    Public Sub Run(body As Action, Optional seconds As Integer = 90)
+        If UiThread Is Nothing Then
+            UiThread = New Thread(AddressOf Loop_) With {.IsBackground = True}
+            UiThread.SetApartmentState(ApartmentState.STA)
+            UiThread.Start()
+        End If
+        Messages.Clear() : Answers.Clear() : FormHandler = Nothing
+        Dim done As New ManualResetEventSlim(False)
+        Dim failure As Exception = Nothing
+        Deadline = Date.Now.AddSeconds(seconds)
+        Work.Add(Sub()
+                     Try
+                         body()
+                     Catch ex As Exception
+                         failure = ex
+                     Finally
+                         done.Set()
+                     End Try
+                 End Sub)
+        If Not done.Wait((seconds + 30) * 1000) Then Throw New TimeoutException("UI thread is stuck")
+        Deadline = Date.MaxValue
+        If TimedOut Then TimedOut = False : Throw New TimeoutException("a window stayed open: " & String.Join(" | ", Messages))
+        If failure IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(failure).Throw()
+    End Sub
+
+    Private TimedOut As Boolean
+
+    Private Sub Loop_()
+        Dim t As New Windows.Forms.Timer With {.Interval = 100}
+        AddHandler t.Tick, AddressOf Tick
+        t.Start()
+        For Each a In Work.GetConsumingEnumerable()
+            a()
+        Next
+    End Sub
+
+    Private Sub Tick(sender As Object, e As EventArgs)
+        For Each f As Form In New ArrayList(Application.OpenForms)
+            If f.GetType().Name = "MessageBoxForm" Then
+                Dim fl = BindingFlags.NonPublic Or BindingFlags.Instance
+                Messages.Add(CStr(f.GetType().GetField("msgbox_text", fl).GetValue(f)))
+                If Answers.Count > 0 Then
+                    f.DialogResult = Answers.Dequeue()
+                    f.Close()
+                Else
+                    CType(f.GetType().GetField("buttons", fl).GetValue(f), Button())(0).PerformClick()
+                End If
+            ElseIf Date.Now > Deadline Then
+                TimedOut = True
+                f.Close()
+            ElseIf f.Modal AndAlso FormHandler IsNot Nothing Then
+                FormHandler(f)
+            End If
+        Next
+    End Sub
+
+    ''' <summary>A fresh program folder: the program's globals point at it, as Main points them at its own folder.</summary>
+    Public Function NewProgramFolder() As String
+        Dim dir = Path.Combine(Path.GetTempPath(), "prilalio-test-" & Guid.NewGuid().ToString("N").Substring(0, 8))
+        Directory.CreateDirectory(dir)
+        sProgramPath = dir & Path.DirectorySeparatorChar
+        sLocalDB = sProgramPath & "db.sdf"
+        Return dir
+    End Function
+End Module
