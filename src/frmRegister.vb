@@ -214,7 +214,7 @@ HataUyar:
 				System.IO.File.Delete(sXMLRegisterInformation)
 			End If
 
-			If Not WebDosyaKopyala(sRegisterInformationAlternatif2, sXMLRegisterInformation, "", Nothing) Then
+			If Not WebDosyaKopyala(sRegisterInformationAlternatif, sXMLRegisterInformation, "", Nothing) Then
 				MsgBox("Kayıt sunucusuna bağlanılamadı! Internet ayarlarınızı kontrol edip tekrar deneyiniz.", MsgBoxStyle.Information)
 				Exit Sub
 			End If
