@@ -9,6 +9,12 @@ Public Enum eType
     _DECIMAL_PARA = 5
     _DECIMAL_MIKTAR = 6
 End Enum
+' Column kinds written to tbDataGridColumnLists.sType and read back as eType; the defaults of
+' ListDesignFisDetay give quantities _DECIMAL_MIKTAR and prices _DECIMAL_PARA.
+Public Enum DataGridTextBoxColumnType
+    Currency = eType._DECIMAL_PARA
+    [Decimal] = eType._DECIMAL_MIKTAR
+End Enum
 ''' <summary>
 ''' Members have no explicit values, so they number from 0 in declaration order. Inserting or
 ''' reordering one shifts every later value. The same holds for the other enums here without
@@ -173,7 +179,14 @@ End Enum
 Public Enum ModuleNumber
     StokFisleri = 1
     Faturalar = 3
+    CekSenet = 5 ' GetModulName: 5 = "Cek/Senet"
     Irsaliyeler = 6
+    ' Module 8 under the spellings its callers use: shortcut codes 800-899 (NewFiche,
+    ' LoadShortcutCaptions, SetShortcutName) and the frmFis lists in NewFiche and frmFisTipSelect.Sec.
+    SiparisFisleri = 8
+    OdemeTahsilat = 8
+    TahsilatOdeme = 8
+    VarisIrsaliy = 8
     Siparisler = 17
     KasaFisi = 38
     DigerIslemler = 999

@@ -6,7 +6,6 @@ Imports System.Data.SqlClient
 Imports System.Data.SqlTypes
 Imports System.Net.Sockets
 Imports System.Windows.Forms
-Imports System.String
 Imports Microsoft.WindowsCE.Forms
 Imports PrilaLio.modDefinitions
 Imports DataGridCustomColumns
@@ -351,7 +350,7 @@ Partial Public Class frmFis
             For FisIQ = 0 To arSTOKMIKTAR.Count - 1
                 STOKMIKTAR1 = arSTOKMIKTAR.Item(FisIQ)
 
-                Call SiparisHareketGuncelle(STOKMIKTAR1.SIPHARTAKIPNO, STOKMIKTAR1.STOKMIKTARI, cSIPFIS.SIPFISCARKOD, False)
+                Call SiparisHareketGuncelle(STOKMIKTAR1.SIPHARTAKIPNO, STOKMIKTAR1.b, cSIPFIS.SIPFISCARKOD, False)
             Next
 
         End If

@@ -22,10 +22,10 @@ Partial Public Class frmFisItem
     Private bufSatir As New clsFisSatir
     Private bNoAction As Boolean = False
     Private bNoActionMiktar As Boolean = False
-    Private cCARKART As New clsCARKART(True)
+    Friend cCARKART As New clsCARKART(True)
     Private cSTKKART As New clsSTKKART(True)
     Public clFisSatir As New ArrayList
-    Private hxd_bBirimliBarkod As Boolean = False
+    Friend hxd_bBirimliBarkod As Boolean = False
 
 #Region " Windows Form Designer generated code "
 

@@ -124,7 +124,7 @@ L1:
         lw1.Items.RemoveAt(lw1.SelectedIndices(0))
         lw1.Items.Insert(i, lwItem)
         ' Reselecting keeps the moved item as the target of the next click.
-        lw1.Items(i).Selected = True
+        lw1.Items(CInt(i)).Selected = True
 L1:
     End Function
     Private Function Down()
@@ -152,7 +152,7 @@ L1:
         i = i + 1
         lw1.Items.RemoveAt(lw1.SelectedIndices(0))
         lw1.Items.Insert(i, lwItem)
-        lw1.Items(i).Selected = True
+        lw1.Items(CInt(i)).Selected = True
 L1:
     End Function
 

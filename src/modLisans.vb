@@ -863,4 +863,16 @@ Hata:
 		Return MacFromFunc
 	End Function
 
+	' MAC address of the first network adapter as hex digits (as GetDeviceID writes bytes), "" when there is none.
+	Public Function GetMacAdress() As String
+		Dim sb As New StringBuilder
+		mAdapters = OpenNETCF.Net.Networking.GetAdapters()
+		If mAdapters.Count = 0 Then Return ""
+		mAdapter = mAdapters(0)
+		For Each b As Byte In mAdapter.MacAddress
+			sb.Append(String.Format("{0:X2}", b))
+		Next
+		Return sb.ToString
+	End Function
+
 End Module

@@ -26,3 +26,17 @@ Public Class xGlobal
         End Get
     End Property
 End Class
+
+''' <summary>
+''' The settings xGlobal keeps (xGlobal is referenced nowhere): a copy of SettingDefaults.Values.
+''' </summary>
+Public Class Settings
+    Inherits Hashtable
+    Public Sub New(ByVal defaults As Object)
+        MyBase.New(CType(defaults, IDictionary))
+    End Sub
+End Class
+
+Public Class SettingDefaults
+    Public Shared ReadOnly Values As New Hashtable
+End Class

@@ -486,7 +486,7 @@ L0:
         Dim bGroupHeader As Boolean, bGroupFooter As Boolean, bDetail As Boolean
         Dim bReportHeader As Boolean, bReportFooter As Boolean
         Dim bPageHeader As Boolean, bPageFooter As Boolean
-        Dim i, n, x As Long
+        Dim n As Long, i, x As Integer
         Dim sVer As String
         Dim sGroupHeader, sGroupFooter, sDetail, sReportHeader, sReportFooter As String
         Dim sPageHeader, sPageFooter, sGroupHeaderLast, sGroupFooterLast As String
@@ -1405,7 +1405,7 @@ L0:
         Dim ctrl As Object
         Dim sText As String
         For n = 0 To TabControl1.TabPages.Count - 1
-            For Each ctrl In TabControl1.TabPages(n).Controls
+            For Each ctrl In TabControl1.TabPages(CInt(n)).Controls
                 If TypeOf ctrl Is TextBox Then
                     sText &= (CType(ctrl, TextBox).Text)
                 End If
@@ -1531,11 +1531,11 @@ L0:
             bp.Init()
 
             If bp.Open(0) = False Then
-                MessageBox.Show("Yazdırma işlemi başarısız. Lütfen tekrar deneyiniz!", 64)
+                MsgBox("Yazdırma işlemi başarısız. Lütfen tekrar deneyiniz!", 64)
             End If
 
             If bp.PrintText(sText, 1) = False Then
-                MessageBox.Show("Yazdırma işlemi başarısız oldu!", 64)
+                MsgBox("Yazdırma işlemi başarısız oldu!", 64)
             End If
 
             Do While nResult = bp.WaitUntilPrintEnd() = 3
