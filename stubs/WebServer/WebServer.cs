@@ -7,7 +7,7 @@
 //    ("ERROR;<text>", which frmRegister shows); it grants nothing and makes no key.
 // Listens on 127.0.0.1 only. Requests in proxy form ("GET http://host/path") are answered from --dir by
 // their path too, so with http_proxy pointing here nothing the program asks leaves the machine.
-// Usage: WebServer.exe --port N --dir FOLDER
+// Usage: dotnet WebServerStandIn.dll --port N --dir FOLDER
 using System;
 using System.IO;
 using System.Net;
@@ -31,7 +31,7 @@ namespace WebServerStandIn
             }
             if (port <= 0 || dir == null || !Directory.Exists(dir))
             {
-                Console.Error.WriteLine("usage: WebServer.exe --port N --dir FOLDER");
+                Console.Error.WriteLine("usage: dotnet WebServerStandIn.dll --port N --dir FOLDER");
                 return 2;
             }
             Start(port, dir);
