@@ -1,6 +1,7 @@
 // Stand-in for the ERP's Microsoft SQL Server: TDS 7.4 wire encoding (packets, tokens, typed values) as the
 // SqlClient of the program (System.Data.SqlClient under Mono) speaks it.
 using System;
+using System.Buffers.Binary;
 using System.Collections.Generic;
 using System.IO;
 using System.Numerics;
@@ -13,10 +14,11 @@ namespace SqlServerStandIn
     {
         public abstract void Put(byte[] b, int off, int n);
         public void Put(byte[] b) => Put(b, 0, b.Length);
-        public void U8(int v) => Put(new[] { (byte)v });
-        public void U16(int v) => Put(BitConverter.GetBytes((ushort)v));
-        public void I32(int v) => Put(BitConverter.GetBytes(v));
-        public void I64(long v) => Put(BitConverter.GetBytes(v));
+        readonly byte[] tmp = new byte[8];
+        public void U8(int v) { tmp[0] = (byte)v; Put(tmp, 0, 1); }
+        public void U16(int v) { BinaryPrimitives.WriteUInt16LittleEndian(tmp, (ushort)v); Put(tmp, 0, 2); }
+        public void I32(int v) { BinaryPrimitives.WriteInt32LittleEndian(tmp, v); Put(tmp, 0, 4); }
+        public void I64(long v) { BinaryPrimitives.WriteInt64LittleEndian(tmp, v); Put(tmp, 0, 8); }
         public void Uni(string s) => Put(Encoding.Unicode.GetBytes(s));
         public void BVarChar(string s) { s ??= ""; if (s.Length > 255) s = s.Substring(0, 255); U8(s.Length); Uni(s); }
         public void UsVarChar(string s) { s ??= ""; if (s.Length > 65535) s = s.Substring(0, 65535); U16(s.Length); Uni(s); }
@@ -130,7 +132,7 @@ namespace SqlServerStandIn
             w.U8(ColMetaData); w.U16(cols.Length);
             for (int i = 0; i < cols.Length; i++)
             {
-                w.I32(0); w.U16(0x0001 | 0x0020); // user type; flags: nullable, unknown updatability
+                w.I32(0); w.U16(0x0009); // user type; flags: nullable, updatability unknown
                 switch (cols[i].K)
                 {
                     case Kind.Int: w.U8(0x26); w.U8(4); break;
