@@ -83,4 +83,15 @@ Public Module Ui
         sLocalDB = sProgramPath & "db.sdf"
         Return dir
     End Function
+
+    ''' <summary>The start as Main runs it behind the licence check: a new program folder, its local database, the saved
+    ''' settings and the schema upgrade. Leaves dbConnCE open on the new db.sdf.</summary>
+    Public Function StartProgram() As String
+        Dim dir = NewProgramFolder()
+        Assert.True(CreateLocalDatabase())
+        Assert.True(LoadSettings())
+        CalismaYiliGuncelle()
+        versiyon_kontrol()
+        Return dir
+    End Function
 End Module
