@@ -47,7 +47,6 @@ namespace System.Data.SqlServerCe
         }
 
         public new SqlCeDataReader ExecuteReader() { return Reader(false); }
-        public new SqlCeDataReader ExecuteReader(CommandBehavior behavior) { return Reader(false); }
         protected override DbDataReader ExecuteDbDataReader(CommandBehavior behavior) { return Reader(false); }
 
         /// <summary>A reader over the result; buffered (read whole at once) for the catalog views and when asked.</summary>
@@ -125,7 +124,6 @@ namespace System.Data.SqlServerCe
         public SqlCeParameter AddWithValue(string parameterName, object value) { return Add(new SqlCeParameter(parameterName, value)); }
         public override int Add(object value) { Add((SqlCeParameter)value); return items.Count - 1; }
 
-        public new SqlCeParameter this[int index] { get { return items[index]; } set { items[index] = value; } }
         public new SqlCeParameter this[string parameterName]
         {
             get

@@ -51,6 +51,7 @@ namespace System.Data.SqlServerCe
             SqliteFunction.RegisterFunction(typeof(CeLikeEscape));
         }
 
+        /// <summary>Registers the collation and LIKE (in the static constructor) before a connection opens.</summary>
         internal static void Register() { }
 
         /// <summary>SQL CE text to SQLite text; catalog is set when the result must be read whole before the caller goes on.</summary>
