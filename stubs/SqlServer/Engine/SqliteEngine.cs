@@ -363,6 +363,23 @@ namespace SqlServerStandIn
             while (pc < code.Count)
             {
                 var i = code[pc++];
+                try { if (Step(i, f, ref pc, out var ret)) return ret; }
+                catch (SqlErrorException e) when (StatementLevel.Contains(e.Number))
+                {
+                    error = e.Number; rowCount = 0;
+                    if (pending == null) pending = e;
+                }
+            }
+            return 0;
+        }
+
+        /// <summary>Errors after which SQL Server goes on with the next statement (the rest end the batch).</summary>
+        static readonly HashSet<int> StatementLevel = new HashSet<int> { 245, 241, 515, 2627, 2812, 8114, 8144, 201, 3902, 3903, 16915, 16916, 16917, 16905 };
+
+        bool Step(Ins i, Frame f, ref int pc, out long ret)
+        {
+            ret = 0;
+            {
                 switch (i.Op)
                 {
                     case Op.Sql: RunSql(i.Q, f); break;
@@ -378,7 +395,7 @@ namespace SqlServerStandIn
                         }
                     case Op.Jump: pc = i.Target; break;
                     case Op.JumpIfNot: { var c = Eval(i.Q, f); error = 0; if (!(c is long l && l != 0)) pc = i.Target; break; }
-                    case Op.Return: return i.Q == null ? 0 : Convert.ToInt64(SqliteEngine.ToType(Eval(i.Q, f), new VarInfo { Type = "int", T = VT.Int }) ?? 0L);
+                    case Op.Return: ret = i.Q == null ? 0 : Convert.ToInt64(SqliteEngine.ToType(Eval(i.Q, f), new VarInfo { Type = "int", T = VT.Int }) ?? 0L); return true;
                     case Op.Exec: ExecProc(i, f); break;
                     case Op.Tran: Tran(i.Name); break;
                     case Op.SetOpt:
@@ -401,7 +418,7 @@ namespace SqlServerStandIn
                         break;
                 }
             }
-            return 0;
+            return false;
         }
 
         void Tran(string kind)
@@ -419,10 +436,13 @@ namespace SqlServerStandIn
             if (!cmds.TryGetValue(q.Sql, out var c))
             {
                 c = con.CreateCommand(); c.CommandText = q.Sql;
-                foreach (var p in q.Params) c.Parameters.Add(new SqliteParameter(":" + p, DBNull.Value));
                 cmds[q.Sql] = c;
             }
-            foreach (var p in q.Params) c.Parameters[":" + p].Value = Param(p, f) ?? DBNull.Value;
+            foreach (var p in q.Params)
+            {
+                if (!c.Parameters.Contains(":" + p)) c.Parameters.Add(new SqliteParameter(":" + p, DBNull.Value));
+                c.Parameters[":" + p].Value = Param(p, f) ?? DBNull.Value;
+            }
             return c;
         }
 
@@ -481,13 +501,7 @@ namespace SqlServerStandIn
                 if (q.DroppedTable != null) { var c = con.CreateCommand(); c.CommandText = "DELETE FROM main._tsql_objects WHERE parent = $t"; c.Parameters.AddWithValue("$t", q.DroppedTable); c.ExecuteNonQuery(); }
                 rowCount = 0; error = 0;
             }
-            catch (SqliteException e)
-            {
-                var m = Map(e);
-                if (e.SqliteErrorCode != 19) throw m;   // only constraint violations end just the statement
-                error = m.Number; rowCount = 0;
-                if (pending == null) pending = m;
-            }
+            catch (SqliteException e) { throw Map(e); }
         }
 
         List<object[]> Rows(Q q, Frame f, out ResultSet rs)
