@@ -48,7 +48,6 @@ namespace System.Data.SqlServerCe
         {
             SqliteFunction.RegisterFunction(typeof(CeCollation));
             SqliteFunction.RegisterFunction(typeof(CeLike));
-            SqliteFunction.RegisterFunction(typeof(CeLikeEscape));
         }
 
         /// <summary>Registers the collation and LIKE (in the static constructor) before a connection opens.</summary>
@@ -178,27 +177,26 @@ namespace System.Data.SqlServerCe
             public override int Compare(string a, string b) { return SqlCeDialect.Compare(a, b); }
         }
 
-        // LIKE with the same folding (SQLite's own folds ASCII letters only); % and _ as in SQL CE.
+        // LIKE with the same folding (SQLite's own folds ASCII letters only); % and _ as in SQL CE (ESCAPE is never used).
         static readonly Dictionary<string, Regex> LikeCache = new Dictionary<string, Regex>();
 
-        internal static object Like(object pattern, object value, char escape)
+        internal static object Like(object pattern, object value)
         {
             if (pattern is DBNull || value is DBNull || pattern == null || value == null) return DBNull.Value;
-            string p = Fold(Convert.ToString(pattern, CultureInfo.InvariantCulture)), key = escape + p;
+            string p = Fold(Convert.ToString(pattern, CultureInfo.InvariantCulture));
             Regex rx;
             lock (LikeCache)
-                if (!LikeCache.TryGetValue(key, out rx))
+                if (!LikeCache.TryGetValue(p, out rx))
                 {
                     var sb = new StringBuilder("^");
                     for (int i = 0; i < p.Length; i++)
                     {
-                        if (p[i] == escape && i + 1 < p.Length) sb.Append(Regex.Escape(p[++i].ToString()));
-                        else if (p[i] == '%') sb.Append(".*");
+                        if (p[i] == '%') sb.Append(".*");
                         else if (p[i] == '_') sb.Append('.');
                         else sb.Append(Regex.Escape(p[i].ToString()));
                     }
                     if (LikeCache.Count > 500) LikeCache.Clear();
-                    LikeCache[key] = rx = new Regex(sb.Append('$').ToString(), RegexOptions.Singleline | RegexOptions.CultureInvariant);
+                    LikeCache[p] = rx = new Regex(sb.Append('$').ToString(), RegexOptions.Singleline | RegexOptions.CultureInvariant);
                 }
             return rx.IsMatch(Fold(Convert.ToString(value, CultureInfo.InvariantCulture))) ? 1 : 0;
         }
@@ -206,17 +204,7 @@ namespace System.Data.SqlServerCe
         [SqliteFunction(Name = "like", Arguments = 2, FuncType = FunctionType.Scalar)]
         sealed class CeLike : SqliteFunction
         {
-            public override object Invoke(object[] args) { return Like(args[0], args[1], '\0'); }
-        }
-
-        [SqliteFunction(Name = "like", Arguments = 3, FuncType = FunctionType.Scalar)]
-        sealed class CeLikeEscape : SqliteFunction
-        {
-            public override object Invoke(object[] args)
-            {
-                var e = Convert.ToString(args[2], CultureInfo.InvariantCulture);
-                return Like(args[0], args[1], string.IsNullOrEmpty(e) ? '\0' : e[0]);
-            }
+            public override object Invoke(object[] args) { return Like(args[0], args[1]); }
         }
     }
 }
