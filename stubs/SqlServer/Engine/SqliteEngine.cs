@@ -397,7 +397,7 @@ namespace SqlServerStandIn
                     case Op.JumpIfNot: { var c = Eval(i.Q, f); error = 0; if (!(c is long l && l != 0)) pc = i.Target; break; }
                     case Op.Return: ret = i.Q == null ? 0 : Convert.ToInt64(SqliteEngine.ToType(Eval(i.Q, f), new VarInfo { Type = "int", T = VT.Int }) ?? 0L); return true;
                     case Op.Exec: ExecProc(i, f); break;
-                    case Op.Tran: Tran(i.Name); break;
+                    case Op.Tran: Tran(i.Name, i.Text); break;
                     case Op.SetOpt:
                         {
                             var on = i.Names.Last() == "ON";
@@ -421,14 +421,19 @@ namespace SqlServerStandIn
             return false;
         }
 
-        void Tran(string kind)
+        readonly HashSet<string> userSavepoints = new HashSet<string>(StringComparer.OrdinalIgnoreCase);
+
+        void Tran(string kind, string name)
         {
             rowCount = 0;
             if (kind == "BEGIN") { if (tranCount == 0) Exec("BEGIN IMMEDIATE"); tranCount++; return; }
             if (tranCount == 0)
-                throw new SqlErrorException("The " + kind + " TRANSACTION request has no corresponding BEGIN TRANSACTION.", kind == "COMMIT" ? 3902 : 3903);
-            if (kind == "COMMIT") { if (--tranCount == 0) Exec("COMMIT"); }
-            else { Exec("ROLLBACK"); tranCount = 0; savepoints = 0; }
+                throw new SqlErrorException(kind == "SAVE" ? "Cannot issue SAVE TRANSACTION when there is no active transaction." : "The " + kind + " TRANSACTION request has no corresponding BEGIN TRANSACTION.", kind == "COMMIT" ? 3902 : kind == "SAVE" ? 628 : 3903);
+            var sp = "\"u_" + name?.Replace("\"", "") + "\"";
+            if (kind == "SAVE") { Exec("SAVEPOINT " + sp); userSavepoints.Add(name); }
+            else if (kind == "COMMIT") { if (--tranCount == 0) { Exec("COMMIT"); userSavepoints.Clear(); } }
+            else if (name != null && userSavepoints.Contains(name)) Exec("ROLLBACK TO " + sp);
+            else { Exec("ROLLBACK"); tranCount = 0; savepoints = 0; userSavepoints.Clear(); }
         }
 
         SqliteCommand Cmd(Q q, Frame f)

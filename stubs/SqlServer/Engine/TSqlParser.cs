@@ -181,12 +181,17 @@ namespace SqlServerStandIn
                 case "CONTINUE": p++; if (loops.Count == 0) throw Syntax(); Emit(Op.Jump).Target = loops.Peek().cont; return;
                 case "BEGIN":
                     if (At(1).Is("TRAN") || At(1).Is("TRANSACTION")) { p += 2; if (IsName(Cur) && !StartsStatement(Cur) && !At(1).IsOp(":")) p++; Emit(Op.Tran).Name = "BEGIN"; return; }
+                    if (At(1).Is("TRY") || At(1).Is("CATCH") || At(1).Is("DISTRIBUTED")) throw Fail<Exception>("BEGIN " + At(1).T);
                     p++;
                     while (!Cur.Is("END")) { if (Cur.K == TK.End) throw Syntax(); Stmt(); }
                     p++; return;
-                case "COMMIT": case "ROLLBACK":
-                    p++; if (Accept("TRAN") || Accept("TRANSACTION") || Accept("WORK")) { if (IsName(Cur) && !StartsStatement(Cur) && !At(1).IsOp(":")) p++; }
-                    Emit(Op.Tran).Name = k.U; return;
+                case "COMMIT": case "ROLLBACK": case "SAVE":
+                    {
+                        p++; var tr = Emit(Op.Tran); tr.Name = k.U;
+                        if (Accept("TRAN") || Accept("TRANSACTION") || Accept("WORK")) { if (IsName(Cur) && !StartsStatement(Cur) && !At(1).IsOp(":")) tr.Text = Name(); }
+                        else if (k.U == "SAVE") throw Syntax();
+                        return;
+                    }
                 case "GOTO": { p++; var g = Emit(Op.Jump); g.Name = Name(); gotos.Add(g); return; }
                 case "RETURN":
                     {
