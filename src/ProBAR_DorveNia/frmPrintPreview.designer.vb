@@ -1,5 +1,6 @@
 Imports PrilaLio
 Namespace Global.ProBAR_DorveNia
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class frmPrintPreview
     Inherits System.Windows.Forms.Form
 
