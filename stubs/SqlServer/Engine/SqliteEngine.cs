@@ -609,7 +609,7 @@ namespace SqlServerStandIn
 
         void Dml(Q q, Frame f)
         {
-            bool local = !q.Table.Contains("\".\"") && q.DmlOp != "TRUNCATE";
+            bool local = !q.Table.Contains("].[") && q.DmlOp != "TRUNCATE";
             var trigs = local ? Triggers(q.TableName).Where(t => t[1].Split(',').Contains(q.DmlOp)).ToList() : new List<string[]>();
             int n;
             if (trigs.Count == 0)
@@ -670,7 +670,7 @@ namespace SqlServerStandIn
             if (q.DmlOp == "INSERT" && n > 0)
             {
                 LoadSchema();
-                var key = q.Table.Contains("\".\"") ? q.Table.Replace("\"", "") : q.TableName;
+                var key = q.Table.Contains("].[") ? q.Table.Replace("[", "").Replace("]", "") : q.TableName;
                 if (identityTables.Contains(key)) identity = Eval(new Q { Sql = "SELECT last_insert_rowid()" }, null);
             }
             if (!nocount) onResult(new StatementResult { RowCount = n });
@@ -784,10 +784,9 @@ namespace SqlServerStandIn
         static SqlErrorException Map(SqliteException e)
         {
             var msg = e.Message;
-            int k = msg.IndexOf("SQLite Error " , StringComparison.Ordinal);
             var m = Regex.Match(msg, @"'?SQLite Error \d+: '(.*)'\.?$", RegexOptions.Singleline);
             var text = m.Success ? m.Groups[1].Value : msg;
-            string Obj(string s) { s = s.Trim(); int d = s.LastIndexOf('.'); return d >= 0 && !s.StartsWith("\"") ? s.Substring(d + 1) : s.Trim('"'); }
+            string Obj(string s) { s = s.Trim().Replace("[", "").Replace("]", "").Replace("\"", ""); return s.Substring(s.LastIndexOf('.') + 1); }
             Match x;
             if ((x = Regex.Match(text, @"^no such table: (.*)$")).Success) return new SqlErrorException("Invalid object name '" + Obj(x.Groups[1].Value) + "'.", 208);
             if ((x = Regex.Match(text, @"^no such column: (.*)$")).Success) return new SqlErrorException("Invalid column name '" + Obj(x.Groups[1].Value) + "'.", 207);
@@ -797,6 +796,7 @@ namespace SqlServerStandIn
             if ((x = Regex.Match(text, @"^table (.*) has no column named (.*)$")).Success) return new SqlErrorException("Invalid column name '" + x.Groups[2].Value + "'.", 207);
             if (text.StartsWith("UNIQUE constraint failed")) return new SqlErrorException("Violation of PRIMARY KEY or UNIQUE KEY constraint: " + text + ". Cannot insert duplicate key.", 2627, 14);
             if (text.StartsWith("NOT NULL constraint failed")) return new SqlErrorException("Cannot insert the value NULL into column: " + text + ".", 515);
+            if (text.StartsWith("Conversion failed") || text.StartsWith("Error converting")) return new SqlErrorException(text, text.Contains("date") ? 241 : 245);
             if (text.Contains("syntax error")) return new SqlErrorException("Incorrect syntax: " + text, 102, 15);
             if (text.Contains("database is locked") || text.Contains("busy")) return new SqlErrorException("Lock request time out period exceeded.", 1222);
             return new SqlErrorException(text, 50000);

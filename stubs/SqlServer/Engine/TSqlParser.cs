@@ -85,7 +85,7 @@ namespace SqlServerStandIn
         void Expect(string w) { if (!Accept(w)) throw Syntax(); }
         void ExpectOp(string o) { if (!AcceptOp(o)) throw Syntax(); }
         SqlErrorException Syntax() => new SqlErrorException(Cur.K == TK.End ? "Incorrect syntax near the end of the batch." : "Incorrect syntax near '" + Cur.T + "'.", Cur.K == TK.Word && Reserved.Contains(Cur.T) ? 156 : 102, 15);
-        static string Qi(string name) => "\"" + name.Replace("\"", "\"\"") + "\"";
+        static string Qi(string name) => "[" + name.Replace("]", "") + "]";   // brackets: SQLite never reads them as a string
         static string Ql(string s) => "'" + s.Replace("'", "''") + "'";
         bool IsName(Tok k) => k.K == TK.QId || (k.K == TK.Word && !Reserved.Contains(k.T));
         string Name() { var k = Cur; if (k.K != TK.QId && k.K != TK.Word) throw Syntax(); p++; return k.T; }
@@ -650,7 +650,7 @@ namespace SqlServerStandIn
             return top;
         }
 
-        static string UnQi(string s) { int i = s.LastIndexOf('"', s.Length - 2); return s.Substring(i + 1, s.Length - i - 2).Replace("\"\"", "\""); }
+        static string UnQi(string s) { int i = s.LastIndexOf('['); return s.Substring(i + 1, s.Length - i - 2); }
 
         void FromList(StringBuilder sb)
         {
@@ -786,6 +786,7 @@ namespace SqlServerStandIn
         E Plus(E a, E b)
         {
             if (a.T == VT.Str && b.T == VT.Str) return new E("(" + a.S + " || " + b.S + ")", VT.Str);
+            if (a.T == VT.Str && IsNum(b.T) || b.T == VT.Str && IsNum(a.T)) return new E("tsql_add(" + a.S + ", " + b.S + ")", IsNum(a.T) ? a.T : b.T);
             if ((IsNum(a.T) && b.K == 3 && b.T != VT.Str) || (IsNum(b.T) && a.K == 3 && a.T != VT.Str) || (IsNum(a.T) && IsNum(b.T)))
                 return new E("(" + a.S + " + " + b.S + ")", NumType(a, b));
             return new E("tsql_add(" + a.S + ", " + b.S + ")", a.T == VT.Str || b.T == VT.Str ? VT.Str : IsNum(a.T) ? a.T : IsNum(b.T) ? b.T : VT.Unknown);
