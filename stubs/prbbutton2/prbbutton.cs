@@ -40,7 +40,7 @@ namespace prbbutton2
             Rectangle strip = Rectangle.Empty;
             if (caption.Length > 0)
             {
-                int h = Math.Min(area.Height, TextRenderer.MeasureText(g, caption, CaptionFont, new Size(area.Width, 0), TextFormatFlags.WordBreak).Height);
+                int h = Math.Min(area.Height, (int)Math.Ceiling(g.MeasureString(caption, CaptionFont, area.Width).Height));
                 int y = (captionAlign & (ContentAlignment.TopLeft | ContentAlignment.TopCenter | ContentAlignment.TopRight)) != 0 ? 0
                       : (captionAlign & (ContentAlignment.MiddleLeft | ContentAlignment.MiddleCenter | ContentAlignment.MiddleRight)) != 0 ? (area.Height - h) / 2
                       : area.Height - h;
@@ -61,11 +61,15 @@ namespace prbbutton2
             {
                 if (captionBackColor.A != 0)
                     using (Brush b = new SolidBrush(captionBackColor)) g.FillRectangle(b, strip);
-                TextFormatFlags f = TextFormatFlags.WordBreak | TextFormatFlags.VerticalCenter |
-                    ((captionAlign & (ContentAlignment.TopLeft | ContentAlignment.MiddleLeft | ContentAlignment.BottomLeft)) != 0 ? TextFormatFlags.Left
-                    : (captionAlign & (ContentAlignment.TopRight | ContentAlignment.MiddleRight | ContentAlignment.BottomRight)) != 0 ? TextFormatFlags.Right
-                    : TextFormatFlags.HorizontalCenter);
-                TextRenderer.DrawText(g, caption, CaptionFont, strip, Enabled ? captionForeColor : SystemColors.GrayText, f);
+                using (StringFormat f = new StringFormat())
+                using (Brush fore = new SolidBrush(Enabled ? captionForeColor : SystemColors.GrayText))
+                {
+                    f.LineAlignment = StringAlignment.Center;
+                    f.Alignment = (captionAlign & (ContentAlignment.TopLeft | ContentAlignment.MiddleLeft | ContentAlignment.BottomLeft)) != 0 ? StringAlignment.Near
+                        : (captionAlign & (ContentAlignment.TopRight | ContentAlignment.MiddleRight | ContentAlignment.BottomRight)) != 0 ? StringAlignment.Far
+                        : StringAlignment.Center;
+                    g.DrawString(caption, CaptionFont, fore, strip, f);
+                }
             }
             if (pressed) ControlPaint.DrawBorder3D(g, ClientRectangle, Border3DStyle.SunkenOuter);
         }
@@ -84,6 +88,8 @@ namespace prbbutton2
 
         protected override void OnClick(EventArgs e)
         {
+            // Click comes before MouseUp, and a handler may open a modal form: release first.
+            if (pressed) { pressed = false; Invalidate(); }
             base.OnClick(e);
             EventHandler h = pClick;
             if (h != null) h(this, e);
