@@ -15,12 +15,13 @@ Public Module Ui
     Public ReadOnly Answers As New Queue(Of DialogResult)
     Public FormHandler As Func(Of Form, Boolean)
 
-    Private ReadOnly Work As New BlockingCollection(Of Action)
+    Private Work As BlockingCollection(Of Action)
     Private UiThread As Thread
     Private Deadline As Date = Date.MaxValue
 
     Public Sub Run(body As Action, Optional seconds As Integer = 90)
         If UiThread Is Nothing Then
+            Work = New BlockingCollection(Of Action)
             UiThread = New Thread(AddressOf Loop_) With {.IsBackground = True}
             UiThread.SetApartmentState(ApartmentState.STA)
             UiThread.Start()
@@ -38,7 +39,10 @@ Public Module Ui
                          done.Set()
                      End Try
                  End Sub)
-        If Not done.Wait((seconds + 30) * 1000) Then Throw New TimeoutException("UI thread is stuck")
+        If Not done.Wait((seconds + 30) * 1000) Then
+            UiThread = Nothing ' left behind; the next test gets a fresh one
+            Throw New TimeoutException("the test body is stuck: " & String.Join(" | ", Messages))
+        End If
         Deadline = Date.MaxValue
         If TimedOut Then TimedOut = False : Throw New TimeoutException("a window stayed open: " & String.Join(" | ", Messages))
         If failure IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(failure).Throw()
@@ -47,10 +51,11 @@ Public Module Ui
     Private TimedOut As Boolean
 
     Private Sub Loop_()
+        Dim queue = Work
         Dim t As New Windows.Forms.Timer With {.Interval = 100}
         AddHandler t.Tick, AddressOf Tick
         t.Start()
-        For Each a In Work.GetConsumingEnumerable()
+        For Each a In queue.GetConsumingEnumerable()
             a()
         Next
     End Sub
