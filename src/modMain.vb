@@ -43,7 +43,7 @@ Module modMain
     Public sPelletorDB As String = ""
     Public sZENDARIA_MASTER As String = "ZENDARIA_MASTER"
     Public sRegisterInformation As String = "http://www.vendor.example/register/register_information.xml"
-    Public sRegisterInformationAlternatif As String = "http://203.0.113.22/register/register_information.xml"
+    Public sRegisterInformationAlternatif As String = "http://" & glb_sUpgradeUrl & "/register/register_information.xml"
     Public sRegisterInformationAlternatif2 As String = "http://10.0.0.9/register/register_information.xml"
 
     Public glb_Versiyon As String = "1.0"
@@ -57,7 +57,7 @@ Module modMain
     ''' </summary>
     Public sUpgradeDosya As String = sProgramPath & "Upgrade.xml"
     Public sUpgradeURL As String = "http://www.vendor.example/updates/MobileUpdates/update_information2005.xml"
-    Public sUpgradeURLAlternatif As String = "http://203.0.113.22/updates/MobileUpdates/update_information2005.xml"
+    Public sUpgradeURLAlternatif As String = "http://" & glb_sUpgradeUrl & "/updates/MobileUpdates/update_information2005.xml"
     Public sUpgradeEXEAdi As String
     Public sProgVersiyon As String = "01.02.24-2005"
 
