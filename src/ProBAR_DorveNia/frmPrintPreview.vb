@@ -268,6 +268,7 @@ L0:
 
         If glb_PrnUse <> "IP" Then
             sHandle = sPrinterPort
+            cboCOMPORT.Text = sPrinterPort
         Else
             LoadComboPrinterIP()
             sHandle = glb_PrinterIP
