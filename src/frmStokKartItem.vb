@@ -183,7 +183,8 @@ HataBarkodGetir:
                 End If
 
                 .STKBARITEMNO = 1
-                .STKBARSTKKOD = txtSTKBARKOD.Text
+                .STKBARKOD = txtSTKBARKOD.Text
+                .STKBARSTKKOD = cSTKKART.STKKOD
                 .STKBARKATSAYI = txtSTKBARKATSAYI.Text
                 .bTransfer = 2
                 .Insert_Local()
