@@ -13,8 +13,8 @@ Public Class frmZiyaretTakip
 
     End Sub
 
-    Dim cZIYARET_HAREKETLERI As New clsZIYARET_HAREKETLERI(True)
-    Public cCARKART As clsCARKART
+    Dim cZIYARET_HAREKETLERI As New clsZIYARET_HAREKETLERI(False)
+    Public cCARKART As New clsCARKART(True)
 
     Public Result As MsgBoxResult = MsgBoxResult.Cancel
 
