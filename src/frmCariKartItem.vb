@@ -457,11 +457,12 @@ L0:
         Dim sCARKOD As String
         Dim DR As SqlCeDataReader
         Dim DR2 As SqlClient.SqlDataReader
-        ' The online path uses dbConn as it is. The connection must already be open here.
+        ' The online path (re)opens the server connection and leaves it open.
         If modMain.bOnlineCariKart = 1 Then
             Dim SQL2 As New SqlClient.SqlCommand
+            modUtility.StartDBConn()
             SQL2.Connection = dbConn
-            SQL2.CommandText = "SELECT TOP 1 CARKOD AS MaxCARKOD FROM tbCARKART  " & _
+            SQL2.CommandText = "SELECT TOP 1 CARKOD AS MaxCARKOD FROM CARKART  " & _
                                 "WITH (NOLOCK) " & _
                                 "WHERE CARKOD Like @CARKOD " & _
                                 "ORDER BY CARKOD DESC "
@@ -494,7 +495,7 @@ L4:
             Dim SQL As New SqlClient.SqlCommand
             SQL.Connection = dbConn
             SQL.CommandText = "SELECT TOP 1 CARKOD AS MaxCARKOD " & _
-                              "FROM tbCARKART WITH (NOLOCK) " & _
+                              "FROM CARKART WITH (NOLOCK) " & _
                               "WHERE CARKOD Like @CARKOD " & _
                               "ORDER BY CARKOD DESC "
             ' Without "%" the LIKE matches only the candidate itself.
