@@ -128,7 +128,7 @@ hata:
         Dim baglantiKuruldu As Boolean
         With frmSelect
             .FormSelect(ModuleNumber.Faturalar)
-            If .Result = MsgBoxResult.Yes Then
+            If .Result = MsgBoxResult.Ok Then
 
                 ' When this setting is 1, customers and invoices are sent as soon as a new invoice
                 ' is saved.
@@ -183,7 +183,7 @@ hata:
         faturaID = lwList.FocusedItem.Text
         With frmFis
             .FormEdit_Fatura(faturaID)
-            If .Result = MsgBoxResult.Yes Then
+            If .Result = MsgBoxResult.Ok Then
                 RefreshList()
             End If
             .Dispose()

@@ -301,23 +301,23 @@ localHandler:
             ' An empty combo or its placeholder text means no filter on that special code.
             If cmbOzelKod1.Text <> "" And cmbOzelKod1.Text <> "<Özel Kod 1>" Then
                 sSQL = sSQL & " AND STKOZKOD1 = @OZKOD1"
-                lstParams.Add(New KeyValuePair(Of String, String)("@OZKOD1", cOZELKOD1.OZKODKODU))
+                lstParams.Add(New KeyValuePair(Of String, String)("@OZKOD1", cmbOzelKod1.SelectedItem.sKod))
             End If
             If cmbOzelKod2.Text <> "" And cmbOzelKod2.Text <> "<Özel Kod 2>" Then
                 sSQL = sSQL & " AND STKOZKOD2 =  @OZKOD2"
-                lstParams.Add(New KeyValuePair(Of String, String)("@OZKOD2", cOZELKOD2.OZKODKODU))
+                lstParams.Add(New KeyValuePair(Of String, String)("@OZKOD2", cmbOzelKod2.SelectedItem.sKod))
             End If
             If cmbOzelKod3.Text <> "" And cmbOzelKod3.Text <> "<Özel Kod 3>" Then
                 sSQL = sSQL & " AND STKOZKOD3 =  @OZKOD3"
-                lstParams.Add(New KeyValuePair(Of String, String)("@OZKOD3", cOZELKOD3.OZKODKODU))
+                lstParams.Add(New KeyValuePair(Of String, String)("@OZKOD3", cmbOzelKod3.SelectedItem.sKod))
             End If
             If cmbOzelKod4.Text <> "" And cmbOzelKod4.Text <> "<Özel Kod 4>" Then
                 sSQL = sSQL & " AND STKOZKOD4 =  @OZKOD4"
-                lstParams.Add(New KeyValuePair(Of String, String)("@OZKOD4", cOZELKOD4.OZKODKODU))
+                lstParams.Add(New KeyValuePair(Of String, String)("@OZKOD4", cmbOzelKod4.SelectedItem.sKod))
             End If
             If cmbOzelKod5.Text <> "" And cmbOzelKod5.Text <> "<Özel Kod 5>" Then
                 sSQL = sSQL & " AND STKOZKOD5 =  @OZKOD5"
-                lstParams.Add(New KeyValuePair(Of String, String)("@OZKOD5", cOZELKOD5.OZKODKODU))
+                lstParams.Add(New KeyValuePair(Of String, String)("@OZKOD5", cmbOzelKod5.SelectedItem.sKod))
             End If
             If optKod.Checked Then
                 'S.Kodu seçildi

@@ -228,13 +228,13 @@ Partial Public Class frmFis
 
     '===============================================================================================================================
     'Type of Dependent objects to a specific Form
-    Private cCARKART As clsCARKART ' Cari Kart Class
+    Private cCARKART As New clsCARKART(True) ' Cari Kart Class
     ''' <summary>
     ''' This is a second clsCARKART instance, so the target account loads apart from cCARKART.
     ''' Changing one does not change the other.
     ''' </summary>
-    Private cCARKART_KARSI As clsCARKART ' Cari Kart Class For Stock Changing Receipts Target Account
-    Private cKASAKART As clsKASAKART ' Kasa Kart Class
+    Private cCARKART_KARSI As New clsCARKART(True) ' Cari Kart Class For Stock Changing Receipts Target Account
+    Private cKASAKART As New clsKASAKART(True) ' Kasa Kart Class
     ''' <summary>
     ''' ArrayList holds items as Object. Each element read back must be cast to DEPOSTOKMIKTAR, and
     ''' a wrong type shows up only at run time as an InvalidCastException.
@@ -242,23 +242,23 @@ Partial Public Class frmFis
     Private arrDEPOSTOKMIKTAR As ArrayList
     Private DEPOSTOKMIKTAR1 As DEPOSTOKMIKTAR
 
-    Private cSTKFIS As clsSTKFIS ' Stok Fis Class
-    Private cFATFIS As clsFATFIS ' Fatura Fis Class
-    Private cIRSFIS As clsIRSFIS ' Irsaliye Fis Class
-    Private cSIPFIS As clsSIPFIS ' Siparis Fis Classs
-    Private cCARFIS As clsCARFIS ' Cari Fis Class
-    Private cKASFISTIP As clsKASFISTIP ' Kasa Fis Tipi Class
-    Private cKASGENFISTIP As clsKASGENFISTIP ' Kasa Genel Fis Tipi Class
-    Private cSTKFISTIP As clsSTKFISTIP ' Stok Fis Tipi Class
-    Private cSTKGENFISTIP As clsSTKGENFISTIP ' Stok Genel Fis Tipi Class
-    Private cIRSFISTIP As clsIRSFISTIP ' Irsaliye Fis Tipi Class
-    Private cIRSGENFISTIP As clsIRSGENFISTIP ' Irsaliye Genel Fis Tipi Class
-    Private cFATFISTIP As clsFATFISTIP ' Faturafis Fis Tipi Class
-    Private cFATGENFISTIP As clsFATGENFISTIP ' Faturafis Genel Fis Tipi Class
-    Private cSIPFISTIP As clsSIPFISTIP ' Siparis Fis Tipi Class
-    Private cSIPGENFISTIP As clsSIPGENFISTIP ' Siparis Genel Fis Tipi Class
-    Private cCARFISTIP As clsCARFISTIP ' Cari Fis Tipi Class
-    Private cCARGENFISTIP As clsCARGENFISTIP ' Cari Genel Fis Tipi Class
+    Private cSTKFIS As New clsSTKFIS(True) ' Stok Fis Class
+    Private cFATFIS As New clsFATFIS(True) ' Fatura Fis Class
+    Private cIRSFIS As New clsIRSFIS(True) ' Irsaliye Fis Class
+    Private cSIPFIS As New clsSIPFIS(True) ' Siparis Fis Classs
+    Private cCARFIS As New clsCARFIS(True) ' Cari Fis Class
+    Private cKASFISTIP As New clsKASFISTIP(True) ' Kasa Fis Tipi Class
+    Private cKASGENFISTIP As New clsKASGENFISTIP(True) ' Kasa Genel Fis Tipi Class
+    Private cSTKFISTIP As New clsSTKFISTIP(True) ' Stok Fis Tipi Class
+    Private cSTKGENFISTIP As New clsSTKGENFISTIP(True) ' Stok Genel Fis Tipi Class
+    Private cIRSFISTIP As New clsIRSFISTIP(True) ' Irsaliye Fis Tipi Class
+    Private cIRSGENFISTIP As New clsIRSGENFISTIP(True) ' Irsaliye Genel Fis Tipi Class
+    Private cFATFISTIP As New clsFATFISTIP(True) ' Faturafis Fis Tipi Class
+    Private cFATGENFISTIP As New clsFATGENFISTIP(True) ' Faturafis Genel Fis Tipi Class
+    Private cSIPFISTIP As New clsSIPFISTIP(True) ' Siparis Fis Tipi Class
+    Private cSIPGENFISTIP As New clsSIPGENFISTIP(True) ' Siparis Genel Fis Tipi Class
+    Private cCARFISTIP As New clsCARFISTIP(True) ' Cari Fis Tipi Class
+    Private cCARGENFISTIP As New clsCARGENFISTIP(True) ' Cari Genel Fis Tipi Class
     Private cDEPSTKKART As clsDEPSTKKART ' Depo Bazinda Stok Miktari Class
     Private cADRESLER As clsADRESLER ' Adres Kart Class
     '===============================================================================================================================
@@ -317,7 +317,7 @@ Partial Public Class frmFis
     ''' This is also an untyped ArrayList. Elements come back as Object and need a cast to
     ''' STOKMIKTAR.
     ''' </summary>
-    Dim arSTOKMIKTAR As ArrayList
+    Dim arSTOKMIKTAR As New ArrayList
     Dim STOKMIKTAR1 As STOKMIKTAR
     ''' <summary>
     ''' bFirstCom starts as False.
@@ -333,9 +333,9 @@ Partial Public Class frmFis
     Public cOZELKOD3 As clsOZELKOD
     Public cOZELKOD4 As clsOZELKOD
     Public cOZELKOD5 As clsOZELKOD
-    Public cFISOZELKOD1 As clsOZELKOD
-    Public cFISOZELKOD2 As clsOZELKOD
-    Public cFISOZELKOD3 As clsOZELKOD
+    Public cFISOZELKOD1 As New clsOZELKOD(True)
+    Public cFISOZELKOD2 As New clsOZELKOD(True)
+    Public cFISOZELKOD3 As New clsOZELKOD(True)
     ''' <summary>
     ''' Both names get the DataTable type: in VB.NET, one As clause covers every name in a Dim list.
     ''' Neither is a Variant or Object, and both are Nothing until assigned.
@@ -350,11 +350,11 @@ Partial Public Class frmFis
     ''' This is an untyped ArrayList as well. Nothing here limits what it holds, so duplicates are
     ''' kept unless the code that fills it checks for them.
     ''' </summary>
-    Dim clBarkodlar As ArrayList
+    Dim clBarkodlar As New ArrayList
     ''' <summary>
     ''' cSATPLSKART is Nothing until it is assigned.
     ''' </summary>
-    Dim cSATPLSKART As clsSATPLSKART
+    Dim cSATPLSKART As New clsSATPLSKART(True)
 #End Region
 
 End Class
