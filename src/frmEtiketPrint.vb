@@ -874,10 +874,10 @@ L0:
                 myReader.Dispose()
 
                 Me.cboBarkod.Items.Clear()
-
-                ' The command still holds @STKKOD, and @STKOZKOD1 when a filter is set, from the
+                ' The command still holds @STKKOD from the first query (and @STKOZKOD1, which the
+                ' barcode table has no column for; the card passed that filter above).
                 ' first query. Both values are reused here.
-                .CommandText = "SELECT  STKBARKOD FROM tbSTKBARKOD  WHERE STKBARSTKKOD = @STKKOD" & sWHERE
+                .CommandText = "SELECT  STKBARKOD FROM tbSTKBARKOD  WHERE STKBARSTKKOD = @STKKOD"
 
                 myReader = .ExecuteReader()
                 While myReader.Read
@@ -942,7 +942,7 @@ L0:
 
             myCommand = New SqlClient.SqlCommand
             myCommand.Connection = dbConn
-            myCommand.CommandText = "SELECT  STKBARKOD FROM STKBARKOD  WHERE STKBARSTKKOD = @STKKOD" & sWHERE
+            myCommand.CommandText = "SELECT  STKBARKOD FROM STKBARKOD  WHERE STKBARSTKKOD = @STKKOD"
             myCommand.Parameters.AddWithValue("@STKKOD", sCode)
             If sWHERE <> "" Then myCommand.Parameters.AddWithValue("@STKOZKOD1", glb_sSTKOZKOD1)
 
