@@ -874,9 +874,9 @@ L0:
                 myReader.Dispose()
 
                 Me.cboBarkod.Items.Clear()
+
                 ' The command still holds @STKKOD from the first query (and @STKOZKOD1, which the
                 ' barcode table has no column for; the card passed that filter above).
-                ' first query. Both values are reused here.
                 .CommandText = "SELECT  STKBARKOD FROM tbSTKBARKOD  WHERE STKBARSTKKOD = @STKKOD"
 
                 myReader = .ExecuteReader()
