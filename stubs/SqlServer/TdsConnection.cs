@@ -175,6 +175,7 @@ namespace SqlServerStandIn
             {
                 var se = e as SqlErrorException;
                 Tds.Error(w, se?.Number ?? 50000, 1, se?.Severity ?? 16, e.Message, "", 1);
+                Console.Error.WriteLine($"error {se?.Number ?? 50000}: {e.Message} | {sql.Replace('\n', ' ').Replace('\r', ' ')}");
                 ok = false;
             }
             if (session.Database != db) Tds.EnvChange(w, 1, session.Database, db);

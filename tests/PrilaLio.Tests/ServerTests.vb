@@ -1,0 +1,127 @@
+''' <summary>Issue 6: the program against the SQL Server stand-in (stubs/SqlServer) through its own code: the connection
+''' test, one download step, one online lookup, one upload.</summary>
+Public Class ServerTests
+    Private Shared Function LocalScalar(sql As String) As Object
+        Using c As New SqlServerCe.SqlCeCommand With {.Connection = dbConnCE, .CommandText = sql}
+            Return c.ExecuteScalar()
+        End Using
+    End Function
+
+    ''' <summary>Ayarlar's Bağlantıyı Test Et with the saved server settings (the main menu's button needs its .resx):
+    ''' the error box for a wrong port, success for the stand-in's.</summary>
+    <Fact>
+    Public Sub ConnectionTestInAyarlarReachesTheServer()
+        Ui.Run(Sub()
+                   StartProgram()
+                   Using srv As New ServerStandIn()
+                       srv.PointProgramAtIt()
+                       Dim tests = 0, posted = False
+                       FormHandler = Function(f)
+                                         Dim a = TryCast(f, frmAyarlar)
+                                         If a Is Nothing OrElse posted Then Return True
+                                         posted = True ' clicked after this tick, so the boxes it shows are answered
+                                         a.BeginInvoke(Sub()
+                                                           Assert.Equal("127.0.0.1", a.txtServer.Text)
+                                                           Assert.Equal(CStr(srv.Port), a.txtPort.Text)
+                                                           a.txtPort.Text = CStr(srv.Port + 1) ' a wrong port first
+                                                           a.cmdConnTest.PerformClick()
+                                                           a.txtPort.Text = CStr(srv.Port)
+                                                           a.cmdConnTest.PerformClick()
+                                                           tests = 2
+                                                           a.Close()
+                                                       End Sub)
+                                         Return True
+                                     End Function
+                       With New frmAyarlar
+                           .ShowDialog()
+                           .Dispose()
+                       End With
+                       Assert.Equal(2, tests)
+                       Assert.StartsWith("Bağlantı hatası! :(", Messages(0))
+                       Assert.Equal("Bağlantı başarılı : )", Messages(1))
+                   End Using
+               End Sub, 120)
+    End Sub
+
+    ''' <summary>One Güncelle step (CARKART, all cards) after the change-tracking set-up (step 1): the server's cards
+    ''' come into tbCARKART.</summary>
+    <Fact>
+    Public Sub DownloadStepCopiesTheServerCardsIntoTheLocalTable()
+        Ui.Run(Sub()
+                   StartProgram()
+                   Using srv As New ServerStandIn()
+                       srv.PointProgramAtIt()
+                       srv.Exec("INSERT INTO CARKART (CARKOD, CARUNVAN, CARCALFLAG, CARBAKIYE) VALUES ('C1', 'Cari Bir', 1, 150.25);" &
+                                "INSERT INTO CARKART (CARKOD, CARUNVAN, CARCALFLAG) VALUES ('C2', 'Şeker Ltd', 1)")
+                       Alter_ColumnsAndTriggers()
+                       Assert.True(New clsCARKART(False).Download_All_FromServer(False))
+                       Assert.Empty(Messages)
+                       Assert.Equal("", srv.Errors)
+                       Assert.Equal(2, LocalScalar("SELECT COUNT(*) FROM tbCARKART"))
+                       Assert.Equal("Şeker Ltd", LocalScalar("SELECT CARUNVAN FROM tbCARKART WHERE CARKOD = 'C2'"))
+                       Assert.Equal(150.25, CDbl(LocalScalar("SELECT CARBAKIYE FROM tbCARKART WHERE CARKOD = 'C1'")))
+                   End Using
+               End Sub)
+    End Sub
+
+    ''' <summary>With online stock and cards, the card, its price and the account card are read from the server.</summary>
+    <Fact>
+    Public Sub OnlineLookupReadsTheServerRows()
+        Ui.Run(Sub()
+                   StartProgram()
+                   Using srv As New ServerStandIn()
+                       srv.PointProgramAtIt()
+                       modDatabase.SaveSetting("bOnlineStokKart", "1")
+                       modDatabase.SaveSetting("bOnlineCariKart", "1")
+                       Assert.True(LoadSettings())
+                       srv.Exec("INSERT INTO STKKART (STKKOD, STKCINSI, STKBIRIM, STKBAKIYE) VALUES ('S1', 'Stok Bir', 'AD', 7);" &
+                                "INSERT INTO STKFIYAT (STKFIYSTKKOD, STKFIYNO, STKFIYTUTAR, STKFIYDOVKOD) VALUES ('S1', 2, 12.5, 'TL');" &
+                                "INSERT INTO CARKART (CARKOD, CARUNVAN, CARBAKIYE) VALUES ('C1', 'Cari Bir', -40)")
+                       Dim stk As New clsSTKKART(True) With {.STKKOD = "S1"}
+                       Assert.True(stk.Select_Online())
+                       Assert.Equal("Stok Bir", stk.STKCINSI)
+                       Assert.Equal(7, stk.STKBAKIYE)
+                       Dim fiyat = GetStokFiyat("S1", -1, "", "2")
+                       Assert.Equal(12.5, fiyat.STKFIYTUTAR)
+                       Assert.Equal("TL", fiyat.STKFIYDOVKOD)
+                       Dim car As New clsCARKART(True) With {.CARKOD = "C1"}
+                       Assert.True(car.Select_Online())
+                       Assert.Equal("Cari Bir", car.CARUNVAN)
+                       Assert.Equal(-40, car.CARBAKIYE)
+                       Assert.Empty(Messages)
+                       Assert.Equal("", srv.Errors)
+                   End Using
+               End Sub)
+    End Sub
+
+    ''' <summary>An account card made on the handheld (as the card editor saves it: bTransfer 2) reaches CARKART with the
+    ''' next send and is marked sent; a code the server already has is moved on to a free one.</summary>
+    <Fact>
+    Public Sub NewAccountCardReachesTheServerWithTheNextSend()
+        Ui.Run(Sub()
+                   StartProgram()
+                   Using srv As New ServerStandIn()
+                       srv.PointProgramAtIt()
+                       srv.Exec("INSERT INTO CARKART (CARKOD, CARUNVAN) VALUES ('M001', 'Sunucudaki')")
+                       For Each kod In {"Y001", "M001"}
+                           With New clsCARKART(True)
+                               .CARKOD = kod : .CARUNVAN = "El terminali " & kod : .CARYETKILI = "Ayşe"
+                               .dteEditDate = Today : .CARCALFLAG = 1 : .bTransfer = 2
+                               .Insert_Local()
+                           End With
+                       Next
+                       Assert.True(StartDBConn())
+                       versiyon_kontrol_server()
+                       Assert.True(SendCariToServer())
+                       Assert.Empty(Messages)
+                       Assert.Equal("", srv.Errors)
+                       Assert.Equal("El terminali Y001", srv.Exec("SELECT CARUNVAN FROM CARKART WHERE CARKOD = 'Y001'"))
+                       Assert.Equal("Ayşe", srv.Exec("SELECT CARYETKILI FROM CARKART WHERE CARKOD = 'Y001'"))
+                       Assert.Equal("El terminali M001", srv.Exec("SELECT CARUNVAN FROM CARKART WHERE CARKOD = 'M002'"))
+                       Assert.Equal("Sunucudaki", srv.Exec("SELECT CARUNVAN FROM CARKART WHERE CARKOD = 'M001'"))
+                       Assert.Equal(0, LocalScalar("SELECT COUNT(*) FROM tbCARKART WHERE bTransfer <> 0"))
+                       Assert.Equal(1, LocalScalar("SELECT COUNT(*) FROM tbCARKART WHERE CARKOD = 'M002'"))
+                   End Using
+               End Sub)
+    End Sub
+End Class
