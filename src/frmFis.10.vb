@@ -35,7 +35,7 @@ Partial Public Class frmFis
             End If
 
             cCARKART.CARKOD = cSIPFIS.SIPFISCARKOD
-            cCARKART.CARKOD = cFATFIS.FATFISCARKOD
+            cCARKART.CARKOD = cSIPFIS.SIPFISCARKOD
 
             ' bOnlineCariKart 0 reads the customer card locally, any other value reads it online.
             ' If the card is not found, the function returns False with only the date-free header

@@ -58,7 +58,7 @@ Partial Public Class frmFis
         cCARKART.CARKOD = cSTKFIS.STKFISCARKOD
 
         'belge bilgileri
-        cCARKART.CARKOD = cFATFIS.FATFISCARKOD
+        cCARKART.CARKOD = cSTKFIS.STKFISCARKOD
         'performansı arttırmak için eklendi
         If bOnlineCariKart = 0 Then
             ' bOnlineCariKart decides whether the customer card is read locally or online. If the

@@ -40,7 +40,7 @@ Partial Public Class frmFis
         STOKKART = New clsSTKKART(True)
 
         cCARKART.CARKOD = cIRSFIS.IRSFISCARKOD
-        cCARKART.CARKOD = cFATFIS.FATFISCARKOD
+        cCARKART.CARKOD = cIRSFIS.IRSFISCARKOD
         ' bOnlineCariKart chooses between the local and the online customer lookup. If the
         ' customer is not found, the load stops here.
         If bOnlineCariKart = 0 Then
