@@ -307,6 +307,7 @@ L0:
         End If
         If (cKASGENFISTIP.KASGENFTKARSI > 0) And (cboKarsiKasa.Text = "") Then
             MsgBox("Lütfen karşı kasa seçiniz!", MsgBoxStyle.Information)
+            Exit Sub
         End If
 
         'INSERT NEW RECORD
