@@ -1,24 +1,32 @@
-''' <summary>Job 7: Güncelle (frmGuncelle) against the SQL Server stand-in, opened as the main menu opens it.</summary>
+''' <summary>Job 7: Güncelle (frmGuncelle) against the SQL Server stand-in, opened as the main menu opens it after the
+''' licence check.</summary>
 Public Class GuncelleTests
-    ''' <summary>Rows of the ERP's card, stock, price, depot and master tables, put in through the stand-in.</summary>
+    ''' <summary>Rows of the ERP's card, stock, price, depot, master and template tables, put in through the stand-in.</summary>
     Friend Shared Sub PutServerRows(srv As ServerStandIn)
         srv.Exec("INSERT INTO STKKART (STKKOD, STKCINSI, STKBIRIM, STKCALFLAG) VALUES ('S1', 'Stok Bir', 'AD', 1);" &
                  "INSERT INTO STKBARKOD (STKBARKOD, STKBARSTKKOD, STKBARKATSAYI) VALUES ('8690001', 'S1', 1);" &
                  "INSERT INTO STKFIYAT (STKFIYSTKKOD, STKFIYNO, STKFIYTUTAR) VALUES ('S1', 1, 12.5);" &
                  "INSERT INTO CARKART (CARKOD, CARUNVAN, CARCALFLAG) VALUES ('C1', 'Cari Bir', 1);" &
                  "INSERT INTO DEPO (DEPKOD, DEPADI) VALUES ('01', 'Merkez');" &
-                 "INSERT INTO ZENDARIA_MASTER..KDVKISIM (KDVKISNO, KDVKISORAN) VALUES (1, 18)")
+                 "INSERT INTO ZENDARIA_MASTER..KDVKISIM (KDVKISNO, KDVKISORAN) VALUES (1, 18);" &
+                 "INSERT INTO ZENDARIA_MASTER..DOVTUR (DOVTURKOD, DOVTURADI) VALUES ('USD', 'Dolar');" &
+                 "INSERT INTO ZENDARIA_MASTER..DOVHAR (DOVHARKOD, DOVHARTUR, DOVHARTUT, DOVHARTAR) VALUES ('USD', 'S', 30.5, '2025-01-02');" &
+                 "INSERT INTO ZENDARIA_MASTER..DOVHAR (DOVHARKOD, DOVHARTUR, DOVHARTUT, DOVHARTAR) VALUES ('USD', 'S', 31.5, '2025-01-03')")
     End Sub
 
-    ''' <summary>Opens Güncelle as the main menu does after the licence check and clicks one of its buttons.</summary>
+    ''' <summary>txtState after the last click.</summary>
     Friend Shared State As String
 
-    Friend Shared Sub ClickInGuncelle(click As Func(Of frmGuncelle, Button), Optional showTumKart As Boolean = True)
+    ''' <summary>Opens Güncelle as the main menu does and clicks one of its buttons; during(form, state line) runs
+    ''' whenever the progress text changes.</summary>
+    Friend Shared Sub ClickInGuncelle(click As Func(Of frmGuncelle, Button), Optional showTumKart As Boolean = True,
+                                      Optional during As Action(Of frmGuncelle, String) = Nothing)
         Dim clicked = False
         FormHandler = Function(f)
                           Dim g = TryCast(f, frmGuncelle)
                           If g IsNot Nothing AndAlso Not clicked Then
                               clicked = True ' clicked after this tick, so the boxes it shows are answered
+                              If during IsNot Nothing Then AddHandler g.txtState.TextChanged, Sub() during(g, g.txtState.Lines(0))
                               g.BeginInvoke(Sub()
                                                 click(g).PerformClick()
                                                 State = g.txtState.Text
@@ -40,24 +48,76 @@ Public Class GuncelleTests
         End Using
     End Function
 
+    ''' <summary>Tümünü İndir: the change tracking is set up on the server, the card, stock, barcode, price, depot and
+    ''' master tables, the latest exchange rate and the print template come down.</summary>
     <Fact>
-    Public Sub FullDownloadFillsTheLocalCardStockPriceDepotTables()
+    Public Sub FullDownloadFillsTheLocalCardStockPriceDepotAndTemplateTables()
         Ui.Run(Sub()
                    StartProgram()
                    Using srv As New ServerStandIn()
                        srv.PointProgramAtIt()
                        PutServerRows(srv)
+                       ' the server's template table, as the first download creates it, holding a template
+                       srv.Exec("CREATE TABLE tbPrb_MobileReport (nPrb_MobileReportID INT IDENTITY(1,1) PRIMARY KEY, bDeleted INT DEFAULT 0," &
+                                " dteEditDate DATETIME DEFAULT 0, sName NVARCHAR(100) DEFAULT '', sDesc NVARCHAR(200) DEFAULT '', sData IMAGE);" &
+                                "INSERT INTO tbPrb_MobileReport (sName, sData, dteEditDate) VALUES ('FATURA1', @p0, '2025-01-01')",
+                                Text.Encoding.Unicode.GetBytes("<rapor/>"))
+                       ' the template picked in Ayarlar (as frmPrintDesigners stores it)
+                       Assert.True(Create_tbPrintDesigns(False))
+                       Using c As New SqlServerCe.SqlCeCommand With {.Connection = dbConnCE, .CommandText =
+                           "INSERT INTO tbPrintDesigns (prn_lastup_date,prn_dizayn_adi,prn_ana_evrak_turu) VALUES ('1900-01-01','FATURA1',1)"}
+                           Assert.Equal(1, c.ExecuteNonQuery())
+                       End Using
                        ClickInGuncelle(Function(g) g.btnTumunuIndir)
                        Assert.Equal("", String.Join(" | ", Messages))
                        Assert.Equal("", srv.Errors)
+                       Assert.Contains("Güncelleme işlemi tamamlandı", State)
                        Assert.Equal(1, LocalCount("SELECT COUNT(*) FROM tbSTKKART WHERE STKKOD = 'S1'"))
                        Assert.Equal(1, LocalCount("SELECT COUNT(*) FROM tbCARKART WHERE CARKOD = 'C1'"))
                        Assert.Equal(1, LocalCount("SELECT COUNT(*) FROM tbSTKBARKOD WHERE STKBARKOD = '8690001' AND STKBARSTKKOD = 'S1'"))
                        Assert.Equal(1, LocalCount("SELECT COUNT(*) FROM tbSTKFIYAT WHERE STKFIYSTKKOD = 'S1' AND STKFIYTUTAR = 12.5"))
                        Assert.Equal(1, LocalCount("SELECT COUNT(*) FROM tbDEPO WHERE DEPKOD = '01'"))
                        Assert.Equal(1, LocalCount("SELECT COUNT(*) FROM tbKDVKISIM WHERE KDVKISNO = 1 AND KDVKISORAN = 18"))
+                       Assert.Equal(1, LocalCount("SELECT COUNT(*) FROM tbDOVTUR WHERE DOVTURKOD = 'USD'"))
+                       Assert.Equal(1, LocalCount("SELECT COUNT(*) FROM tbDOVHAR"))
+                       Assert.Equal(1, LocalCount("SELECT COUNT(*) FROM tbDOVHAR WHERE DOVHARKOD = 'USD' AND DOVHARTUT = 31.5"))
+                       Assert.Equal("<rapor/>", File.ReadAllText(sProgramPath & "FATURA1.xml"))
+                       Assert.Equal(1, LocalCount("SELECT COUNT(*) FROM tbPrintDesigns WHERE prn_dizayn_adi = 'FATURA1' AND prn_lastup_date > '2024-12-31'"))
                        Assert.Equal("", modDatabase.GetSetting("DownServerTumKart", "x"))
                        Assert.Equal(1, srv.Exec("SELECT COUNT(*) FROM tbProBAR_Variants WHERE sVariant = 'ZENDARIA_DB_CHANGE_V8'"))
+                   End Using
+               End Sub, 300)
+    End Sub
+
+    ''' <summary>DURDUR during the CARKART step stops the run after that step; the next run offers to resume there and
+    ''' goes on from CARKART without rebuilding the stock tables.</summary>
+    <Fact>
+    Public Sub StoppedDownloadResumesAtTheStepWhereItStopped()
+        Ui.Run(Sub()
+                   StartProgram()
+                   Using srv As New ServerStandIn()
+                       srv.PointProgramAtIt()
+                       PutServerRows(srv)
+                       ClickInGuncelle(Function(g) g.btnTumunuIndir, True,
+                                       Sub(g, line)
+                                           If line.StartsWith("CARKART") Then g.btnDURDUR.PerformClick()
+                                       End Sub)
+                       Assert.StartsWith("İşlem durduruldu", State)
+                       Assert.Equal("17", modDatabase.GetSetting("DownServerTumKart", ""))
+                       Assert.Equal(1, LocalCount("SELECT COUNT(*) FROM tbCARKART WHERE CARKOD = 'C1'"))
+                       Assert.Equal(0, LocalCount("SELECT COUNT(*) FROM tbDEPO"))
+
+                       srv.Exec("INSERT INTO STKKART (STKKOD, STKCINSI) VALUES ('S2', 'Sonra eklenen')")
+                       Answers.Enqueue(DialogResult.Yes)
+                       ClickInGuncelle(Function(g) g.btnTumunuIndir)
+                       Assert.Equal("Bir önceki güncelleme işlemi yarıda kesilmiş. Adım No: 17." & vbCrLf & "Kaldığı yerden devam etmek ister misiniz?",
+                                    String.Join(" | ", Messages))
+                       Assert.DoesNotContain("STKKART ...", State)
+                       Assert.Contains("Güncelleme işlemi tamamlandı", State)
+                       Assert.Equal("", modDatabase.GetSetting("DownServerTumKart", "x"))
+                       Assert.Equal(1, LocalCount("SELECT COUNT(*) FROM tbDEPO WHERE DEPKOD = '01'"))
+                       Assert.Equal(0, LocalCount("SELECT COUNT(*) FROM tbSTKKART WHERE STKKOD = 'S2'"))
+                       Assert.Equal("", srv.Errors)
                    End Using
                End Sub, 300)
     End Sub
@@ -81,6 +141,43 @@ Public Class GuncelleTests
                        Assert.Equal(1, LocalCount("SELECT COUNT(*) FROM tbSTKKART WHERE STKKOD = 'S1' AND STKCINSI = 'Stok Bir Yeni'"))
                        Assert.Equal(1, LocalCount("SELECT COUNT(*) FROM tbSTKKART WHERE STKKOD = 'S2'"))
                        Assert.Equal(2, LocalCount("SELECT COUNT(*) FROM tbSTKKART"))
+                   End Using
+               End Sub, 300)
+    End Sub
+
+    ''' <summary>Sip. Sevk İndir, Cari Har. İndir and Depo stoğu indir: the open order with its line and total, the
+    ''' account's movements with their running balance, the depot stock (after a first download, which makes the local
+    ''' order tables: on a database never updated, Sip. Sevk İndir meets "no such table: tbSIPFIS").</summary>
+    <Fact>
+    Public Sub OrderMovementAndDepotStockDownloads()
+        Ui.Run(Sub()
+                   StartProgram()
+                   Using srv As New ServerStandIn()
+                       srv.PointProgramAtIt()
+                       PutServerRows(srv)
+                       srv.Exec("INSERT INTO SIPFIS (SIPFISREFNO, SIPFISKAYNAK, SIPFISKAYONC, SIPFISAKFLAG, SIPFISTESLIMFLAG, SIPFISEVRAKNO1, SIPFISCARKOD) VALUES (100, 17, 1, 1, 0, 'SP-1', 'C1');" &
+                                "INSERT INTO SIPFIS (SIPFISREFNO, SIPFISKAYNAK, SIPFISKAYONC, SIPFISAKFLAG, SIPFISTESLIMFLAG, SIPFISEVRAKNO1, SIPFISCARKOD) VALUES (101, 17, 1, 1, 1, 'SP-2', 'C1');" &
+                                "INSERT INTO SIPHAR (SIPHARREFNO, SIPHARSIRANO, SIPHARSTKKOD, SIPHARMIKTAR, SIPHARTESFLAG) VALUES (100, 1, 'S1', 3, 0);" &
+                                "INSERT INTO SIPFISTOPLAM (SPTREFNO, SPTKONU, SPTORAN) VALUES (100, 31, 5);" &
+                                "INSERT INTO CARHAR (CARHARCARKOD, CARHARREFNO, CARHARTAR, CARHARGCFLAG, CARHARTUTAR, CARHAREVRAKNO) VALUES ('C1', 1, '2025-01-02', 1, 100, 'F1');" &
+                                "INSERT INTO CARHAR (CARHARCARKOD, CARHARREFNO, CARHARTAR, CARHARGCFLAG, CARHARTUTAR, CARHAREVRAKNO) VALUES ('C1', 2, '2025-01-03', 2, 30, 'T1');" &
+                                "INSERT INTO DEPSTKKART (DEPSTKDEPOKOD, DEPSTKSTKKOD, DEPSTKBAKIYE) VALUES ('01', 'S1', 42)")
+                       ClickInGuncelle(Function(g) g.btnTumunuIndir) ' the local tables exist after a download
+                       Answers.Enqueue(DialogResult.Yes)
+                       ClickInGuncelle(Function(g) g.btnSipSevkIndir, False)
+                       Assert.Equal("Toplam 1 sipariş var. Indirmek ister misiniz?", String.Join(" | ", Messages))
+                       Assert.Equal(1, LocalCount("SELECT COUNT(*) FROM tbSIPFIS WHERE bTransfer = -1 AND SIPFISEVRAKNO1 = 'SP-1'"))
+                       Assert.Equal(1, LocalCount("SELECT COUNT(*) FROM tbSIPHAR WHERE bTransfer = -1 AND SIPHARSTKKOD = 'S1' AND SIPHARMIKTAR = 3"))
+                       Assert.Equal(1, LocalCount("SELECT COUNT(*) FROM tbSIPFISTOPLAM WHERE bTransfer = -1 AND SPTKONU = 31"))
+
+                       Messages.Clear()
+                       ClickInGuncelle(Function(g) g.btnCariHarIndir, False)
+                       Assert.Contains("Cari hareketler indirildi.", State)
+                       Assert.Equal(70, LocalCount("SELECT Bakiye FROM tbCariHareket WHERE CariKod = 'C1' AND EvrakNo = 'T1'"))
+
+                       ClickInGuncelle(Function(g) g.btnDepoStoguIndir, False)
+                       Assert.Equal(42, LocalCount("SELECT DEPSTKBAKIYE FROM tbDEPSTKKART WHERE DEPSTKDEPOKOD = '01' AND DEPSTKSTKKOD = 'S1'"))
+                       Assert.Equal("", String.Join(" | ", Messages) & srv.Errors)
                    End Using
                End Sub, 300)
     End Sub

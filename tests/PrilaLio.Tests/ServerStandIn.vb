@@ -54,11 +54,14 @@ Public NotInheritable Class ServerStandIn
         End Get
     End Property
 
-    ''' <summary>Runs a batch; returns the first column of the first row (Nothing if none).</summary>
-    Public Function Exec(sql As String) As Object
+    ''' <summary>Runs a batch with values as @p0, @p1, ...; returns the first column of the first row (Nothing if none).</summary>
+    Public Function Exec(sql As String, ParamArray values() As Object) As Object
         Using c As New SqlConnection(ConnectionString)
             c.Open()
             Using cmd As New SqlCommand(sql, c)
+                For i = 0 To values.Length - 1
+                    cmd.Parameters.AddWithValue("@p" & i, values(i))
+                Next
                 Dim v = cmd.ExecuteScalar()
                 Return If(IsDBNull(v), Nothing, v)
             End Using
