@@ -164,6 +164,8 @@ namespace SqlServerStandIn
                     {
                         p++; var jf = Emit(Op.JumpIfNot); jf.Q = Cond();
                         Stmt();
+                        int n = 0; while (At(n).IsOp(";")) n++;
+                        if (n > 0 && At(n).Is("ELSE")) p += n; // "END; ELSE" is accepted, as SQL Server does
                         if (Accept("ELSE")) { var j = Emit(Op.Jump); jf.Target = prog.Code.Count; Stmt(); j.Target = prog.Code.Count; }
                         else jf.Target = prog.Code.Count;
                         return;
