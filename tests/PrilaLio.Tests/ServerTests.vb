@@ -124,4 +124,46 @@ Public Class ServerTests
                    End Using
                End Sub)
     End Sub
+
+    ''' <summary>Issue 7: a stock-out slip made on the handheld is sent (Send_tbSTKFIS, after the server procedures are
+    ''' set up as Sis. Gönder does): header and line are on the server under the next HARREFNO reference and the number
+    ''' EVRAKNO gives, the procedures take the quantity off the stock card and the depot stock, the slip is marked sent.</summary>
+    <Fact>
+    Public Sub StockSlipSendNumbersItAndLowersTheStockBalances()
+        Ui.Run(Sub()
+                   StartProgram()
+                   Using srv As New ServerStandIn()
+                       srv.PointProgramAtIt()
+                       srv.Exec("INSERT INTO STKKART (STKKOD, STKCINSI, STKBAKIYE) VALUES ('S1', 'Stok Bir', 10);" &
+                                "INSERT INTO DEPSTKKART (DEPSTKDEPOKOD, DEPSTKSTKKOD, DEPSTKBAKIYE) VALUES ('01', 'S1', 10);" &
+                                "INSERT INTO STKFISTIP (STKFTNO, STKFTEVRAKNO, STKFTACIKLAMA) VALUES (5, 3, 'Ambar Çıkış');" &
+                                "INSERT INTO EVRAKNO (EVRNOMODUL, EVRSIRANO, EVRONTAKI, EVRHANEBOY, EVRNO) VALUES (1, 3, 'AMB', 6, 41);" &
+                                "INSERT INTO HARREFNO (HARREFMODUL, HARREFKONU, HARREFDEGER) VALUES (1, 1, 500);" &
+                                "INSERT INTO ZENDARIA_MASTER..STKGENFISTIP (STKGENFTNO, STKGENFTTIP, STKGENFTIADE, STKGENFTDEPO, STKGENFTOZELFIS) VALUES (5, 2, 0, 0, 0)")
+                       With New clsSTKFIS(False)
+                           .STKFISREFNO = 1 : .STKFISTAR = Today : .STKFISTIPI = 5 : .STKFISGCFLAG = 2 : .STKFISKAYNAK = 1
+                           .STKFISANADEPO = "01" : .STKFISTOPBTUT = 6 : .bTransfer = 0
+                           .Insert_Local()
+                       End With
+                       With New clsSTKHAR(False)
+                           .STKHARREFNO = 1 : .STKHARTAR = Today : .STKHARVADETAR = Today : .STKHARTIPI = 5 : .STKHARGCFLAG = 2
+                           .STKHARKAYNAK = 1 : .STKHARSTKKOD = "S1" : .STKHARANADEPO = "01" : .STKHARMIKTAR = 3 : .STKHARFIYAT = 2
+                           .STKHARTUTAR = 6 : .STKHARSIRANO = 1 : .bTransfer = 0
+                           .Insert_Local()
+                       End With
+                       Assert.True(StartDBConn())
+                       versiyon_kontrol_server()
+                       Assert.True(Send_tbSTKFIS())
+                       Assert.Empty(Messages)
+                       Assert.Equal("", srv.Errors)
+                       Assert.Equal("AMB000041", srv.Exec("SELECT STKFISEVRAKNO1 FROM STKFIS WHERE STKFISREFNO = 1"))
+                       Assert.Equal(3.0, srv.Exec("SELECT STKHARMIKTAR FROM STKHAR WHERE STKHARREFNO = 1 AND STKHARSTKKOD = 'S1'"))
+                       Assert.Equal(42, srv.Exec("SELECT EVRNO FROM EVRAKNO WHERE EVRSIRANO = 3"))
+                       Assert.Equal(501, srv.Exec("SELECT HARREFDEGER FROM HARREFNO WHERE HARREFMODUL = 1 AND HARREFKONU = 1"))
+                       Assert.Equal(7.0, srv.Exec("SELECT STKBAKIYE FROM STKKART WHERE STKKOD = 'S1'"))
+                       Assert.Equal(7.0, srv.Exec("SELECT DEPSTKBAKIYE FROM DEPSTKKART WHERE DEPSTKDEPOKOD = '01' AND DEPSTKSTKKOD = 'S1'"))
+                       Assert.Equal(1, LocalScalar("SELECT bTransfer FROM tbSTKFIS WHERE STKFISREFNO = 1"))
+                   End Using
+               End Sub)
+    End Sub
 End Class
