@@ -12,11 +12,9 @@ namespace Bluebird.Printer
     {
         private StreamWriter writer;
 
-        public int LineSpacing { get; private set; }
-        public int FontType { get; private set; }
-
-        public void SetLineSpacing(int spacing) { LineSpacing = spacing; }
-        public void RegisterFontType(int fontType) { FontType = fontType; }
+        // Line spacing and font shape printed paper; a text file has neither.
+        public void SetLineSpacing(int spacing) { }
+        public void RegisterFontType(int fontType) { }
         public void Init() { }
 
         // Opens the printer; False when it cannot be opened.

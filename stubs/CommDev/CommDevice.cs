@@ -11,12 +11,9 @@ namespace CFPrinting2
     {
         private FileStream stream;
 
-        public CommDevice(int baudRate)
-        {
-            BaudRate = baudRate;
-        }
+        // The baud rate means nothing to a file.
+        public CommDevice(int baudRate) { }
 
-        public int BaudRate { get; private set; }
         public string Port { get; set; }
 
         public void Init()

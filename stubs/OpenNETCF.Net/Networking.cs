@@ -10,11 +10,9 @@ namespace OpenNETCF.Net
     {
         internal Adapter(NetworkInterface nic)
         {
-            Name = nic.Name;
             MacAddress = nic.GetPhysicalAddress().GetAddressBytes();
         }
 
-        public string Name { get; private set; }
         public byte[] MacAddress { get; private set; }
     }
 
