@@ -27,7 +27,7 @@ Public Class frmCariKartSelect
         ' This must run before any search, because RefreshList clears and fills the dt created
         ' here. If dt were still Nothing, the search would fail.
         Call Initialize_DataGrid()
-        Me.dgList.DataSource = dt
+        Me.ActiveControl = Me.txtCariKod
         Me.ShowDialog()
     End Sub
 
