@@ -28,11 +28,13 @@ namespace SqlServerStandIn
         public List<object[]> Rows = new List<object[]>();   // null cell = NULL
     }
 
-    /// <summary>What one statement gave: a result set (Rows != null), and/or a row count (RowCount >= 0).</summary>
+    /// <summary>What one statement gave: a result set (Rows != null), and/or a row count (RowCount >= 0), or an error
+    /// that ended only this statement (Error != null; the batch goes on, as in SQL Server).</summary>
     public sealed class StatementResult
     {
         public ResultSet Rows;
         public int RowCount = -1;
+        public SqlErrorException Error;
     }
 
     /// <summary>A T-SQL error; reaches the client as an ERROR token (SqlException there).</summary>

@@ -162,7 +162,14 @@ namespace SqlServerStandIn
             {
                 session.Execute(sql, ps, res =>
                 {
-                    if (res.Rows != null && res.Rows.Columns.Count > 0)
+                    if (res.Error != null)
+                    {
+                        Tds.Error(w, res.Error.Number, 1, res.Error.Severity, res.Error.Message, "", 1);
+                        Tds.DoneToken(w, doneToken, Tds.DoneMore | Tds.DoneError, 0, 0);
+                        Log(res.Error.Number, res.Error.Message, sql);
+                        ok = false;
+                    }
+                    else if (res.Rows != null && res.Rows.Columns.Count > 0)
                     {
                         Tds.ResultSet(w, res.Rows);
                         Tds.DoneToken(w, doneToken, Tds.DoneMore | Tds.DoneCount, Tds.CmdSelect, res.Rows.Rows.Count);
@@ -175,12 +182,16 @@ namespace SqlServerStandIn
             {
                 var se = e as SqlErrorException;
                 Tds.Error(w, se?.Number ?? 50000, 1, se?.Severity ?? 16, e.Message, "", 1);
-                Console.Error.WriteLine($"error {se?.Number ?? 50000}: {e.Message} | {sql.Replace('\n', ' ').Replace('\r', ' ')}");
+                Log(se?.Number ?? 50000, e.Message, sql);
                 ok = false;
             }
             if (session.Database != db) Tds.EnvChange(w, 1, session.Database, db);
             return ok;
         }
+
+        /// <summary>Each error answered goes to stderr with its statement text, as a server's error log.</summary>
+        static void Log(int number, string message, string sql) =>
+            Console.Error.WriteLine($"error {number}: {message} | {sql.Replace('\n', ' ').Replace('\r', ' ')}");
 
         void Rpc(byte[] msg)
         {

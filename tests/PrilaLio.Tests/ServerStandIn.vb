@@ -70,6 +70,7 @@ Public NotInheritable Class ServerStandIn
 
     Public ReadOnly Property Errors As String
         Get
+            Threading.Thread.Sleep(200) ' lines the stand-in has written may still be on their way
             SyncLock ErrorLines
                 Return String.Join(vbLf, ErrorLines)
             End SyncLock

@@ -111,6 +111,7 @@ Public Class ServerTests
                            End With
                        Next
                        Assert.True(StartDBConn())
+                       glb_Versiyon_Server = "1.0"
                        versiyon_kontrol_server()
                        Assert.True(SendCariToServer())
                        Assert.Empty(Messages)
@@ -152,6 +153,7 @@ Public Class ServerTests
                            .Insert_Local()
                        End With
                        Assert.True(StartDBConn())
+                       glb_Versiyon_Server = "1.0" ' a new server: its procedures are made (the global outlives a test)
                        versiyon_kontrol_server()
                        Assert.True(Send_tbSTKFIS())
                        Assert.Empty(Messages)

@@ -169,7 +169,6 @@ namespace SqlServerStandIn
         int tranCount, rowCount, error, fetchStatus = -1, trigDepth, savepoints;
         object identity;
         bool nocount, ansiNullsOff, quotedIdentifier = true;
-        SqlErrorException pending;
         Action<StatementResult> onResult;
         public string Database { get; }
 
@@ -336,7 +335,7 @@ namespace SqlServerStandIn
         // ---------------------------------------------------------------- batches
         public void Execute(string sql, IReadOnlyList<SqlParam> parameters, Action<StatementResult> onResult)
         {
-            this.onResult = onResult; pending = null;
+            this.onResult = onResult;
             var frame = new Frame(); var infos = new Dictionary<string, VarInfo>();
             foreach (var p in parameters ?? new SqlParam[0])
             {
@@ -354,7 +353,6 @@ namespace SqlServerStandIn
                 Run(prog, frame);
             }
             catch (SqliteException e) { throw Map(e); }
-            if (pending != null) throw pending;
         }
 
         long Run(Prog prog, Frame f)
@@ -367,7 +365,7 @@ namespace SqlServerStandIn
                 catch (SqlErrorException e) when (StatementLevel.Contains(e.Number))
                 {
                     error = e.Number; rowCount = 0;
-                    if (pending == null) pending = e;
+                    onResult(new StatementResult { Error = e }); // reported where it happens, as SQL Server does
                 }
             }
             return 0;
