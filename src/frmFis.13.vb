@@ -624,7 +624,7 @@ Partial Public Class frmFis
                     If glb_bFislerdeGenelIndirimlerAraToplamlaraUygulansin = 1 Then
                         .IFTFORMUL = "FISF45"
                         .IFTKOSUL = "FISFGI012"
-                        .IFTMATRAH = cFATFIS.FATFISMALTOP - cFATFIS.FATFISKALINDYTOP
+                        .IFTMATRAH = cIRSFIS.IRSFISMALTOP - cIRSFIS.IRSFISKALINDYTOP
                     Else
                         .IFTMATRAH = 0.0
                     End If
@@ -644,7 +644,7 @@ Partial Public Class frmFis
                     If glb_bFislerdeGenelIndirimlerAraToplamlaraUygulansin = 1 Then
                         .IFTFORMUL = "FISF45"
                         .IFTKOSUL = "FISFGI022"
-                        .IFTMATRAH = cFATFIS.FATFISMALTOP - cFATFIS.FATFISKALINDYTOP - CDbl(txtIndirimTutar1.Text)
+                        .IFTMATRAH = cIRSFIS.IRSFISMALTOP - cIRSFIS.IRSFISKALINDYTOP - CDbl(txtIndirimTutar1.Text)
                     Else
                         .IFTMATRAH = 0.0
                     End If
@@ -664,7 +664,7 @@ Partial Public Class frmFis
                     If glb_bFislerdeGenelIndirimlerAraToplamlaraUygulansin = 1 Then
                         .IFTFORMUL = "FISF45"
                         .IFTKOSUL = "FISFGI032"
-                        .IFTMATRAH = cFATFIS.FATFISMALTOP - cFATFIS.FATFISKALINDYTOP - CDbl(txtIndirimTutar1.Text) - CDbl(txtIndirimTutar2.Text)
+                        .IFTMATRAH = cIRSFIS.IRSFISMALTOP - cIRSFIS.IRSFISKALINDYTOP - CDbl(txtIndirimTutar1.Text) - CDbl(txtIndirimTutar2.Text)
                     Else
                         .IFTMATRAH = 0.0
                     End If
