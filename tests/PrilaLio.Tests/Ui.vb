@@ -17,6 +17,7 @@ Public Module Ui
 
     Private Work As BlockingCollection(Of Action)
     Private UiThread As Thread
+    Private Generation As Integer
     Private Deadline As Date = Date.MaxValue
 
     Public Sub Run(body As Action, Optional seconds As Integer = 90)
@@ -40,7 +41,8 @@ Public Module Ui
                      End Try
                  End Sub)
         If Not done.Wait((seconds + 30) * 1000) Then
-            UiThread = Nothing ' left behind; the next test gets a fresh one
+            UiThread = Nothing ' left behind, its timer stopped; the next test gets a fresh one
+            Generation += 1
             Throw New TimeoutException("the test body is stuck: " & String.Join(" | ", Messages))
         End If
         Deadline = Date.MaxValue
@@ -52,17 +54,22 @@ Public Module Ui
 
     Private Sub Loop_()
         Dim queue = Work
+        Dim gen = Generation
         Dim t As New Windows.Forms.Timer With {.Interval = 100}
-        AddHandler t.Tick, AddressOf Tick
+        AddHandler t.Tick, Sub()
+                               If gen = Generation Then Tick() Else t.Stop()
+                           End Sub
         t.Start()
         For Each a In queue.GetConsumingEnumerable()
             a()
         Next
     End Sub
 
-    Private Sub Tick(sender As Object, e As EventArgs)
+    Private Sub Tick()
         For Each f As Form In New ArrayList(Application.OpenForms)
-            If f.GetType().Name = "MessageBoxForm" Then
+            If f.InvokeRequired Then
+                ' another thread's form
+            ElseIf f.GetType().Name = "MessageBoxForm" Then
                 Dim fl = BindingFlags.NonPublic Or BindingFlags.Instance
                 Messages.Add(CStr(f.GetType().GetField("msgbox_text", fl).GetValue(f)))
                 If Answers.Count > 0 Then
