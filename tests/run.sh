@@ -13,7 +13,7 @@ runner="$packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 results="$PRILA_OUT/test-results.xml"
 rm -f "$results"
 timeout 2400 xvfb-run -a -s "-screen 0 1024x768x24" mono "$runner" \
-    "$PRILA_OUT/bin/PrilaLio.Tests/Debug/PrilaLio.Tests.dll" -parallel none -noshadow -appdomains denied -xml "$results" "$@"
+    "$PRILA_OUT/bin/PrilaLio.Tests/Debug/PrilaLio.Tests.dll" -parallel none -noshadow -appdomains denied -verbose -xml "$results" "$@"
 code=$?
 if [ -f "$results" ]; then
     passed=$(grep -o 'passed="[0-9]*"' "$results" | head -1 | tr -dc 0-9)
