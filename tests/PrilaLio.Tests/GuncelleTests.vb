@@ -48,6 +48,38 @@ Public Class GuncelleTests
         End Using
     End Function
 
+    ''' <summary>The menu's Güncelle stays behind the licence check: without a licence the register form comes up
+    ''' instead, and closing it opens no download.</summary>
+    <Fact>
+    Public Sub MenuGuncelleAsksForTheLicenceFirst()
+        Ui.Run(Sub()
+                   StartProgram()
+                   Dim seen As New List(Of String), posted = False
+                   FormHandler = Function(f)
+                                     If seen.LastOrDefault() <> f.GetType().Name Then seen.Add(f.GetType().Name)
+                                     If TypeOf f Is frmRegister Then
+                                         f.Close()
+                                     ElseIf TypeOf f Is frmGuncelle Then
+                                         f.Close()
+                                     ElseIf TypeOf f Is frmMainMenu AndAlso Not posted Then
+                                         posted = True
+                                         Dim m = CType(f, frmMainMenu)
+                                         m.BeginInvoke(Sub()
+                                                           ServerTests.PressMenuButton(m.btnGuncelle)
+                                                           Answers.Enqueue(DialogResult.Yes) ' Programdan çıkmak istiyor musunuz?
+                                                           m.Close()
+                                                       End Sub)
+                                     End If
+                                     Return True
+                                 End Function
+                   With New frmMainMenu
+                       .FormShow()
+                       .Dispose()
+                   End With
+                   Assert.Equal({"frmMainMenu", "frmRegister", "frmMainMenu"}, seen)
+               End Sub)
+    End Sub
+
     ''' <summary>Tümünü İndir: the change tracking is set up on the server, the card, stock, barcode, price, depot and
     ''' master tables, the latest exchange rate and the print template come down.</summary>
     <Fact>

@@ -43,6 +43,41 @@ Public Class ServerTests
                End Sub, 120)
     End Sub
 
+    ''' <summary>The main menu's Bağlantıyı Test Et with the stand-in set in Ayarlar: "Bağlantı başarılı".</summary>
+    <Fact>
+    Public Sub MainMenuConnectionTestSaysBaglantiBasarili()
+        Ui.Run(Sub()
+                   StartProgram()
+                   Using srv As New ServerStandIn()
+                       srv.PointProgramAtIt()
+                       Dim shown As New List(Of String), posted = False
+                       FormHandler = Function(f)
+                                         Dim m = TryCast(f, frmMainMenu)
+                                         If m Is Nothing OrElse posted Then Return True
+                                         posted = True
+                                         AddHandler m.lblWait.TextChanged, Sub() shown.Add(m.lblWait.Text.Trim())
+                                         m.BeginInvoke(Sub()
+                                                           PressMenuButton(m.btnBaglantiyiTestEt)
+                                                           Answers.Enqueue(DialogResult.Yes) ' Programdan çıkmak istiyor musunuz?
+                                                           m.Close()
+                                                       End Sub)
+                                         Return True
+                                     End Function
+                       With New frmMainMenu
+                           .FormShow()
+                           .Dispose()
+                       End With
+                       Assert.Equal({"Ana bilgisayara bağlanılıyor ...", "Bağlantı başarılı :-)"}, shown)
+                       Assert.Equal("", srv.Errors)
+                   End Using
+               End Sub)
+    End Sub
+
+    ''' <summary>A click on a menu button (prbbutton raises pClick from OnClick).</summary>
+    Friend Shared Sub PressMenuButton(b As Control)
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(b, {EventArgs.Empty})
+    End Sub
+
     ''' <summary>One Güncelle step (CARKART, all cards) after the change-tracking set-up (step 1): the server's cards
     ''' come into tbCARKART.</summary>
     <Fact>
