@@ -26,7 +26,7 @@ Public NotInheritable Class ServerStandIn
         l.Stop()
         DataDir = Path.Combine(Path.GetTempPath(), "prilalio-sql-" & Guid.NewGuid().ToString("N").Substring(0, 8))
         Directory.CreateDirectory(DataDir)
-        Proc = Process.Start(New ProcessStartInfo("dotnet", """" & dll & """ --port " & Port & " --data """ & DataDir & """") With
+        Proc = Process.Start(New ProcessStartInfo("dotnet", """" & dll & """ --port " & Port & " --data """ & DataDir & """ --parent " & Process.GetCurrentProcess().Id) With
             {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
         AddHandler Proc.ErrorDataReceived, Sub(o, e)
                                                If e.Data IsNot Nothing Then SyncLock ErrorLines : ErrorLines.Add(e.Data) : End SyncLock
