@@ -86,6 +86,9 @@ namespace System.Data.SqlServerCe
         /// readers are read to their end into memory and the step is tried again, as SQL CE allows it.</summary>
         internal T Run<T>(Func<T> step)
         {
+            // SQLite would wait out its busy timeout before it reports the lock: read the readers in first.
+            if (connection.OpenReaders.Count > 0 && (CommandText ?? "").TrimStart().StartsWith("DROP", StringComparison.OrdinalIgnoreCase))
+                foreach (var r in connection.OpenReaders.ToArray()) r.Buffer();
             try { return step(); }
             catch (SqliteException e) when (e.ErrorCode == SQLiteErrorCode.Locked && connection.OpenReaders.Count > 0)
             {
