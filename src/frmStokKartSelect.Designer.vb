@@ -226,7 +226,6 @@ Partial Class frmStokKartSelect
         Me.btnYeni.Size = New System.Drawing.Size(54, 24)
         Me.btnYeni.TabIndex = 14
         Me.btnYeni.Text = "Yeni"
-        Me.btnYeni.Visible = False
         '
         'frmStokKartSelect
         '
