@@ -29,7 +29,8 @@ Public Class SendAndCashTests
         With New clsKASAKART(True) : .KASKOD = "K01" : .KASADI = "Merkez Kasa" : .Insert_Local() : End With
         With New clsCARFISTIP(True) : .CARFTMODUL = 2 : .CARFTNO = 1 : .CARFTKOD = "KAS" : .CARFTACIKLAMA = "Kasa" : .Insert_Local() : End With
         With New clsCARGENFISTIP(True) : .CARGENFTNO = 1 : .CARGENFTKOD = "KAS" : .CARGENFTACIKLAMA = "Kasa" : .Insert_Local() : End With
-        With New clsCARKART(True) : .CARKOD = "C01" : .CARUNVAN = "Deneme Ltd" : .Insert_Local() : End With
+        With New clsCARKART(True) : .CARKOD = "C01" : .CARUNVAN = "Deneme Ltd" : .CARCALFLAG = 1 : .Insert_Local() : End With
+        SaveSetting("KasaKod", "K01") : LoadSettings()
     End Sub
 
     Private Shared Function Ctl(Of T As Control)(f As Form, name As String) As T
@@ -41,22 +42,32 @@ Public Class SendAndCashTests
         lw.FocusedItem = lw.Items(index)
     End Sub
 
-    ''' <summary>Drives the program's modal forms: each form that opens gets its step once, run from the message
+    ''' <summary>Drives the program's modal forms: each form that opens gets its step once (after it has shown), run from the message
     ''' loop (not inside the timer tick), so a dialog it opens in turn is driven too.</summary>
     Private Shared Sub Drive(steps As Dictionary(Of String, Action(Of Form)))
-        Dim seen As New HashSet(Of Form)
+        Dim seen As New Dictionary(Of Form, Date), done As New HashSet(Of Form)
+        StepFailure = Nothing
         FormHandler = Function(f)
-                          If seen.Add(f) AndAlso steps.ContainsKey(f.GetType().Name) Then
+                          If Not seen.ContainsKey(f) Then seen(f) = Date.Now ' laid out and painted before its step
+                          If Date.Now > seen(f).AddMilliseconds(200) AndAlso steps.ContainsKey(f.GetType().Name) AndAlso done.Add(f) Then
                               f.BeginInvoke(Sub()
                                                 Try
                                                     steps(f.GetType().Name)(f)
                                                 Catch ex As Exception
-                                                    Console.WriteLine(ex.ToString())
+                                                    If StepFailure Is Nothing Then StepFailure = ex
+                                                    f.Close()
                                                 End Try
                                             End Sub)
                           End If
                           Return True
                       End Function
+    End Sub
+
+    Private Shared StepFailure As Exception
+
+    ''' <summary>A step that failed fails the test (with the messages the program showed).</summary>
+    Private Shared Sub CheckSteps()
+        If StepFailure IsNot Nothing Then Throw New Exception("step failed: " & String.Join(" | ", Messages), StepFailure)
     End Sub
 
     ''' <summary>Presses a button as the user does: its tab page brought to the front first.</summary>
@@ -66,53 +77,72 @@ Public Class SendAndCashTests
         b.PerformClick()
     End Sub
 
-    ''' <summary>Job 17: Kasa Fişleri → Yeni → type → two lines (Ekle) → Kaydet; the slip is listed and booked.</summary>
+    ''' <summary>On a cash slip line: the account through the account picker, the amount, Tamam.</summary>
+    Private Shared Sub LineSteps(f As Form, amount As String)
+        Click(f, "cmdCariSelect")
+        Ctl(Of TextBox)(f, "txtTutar").Text = amount
+        Click(f, "cmdTamam")
+    End Sub
+
+    Private Shared Sub PickAccount(f As Form)
+        Ctl(Of TextBox)(f, "txtCariKod").Text = "C01"
+        Click(f, "cmdBul")
+        Click(f, "cmdSec")
+    End Sub
+
+    ''' <summary>On the cash slip list: Yeni → the type → lines of the given amounts (Ekle) → Kaydet.</summary>
+    Private Shared Function NewCashSlipSteps(listStep As Action(Of Form), ParamArray amounts As String()) As Dictionary(Of String, Action(Of Form))
+        Dim left As New Queue(Of String)(amounts)
+        Return New Dictionary(Of String, Action(Of Form)) From {
+            {"frmKasaFisleri", listStep},
+            {"frmFisTipSelect", Sub(f)
+                                    Pick(Ctl(Of ListView)(f, "lwList"), 0)
+                                    Click(f, "cmdDevam")
+                                End Sub},
+            {"frmKasaFis", Sub(f)
+                               Ctl(Of ComboBox)(f, "cboISLEMTIP").SelectedIndex = 0
+                               For Each x In amounts
+                                   Click(f, "cmdEkle")
+                               Next
+                               Click(f, "cmdKaydet")
+                           End Sub},
+            {"frmKasaFisItem", Sub(f) LineSteps(f, left.Dequeue())},
+            {"frmCariKartSelect", AddressOf PickAccount}}
+    End Function
+
+    ''' <summary>Job 17: Kasa Fişleri → Yeni → type → two lines → Kaydet; the slip is listed and booked to the register,
+    ''' the account slips and the account movements.</summary>
     <Fact>
     Public Sub CashSlipWithTwoLinesIsSavedAndListed()
         Ui.Run(Sub()
                    StartProgram()
                    SeedCash()
-                   glb_bUseDefaultCari = 1 : glb_sDefaultCariKod = "C01" : glb_KasaKod = "K01"
-                   Dim amounts As New Queue(Of String)({"100", "25"})
                    Dim listed As Integer = -1
-                   Drive(New Dictionary(Of String, Action(Of Form)) From {
-                       {"frmKasaFisleri", Sub(f)
+                   Drive(NewCashSlipSteps(Sub(f)
                                               Click(f, "cmdYeni")
                                               listed = Ctl(Of ListView)(f, "lwList").Items.Count
                                               f.Close()
-                                          End Sub},
-                       {"frmFisTipSelect", Sub(f)
-                                               Pick(Ctl(Of ListView)(f, "lwList"), 0)
-                                               Click(f, "cmdDevam")
-                                           End Sub},
-                       {"frmKasaFis", Sub(f)
-                                          Ctl(Of ComboBox)(f, "cboISLEMTIP").SelectedIndex = 0
-                                          Click(f, "cmdEkle")
-                                          Click(f, "cmdEkle")
-                                          Click(f, "cmdKaydet")
-                                      End Sub},
-                       {"frmKasaFisItem", Sub(f)
-                                              Ctl(Of TextBox)(f, "txtTutar").Text = amounts.Dequeue()
-                                              Click(f, "cmdTamam")
-                                          End Sub}})
+                                          End Sub, "100", "25"))
                    Using l As New frmKasaFisleri
                        l.FormShow()
                    End Using
-                   Assert.Equal("", String.Join(" | ", Messages))
+                   CheckSteps()
+                   Assert.Empty(Messages)
                    Assert.Equal(1, listed)
-                   Assert.Equal(125.0, CDbl(Scalar("SELECT KASFISBORCTOP FROM tbKASAFIS")))
-                   Assert.Equal(2, CInt(Scalar("SELECT COUNT(*) FROM tbKASAHAR")))
-                   Assert.Equal(2, CInt(Scalar("SELECT COUNT(*) FROM tbCARHAR")))
+                   Assert.Equal(125.0, CDbl(Scalar("SELECT KASFISBORCTOP FROM tbKASAFIS WHERE KASFISKASKOD = 'K01'")))
+                   Assert.Equal(2, CInt(Scalar("SELECT COUNT(*) FROM tbKASAHAR WHERE KASHARCARKOD = 'C01'")))
+                   Assert.Equal(2, CInt(Scalar("SELECT COUNT(*) FROM tbCARHAR WHERE CARHARCARKOD = 'C01'")))
+                   Assert.Equal(125.0, CDbl(Scalar("SELECT KASBORCTOP FROM tbKASAKART WHERE KASKOD = 'K01'")))
                End Sub)
     End Sub
-    ''' <summary>Job 17, error path: a slip type that needs a counter register, left empty, gives the program's message
-    ''' and saves nothing (the form stays open until Vazgeç).</summary>
+
+    ''' <summary>Job 17, required field: a slip type that needs a counter register, left empty, gives the program's
+    ''' message and saves nothing; the slip stays open until Vazgeç.</summary>
     <Fact>
     Public Sub CashSlipWithoutItsCounterRegisterIsNotSaved()
         Ui.Run(Sub()
                    StartProgram()
                    SeedCash()
-                   glb_bUseDefaultCari = 1 : glb_sDefaultCariKod = "C01" : glb_KasaKod = "K01"
                    Drive(New Dictionary(Of String, Action(Of Form)) From {
                        {"frmKasaFis", Sub(f)
                                           Ctl(Of ComboBox)(f, "cboISLEMTIP").SelectedIndex = 0
@@ -120,49 +150,209 @@ Public Class SendAndCashTests
                                           Click(f, "cmdKaydet")
                                           Click(f, "cmdVazgec")
                                       End Sub},
-                       {"frmKasaFisItem", Sub(f)
-                                              Ctl(Of TextBox)(f, "txtTutar").Text = "40"
-                                              Click(f, "cmdTamam")
-                                          End Sub}})
+                       {"frmKasaFisItem", Sub(f) LineSteps(f, "40")},
+                       {"frmCariKartSelect", AddressOf PickAccount}})
                    Using k As New frmKasaFis With {.ModulNo = ModuleNumber.KasaFisi, .FTNO = 2}
                        k.FormNew()
                        Assert.Equal(MsgBoxResult.Cancel, k.Result)
                    End Using
+                   CheckSteps()
                    Assert.Equal("Lütfen karşı kasa seçiniz!", Messages(0))
                    Assert.Equal(0, CInt(Scalar("SELECT COUNT(*) FROM tbKASAFIS")))
                    Assert.Equal(0, CInt(Scalar("SELECT COUNT(*) FROM tbCARHAR")))
                End Sub)
     End Sub
 
-    ''' <summary>Job 18: the line's lot picker (frmPartiSelect) → Yeni → frmPartiItem → Kaydet; the new lot is listed,
-    ''' picked, and stored for the next send (bTransfer 2).</summary>
+    ''' <summary>Job 15 for cash slips: the list's Sis. Gönder uploads a saved slip (header, line, account slip) to the
+    ''' server stand-in and marks it sent; Temizle then removes it from the device.</summary>
     <Fact>
-    Public Sub LotIsDefinedAndPicked()
+    Public Sub CashListSendsItsSlipsAndCleansThem()
         Ui.Run(Sub()
                    StartProgram()
-                   Dim x = New clsPARTI(False)
-                   bOnlineStokKart = 0
-                   Dim listed As Integer = -1
-                   Drive(New Dictionary(Of String, Action(Of Form)) From {
-                       {"frmPartiSelect", Sub(f)
-                                              Click(f, "btnYeni")
-                                              listed = CType(Ctl(Of DataGrid)(f, "dgList").DataSource, DataTable).Rows.Count
-                                              Click(f, "btnSec")
-                                          End Sub},
-                       {"frmPartiItem", Sub(f)
-                                            Ctl(Of TextBox)(f, "txtPARTIKOD").Text = "P-001"
-                                            Ctl(Of TextBox)(f, "txtPARTIACIKLAMA").Text = "Ilk parti"
-                                            Click(f, "btnKaydet")
-                                        End Sub}})
-                   Using s As New frmPartiSelect
-                       s.FormSelect("S01")
-                       Assert.Equal("", String.Join(" | ", Messages))
-                       Assert.Equal(1, listed)
-                       Assert.Equal(MsgBoxResult.Ok, s.Result)
-                       Assert.Equal("P-001", s.cPARTI.PARTIKOD)
-                       Assert.Equal("Ilk parti", s.cPARTI.PARTIACIKLAMA)
+                   SeedCash()
+                   glb_Versiyon_Server = "1.0"
+                   Using srv As New ServerStandIn()
+                       srv.PointProgramAtIt()
+                       srv.Exec("INSERT INTO KASAKART (KASKOD, KASADI, KASBORCTOP, KASALACAKTOP, KASBAKIYE) VALUES ('K01', 'Merkez Kasa', 0, 0, 0);" &
+                                "INSERT INTO CARKART (CARKOD, CARUNVAN, CARBORCTOP, CARALACAKTOP, CARBAKIYE) VALUES ('C01', 'Deneme Ltd', 0, 0, 0)")
+                       Dim sentMark As String = "", afterClean As Integer = -1
+                       Drive(NewCashSlipSteps(Sub(f)
+                                                  Click(f, "cmdYeni")
+                                                  Click(f, "cmdSisGonder")
+                                                  sentMark = Ctl(Of ListView)(f, "lwList").Items(0).SubItems(1).Text
+                                                  Click(f, "cmdTemizle")
+                                                  afterClean = Ctl(Of ListView)(f, "lwList").Items.Count
+                                                  f.Close()
+                                              End Sub, "70"))
+                       Using l As New frmKasaFisleri
+                           l.FormShow()
+                       End Using
+                       CheckSteps()
+                       Assert.Equal({"Sisteme gönderilmiş kayıtlar silinecektir. Onaylıyor musunuz?"}, Messages)
+                       Assert.Equal("", srv.Errors)
+                       Assert.Equal("1", sentMark)
+                       Assert.Equal(0, afterClean)
+                       Assert.Equal(70.0, CDbl(srv.Exec("SELECT KASFISBORCTOP FROM KASAFIS WHERE KASFISKASKOD = 'K01'")))
+                       Assert.Equal(1, CInt(srv.Exec("SELECT COUNT(*) FROM KASAHAR WHERE KASHARCARKOD = 'C01'")))
+                       Assert.Equal(1, CInt(srv.Exec("SELECT COUNT(*) FROM CARHAR WHERE CARHARCARKOD = 'C01'")))
+                       Assert.Equal(0, CInt(Scalar("SELECT COUNT(*) FROM tbKASAFIS")))
                    End Using
-                   Assert.Equal(2, CInt(Scalar("SELECT bTransfer FROM tbPARTI WHERE PARTIKAYKOD='S01'")))
-               End Sub)
+               End Sub, 120)
+    End Sub
+
+    ' Documents are made as DocumentTests makes them: through the lists and frmFis, driven by its step queue.
+    Private Shared Function Doc(name As String, ParamArray args As Object()) As Object
+        Return GetType(DocumentTests).GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Static).Invoke(Nothing, args)
+    End Function
+
+    Private Shared Sub Go(formName As String, act As Action(Of Form))
+        Doc("Go", formName, act)
+    End Sub
+
+    Private Shared Function Press(f As Form, action As String) As Button
+        Return CType(Doc("Press", f, action), Button)
+    End Function
+
+    ''' <summary>Job 18: while a stock slip is scanned, the line's lot picker (frmPartiSelect) → Yeni → frmPartiItem →
+    ''' Kaydet; the new lot is listed and picked, kept for the next send (bTransfer 2) and saved on the line.</summary>
+    <Fact>
+    Public Sub LotIsDefinedAndPickedWhileScanning()
+        Ui.Run(Sub()
+                   Doc("StartWithData")
+                   SaveSetting("glb_bFisYazdirilmasin", "1") : LoadSettings()
+                   Dim listed As Integer = -1
+                   Dim list As New frmStokFisleri
+                   Go("frmStokFisleri", Sub(f) Press(f, "Yeni").PerformClick())
+                   Go("frmFisTipSelect", Sub(f)
+                                             Pick(CType(f, frmFisTipSelect).lwList, 0)
+                                             CType(f, frmFisTipSelect).cmdDevam.PerformClick()
+                                         End Sub)
+                   Go("frmFis", Sub(f) Doc("Scan", f, "8690001"))
+                   Go("frmFisItem", Sub(f) CType(f, frmFisItem).btnPartiSelect.PerformClick())
+                   Go("frmPartiSelect", Sub(f) CType(f, frmPartiSelect).btnYeni.PerformClick())
+                   Go("frmPartiItem", Sub(f)
+                                          Dim p = CType(f, frmPartiItem)
+                                          p.txtPARTIKOD.Text = "P-001" : p.txtPARTIACIKLAMA.Text = "İlk parti"
+                                          p.btnKaydet.PerformClick()
+                                      End Sub)
+                   Go("frmPartiSelect", Sub(f)
+                                            listed = CType(CType(f, frmPartiSelect).dgList.DataSource, DataTable).Rows.Count
+                                            CType(f, frmPartiSelect).btnSec.PerformClick()
+                                        End Sub)
+                   Go("frmFisItem", Sub(f)
+                                        CType(f, frmFisItem).txtMIKTAR.Text = "2"
+                                        CType(f, frmFisItem).btnTamam.PerformClick()
+                                    End Sub)
+                   Go("frmFis", Sub(f) CType(f, frmFis).btnKaydet.PerformClick())
+                   Go("frmStokFisleri", Sub(f) f.Close())
+                   Doc("Play", CType(AddressOf list.FormShow, Action))
+                   Assert.Equal({"Kaydetmek istediğinizden emin misiniz?"}, Messages)
+                   Assert.Equal(1, listed)
+                   Assert.Equal(2, CInt(Scalar("SELECT bTransfer FROM tbPARTI WHERE PARTIKOD = 'P-001' AND PARTIKAYKOD = 'S001'")))
+                   Assert.Equal("P-001", CStr(Scalar("SELECT STKHARPARTINO FROM tbSTKHAR WHERE STKHARSTKKOD = 'S001'")))
+               End Sub, 90)
+    End Sub
+
+    ''' <summary>Job 15 on each document list: a new document is sent at once after its save (send-at-once set), the
+    ''' sent mark is removed (the list's mark button), Sis. Gönder sends it again and marks it, Temizle cleans it.</summary>
+    <Theory>
+    <InlineData("frmStokFisleri", "Ambar Çıkış", False, "STK")>
+    <InlineData("frmFaturalar", "Satış Faturası", True, "FAT")>
+    <InlineData("frmIrsaliyeler", "Satış İrsaliyesi", True, "IRS")>
+    <InlineData("frmSiparisler", "Alınan Sipariş", True, "SIP")>
+    Public Sub ListSendsItsDocumentsMarksCleansAndUnmarksThem(listName As String, typeText As String, withAccount As Boolean, pfx As String)
+        Ui.Run(Sub()
+                   Doc("StartWithData") : glb_Versiyon_Server = "1.0"
+                   SaveSetting("glb_bFisYazdirilmasin", "1") : SaveSetting("glb_bSonFisiHemenGonder", "1")
+                   For Each k In {"FaturaGIK", "IrsaliyeGIK", "SiparisGIK"} ' the right to remove the mark, as Ayarlar gives it
+                       SaveSetting("kisit_" & k, "1")
+                   Next
+                   LoadSettings()
+                   Using srv As New ServerStandIn()
+                       srv.PointProgramAtIt()
+                       Dim list = CType(Activator.CreateInstance(GetType(frmFis).Assembly.GetType("PrilaLio." & listName)), Form)
+                       Dim sent = Function() CInt(Scalar("SELECT COUNT(*) FROM tb" & pfx & "FIS WHERE bTransfer = 1"))
+                       Dim marks As New List(Of Integer), rows As Integer = -1
+                       Go(listName, Sub(f) Press(f, "Yeni").PerformClick())
+                       Doc("NewDocumentSteps", typeText, withAccount)
+                       Go(listName, Sub(f)
+                                        marks.Add(sent())
+                                        Doc("OnFirstRow", f, "GonderildiIsaretiKaldir")
+                                        marks.Add(sent())
+                                        Press(f, "SisGonder").PerformClick()
+                                        marks.Add(sent())
+                                        Press(f, "Temizle").PerformClick()
+                                        rows = CType(Doc("Lines", f), ListView).Items.Count
+                                        f.Close()
+                                    End Sub)
+                       Doc("Play", CType(Sub() list.GetType().GetMethod("FormShow").Invoke(list, Nothing), Action))
+                       Assert.Equal("", srv.Errors)
+                       Assert.Equal(3, Messages.Count) ' save?, remove the mark?, clean?
+                       Assert.Equal({1, 0, 1}, marks)
+                       Assert.Equal(0, rows)
+                       Assert.Equal(0, CInt(Scalar("SELECT COUNT(*) FROM tb" & pfx & "FIS")))
+                       Assert.Equal(2, CInt(srv.Exec("SELECT COUNT(*) FROM " & pfx & "FIS")))
+                       Assert.Equal(6, CInt(srv.Exec("SELECT COUNT(*) FROM " & pfx & "HAR")))
+                   End Using
+               End Sub, 120)
+    End Sub
+
+    ''' <summary>Job 20: an order closing slip takes the account's open orders (or the one picked in frmSiparisSelect)
+    ''' downloaded from the server stand-in, places their lines, is filled by scanning, saved and sent; the server's
+    ''' order line is then delivered.</summary>
+    <Theory>
+    <InlineData(False)>
+    <InlineData(True)>
+    Public Sub OrderClosingSlipPlacesTheServersOpenOrdersAndDeliversThem(picked As Boolean)
+        Ui.Run(Sub()
+                   Doc("StartWithData") : glb_Versiyon_Server = "1.0"
+                   Exec("INSERT INTO tbSIPFISTIP (SIPFTMODUL,SIPFTNO,SIPFTKOD,SIPFTACIKLAMA,SIPFTFATFTNO) VALUES (17,2,'SK','Sipariş Kapama',2)")
+                   Exec("INSERT INTO tbSIPGENFISTIP (SIPGENFTNO,SIPGENFTKOD,SIPGENFTACIKLAMA,SIPGENFTTIP,SIPGENFTACKAPA) VALUES (2,'SK','Sipariş Kapama',2,2)")
+                   SaveSetting("glb_bFisYazdirilmasin", "1") : SaveSetting("glb_bCariBaglantiliTumSiparisDetaylariniGetir", If(picked, "0", "1"))
+                   SaveSetting("glb_bSiparistenSevkIslemiEsnasindaSiparisiOnlineCekVeOfflineKullan", "1") : LoadSettings()
+                   Using srv As New ServerStandIn()
+                       srv.PointProgramAtIt()
+                       srv.Exec("INSERT INTO SIPFIS (SIPFISREFNO,SIPFISTAR,SIPFISTIPI,SIPFISKAYNAK,SIPFISKAYONC,SIPFISAKFLAG,SIPFISTESLIMFLAG,SIPFISGCFLAG,SIPFISCARKOD,SIPFISCARUNVAN,SIPFISANADEPO) VALUES (100,'2025-01-10 00:00:00',1,17,1,1,0,2,'C001','Akın Gıda','01')")
+                       For Each l In {"1,'S001','Elma',5,12.5,'T000001'", "2,'S002','Armut',3,20,'T000002'"}
+                           srv.Exec("INSERT INTO SIPHAR (SIPHARREFNO,SIPHARTAR,SIPHARGCFLAG,SIPHARCARKOD,SIPHARAKFLAG,SIPHARTESFLAG,SIPHARSTKBRM,SIPHARSIRANO,SIPHARSTKKOD,SIPHARSTKCINS,SIPHARMIKTAR,SIPHARFIYAT,SIPHARTAKIPNO,SIPHARKALMIKTAR) " &
+                                    "VALUES (100,'2025-01-10 00:00:00',2,'C001',1,0,'AD'," & l & ",0)")
+                       Next
+                       srv.Exec("UPDATE SIPHAR SET SIPHARKALMIKTAR = SIPHARMIKTAR")
+                       Dim list As New frmSiparisler, placed As Integer = -1
+                       Go("frmSiparisler", Sub(f) Press(f, "Yeni").PerformClick())
+                       Go("frmFisTipSelect", Sub(f)
+                                                 Dim t = CType(f, frmFisTipSelect)
+                                                 Dim it = t.lwList.Items.Cast(Of ListViewItem).First(Function(i) i.SubItems(1).Text = "Sipariş Kapama")
+                                                 it.Selected = True : it.Focused = True
+                                                 t.cmdDevam.PerformClick()
+                                             End Sub)
+                       Go("frmCariKartSelect", Sub(f) Doc("PickAccount", f, "C001"))
+                       Go("frmFis", Sub(f) CType(f, frmFis).btnSiparisSec.PerformClick())
+                       If picked Then Go("frmSiparisSelect", Sub(f) CType(f, frmSiparisSelect).btnSec.PerformClick())
+                       Go("frmFis", Sub(f)
+                                        placed = CType(CType(f, frmFis).dgDetay.DataSource, DataTable).Rows.Count
+                                        Doc("Scan", f, "8690001")
+                                    End Sub)
+                       Go("frmFisItem", Sub(f)
+                                            CType(f, frmFisItem).txtMIKTAR.Text = "5"
+                                            CType(f, frmFisItem).btnTamam.PerformClick()
+                                        End Sub)
+                       Go("frmFis", Sub(f) CType(f, frmFis).btnKaydet.PerformClick())
+                       Go("frmSiparisler", Sub(f)
+                                               Press(f, "SisGonder").PerformClick()
+                                               f.Close()
+                                           End Sub)
+                       Doc("Play", CType(AddressOf list.FormShow, Action))
+                       Assert.Equal({"Kaydetmek istediğinizden emin misiniz?"}, Messages)
+                       Assert.Equal("", srv.Errors)
+                       Assert.Equal(2, placed)
+                       Assert.Equal(0.0, CDbl(Scalar("SELECT SIPHARKALMIKTAR FROM tbSIPHAR WHERE bTransfer = -1 AND SIPHARSTKKOD = 'S001'")))
+                       Assert.Equal(1, CInt(Scalar("SELECT COUNT(*) FROM tbSIPFIS WHERE bTransfer = 1 AND SIPFISAKFLAG = 2")))
+                       Assert.Equal(5.0, CDbl(srv.Exec("SELECT SIPHARTESMIKTAR FROM SIPHAR WHERE SIPHARTAKIPNO = 'T000001'")))
+                       Assert.Equal(1, CInt(srv.Exec("SELECT SIPHARTESFLAG FROM SIPHAR WHERE SIPHARTAKIPNO = 'T000001'")))
+                       Assert.Equal(3.0, CDbl(srv.Exec("SELECT SIPHARKALMIKTAR FROM SIPHAR WHERE SIPHARTAKIPNO = 'T000002'")))
+                       Assert.Equal(1, CInt(srv.Exec("SELECT COUNT(*) FROM SIPFIS WHERE SIPFISAKFLAG = 2 AND SIPFISCARKOD = 'C001'")))
+                   End Using
+               End Sub, 120)
     End Sub
 End Class
