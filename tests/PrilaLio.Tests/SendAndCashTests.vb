@@ -254,7 +254,8 @@ Public Class SendAndCashTests
     End Sub
 
     ''' <summary>Job 15 on each document list: a new document is sent at once after its save (send-at-once set), the
-    ''' sent mark is removed (the list's mark button), Sis. Gönder sends it again and marks it, Temizle cleans it.</summary>
+    ''' sent mark is removed (the list's mark button), Sis. Gönder uploads the new lot, barcode, account, stock card and visit
+    ''' and sends the document again and marks it, Temizle cleans it.</summary>
     <Theory>
     <InlineData("frmStokFisleri", "Ambar Çıkış", False, "STK")>
     <InlineData("frmFaturalar", "Satış Faturası", True, "FAT")>
@@ -268,6 +269,13 @@ Public Class SendAndCashTests
                        SaveSetting("kisit_" & k, "1")
                    Next
                    LoadSettings()
+                   ' What the device made since the last send: a lot, a barcode, an account and a stock card (as their forms
+                   ' save them, to be uploaded), and a visit.
+                   With New clsPARTI(True) : .PARTIKOD = "P-9" : .PARTIKAYKOD = "S900" : .PARTIKAYPROG = 1 : .bTransfer = 2 : .Insert_Local() : End With
+                   With New clsSTKBARKOD(True) : .STKBARKOD = "8690009" : .STKBARSTKKOD = "S002" : .STKBARKATSAYI = 1 : .STKBARBRMNO = 1 : .bTransfer = 2 : .Insert_Local() : End With
+                   With New clsCARKART(True) : .CARKOD = "C900" : .CARUNVAN = "Yeni Cari" : .CARCALFLAG = 1 : .bTransfer = 2 : .Insert_Local() : End With
+                   With New clsSTKKART(True) : .STKKOD = "S900" : .STKCINSI = "Yeni Stok" : .STKBIRIM = "AD" : .bTransfer = 2 : .Insert_Local() : End With
+                   With New clsZIYARET_HAREKETLERI(False) : .sCariKod = "C001" : .dtTarih = Today : .Insert_Local() : End With
                    Using srv As New ServerStandIn()
                        srv.PointProgramAtIt()
                        Dim list = CType(Activator.CreateInstance(GetType(frmFis).Assembly.GetType("PrilaLio." & listName)), Form)
@@ -293,6 +301,10 @@ Public Class SendAndCashTests
                        Assert.Equal(0, CInt(Scalar("SELECT COUNT(*) FROM tb" & pfx & "FIS")))
                        Assert.Equal(2, CInt(srv.Exec("SELECT COUNT(*) FROM " & pfx & "FIS")))
                        Assert.Equal(6, CInt(srv.Exec("SELECT COUNT(*) FROM " & pfx & "HAR")))
+                       For Each q In {"PARTI WHERE PARTIKOD = 'P-9'", "STKBARKOD WHERE STKBARKOD = '8690009'", "CARKART WHERE CARKOD = 'C900'",
+                                      "STKKART WHERE STKKOD = 'S900'", "tbZIYARET_HAREKETLERI WHERE sCariKod = 'C001'"}
+                           Assert.Equal(1, CInt(srv.Exec("SELECT COUNT(*) FROM " & q)))
+                       Next
                    End Using
                End Sub, 120)
     End Sub
