@@ -214,11 +214,12 @@ Public Class SendAndCashTests
     End Function
 
     ''' <summary>Job 18: while a stock slip is scanned, the line's lot picker (frmPartiSelect) → Yeni → frmPartiItem →
-    ''' Kaydet; the new lot is listed and picked, kept for the next send (bTransfer 2) and saved on the line.</summary>
+    ''' Kaydet; the new lot is listed and picked, kept for the next send (bTransfer 2) and saved on the line. Sis. Gönder
+    ''' then uploads it; its code being taken on the server already, it goes up as the next code, on the line too.</summary>
     <Fact>
     Public Sub LotIsDefinedAndPickedWhileScanning()
         Ui.Run(Sub()
-                   Doc("StartWithData")
+                   Doc("StartWithData") : glb_Versiyon_Server = "1.0"
                    SaveSetting("glb_bFisYazdirilmasin", "1") : LoadSettings()
                    Dim listed As Integer = -1
                    Dim list As New frmStokFisleri
@@ -244,12 +245,25 @@ Public Class SendAndCashTests
                                         CType(f, frmFisItem).btnTamam.PerformClick()
                                     End Sub)
                    Go("frmFis", Sub(f) CType(f, frmFis).btnKaydet.PerformClick())
-                   Go("frmStokFisleri", Sub(f) f.Close())
-                   Doc("Play", CType(AddressOf list.FormShow, Action))
-                   Assert.Equal({"Kaydetmek istediğinizden emin misiniz?"}, Messages)
-                   Assert.Equal(1, listed)
-                   Assert.Equal(2, CInt(Scalar("SELECT bTransfer FROM tbPARTI WHERE PARTIKOD = 'P-001' AND PARTIKAYKOD = 'S001'")))
-                   Assert.Equal("P-001", CStr(Scalar("SELECT STKHARPARTINO FROM tbSTKHAR WHERE STKHARSTKKOD = 'S001'")))
+                   Dim saved As Object() = Nothing
+                   Go("frmStokFisleri", Sub(f)
+                                            saved = {Scalar("SELECT bTransfer FROM tbPARTI WHERE PARTIKOD = 'P-001' AND PARTIKAYKOD = 'S001'"),
+                                                     Scalar("SELECT STKHARPARTINO FROM tbSTKHAR WHERE STKHARSTKKOD = 'S001'")}
+                                            Press(f, "SisGonder").PerformClick()
+                                            f.Close()
+                                        End Sub)
+                   Using srv As New ServerStandIn()
+                       srv.PointProgramAtIt()
+                       srv.Exec("INSERT INTO PARTI (PARTIKOD, PARTIACIKLAMA, PARTIKAYPROG, PARTIKAYKOD) VALUES ('P-001', 'Başka', 1, 'S004')")
+                       Doc("Play", CType(AddressOf list.FormShow, Action))
+                       Assert.Equal({"Kaydetmek istediğinizden emin misiniz?"}, Messages)
+                       Assert.Equal("", srv.Errors)
+                       Assert.Equal(1, listed)
+                       Assert.Equal({CObj(2), "P-001"}, saved)
+                       Assert.Equal("S001", CStr(srv.Exec("SELECT PARTIKAYKOD FROM PARTI WHERE PARTIKOD = 'P-002'")))
+                       Assert.Equal("P-002", CStr(srv.Exec("SELECT STKHARPARTINO FROM STKHAR WHERE STKHARSTKKOD = 'S001'")))
+                       Assert.Equal(0, CInt(Scalar("SELECT bTransfer FROM tbPARTI WHERE PARTIKOD = 'P-002'")))
+                   End Using
                End Sub, 90)
     End Sub
 
