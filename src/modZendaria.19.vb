@@ -508,7 +508,7 @@ Err_Renamed:
                         bKontrol = True
                     End If
                     If bKontrol Then
-                        cmd.CommandText = "UPDATE tbSIPHAR SET SIPHARCARKOD = @yenikod WHERE SIPHARCARKOD = @eskikod"
+                        cmd.CommandText = "UPDATE tbSIPHAR SET SIPHARSTKKOD = @yenikod WHERE SIPHARSTKKOD = @eskikod"
                         cmd.Parameters.AddWithValue("@yenikod", yenikod)
                         cmd.Parameters.AddWithValue("@eskikod", apt.STKKOD)
                         cmd.ExecuteNonQuery()
@@ -521,7 +521,7 @@ Err_Renamed:
                         bKontrol = True
                     End If
                     If bKontrol Then
-                        cmd.CommandText = "UPDATE tbIRSHAR SET IRSHARCARKOD = @yenikod WHERE IRSHARCARKOD = @eskikod"
+                        cmd.CommandText = "UPDATE tbIRSHAR SET IRSHARSTKKOD = @yenikod WHERE IRSHARSTKKOD = @eskikod"
                         cmd.Parameters.AddWithValue("@yenikod", yenikod)
                         cmd.Parameters.AddWithValue("@eskikod", apt.STKKOD)
                         cmd.ExecuteNonQuery()
