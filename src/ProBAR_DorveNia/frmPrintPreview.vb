@@ -1861,6 +1861,7 @@ L0:
 
             End If
         End If
+        If PrnUse = "IP" Then cboPrinterIP.Text = sHandle & "," & nHandle
         If PrnUse = "COM" Then
             If Mid(sHandle, sHandle.Length, 1) <> ":" Then
                 sHandle &= ":"
