@@ -10,18 +10,23 @@ export PRILA_SQLSERVER="$PRILA_OUT/bin/SqlServerStandIn/Debug/net10.0/SqlServerS
 export PRILA_WEBSERVER="$PRILA_OUT/bin/WebServerStandIn/Debug/net10.0/WebServerStandIn.dll"
 packages=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')
 runner="$packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
-results="$PRILA_OUT/test-results.xml"
-rm -f "$results"
-timeout 2400 xvfb-run -a -s "-screen 0 1024x768x24" mono "$runner" \
-    "$PRILA_OUT/bin/PrilaLio.Tests/Debug/PrilaLio.Tests.dll" -parallel none -noshadow -appdomains denied -verbose -xml "$results" "$@"
-code=$?
-if [ -f "$results" ]; then
-    passed=$(grep -o 'passed="[0-9]*"' "$results" | head -1 | tr -dc 0-9)
-    failed=$(grep -o 'failed="[0-9]*"' "$results" | head -1 | tr -dc 0-9)
-    errors=$(grep -o 'errors="[0-9]*"' "$results" | head -1 | tr -dc 0-9)
-    echo "${passed:-0} passed, $(( ${failed:-0} + ${errors:-0} )) failed"
-else
-    echo "0 passed, 1 failed"
-    [ $code -eq 0 ] && code=1
-fi
+# Each test class runs in a mono process of its own: the program keeps its state in globals and forms.
+passed=0; failed=0; code=0
+for cls in $(sed -n 's/^Public Class \([A-Za-z]*Tests\)$/\1/p' "$root"/tests/PrilaLio.Tests/*.vb); do
+    results="$PRILA_OUT/test-results-$cls.xml"
+    rm -f "$results"
+    timeout 1200 xvfb-run -a -s "-screen 0 1024x768x24" mono "$runner" \
+        "$PRILA_OUT/bin/PrilaLio.Tests/Debug/PrilaLio.Tests.dll" -parallel none -noshadow -appdomains denied -verbose \
+        -class "PrilaLio.Tests.$cls" -xml "$results" "$@" || code=1
+    if [ -f "$results" ]; then
+        p=$(grep -o 'passed="[0-9]*"' "$results" | head -1 | tr -dc 0-9)
+        f=$(grep -o 'failed="[0-9]*"' "$results" | head -1 | tr -dc 0-9)
+        e=$(grep -o 'errors="[0-9]*"' "$results" | head -1 | tr -dc 0-9)
+        passed=$((passed + ${p:-0})); failed=$((failed + ${f:-0} + ${e:-0}))
+    else
+        failed=$((failed + 1)); code=1
+    fi
+done
+echo "$passed passed, $failed failed"
+[ "$failed" -eq 0 ] || code=1
 exit $code
