@@ -4,33 +4,6 @@ Imports System.Reflection
 ''' <summary>Issue 10, jobs 23–30: account and stock cards, labels, day-end reports and visit tracking, driven through the
 ''' program's forms as the menus open them, on a local database filled as a download fills it.</summary>
 Public Class CardJobTests
-    ''' <summary>Steps a user takes, each on the form it names; one runs when that form is the topmost open dialog.</summary>
-    Private Shared ReadOnly Steps As New Queue(Of KeyValuePair(Of String, Action(Of Form)))
-
-    Private Shared Sub Go(formName As String, act As Action(Of Form))
-        Steps.Enqueue(New KeyValuePair(Of String, Action(Of Form))(formName, act))
-    End Sub
-
-    Private Shared Function Drive(f As Form) As Boolean
-        Dim top As Form = Nothing
-        For Each o As Form In Application.OpenForms
-            If o.Modal AndAlso o.Visible Then top = o
-        Next
-        If f IsNot top OrElse Steps.Count = 0 OrElse Steps.Peek().Key <> f.GetType().Name Then Return False
-        Dim act = Steps.Dequeue().Value
-        f.BeginInvoke(Sub() act(f))
-        Return True
-    End Function
-
-    Private Shared Function Sql(text As String, ParamArray values As Object()) As Object
-        Using c As New SqlCeCommand With {.Connection = dbConnCE, .CommandText = text}
-            For i = 0 To values.Length - 1
-                c.Parameters.AddWithValue("@p" & i, values(i))
-            Next
-            Return c.ExecuteScalar()
-        End Using
-    End Function
-
     ''' <summary>A print template in the program folder, as the template download leaves it: a Design row with the bands and a
     ''' Fields row per "name|number|alignment|format".</summary>
     Private Shared Sub Template(name As String, header As String, detail As String, footer As String, ParamArray fields As String())
@@ -71,11 +44,6 @@ Public Class CardJobTests
         Dim got = IO.File.ReadAllText(file, Text.Encoding.GetEncoding(28591)).Replace(ChrW(0), "")
         Return String.Join(vbCrLf, got.Split({vbCrLf}, StringSplitOptions.None).Select(Function(l) l.TrimEnd())).TrimEnd()
     End Function
-
-    ''' <summary>A prbbutton menu button raises pClick on a click.</summary>
-    Private Shared Sub Tap(b As Control)
-        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(b, {EventArgs.Empty})
-    End Sub
 
     Private Shared Sub Row(g As DataGrid, i As Integer)
         g.CurrentCell = New DataGridCell(i, 0)
@@ -118,33 +86,15 @@ Public Class CardJobTests
         Next
         ' Globals other tests may have changed go back to what a fresh start has.
         bOnlineCariKart = 0 : bOnlineStokKart = 0 : glb_bRotaTakibiYapilsin = 0 : glb_Versiyon_Server = "1.0" : glb_sDefaultCariKod = "" : glb_sSTKOZKOD1 = ""
-        Steps.Clear()
-        FormHandler = AddressOf Drive
     End Sub
 
     Private Shared Function Prices(lw As ListView) As String
         Return String.Join("; ", lw.Items.Cast(Of ListViewItem).Select(Function(i) i.Text & " " & i.SubItems(1).Text & " %" & i.SubItems(2).Text))
     End Function
 
-    Private Shared Sub Pick(lw As ListView, i As Integer)
-        lw.Items(i).Focused = True
-        lw.Items(i).Selected = True
-    End Sub
-
     Private Shared Function Rows(g As DataGrid) As Integer
         Return CType(g.DataSource, DataTable).Rows.Count
     End Function
-
-    ''' <summary>Opens the form as its menu does; the steps queued with Go run on the dialogs it opens; every step must have
-    ''' run. The form is disposed, as its callers do (a shown form left to the finalizer takes Mono down).</summary>
-    Private Shared Sub Play(Of T As Form)(f As T, open As Action(Of T))
-        Try
-            open(f)
-        Finally
-            f.Dispose()
-        End Try
-        Assert.True(Steps.Count = 0, "steps left: " & String.Join(", ", Steps.Select(Function(k) k.Key)) & " | " & String.Join(" | ", Messages))
-    End Sub
 
     ''' <summary>The server's rows for the online modes: accounts with an address and movements, delivery notes with lines,
     ''' stock cards with barcodes and prices.</summary>

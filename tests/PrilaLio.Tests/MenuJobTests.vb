@@ -5,34 +5,6 @@ Imports System.Data.SqlServerCe
 ''' <summary>Jobs 2–6 and 8–11 run from the main menu and the register form as a user runs them: each step acts on the
 ''' form it names once that form is the topmost dialog.</summary>
 Public Class MenuJobTests
-    Private Shared ReadOnly Steps As New Queue(Of KeyValuePair(Of String, Action(Of Form)))
-
-    Private Shared Sub Go(formName As String, act As Action(Of Form))
-        Steps.Enqueue(New KeyValuePair(Of String, Action(Of Form))(formName, act))
-    End Sub
-
-    Private Shared Function Drive(f As Form) As Boolean
-        Dim top As Form = Nothing
-        For Each o As Form In Application.OpenForms
-            If o.Modal AndAlso o.Visible Then top = o
-        Next
-        If f IsNot top OrElse Steps.Count = 0 OrElse Steps.Peek().Key <> f.GetType().Name Then Return False
-        Dim act = Steps.Dequeue().Value
-        f.BeginInvoke(Sub() act(f))
-        Return True
-    End Function
-
-    ''' <summary>A tap on a button (also on a tab page not in front, and on the image buttons).</summary>
-    Private Shared Sub Tap(c As Control)
-        c.GetType().GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
-    End Sub
-
-    Private Shared Function Scalar(sql As String) As Object
-        Using c As New SqlCeCommand With {.CommandText = sql, .Connection = dbConnCE}
-            Return c.ExecuteScalar()
-        End Using
-    End Function
-
     ''' <summary>Opens the main menu as Main does after the start checks and runs the queued steps; the last one leaves
     ''' with İş Sonu, answering the exit question with Yes.</summary>
     Private Shared Sub RunMenu()
@@ -40,12 +12,7 @@ Public Class MenuJobTests
                               Answers.Enqueue(DialogResult.Yes)
                               Tap(CType(f, frmMainMenu).btnIsSonu)
                           End Sub)
-        FormHandler = AddressOf Drive
-        With New frmMainMenu
-            .FormShow()
-            .Dispose()
-        End With
-        Assert.Empty(Steps)
+        Play(New frmMainMenu, Sub(m) m.FormShow())
     End Sub
 
     ''' <summary>The web stand-in on a free loopback port serving www, with the register information naming it as the
@@ -96,7 +63,6 @@ Public Class MenuJobTests
                                              answer = r.txtMSG.Text
                                              Tap(r.cmdKapat)
                                          End Sub)
-                       FormHandler = AddressOf Drive
                        Assert.False(DemoCounter(True, True))
                        Assert.Equal("Kayıt reddedildi: bu sunucu lisans vermez.", answer)
                        Assert.False(File.Exists(sProgramPath & "register.dat"))
@@ -129,7 +95,6 @@ Public Class MenuJobTests
                                              Tap(CType(f, frmRegister).cmdProgramUpgrade)
                                              f.Close()
                                          End Sub)
-                       FormHandler = AddressOf Drive
                        With New frmRegister
                            .FormShow()
                            .Dispose()
@@ -240,14 +205,14 @@ Public Class MenuJobTests
                        "clsSTKHAR clsKASAHAR clsIRSHAR clsSIPHAR clsIRSFISTOPLAM clsSIPFISTOPLAM").Split(" "c)
             Activator.CreateInstance(GetType(frmFis).Assembly.GetTypes().First(Function(t) t.Name = n), New Object() {False})
         Next
-        Scalar("INSERT INTO tbDEPO (DEPKOD,DEPADI) VALUES ('01','Merkez')")
-        Scalar("INSERT INTO tbCARKART (CARKOD,CARUNVAN,CARCALFLAG) VALUES ('C001','Akın Gıda',1)")
-        Scalar("INSERT INTO tbSTKFISTIP (STKFTMODUL,STKFTNO,STKFTKOD,STKFTACIKLAMA,STKFTFIYTIP) VALUES (3,1,'AC','Ambar Çıkış',2)")
-        Scalar("INSERT INTO tbSTKGENFISTIP (STKGENFTNO,STKGENFTKOD,STKGENFTACIKLAMA,STKGENFTTIP) VALUES (1,'AC','Ambar Çıkış',2)")
-        Scalar("INSERT INTO tbCARFISTIP (CARFTMODUL,CARFTNO,CARFTKOD,CARFTACIKLAMA) VALUES (2,1,'CF','Cari Fiş')")
-        Scalar("INSERT INTO tbCARGENFISTIP (CARGENFTNO,CARGENFTKOD,CARGENFTACIKLAMA) VALUES (1,'CF','Cari Fiş')")
-        Scalar("INSERT INTO tbFATFISTIP (FATFTMODUL,FATFTNO,FATFTKOD,FATFTACIKLAMA,FATFTSTKFTNO,FATFTCARFTNO) VALUES (3,2,'SF','Satış Faturası',1,1)")
-        Scalar("INSERT INTO tbFATGENFISTIP (FATGENFTNO,FATGENFTKOD,FATGENFTACIKLAMA,FATGENFTTIP,FATGENFTSTK,FATGENFTCAR) VALUES (2,'SF','Satış Faturası',2,1,1)")
+        Sql("INSERT INTO tbDEPO (DEPKOD,DEPADI) VALUES ('01','Merkez')")
+        Sql("INSERT INTO tbCARKART (CARKOD,CARUNVAN,CARCALFLAG) VALUES ('C001','Akın Gıda',1)")
+        Sql("INSERT INTO tbSTKFISTIP (STKFTMODUL,STKFTNO,STKFTKOD,STKFTACIKLAMA,STKFTFIYTIP) VALUES (3,1,'AC','Ambar Çıkış',2)")
+        Sql("INSERT INTO tbSTKGENFISTIP (STKGENFTNO,STKGENFTKOD,STKGENFTACIKLAMA,STKGENFTTIP) VALUES (1,'AC','Ambar Çıkış',2)")
+        Sql("INSERT INTO tbCARFISTIP (CARFTMODUL,CARFTNO,CARFTKOD,CARFTACIKLAMA) VALUES (2,1,'CF','Cari Fiş')")
+        Sql("INSERT INTO tbCARGENFISTIP (CARGENFTNO,CARGENFTKOD,CARGENFTACIKLAMA) VALUES (1,'CF','Cari Fiş')")
+        Sql("INSERT INTO tbFATFISTIP (FATFTMODUL,FATFTNO,FATFTKOD,FATFTACIKLAMA,FATFTSTKFTNO,FATFTCARFTNO) VALUES (3,2,'SF','Satış Faturası',1,1)")
+        Sql("INSERT INTO tbFATGENFISTIP (FATGENFTNO,FATGENFTKOD,FATGENFTACIKLAMA,FATGENFTTIP,FATGENFTSTK,FATGENFTCAR) VALUES (2,'SF','Satış Faturası',2,1,1)")
         modDatabase.SaveSetting("kisit_YerelAyarlarGiris", "1") : modDatabase.SaveSetting("kisit_FaturaYeni", "1")
         modDatabase.SaveSetting("DepoKod", "01")
         LoadSettings()
@@ -339,8 +304,8 @@ Public Class MenuJobTests
         Ui.Run(Sub()
                    StartWithDocumentTypes()
                    modDatabase.SaveSetting("ShortcutButton1", "901") : modDatabase.SaveSetting("ShortcutButton2", "902")
-                   Scalar("INSERT INTO tbCARKART (CARKOD,CARUNVAN,CARCALFLAG,bTransfer) VALUES ('Y001','El terminali',1,2)")
-                   Scalar("INSERT INTO tbFATFIS (FATFISREFNO,FATFISCARKOD,bTransfer) VALUES (7,'C001',1)")
+                   Sql("INSERT INTO tbCARKART (CARKOD,CARUNVAN,CARCALFLAG,bTransfer) VALUES ('Y001','El terminali',1,2)")
+                   Sql("INSERT INTO tbFATFIS (FATFISREFNO,FATFISCARKOD,bTransfer) VALUES (7,'C001',1)")
                    Dim captions = ""
                    Using srv As New ServerStandIn()
                        srv.PointProgramAtIt()
@@ -357,8 +322,8 @@ Public Class MenuJobTests
                        Assert.Equal("El terminali", srv.Exec("SELECT CARUNVAN FROM CARKART WHERE CARKOD = 'Y001'"))
                    End Using
                    Assert.Equal("1-Gönder 2-Temizle", captions)
-                   Assert.Equal(0, CInt(Scalar("SELECT COUNT(*) FROM tbCARKART WHERE bTransfer <> 0")))
-                   Assert.Equal(0, CInt(Scalar("SELECT COUNT(*) FROM tbFATFIS")))
+                   Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM tbCARKART WHERE bTransfer <> 0")))
+                   Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM tbFATFIS")))
                    Assert.Equal({"Programdan çıkmak istiyor musunuz?"}, Messages)
                End Sub, 120)
     End Sub

@@ -1,19 +1,5 @@
-Imports System.Data.SqlServerCe
-
 ''' <summary>Jobs 15, 17, 18, 20: cash slips, lots, sending documents and shipping orders, through the program's forms.</summary>
 Public Class SendAndCashTests
-
-    Private Shared Sub Exec(sql As String)
-        Using c As New SqlCeCommand With {.Connection = dbConnCE, .CommandText = sql}
-            c.ExecuteNonQuery()
-        End Using
-    End Sub
-
-    Private Shared Function Scalar(sql As String) As Object
-        Using c As New SqlCeCommand With {.Connection = dbConnCE, .CommandText = sql}
-            Return c.ExecuteScalar()
-        End Using
-    End Function
 
     ''' <summary>The local rows a download from the server leaves for cash slips: types, a register, an account.</summary>
     Private Shared Sub SeedCash()
@@ -33,43 +19,6 @@ Public Class SendAndCashTests
         SaveSetting("KasaKod", "K01") : LoadSettings()
     End Sub
 
-    Private Shared Function Ctl(Of T As Control)(f As Form, name As String) As T
-        Return CType(f.Controls.Find(name, True)(0), T)
-    End Function
-
-    Private Shared Sub Pick(lw As ListView, index As Integer)
-        lw.Items(index).Selected = True
-        lw.FocusedItem = lw.Items(index)
-    End Sub
-
-    ''' <summary>Drives the program's modal forms: each form that opens gets its step once (after it has shown), run from the message
-    ''' loop (not inside the timer tick), so a dialog it opens in turn is driven too.</summary>
-    Private Shared Sub Drive(steps As Dictionary(Of String, Action(Of Form)))
-        Dim seen As New Dictionary(Of Form, Date), done As New HashSet(Of Form)
-        StepFailure = Nothing
-        FormHandler = Function(f)
-                          If Not seen.ContainsKey(f) Then seen(f) = Date.Now ' laid out and painted before its step
-                          If Date.Now > seen(f).AddMilliseconds(200) AndAlso steps.ContainsKey(f.GetType().Name) AndAlso done.Add(f) Then
-                              f.BeginInvoke(Sub()
-                                                Try
-                                                    steps(f.GetType().Name)(f)
-                                                Catch ex As Exception
-                                                    If StepFailure Is Nothing Then StepFailure = ex
-                                                    f.Close()
-                                                End Try
-                                            End Sub)
-                          End If
-                          Return True
-                      End Function
-    End Sub
-
-    Private Shared StepFailure As Exception
-
-    ''' <summary>A step that failed fails the test (with the messages the program showed).</summary>
-    Private Shared Sub CheckSteps()
-        If StepFailure IsNot Nothing Then Throw New Exception("step failed: " & String.Join(" | ", Messages), StepFailure)
-    End Sub
-
     ''' <summary>Presses a button as the user does: its tab page brought to the front first.</summary>
     Private Shared Sub Click(f As Form, name As String)
         Dim b = Ctl(Of Button)(f, name)
@@ -78,37 +27,33 @@ Public Class SendAndCashTests
     End Sub
 
     ''' <summary>On a cash slip line: the account through the account picker, the amount, Tamam.</summary>
-    Private Shared Sub LineSteps(f As Form, amount As String)
-        Click(f, "cmdCariSelect")
-        Ctl(Of TextBox)(f, "txtTutar").Text = amount
-        Click(f, "cmdTamam")
-    End Sub
-
-    Private Shared Sub PickAccount(f As Form)
-        Ctl(Of TextBox)(f, "txtCariKod").Text = "C01"
-        Click(f, "cmdBul")
-        Click(f, "cmdSec")
+    Private Shared Sub LineSteps(amount As String)
+        Go("frmKasaFisItem", Sub(f)
+                                 Click(f, "cmdCariSelect")
+                                 Ctl(Of TextBox)(f, "txtTutar").Text = amount
+                                 Click(f, "cmdTamam")
+                             End Sub)
+        Go("frmCariKartSelect", Sub(f) PickAccount(CType(f, frmCariKartSelect), "C01"))
     End Sub
 
     ''' <summary>On the cash slip list: Yeni → the type → lines of the given amounts (Ekle) → Kaydet.</summary>
-    Private Shared Function NewCashSlipSteps(listStep As Action(Of Form), ParamArray amounts As String()) As Dictionary(Of String, Action(Of Form))
-        Dim left As New Queue(Of String)(amounts)
-        Return New Dictionary(Of String, Action(Of Form)) From {
-            {"frmKasaFisleri", listStep},
-            {"frmFisTipSelect", Sub(f)
-                                    Pick(Ctl(Of ListView)(f, "lwList"), 0)
-                                    Click(f, "cmdDevam")
-                                End Sub},
-            {"frmKasaFis", Sub(f)
-                               Ctl(Of ComboBox)(f, "cboISLEMTIP").SelectedIndex = 0
-                               For Each x In amounts
-                                   Click(f, "cmdEkle")
-                               Next
-                               Click(f, "cmdKaydet")
-                           End Sub},
-            {"frmKasaFisItem", Sub(f) LineSteps(f, left.Dequeue())},
-            {"frmCariKartSelect", AddressOf PickAccount}}
-    End Function
+    Private Shared Sub NewCashSlipSteps(listStep As Action(Of Form), ParamArray amounts As String())
+        Go("frmKasaFisleri", listStep)
+        Go("frmFisTipSelect", Sub(f)
+                                  Pick(Ctl(Of ListView)(f, "lwList"), 0)
+                                  Click(f, "cmdDevam")
+                              End Sub)
+        Go("frmKasaFis", Sub(f)
+                             Ctl(Of ComboBox)(f, "cboISLEMTIP").SelectedIndex = 0
+                             For Each x In amounts
+                                 Click(f, "cmdEkle")
+                             Next
+                             Click(f, "cmdKaydet")
+                         End Sub)
+        For Each a In amounts
+            LineSteps(a)
+        Next
+    End Sub
 
     ''' <summary>Job 17: Kasa Fişleri → Yeni → type → two lines → Kaydet; the slip is listed and booked to the register,
     ''' the account slips and the account movements.</summary>
@@ -118,21 +63,18 @@ Public Class SendAndCashTests
                    StartProgram()
                    SeedCash()
                    Dim listed As Integer = -1
-                   Drive(NewCashSlipSteps(Sub(f)
-                                              Click(f, "cmdYeni")
-                                              listed = Ctl(Of ListView)(f, "lwList").Items.Count
-                                              f.Close()
-                                          End Sub, "100", "25"))
-                   Using l As New frmKasaFisleri
-                       l.FormShow()
-                   End Using
-                   CheckSteps()
+                   NewCashSlipSteps(Sub(f)
+                                        Click(f, "cmdYeni")
+                                        listed = Ctl(Of ListView)(f, "lwList").Items.Count
+                                        f.Close()
+                                    End Sub, "100", "25")
+                   Play(New frmKasaFisleri, Sub(l) l.FormShow())
                    Assert.Empty(Messages)
                    Assert.Equal(1, listed)
-                   Assert.Equal(125.0, CDbl(Scalar("SELECT KASFISBORCTOP FROM tbKASAFIS WHERE KASFISKASKOD = 'K01'")))
-                   Assert.Equal(2, CInt(Scalar("SELECT COUNT(*) FROM tbKASAHAR WHERE KASHARCARKOD = 'C01'")))
-                   Assert.Equal(2, CInt(Scalar("SELECT COUNT(*) FROM tbCARHAR WHERE CARHARCARKOD = 'C01'")))
-                   Assert.Equal(125.0, CDbl(Scalar("SELECT KASBORCTOP FROM tbKASAKART WHERE KASKOD = 'K01'")))
+                   Assert.Equal(125.0, CDbl(Sql("SELECT KASFISBORCTOP FROM tbKASAFIS WHERE KASFISKASKOD = 'K01'")))
+                   Assert.Equal(2, CInt(Sql("SELECT COUNT(*) FROM tbKASAHAR WHERE KASHARCARKOD = 'C01'")))
+                   Assert.Equal(2, CInt(Sql("SELECT COUNT(*) FROM tbCARHAR WHERE CARHARCARKOD = 'C01'")))
+                   Assert.Equal(125.0, CDbl(Sql("SELECT KASBORCTOP FROM tbKASAKART WHERE KASKOD = 'K01'")))
                End Sub)
     End Sub
 
@@ -143,23 +85,20 @@ Public Class SendAndCashTests
         Ui.Run(Sub()
                    StartProgram()
                    SeedCash()
-                   Drive(New Dictionary(Of String, Action(Of Form)) From {
-                       {"frmKasaFis", Sub(f)
-                                          Ctl(Of ComboBox)(f, "cboISLEMTIP").SelectedIndex = 0
-                                          Click(f, "cmdEkle")
-                                          Click(f, "cmdKaydet")
-                                          Click(f, "cmdVazgec")
-                                      End Sub},
-                       {"frmKasaFisItem", Sub(f) LineSteps(f, "40")},
-                       {"frmCariKartSelect", AddressOf PickAccount}})
+                   Go("frmKasaFis", Sub(f)
+                                        Ctl(Of ComboBox)(f, "cboISLEMTIP").SelectedIndex = 0
+                                        Click(f, "cmdEkle")
+                                        Click(f, "cmdKaydet")
+                                        Click(f, "cmdVazgec")
+                                    End Sub)
+                   LineSteps("40")
                    Using k As New frmKasaFis With {.ModulNo = ModuleNumber.KasaFisi, .FTNO = 2}
-                       k.FormNew()
+                       Play(AddressOf k.FormNew)
                        Assert.Equal(MsgBoxResult.Cancel, k.Result)
                    End Using
-                   CheckSteps()
                    Assert.Equal("Lütfen karşı kasa seçiniz!", Messages(0))
-                   Assert.Equal(0, CInt(Scalar("SELECT COUNT(*) FROM tbKASAFIS")))
-                   Assert.Equal(0, CInt(Scalar("SELECT COUNT(*) FROM tbCARHAR")))
+                   Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM tbKASAFIS")))
+                   Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM tbCARHAR")))
                End Sub)
     End Sub
 
@@ -176,18 +115,15 @@ Public Class SendAndCashTests
                        srv.Exec("INSERT INTO KASAKART (KASKOD, KASADI, KASBORCTOP, KASALACAKTOP, KASBAKIYE) VALUES ('K01', 'Merkez Kasa', 0, 0, 0);" &
                                 "INSERT INTO CARKART (CARKOD, CARUNVAN, CARBORCTOP, CARALACAKTOP, CARBAKIYE) VALUES ('C01', 'Deneme Ltd', 0, 0, 0)")
                        Dim sentMark As String = "", afterClean As Integer = -1
-                       Drive(NewCashSlipSteps(Sub(f)
-                                                  Click(f, "cmdYeni")
-                                                  Click(f, "cmdSisGonder")
-                                                  sentMark = Ctl(Of ListView)(f, "lwList").Items(0).SubItems(1).Text
-                                                  Click(f, "cmdTemizle")
-                                                  afterClean = Ctl(Of ListView)(f, "lwList").Items.Count
-                                                  f.Close()
-                                              End Sub, "70"))
-                       Using l As New frmKasaFisleri
-                           l.FormShow()
-                       End Using
-                       CheckSteps()
+                       NewCashSlipSteps(Sub(f)
+                                            Click(f, "cmdYeni")
+                                            Click(f, "cmdSisGonder")
+                                            sentMark = Ctl(Of ListView)(f, "lwList").Items(0).SubItems(1).Text
+                                            Click(f, "cmdTemizle")
+                                            afterClean = Ctl(Of ListView)(f, "lwList").Items.Count
+                                            f.Close()
+                                        End Sub, "70")
+                       Play(New frmKasaFisleri, Sub(l) l.FormShow())
                        Assert.Equal({"Sisteme gönderilmiş kayıtlar silinecektir. Onaylıyor musunuz?"}, Messages)
                        Assert.Equal("", srv.Errors)
                        Assert.Equal("1", sentMark)
@@ -195,23 +131,10 @@ Public Class SendAndCashTests
                        Assert.Equal(70.0, CDbl(srv.Exec("SELECT KASFISBORCTOP FROM KASAFIS WHERE KASFISKASKOD = 'K01'")))
                        Assert.Equal(1, CInt(srv.Exec("SELECT COUNT(*) FROM KASAHAR WHERE KASHARCARKOD = 'C01'")))
                        Assert.Equal(1, CInt(srv.Exec("SELECT COUNT(*) FROM CARHAR WHERE CARHARCARKOD = 'C01'")))
-                       Assert.Equal(0, CInt(Scalar("SELECT COUNT(*) FROM tbKASAFIS")))
+                       Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM tbKASAFIS")))
                    End Using
                End Sub, 120)
     End Sub
-
-    ' Documents are made as DocumentTests makes them: through the lists and frmFis, driven by its step queue.
-    Private Shared Function Doc(name As String, ParamArray args As Object()) As Object
-        Return GetType(DocumentTests).GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Static).Invoke(Nothing, args)
-    End Function
-
-    Private Shared Sub Go(formName As String, act As Action(Of Form))
-        Doc("Go", formName, act)
-    End Sub
-
-    Private Shared Function Press(f As Form, action As String) As Button
-        Return CType(Doc("Press", f, action), Button)
-    End Function
 
     ''' <summary>Job 18: while a stock slip is scanned, the line's lot picker (frmPartiSelect) → Yeni → frmPartiItem →
     ''' Kaydet; the new lot is listed and picked, kept for the next send (bTransfer 2) and saved on the line. Sis. Gönder
@@ -219,7 +142,7 @@ Public Class SendAndCashTests
     <Fact>
     Public Sub LotIsDefinedAndPickedWhileScanning()
         Ui.Run(Sub()
-                   Doc("StartWithData") : glb_Versiyon_Server = "1.0"
+                   DocumentTests.StartWithData() : glb_Versiyon_Server = "1.0"
                    SaveSetting("glb_bFisYazdirilmasin", "1") : LoadSettings()
                    Dim listed As Integer = -1
                    Dim list As New frmStokFisleri
@@ -228,7 +151,7 @@ Public Class SendAndCashTests
                                              Pick(CType(f, frmFisTipSelect).lwList, 0)
                                              CType(f, frmFisTipSelect).cmdDevam.PerformClick()
                                          End Sub)
-                   Go("frmFis", Sub(f) Doc("Scan", f, "8690001"))
+                   Go("frmFis", Sub(f) Scan(CType(f, frmFis), "8690001"))
                    Go("frmFisItem", Sub(f) CType(f, frmFisItem).btnPartiSelect.PerformClick())
                    Go("frmPartiSelect", Sub(f) CType(f, frmPartiSelect).btnYeni.PerformClick())
                    Go("frmPartiItem", Sub(f)
@@ -247,22 +170,22 @@ Public Class SendAndCashTests
                    Go("frmFis", Sub(f) CType(f, frmFis).btnKaydet.PerformClick())
                    Dim saved As Object() = Nothing
                    Go("frmStokFisleri", Sub(f)
-                                            saved = {Scalar("SELECT bTransfer FROM tbPARTI WHERE PARTIKOD = 'P-001' AND PARTIKAYKOD = 'S001'"),
-                                                     Scalar("SELECT STKHARPARTINO FROM tbSTKHAR WHERE STKHARSTKKOD = 'S001'")}
+                                            saved = {Sql("SELECT bTransfer FROM tbPARTI WHERE PARTIKOD = 'P-001' AND PARTIKAYKOD = 'S001'"),
+                                                     Sql("SELECT STKHARPARTINO FROM tbSTKHAR WHERE STKHARSTKKOD = 'S001'")}
                                             Press(f, "SisGonder").PerformClick()
                                             f.Close()
                                         End Sub)
                    Using srv As New ServerStandIn()
                        srv.PointProgramAtIt()
                        srv.Exec("INSERT INTO PARTI (PARTIKOD, PARTIACIKLAMA, PARTIKAYPROG, PARTIKAYKOD) VALUES ('P-001', 'Başka', 1, 'S004')")
-                       Doc("Play", CType(AddressOf list.FormShow, Action))
+                       Play(AddressOf list.FormShow)
                        Assert.Equal({"Kaydetmek istediğinizden emin misiniz?"}, Messages)
                        Assert.Equal("", srv.Errors)
                        Assert.Equal(1, listed)
                        Assert.Equal({CObj(2), "P-001"}, saved)
                        Assert.Equal("S001", CStr(srv.Exec("SELECT PARTIKAYKOD FROM PARTI WHERE PARTIKOD = 'P-002'")))
                        Assert.Equal("P-002", CStr(srv.Exec("SELECT STKHARPARTINO FROM STKHAR WHERE STKHARSTKKOD = 'S001'")))
-                       Assert.Equal(0, CInt(Scalar("SELECT bTransfer FROM tbPARTI WHERE PARTIKOD = 'P-002'")))
+                       Assert.Equal(0, CInt(Sql("SELECT bTransfer FROM tbPARTI WHERE PARTIKOD = 'P-002'")))
                    End Using
                End Sub, 90)
     End Sub
@@ -277,7 +200,7 @@ Public Class SendAndCashTests
     <InlineData("frmSiparisler", "Alınan Sipariş", True, "SIP")>
     Public Sub ListSendsItsDocumentsMarksCleansAndUnmarksThem(listName As String, typeText As String, withAccount As Boolean, pfx As String)
         Ui.Run(Sub()
-                   Doc("StartWithData") : glb_Versiyon_Server = "1.0"
+                   DocumentTests.StartWithData() : glb_Versiyon_Server = "1.0"
                    SaveSetting("glb_bFisYazdirilmasin", "1") : SaveSetting("glb_bSonFisiHemenGonder", "1")
                    For Each k In {"FaturaGIK", "IrsaliyeGIK", "SiparisGIK"} ' the right to remove the mark, as Ayarlar gives it
                        SaveSetting("kisit_" & k, "1")
@@ -293,26 +216,26 @@ Public Class SendAndCashTests
                    Using srv As New ServerStandIn()
                        srv.PointProgramAtIt()
                        Dim list = CType(Activator.CreateInstance(GetType(frmFis).Assembly.GetType("PrilaLio." & listName)), Form)
-                       Dim sent = Function() CInt(Scalar("SELECT COUNT(*) FROM tb" & pfx & "FIS WHERE bTransfer = 1"))
+                       Dim sent = Function() CInt(Sql("SELECT COUNT(*) FROM tb" & pfx & "FIS WHERE bTransfer = 1"))
                        Dim marks As New List(Of Integer), rows As Integer = -1
                        Go(listName, Sub(f) Press(f, "Yeni").PerformClick())
-                       Doc("NewDocumentSteps", typeText, withAccount)
+                       DocumentTests.NewDocumentSteps(typeText, withAccount)
                        Go(listName, Sub(f)
                                         marks.Add(sent())
-                                        Doc("OnFirstRow", f, "GonderildiIsaretiKaldir")
+                                        OnFirstRow(f, "GonderildiIsaretiKaldir")
                                         marks.Add(sent())
                                         Press(f, "SisGonder").PerformClick()
                                         marks.Add(sent())
                                         Press(f, "Temizle").PerformClick()
-                                        rows = CType(Doc("Lines", f), ListView).Items.Count
+                                        rows = Lines(f).Items.Count
                                         f.Close()
                                     End Sub)
-                       Doc("Play", CType(Sub() list.GetType().GetMethod("FormShow").Invoke(list, Nothing), Action))
+                       Play(Sub() list.GetType().GetMethod("FormShow").Invoke(list, Nothing))
                        Assert.Equal("", srv.Errors)
                        Assert.Equal(3, Messages.Count) ' save?, remove the mark?, clean?
                        Assert.Equal({1, 0, 1}, marks)
                        Assert.Equal(0, rows)
-                       Assert.Equal(0, CInt(Scalar("SELECT COUNT(*) FROM tb" & pfx & "FIS")))
+                       Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM tb" & pfx & "FIS")))
                        Assert.Equal(2, CInt(srv.Exec("SELECT COUNT(*) FROM " & pfx & "FIS")))
                        Assert.Equal(6, CInt(srv.Exec("SELECT COUNT(*) FROM " & pfx & "HAR")))
                        For Each q In {"PARTI WHERE PARTIKOD = 'P-9'", "STKBARKOD WHERE STKBARKOD = '8690009'", "CARKART WHERE CARKOD = 'C900'",
@@ -331,9 +254,9 @@ Public Class SendAndCashTests
     <InlineData(True)>
     Public Sub OrderClosingSlipPlacesTheServersOpenOrdersAndDeliversThem(picked As Boolean)
         Ui.Run(Sub()
-                   Doc("StartWithData") : glb_Versiyon_Server = "1.0"
-                   Exec("INSERT INTO tbSIPFISTIP (SIPFTMODUL,SIPFTNO,SIPFTKOD,SIPFTACIKLAMA,SIPFTFATFTNO) VALUES (17,2,'SK','Sipariş Kapama',2)")
-                   Exec("INSERT INTO tbSIPGENFISTIP (SIPGENFTNO,SIPGENFTKOD,SIPGENFTACIKLAMA,SIPGENFTTIP,SIPGENFTACKAPA) VALUES (2,'SK','Sipariş Kapama',2,2)")
+                   DocumentTests.StartWithData() : glb_Versiyon_Server = "1.0"
+                   Sql("INSERT INTO tbSIPFISTIP (SIPFTMODUL,SIPFTNO,SIPFTKOD,SIPFTACIKLAMA,SIPFTFATFTNO) VALUES (17,2,'SK','Sipariş Kapama',2)")
+                   Sql("INSERT INTO tbSIPGENFISTIP (SIPGENFTNO,SIPGENFTKOD,SIPGENFTACIKLAMA,SIPGENFTTIP,SIPGENFTACKAPA) VALUES (2,'SK','Sipariş Kapama',2,2)")
                    SaveSetting("glb_bFisYazdirilmasin", "1") : SaveSetting("glb_bCariBaglantiliTumSiparisDetaylariniGetir", If(picked, "0", "1"))
                    SaveSetting("glb_bSiparistenSevkIslemiEsnasindaSiparisiOnlineCekVeOfflineKullan", "1") : LoadSettings()
                    Using srv As New ServerStandIn()
@@ -352,12 +275,12 @@ Public Class SendAndCashTests
                                                  it.Selected = True : it.Focused = True
                                                  t.cmdDevam.PerformClick()
                                              End Sub)
-                       Go("frmCariKartSelect", Sub(f) Doc("PickAccount", f, "C001"))
+                       Go("frmCariKartSelect", Sub(f) PickAccount(CType(f, frmCariKartSelect), "C001"))
                        Go("frmFis", Sub(f) CType(f, frmFis).btnSiparisSec.PerformClick())
                        If picked Then Go("frmSiparisSelect", Sub(f) CType(f, frmSiparisSelect).btnSec.PerformClick())
                        Go("frmFis", Sub(f)
                                         placed = CType(CType(f, frmFis).dgDetay.DataSource, DataTable).Rows.Count
-                                        Doc("Scan", f, "8690001")
+                                        Scan(CType(f, frmFis), "8690001")
                                     End Sub)
                        Go("frmFisItem", Sub(f)
                                             CType(f, frmFisItem).txtMIKTAR.Text = "5"
@@ -368,12 +291,12 @@ Public Class SendAndCashTests
                                                Press(f, "SisGonder").PerformClick()
                                                f.Close()
                                            End Sub)
-                       Doc("Play", CType(AddressOf list.FormShow, Action))
+                       Play(AddressOf list.FormShow)
                        Assert.Equal({"Kaydetmek istediğinizden emin misiniz?"}, Messages)
                        Assert.Equal("", srv.Errors)
                        Assert.Equal(2, placed)
-                       Assert.Equal(0.0, CDbl(Scalar("SELECT SIPHARKALMIKTAR FROM tbSIPHAR WHERE bTransfer = -1 AND SIPHARSTKKOD = 'S001'")))
-                       Assert.Equal(1, CInt(Scalar("SELECT COUNT(*) FROM tbSIPFIS WHERE bTransfer = 1 AND SIPFISAKFLAG = 2")))
+                       Assert.Equal(0.0, CDbl(Sql("SELECT SIPHARKALMIKTAR FROM tbSIPHAR WHERE bTransfer = -1 AND SIPHARSTKKOD = 'S001'")))
+                       Assert.Equal(1, CInt(Sql("SELECT COUNT(*) FROM tbSIPFIS WHERE bTransfer = 1 AND SIPFISAKFLAG = 2")))
                        Assert.Equal(5.0, CDbl(srv.Exec("SELECT SIPHARTESMIKTAR FROM SIPHAR WHERE SIPHARTAKIPNO = 'T000001'")))
                        Assert.Equal(1, CInt(srv.Exec("SELECT SIPHARTESFLAG FROM SIPHAR WHERE SIPHARTAKIPNO = 'T000001'")))
                        Assert.Equal(3.0, CDbl(srv.Exec("SELECT SIPHARKALMIKTAR FROM SIPHAR WHERE SIPHARTAKIPNO = 'T000002'")))

@@ -1,14 +1,16 @@
 Imports System.Reflection
 Imports System.Threading
 Imports System.Collections.Concurrent
+Imports System.Data.SqlServerCe
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
 ''' Runs test bodies on one UI thread, as the program runs on one. Message boxes the program shows are recorded in
 ''' Messages and answered: with the next entry of Answers, else with their first button. Other forms that block the
-''' body (ShowDialog) are given to FormHandler; a body still blocked after its time limit has every form closed and
-''' fails, so an open box fails the run instead of hanging it.
+''' body (ShowDialog) are given to FormHandler (Drive, which runs the steps queued with Go, unless a test sets its own);
+''' a body still blocked after its time limit has every form closed and fails, so an open box fails the run instead of
+''' hanging it. The local-data helpers (Sql, Count) and the form helpers (Ctl, Press, Tap, ...) are shared here too.
 ''' </summary>
 Public Module Ui
     Public ReadOnly Messages As New List(Of String)
@@ -27,7 +29,8 @@ Public Module Ui
             UiThread.SetApartmentState(ApartmentState.STA)
             UiThread.Start()
         End If
-        Messages.Clear() : Answers.Clear() : FormHandler = Nothing
+        Messages.Clear() : Answers.Clear() : Steps.Clear() : StepFailure = Nothing
+        FormHandler = AddressOf Drive
         Dim done As New ManualResetEventSlim(False)
         Dim failure As Exception = Nothing
         Deadline = Date.Now.AddSeconds(seconds)
@@ -47,6 +50,7 @@ Public Module Ui
         End If
         Deadline = Date.MaxValue
         If TimedOut Then TimedOut = False : Throw New TimeoutException("a window stayed open: " & String.Join(" | ", Messages))
+        CheckSteps()
         If failure IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(failure).Throw()
     End Sub
 
@@ -86,6 +90,116 @@ Public Module Ui
             End If
         Next
     End Sub
+
+    ''' <summary>Steps a user takes, each on the form it names (Go); Drive, the default FormHandler, runs one when that
+    ''' form is the topmost visible form of the test's thread.</summary>
+    Private ReadOnly Steps As New Queue(Of KeyValuePair(Of String, Action(Of Form)))
+    Private StepFailure As Exception
+    Private LastTop As Form, TopSince As Date
+
+    Public Sub Go(formName As String, act As Action(Of Form))
+        Steps.Enqueue(New KeyValuePair(Of String, Action(Of Form))(formName, act))
+    End Sub
+
+    Public Function Drive(f As Form) As Boolean
+        ' The last form opened, once it has stayed so for two ticks: a dialog just closed may leave before the code
+        ' that opened it has run on (its modal loop ends on the next message), and a step must not run in between.
+        Dim top As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) Not x.InvokeRequired AndAlso x.Visible)
+        If top IsNot LastTop Then LastTop = top : TopSince = Date.Now
+        If Date.Now < TopSince.AddMilliseconds(150) Then Return False
+        If f IsNot top OrElse Steps.Count = 0 OrElse Steps.Peek().Key <> f.GetType().Name Then Return False
+        Dim act = Steps.Dequeue().Value
+        f.BeginInvoke(Sub()
+                          Try
+                              act(f)
+                          Catch ex As Exception
+                              ' A failed step ends the run: the forms close, the test body sees the failure.
+                              StepFailure = ex : Steps.Clear()
+                              For Each o As Form In Application.OpenForms.Cast(Of Form).Reverse().ToList()
+                                  If o.Modal Then o.Close()
+                              Next
+                          End Try
+                      End Sub)
+        Return True
+    End Function
+
+    ''' <summary>A step that failed fails the test (with the messages the program showed).</summary>
+    Private Sub CheckSteps()
+        If StepFailure IsNot Nothing Then Dim ex = StepFailure : StepFailure = Nothing : Throw New Exception("step failed: " & String.Join(" | ", Messages), ex)
+    End Sub
+
+    ''' <summary>Runs the user's steps from the dialog that opens them; a step that failed or one left over fails the test.</summary>
+    Public Sub Play(open As Action)
+        open()
+        CheckSteps()
+        Assert.True(Steps.Count = 0, "steps left: " & String.Join(", ", Steps.Select(Function(k) k.Key)) & " | " & String.Join(" | ", Messages))
+    End Sub
+
+    ''' <summary>Play on a form opened as its menu opens it; the form is disposed, as its callers do (a shown form left to
+    ''' the finalizer takes Mono down).</summary>
+    Public Sub Play(Of T As Form)(f As T, open As Action(Of T))
+        Try
+            Play(Sub() open(f))
+        Finally
+            f.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>A tap on a button (also on a tab page not in front, and on the image buttons, which raise pClick).</summary>
+    Public Sub Tap(c As Control)
+        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
+    End Sub
+
+    Public Sub Pick(lw As ListView, i As Integer)
+        lw.Items(i).Focused = True
+        lw.Items(i).Selected = True
+    End Sub
+
+    Public Function Ctl(Of T As Control)(f As Form, ParamArray names As String()) As T
+        For Each n In names
+            Dim found = f.Controls.Find(n, True)
+            If found.Length > 0 Then Return CType(found(0), T)
+        Next
+        Throw New Exception("no control " & String.Join("/", names) & " on " & f.Name)
+    End Function
+
+    Public Function Press(f As Form, action As String) As Button
+        Return Ctl(Of Button)(f, "cmd" & action, "btn" & action)
+    End Function
+
+    Public Function Lines(f As Form) As ListView
+        Return CType(f.GetType().GetProperty("lwList", BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(f), ListView)
+    End Function
+
+    Public Sub OnFirstRow(f As Form, action As String)
+        Lines(f).Items(0).Selected = True : Lines(f).Items(0).Focused = True
+        Press(f, action).PerformClick()
+    End Sub
+
+    Public Sub Scan(f As frmFis, barcode As String)
+        f.txtBarkod.Text = barcode
+        f.btnBul.PerformClick()
+    End Sub
+
+    Public Sub PickAccount(f As frmCariKartSelect, code As String)
+        f.txtCariKod.Text = code
+        f.cmdBul.PerformClick()
+        f.cmdSec.PerformClick()
+    End Sub
+
+    ''' <summary>A statement on the local database with values as @p0, @p1, ...; returns the first column of the first row.</summary>
+    Public Function Sql(text As String, ParamArray values As Object()) As Object
+        Using c As New SqlCeCommand With {.CommandText = text, .Connection = dbConnCE}
+            For i = 0 To values.Length - 1
+                c.Parameters.AddWithValue("@p" & i, values(i))
+            Next
+            Return c.ExecuteScalar()
+        End Using
+    End Function
+
+    Public Function Count(table As String, Optional where As String = "1=1") As Integer
+        Return CInt(Sql("SELECT COUNT(*) FROM " & table & " WHERE " & where))
+    End Function
 
     ''' <summary>A fresh program folder: the program's globals point at it, as Main points them at its own folder.</summary>
     Public Function NewProgramFolder() As String
