@@ -206,6 +206,22 @@ HELL:
             cCARKART.Select_Online()
         End If
 
+        ' Today's visit of this account, when started, shows its start time and note, and Bitir keeps that start.
+        ' With no visit the start is 00:00:00, which TimeFormat shows as "", and the note box is emptied.
+        Dim cmd As New SqlCeCommand
+        cmd.Connection = dbConnCE
+        cmd.CommandText = "SELECT ID FROM tbZIYARET_HAREKETLERI WHERE sCariKod = @sCariKod AND dtTarih = @dtTarih"
+        cmd.Parameters.AddWithValue("@sCariKod", sCARKOD)
+        cmd.Parameters.AddWithValue("@dtTarih", DateSerial(Now.Year, Now.Month, Now.Day))
+        With New clsZIYARET_HAREKETLERI(True)
+            .ID = IfDBNull(cmd.ExecuteScalar, 0)
+            .Select_Local()
+            cZIYARET_HAREKETLERI.dtZiyaretBaslamaZamani = .dtZiyaretBaslamaZamani
+            lblBaslamaZamani.Text = TimeFormat(.dtZiyaretBaslamaZamani.Hour, .dtZiyaretBaslamaZamani.Minute, .dtZiyaretBaslamaZamani.Second)
+            cboAciklama.Text = .sAciklama
+        End With
+        cmd.Dispose()
+
         ' Aqua rows cannot start or end a visit.
         If lwList.FocusedItem.BackColor = Color.Aqua Then
             cmdZiyaretBaslat.Enabled = False

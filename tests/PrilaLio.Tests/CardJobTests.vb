@@ -654,7 +654,7 @@ Public Class CardJobTests
     End Sub
 
     ''' <summary>Job 30: with route tracking on, Cari İşlemler opens the day's route by itself (Döküm before a pick first);
-    ''' a visit is started there, the working account and "visit on" show, and "..." ends the visit.</summary>
+    ''' a visit is started there, the working account and "visit on" show, and "..." ends the visit, keeping the start time and note.</summary>
     <Fact>
     Public Sub VisitsOfTheDayAreStartedAndEnded()
         Ui.Run(Sub()
@@ -663,6 +663,7 @@ Public Class CardJobTests
                    Sql("UPDATE tbCARKART SET CAROZKOD5 = '-------' WHERE CARKOD = 'C002'")
                    glb_bRotaTakibiYapilsin = 1
                    Dim route = "", during = "", after = ""
+                   Dim began = Today.AddHours(Now.Hour).AddMinutes(Now.Minute - 1) ' a minute ago, in whole seconds as the table keeps them
                    Go("frmZiyaretTakip", Sub(f)
                                              Dim z = CType(f, frmZiyaretTakip)
                                              route = String.Join(", ", z.lwList.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(2).Text))
@@ -674,6 +675,7 @@ Public Class CardJobTests
                    Go("frmCariIslemler", Sub(f)
                                              Dim c = CType(f, frmCariIslemler)
                                              during = c.lblCariKod.Text & " " & c.lblZiyaretBilgi.Visible
+                                             Sql("UPDATE tbZIYARET_HAREKETLERI SET dtZiyaretBaslamaZamani = @p0", began) ' started a minute before Bitir
                                              c.btnRota.PerformClick()
                                          End Sub)
                    Go("frmZiyaretTakip", Sub(f)
@@ -690,7 +692,7 @@ Public Class CardJobTests
                    Assert.Equal("C003 True", during)
                    Assert.Equal("False", after)
                    Assert.Equal(1, CInt(Sql("SELECT COUNT(*) FROM tbZIYARET_HAREKETLERI WHERE sCariKod = 'C003' AND dtTarih = @p0 AND bZiyaretTamamlandi = 1 " &
-                                            "AND dtZiyaretBitisZamani >= dtZiyaretBaslamaZamani AND bTransfer = 0", Today)))
+                                            "AND dtZiyaretBitisZamani >= dtZiyaretBaslamaZamani AND bTransfer = 0 AND dtZiyaretBaslamaZamani = @p1 AND sAciklama = @p2", Today, began, "Sipariş alındı")))
                    Assert.Equal("Lütfen bir cari seçiniz! | Ziyaret kapatılsın mı?", String.Join(" | ", Messages))
                End Sub)
     End Sub
