@@ -1462,8 +1462,9 @@ L0:
     End Sub
 
     ''' <summary>
-    ''' Load runs when the form is shown. In preview mode the saved copy count and port replace the
-    ''' values FormPrint set; a direct print keeps glb_nPrintCount.
+    ''' Load runs when the form is shown. In preview mode the saved copy count replaces the value
+    ''' FormPrint set, and the saved port fills the port box only when the caller left it empty (PrintTest
+    ''' puts the port typed in Ayarlar there); a direct print keeps glb_nPrintCount.
     ''' </summary>
     Private Sub frmPrintPreview_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim s As String
@@ -1473,7 +1474,7 @@ L0:
         Else
             chkPrintDelay.Checked = False
         End If
-        cboCOMPORT.Text = GetSetting("PrinterPort", "")
+        If cboCOMPORT.Text = "" Then cboCOMPORT.Text = GetSetting("PrinterPort", "")
         s = GetSetting("glb_nPrinterKopyaSayisi", "")
         If IsNumeric(s) Then
             NumericUpDown1.Value = CInt(s)
@@ -1862,6 +1863,7 @@ L0:
             End If
         End If
         If PrnUse = "IP" Then cboPrinterIP.Text = sHandle & "," & nHandle
+        If PrnUse = "COM" Then cboCOMPORT.Text = sHandle
         If PrnUse = "COM" Then
             If Mid(sHandle, sHandle.Length, 1) <> ":" Then
                 sHandle &= ":"

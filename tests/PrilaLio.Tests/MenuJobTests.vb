@@ -173,7 +173,7 @@ Public Class MenuJobTests
 
     ''' <summary>Job 4 (and issue 5): behind its password Ayarlar saves the server connection; after a restart (the local
     ''' database opened again and the settings loaded as Main loads them) Ayarlar holds what was saved and the menu shows
-    ''' the stored DB version. PRN TEST prints the test page to the COM printer.</summary>
+    ''' the stored DB version. PRN TEST prints the test page to the COM port typed there (COM1), not the saved one (COM4).</summary>
     <Fact>
     Public Sub SettingsSavedInAyarlarAreThereAfterARestart()
         Ui.Run(Sub()
@@ -189,7 +189,7 @@ Public Class MenuJobTests
                    Go("frmAyarlar", Sub(f)
                                         Dim a = CType(f, frmAyarlar)
                                         a.txtServer.Text = "127.0.0.1" : a.txtDatabase.Text = "ERPDB" : a.txtPort.Text = "14330"
-                                        a.txtDBUserName.Text = "sa"
+                                        a.txtDBUserName.Text = "sa" : a.cboCOMPORT.Text = "COM1"
                                         Tap(a.cmdPRNTest)
                                     End Sub)
                    Go("frmPrintPreview", Sub(f)
@@ -202,7 +202,7 @@ Public Class MenuJobTests
                    Finally
                        Environment.SetEnvironmentVariable("PRILA_DEVICE_OUT", Nothing)
                    End Try
-                   Assert.StartsWith("-----  PROBAR PRINTER TEST PAGE", File.ReadAllText(Path.Combine(dir, "device-out", "COM4.txt")))
+                   Assert.StartsWith("-----  PROBAR PRINTER TEST PAGE", File.ReadAllText(Path.Combine(dir, "device-out", "COM1.txt")))
 
                    dbConnCE.Close()
                    sServer = "" : sDatabase = "" : nDBPortNo = 0 : glb_Versiyon = "1.0"
