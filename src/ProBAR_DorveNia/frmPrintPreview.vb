@@ -509,9 +509,10 @@ L0:
         Sayfalar(0) = New TextBox
         Sayfalar(1) = txtPrnData
 
-        ' ".XML" is added only when it appears nowhere in the upper-cased name.
+        ' ".xml", the extension the template download writes, is added only when ".XML" appears
+        ' nowhere in the upper-cased name.
         If InStr(UCase(sXMLDesignFileName), ".XML") <= 0 Then
-            sXMLDesignFileName &= ".XML"
+            sXMLDesignFileName &= ".xml"
         End If
 
         txtPrnData.Text = ""

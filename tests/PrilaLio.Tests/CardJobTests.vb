@@ -31,9 +31,13 @@ Public Class CardJobTests
         End Using
     End Function
 
-    ''' <summary>A print template in the program folder, as the template download leaves it: a Design row with the bands and a
-    ''' Fields row per "name|number|alignment|format".</summary>
+    ''' <summary>A print template in the program folder, as the template download leaves it (&lt;name&gt;.xml).</summary>
     Private Shared Sub Template(name As String, header As String, detail As String, footer As String, ParamArray fields As String())
+        IO.File.WriteAllText(sProgramPath & name & ".xml", TemplateXml(header, detail, footer, fields))
+    End Sub
+
+    ''' <summary>A print template's text: a Design row with the bands and a Fields row per "name|number|alignment|format".</summary>
+    Private Shared Function TemplateXml(header As String, detail As String, footer As String, ParamArray fields As String()) As String
         Dim ds As New DataSet("Report")
         Dim d = ds.Tables.Add("Design")
         For Each c In ("ReportHeader Detail ReportFooter GroupHeader GroupFooter PageHeader PageFooter ReportHeaderVisible ReportFooterVisible " &
@@ -50,8 +54,8 @@ Public Class CardJobTests
             Dim p = f.Split("|"c)
             t.Rows.Add(p(0), p(1), p(2), p(3), "")
         Next
-        ds.WriteXml(sProgramPath & name & ".XML")
-    End Sub
+        Return ds.GetXml()
+    End Function
 
     ''' <summary>The printer: COM mode on a port whose bytes the CommDev stand-in writes to a file; returns that file.</summary>
     Private Shared Function ComPrinter() As String
@@ -728,7 +732,8 @@ Public Class CardJobTests
         End Using
     End Sub
     ''' <summary>Job 24 online: the statement reads the server's movements (the last 100, with the carried-over total of
-    ''' older ones) and prints them.</summary>
+    ''' older ones) and prints them, with the template named in Ayarlar that Güncelle brought down from the server's
+    ''' tbPrb_MobileReport.</summary>
     <Fact>
     Public Sub AccountStatementOnlineComesFromTheServer()
         Using srv As New ServerStandIn
@@ -736,9 +741,16 @@ Public Class CardJobTests
                        StartWithData()
                        srv.PointProgramAtIt()
                        SeedServer(srv)
+                       srv.Exec("CREATE TABLE tbPrb_MobileReport (nPrb_MobileReportID INT IDENTITY(1,1) PRIMARY KEY, bDeleted INT DEFAULT 0," &
+                                " dteEditDate DATETIME DEFAULT 0, sName NVARCHAR(100) DEFAULT '', sDesc NVARCHAR(200) DEFAULT '', sData IMAGE);" &
+                                "INSERT INTO tbPrb_MobileReport (sName, sData, dteEditDate) VALUES ('CARIDOKUM', @p0, '2025-01-01')",
+                                Text.Encoding.UTF8.GetBytes(TemplateXml("[F1 ] [F2            ]", "[F3    ] [F5][F6      ][F7      ]", "",
+                                "CARIKOD|1|Left|", "CARIUNVAN|2|Left|", "TARIH|3|Left|dd.MM.yy", "EVRAKNO|5|Left|", "BORC|6|Right|0.00", "ALACAK|7|Right|0.00")))
+                       Assert.True(Create_tbPrintDesigns(False))
+                       Sql("INSERT INTO tbPrintDesigns (prn_lastup_date,prn_dizayn_adi,prn_ana_evrak_turu) VALUES ('1900-01-01','CARIDOKUM',@p0)", CInt(typYazdirmaSablonu.CariDokum))
+                       GuncelleTests.ClickInGuncelle(Function(g) g.btnTumunuIndir)
+                       FormHandler = AddressOf Drive
                        bOnlineCariKart = 1 : kisit_CariDokum = 1
-                       Template("CARIDOKUM", "[F1 ] [F2            ]", "[F3    ] [F5][F6      ][F7      ]", "",
-                                "CARIKOD|1|Left|", "CARIUNVAN|2|Left|", "TARIH|3|Left|dd.MM.yy", "EVRAKNO|5|Left|", "BORC|6|Right|0.00", "ALACAK|7|Right|0.00")
                        glb_bRptCariDokumSorulsun = 0 : glb_RptCariDokum = "CARIDOKUM"
                        Dim out = ComPrinter()
                        Dim shown = ""

@@ -20,7 +20,7 @@ Public Class PrintDeviceTests
                        t.Columns.Add(c)
                    Next
                    t.Rows.Add("KOD", "1", "Left", "", "") : t.Rows.Add("ADI", "2", "Left", "", "") : t.Rows.Add("NO", "3", "Left", "", "")
-                   ds.WriteXml(Path.Combine(dir, "IRS.XML"))
+                   ds.WriteXml(Path.Combine(dir, "IRS.xml"))
                    For Each s In {"CREATE TABLE tbSatir (KOD NVARCHAR(10), ADI NVARCHAR(30), NO NVARCHAR(10))",
                                   "INSERT INTO tbSatir VALUES ('S001', 'Elma', 'A-42')", "INSERT INTO tbSatir VALUES ('S002', 'Kiraz', 'A-42')"}
                        Using c As New SqlCeCommand With {.CommandText = s, .Connection = dbConnCE}
