@@ -515,14 +515,16 @@ Public Class CardJobTests
     End Sub
 
     ''' <summary>Job 28: Araçlar → Etiketler → Yeni finds items by barcode and by code and queues their labels (an unknown
-    ''' barcode first), prints one at once; the queue prints a label, deletes one and is cleared.</summary>
+    ''' barcode first), prints one at once; the queue prints a label, deletes one and is cleared. The templates are the
+    ''' shipped EAN8.PRN / EAN13.PRN, picked by barcode length.</summary>
     <Fact>
     Public Sub LabelsAreFoundQueuedPrintedDeletedAndCleared()
         Ui.Run(Sub()
                    StartWithData()
-                   IO.File.WriteAllText(sProgramPath & "ETIKET.PRN", "N" & vbCrLf & "A10,10,0,3,1,1,N,""@sIsim,1,20@""" & vbCrLf &
-                                        "B10,50,0,E30,2,4,60,B,""@sBarkod,1,13@""" & vbCrLf & "A10,120,0,4,1,1,N,""@mFiyat,1,8@ TL""" & vbCrLf & "P@nPrintCount,1,2@" & vbCrLf)
-                   glb_sPrnEtiket = "ETIKET.PRN" : glb_bBarkodUzunlugunaGoreOtomatikSablonSecilsin = 0
+                   For Each t In {"EAN13.PRN", "EAN8.PRN"} ' from beside the built program into the program folder
+                       IO.File.Copy(Path.Combine(Path.GetDirectoryName(GetType(frmEtiketPrint).Assembly.Location), t), sProgramPath & t)
+                   Next
+                   glb_bBarkodUzunlugunaGoreOtomatikSablonSecilsin = 1
                    Dim out = ComPrinter()
                    glb_bEtiketiIPdenDogrudanYazdir = 0 : glb_bBarkoduDogrudanKaydet = 1 : glb_bYeniBarkodTanimlanabilsin = 0
                    Dim atOnce = "", queue = "", left = ""
@@ -556,11 +558,11 @@ Public Class CardJobTests
                                       End Sub)
                    Go("frmAraclar", Sub(f) Tap(CType(f, frmAraclar).btnAnaMenu))
                    Play(New frmAraclar, Sub(f) f.FormShow())
-                   Assert.Equal("N" & vbCrLf & "A10,10,0,3,1,1,N,""Kiraz""" & vbCrLf & "B10,50,0,E30,2,4,60,B,""86900030""" & vbCrLf &
-                                "A10,120,0,4,1,1,N,""7.25 TL""" & vbCrLf & "P1", atOnce)
+                   Assert.Equal("N" & vbCrLf & "A10,10,0,3,1,1,N,""Kiraz""" & vbCrLf & "B10,50,0,E80,2,4,60,B,""8690003""" & vbCrLf &
+                                "A10,140,0,4,1,1,N,""7.25""" & vbCrLf & "P1", atOnce)
                    Assert.Equal("8690001000011 S001-Elma; 8690002000010 S002-Armut", queue)
-                   Assert.Equal("N" & vbCrLf & "A10,10,0,3,1,1,N,""Armut""" & vbCrLf & "B10,50,0,E30,2,4,60,B,""8690002000010""" & vbCrLf &
-                                "A10,120,0,4,1,1,N,""20 TL""" & vbCrLf & "P2", Printed(out))
+                   Assert.Equal("N" & vbCrLf & "A10,10,0,3,1,1,N,""Armut""" & vbCrLf & "B10,50,0,E30,2,4,60,B,""869000200001""" & vbCrLf &
+                                "A10,140,0,4,1,1,N,""20""" & vbCrLf & "P2", Printed(out))
                    Assert.Equal("S001-Elma 0", left)
                    Assert.Equal("Lütfen stok seçiniz! | Etiketleri temizlemek istediğinizden eminmisini? ", String.Join(" | ", Messages))
                End Sub)
