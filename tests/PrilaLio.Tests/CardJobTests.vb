@@ -4,9 +4,13 @@ Imports System.Reflection
 ''' <summary>Issue 10, jobs 23–30: account and stock cards, labels, day-end reports and visit tracking, driven through the
 ''' program's forms as the menus open them, on a local database filled as a download fills it.</summary>
 Public Class CardJobTests
-    ''' <summary>A print template in the program folder, as the template download leaves it: a Design row with the bands and a
-    ''' Fields row per "name|number|alignment|format".</summary>
+    ''' <summary>A print template in the program folder, as the template download leaves it (&lt;name&gt;.xml).</summary>
     Private Shared Sub Template(name As String, header As String, detail As String, footer As String, ParamArray fields As String())
+        IO.File.WriteAllText(sProgramPath & name & ".xml", TemplateXml(header, detail, footer, fields))
+    End Sub
+
+    ''' <summary>A print template's text: a Design row with the bands and a Fields row per "name|number|alignment|format".</summary>
+    Private Shared Function TemplateXml(header As String, detail As String, footer As String, ParamArray fields As String()) As String
         Dim ds As New DataSet("Report")
         Dim d = ds.Tables.Add("Design")
         For Each c In ("ReportHeader Detail ReportFooter GroupHeader GroupFooter PageHeader PageFooter ReportHeaderVisible ReportFooterVisible " &
@@ -23,8 +27,8 @@ Public Class CardJobTests
             Dim p = f.Split("|"c)
             t.Rows.Add(p(0), p(1), p(2), p(3), "")
         Next
-        ds.WriteXml(sProgramPath & name & ".XML")
-    End Sub
+        Return ds.GetXml()
+    End Function
 
     ''' <summary>The printer: COM mode on a port whose bytes the CommDev stand-in writes to a file; returns that file.</summary>
     Private Shared Function ComPrinter() As String
@@ -461,14 +465,16 @@ Public Class CardJobTests
     End Sub
 
     ''' <summary>Job 28: Araçlar → Etiketler → Yeni finds items by barcode and by code and queues their labels (an unknown
-    ''' barcode first), prints one at once; the queue prints a label, deletes one and is cleared.</summary>
+    ''' barcode first), prints one at once; the queue prints a label, deletes one and is cleared. The templates are the
+    ''' shipped EAN8.PRN / EAN13.PRN, picked by barcode length.</summary>
     <Fact>
     Public Sub LabelsAreFoundQueuedPrintedDeletedAndCleared()
         Ui.Run(Sub()
                    StartWithData()
-                   IO.File.WriteAllText(sProgramPath & "ETIKET.PRN", "N" & vbCrLf & "A10,10,0,3,1,1,N,""@sIsim,1,20@""" & vbCrLf &
-                                        "B10,50,0,E30,2,4,60,B,""@sBarkod,1,13@""" & vbCrLf & "A10,120,0,4,1,1,N,""@mFiyat,1,8@ TL""" & vbCrLf & "P@nPrintCount,1,2@" & vbCrLf)
-                   glb_sPrnEtiket = "ETIKET.PRN" : glb_bBarkodUzunlugunaGoreOtomatikSablonSecilsin = 0
+                   For Each t In {"EAN13.PRN", "EAN8.PRN"} ' from beside the built program into the program folder
+                       IO.File.Copy(Path.Combine(Path.GetDirectoryName(GetType(frmEtiketPrint).Assembly.Location), t), sProgramPath & t)
+                   Next
+                   glb_bBarkodUzunlugunaGoreOtomatikSablonSecilsin = 1
                    Dim out = ComPrinter()
                    glb_bEtiketiIPdenDogrudanYazdir = 0 : glb_bBarkoduDogrudanKaydet = 1 : glb_bYeniBarkodTanimlanabilsin = 0
                    Dim atOnce = "", queue = "", left = ""
@@ -502,11 +508,11 @@ Public Class CardJobTests
                                       End Sub)
                    Go("frmAraclar", Sub(f) Tap(CType(f, frmAraclar).btnAnaMenu))
                    Play(New frmAraclar, Sub(f) f.FormShow())
-                   Assert.Equal("N" & vbCrLf & "A10,10,0,3,1,1,N,""Kiraz""" & vbCrLf & "B10,50,0,E30,2,4,60,B,""86900030""" & vbCrLf &
-                                "A10,120,0,4,1,1,N,""7.25 TL""" & vbCrLf & "P1", atOnce)
+                   Assert.Equal("N" & vbCrLf & "A10,10,0,3,1,1,N,""Kiraz""" & vbCrLf & "B10,50,0,E80,2,4,60,B,""8690003""" & vbCrLf &
+                                "A10,140,0,4,1,1,N,""7.25""" & vbCrLf & "P1", atOnce)
                    Assert.Equal("8690001000011 S001-Elma; 8690002000010 S002-Armut", queue)
-                   Assert.Equal("N" & vbCrLf & "A10,10,0,3,1,1,N,""Armut""" & vbCrLf & "B10,50,0,E30,2,4,60,B,""8690002000010""" & vbCrLf &
-                                "A10,120,0,4,1,1,N,""20 TL""" & vbCrLf & "P2", Printed(out))
+                   Assert.Equal("N" & vbCrLf & "A10,10,0,3,1,1,N,""Armut""" & vbCrLf & "B10,50,0,E30,2,4,60,B,""869000200001""" & vbCrLf &
+                                "A10,140,0,4,1,1,N,""20""" & vbCrLf & "P2", Printed(out))
                    Assert.Equal("S001-Elma 0", left)
                    Assert.Equal("Lütfen stok seçiniz! | Etiketleri temizlemek istediğinizden eminmisini? ", String.Join(" | ", Messages))
                End Sub)
@@ -679,8 +685,10 @@ Public Class CardJobTests
                    End Sub)
         End Using
     End Sub
+
     ''' <summary>Job 24 online: the statement reads the server's movements (the last 100, with the carried-over total of
-    ''' older ones) and prints them.</summary>
+    ''' older ones) and prints them, with the template named in Ayarlar that Güncelle brought down from the server's
+    ''' tbPrb_MobileReport.</summary>
     <Fact>
     Public Sub AccountStatementOnlineComesFromTheServer()
         Using srv As New ServerStandIn
@@ -688,9 +696,16 @@ Public Class CardJobTests
                        StartWithData()
                        srv.PointProgramAtIt()
                        SeedServer(srv)
+                       srv.Exec("CREATE TABLE tbPrb_MobileReport (nPrb_MobileReportID INT IDENTITY(1,1) PRIMARY KEY, bDeleted INT DEFAULT 0," &
+                                " dteEditDate DATETIME DEFAULT 0, sName NVARCHAR(100) DEFAULT '', sDesc NVARCHAR(200) DEFAULT '', sData IMAGE);" &
+                                "INSERT INTO tbPrb_MobileReport (sName, sData, dteEditDate) VALUES ('CARIDOKUM', @p0, '2025-01-01')",
+                                Text.Encoding.UTF8.GetBytes(TemplateXml("[F1 ] [F2            ]", "[F3    ] [F5][F6      ][F7      ]", "",
+                                "CARIKOD|1|Left|", "CARIUNVAN|2|Left|", "TARIH|3|Left|dd.MM.yy", "EVRAKNO|5|Left|", "BORC|6|Right|0.00", "ALACAK|7|Right|0.00")))
+                       Assert.True(Create_tbPrintDesigns(False))
+                       Sql("INSERT INTO tbPrintDesigns (prn_lastup_date,prn_dizayn_adi,prn_ana_evrak_turu) VALUES ('1900-01-01','CARIDOKUM',@p0)", CInt(typYazdirmaSablonu.CariDokum))
+                       GuncelleTests.ClickInGuncelle(Function(g) g.btnTumunuIndir)
+                       FormHandler = AddressOf Drive
                        bOnlineCariKart = 1 : kisit_CariDokum = 1
-                       Template("CARIDOKUM", "[F1 ] [F2            ]", "[F3    ] [F5][F6      ][F7      ]", "",
-                                "CARIKOD|1|Left|", "CARIUNVAN|2|Left|", "TARIH|3|Left|dd.MM.yy", "EVRAKNO|5|Left|", "BORC|6|Right|0.00", "ALACAK|7|Right|0.00")
                        glb_bRptCariDokumSorulsun = 0 : glb_RptCariDokum = "CARIDOKUM"
                        Dim out = ComPrinter()
                        Dim shown = ""
