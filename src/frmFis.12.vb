@@ -76,49 +76,9 @@ Partial Public Class frmFis
             Exit Function
         End If
 
-        ' An existing slip is re-saved by first applying the stored quantities in
-        ' arrDEPOSTOKMIKTAR to the balances, then deleting the old rows, then inserting everything
-        ' again under the same reference number.
+        ' An existing slip is re-saved by deleting the old rows (Delete_STKFIS posts their stock
+        ' back), then inserting everything again under the same reference number.
         If cSTKFIS.STKFISREFNO > 0 Then
-            '---DIKKAT!!!!! STOK MIKTARI GUNCELLENIRKEN FATURA DETAYINDAN ISLEM YAPILMIYORSA GIRILIR.
-            'Fatura detayına göre giriş ve çıkış belirleniyor
-
-            If glb_bOfflineStokBakiyeGuncelle = 1 And bIrsaliyeVeyaFaturaDetayi = False Then
-
-                'FATURA BEDELSIZSE YANİ FATURA DETAY BOLUMDEN GELMIYORSA EKLEDIGI KADAR STOK BAKİYESİ ARTIYOR
-                'YADA AZALIYOR.AMA FATURA DETAY BOLUMUNDEN GELIRSE ZATEN ONDAN ARTIS YAPILMISTIR.
-                'BU YUZDEN FATURA DETAY BOLUMUNDEN GELIRSE BURDA ARTIS YAPMAYACAK SADECE 
-                'STOKFISDETAY VE ANA KISMI TEKRAR YAZACAK.
-                For lLoopIndex = 0 To arrDEPOSTOKMIKTAR.Count - 1
-
-                    DEPOSTOKMIKTAR1 = arrDEPOSTOKMIKTAR.Item(lLoopIndex)
-                    ' STKGENFTDEPO = 1 marks a slip with two warehouses. The source warehouse gets
-                    ' GCFLAG and the target warehouse gets the opposite direction.
-                    If cSTKGENFISTIP.STKGENFTDEPO = 1 Then
-
-                        ' These calls pass False as the last argument. The calls made while
-                        ' writing the lines pass True.
-                        StokBakiyeGuncelle(DEPOSTOKMIKTAR1.DEPOKODKAYNAK, DEPOSTOKMIKTAR1.STOKKOD, GCFLAG, DEPOSTOKMIKTAR1.STOKMIKTAR, False)
-                        ' If GCFLAG is neither Giris nor Cikis, newGCFLAG keeps whatever value it
-                        ' already had.
-                        If GCFLAG = typGirisCikisFlag.Giris Then
-                            newGCFLAG = typGirisCikisFlag.Cikis
-                        ElseIf GCFLAG = typGirisCikisFlag.Cikis Then
-                            newGCFLAG = typGirisCikisFlag.Giris
-                        End If
-                        StokBakiyeGuncelle(DEPOSTOKMIKTAR1.DEPOKODHEDEF, DEPOSTOKMIKTAR1.STOKKOD, newGCFLAG, DEPOSTOKMIKTAR1.STOKMIKTAR, False)
-                    Else
-
-                        'BURASI NORMAL DURUM
-                        StokBakiyeGuncelle(DEPOSTOKMIKTAR1.DEPOKODKAYNAK, DEPOSTOKMIKTAR1.STOKKOD, GCFLAG, DEPOSTOKMIKTAR1.STOKMIKTAR, False)
-
-                    End If
-                   
-                Next lLoopIndex
-
-
-            End If
-
             Delete_STKFIS(cSTKFIS.STKFISREFNO)
 
         End If
@@ -474,8 +434,8 @@ Partial Public Class frmFis
 
 
                     ' Balances move here only when offline balance updating is on and the slip
-                    ' does not come from invoice or waybill detail. This matches the reversal done
-                    ' at the top of the method.
+                    ' does not come from invoice or waybill detail. Delete_STKFIS takes them back
+                    ' when offline balance updating is on.
                     If glb_bOfflineStokBakiyeGuncelle = 1 And bIrsaliyeVeyaFaturaDetayi = False Then
                         If cSTKFIS.STKFISREFNO > 0 Then
                             If cSTKGENFISTIP.STKGENFTDEPO = 1 Then

@@ -55,16 +55,9 @@ Partial Public Class frmFis
             Exit Function
         End If
 
-        ' When editing a saved note, the balances recorded for its old lines are passed back with
-        ' False, where the new lines below pass True. The old note is then deleted so it can be
-        ' written again under the same IRSFISREFNO.
+        ' When editing a saved note, the old note is deleted (Delete_IRSFIS posts its lines' stock
+        ' back) so it can be written again under the same IRSFISREFNO.
         If cIRSFIS.IRSFISREFNO > 0 Then
-            If glb_bOfflineStokBakiyeGuncelle = 1 Then
-                For iDepoSayac As Integer = 0 To arrDEPOSTOKMIKTAR.Count - 1
-                    DEPOSTOKMIKTAR1 = arrDEPOSTOKMIKTAR(iDepoSayac)
-                    StokBakiyeGuncelle(DEPOSTOKMIKTAR1.DEPOKODKAYNAK, DEPOSTOKMIKTAR1.STOKKOD, DEPOSTOKMIKTAR1.GCFLAG, DEPOSTOKMIKTAR1.STOKMIKTAR, False)
-                Next
-            End If
             Delete_IRSFIS(cIRSFIS.IRSFISREFNO)
         End If
 
@@ -473,7 +466,7 @@ Partial Public Class frmFis
                     cIRSHAR.IRSHAROTVTUTAR = cIRSHAR.IRSHARTUTAR - cIRSHAR.IRSHARTOPLAMIND
 
                     ' Each saved line updates the offline balance with True, the counterpart of
-                    ' the False call made when an edited note is reversed.
+                    ' the False call Delete_IRSFIS makes when the note is saved again or deleted.
                     If glb_bOfflineStokBakiyeGuncelle = 1 Then StokBakiyeGuncelle(cIRSFIS.IRSFISANADEPO, _
                     cIRSHAR.IRSHARSTKKOD, GCFLAG, cIRSHAR.IRSHARMIKTAR, True)
 

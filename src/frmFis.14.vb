@@ -57,20 +57,9 @@ Partial Public Class frmFis
         CreateCariHareket(False)
 
 
-        ' When an existing invoice is saved again, the stock amounts held in arrDEPOSTOKMIKTAR are
-        ' posted back with False. The earlier invoice is then removed before everything is written
-        ' again.
+        ' When an existing invoice is saved again, the earlier invoice is removed before everything
+        ' is written again; Delete_FATFIS posts its stock and account movements back.
         If cFATFIS.FATFISREFNO > 0 Then
-            'stok düşülmüş ise geri al
-            If glb_bOfflineStokBakiyeGuncelle = 1 Then
-                For iDepoSirasi As Integer = 0 To arrDEPOSTOKMIKTAR.Count - 1
-                    DEPOSTOKMIKTAR1 = arrDEPOSTOKMIKTAR.Item(iDepoSirasi)
-                    Call StokBakiyeGuncelle(DEPOSTOKMIKTAR1.DEPOKODKAYNAK, _
-                                            DEPOSTOKMIKTAR1.STOKKOD, _
-                                            DEPOSTOKMIKTAR1.GCFLAG, _
-                                            DEPOSTOKMIKTAR1.STOKMIKTAR, False)
-                Next
-            End If
             Delete_FATFIS(cFATFIS.FATFISREFNO)
         End If
 
@@ -539,8 +528,8 @@ Partial Public Class frmFis
 
                     'Bu Satırdaki Miktarı Depodan Düş
                     If glb_bOfflineStokBakiyeGuncelle = 1 Then
-                        ' Each live row is posted with True. The loop at the top posts with False
-                        ' when the invoice is saved again.
+                        ' Each live row is posted with True. Delete_FATFIS posts it back with False
+                        ' when the invoice is saved again or deleted.
                         Call StokBakiyeGuncelle(cFATFIS.FATFISANADEPO, _
                                                 .FATHARSTKKOD, _
                                                 GCFLAG, _

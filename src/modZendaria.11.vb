@@ -360,10 +360,10 @@ Exit_:
         End If
         rdr.Close()
         rdr.Dispose()
-        ' bTransfer is an Integer compared with False, so stock is restored only when it is 0.
-        ' This call comes before any delete, while the invoice and its lines are still in the
-        ' database.
-        If bTransfer = False Then
+        ' bTransfer is an Integer compared with False, so stock is restored only when it is 0, and
+        ' only with offline stock balance on, as the save posts it. This call comes before any
+        ' delete, while the invoice and its lines are still in the database.
+        If bTransfer = False And glb_bOfflineStokBakiyeGuncelle = 1 Then
             BeforStokBakiyeGuncelle(FATFISREFNO, FisTipi.Fatura)
         End If
 
@@ -410,8 +410,8 @@ Err_:
 
     ''' <summary>
     ''' Deletes a waybill, its lines, its linked stock voucher and its totals row. The stock restore
-    ''' runs first and is skipped when bTransfer is nonzero. It returns False after showing a
-    ''' message on any error.
+    ''' runs first and is skipped when bTransfer is nonzero or offline stock balance is off. It
+    ''' returns False after showing a message on any error.
     ''' </summary>
     Public Function Delete_IRSFIS(ByVal IRSFISREFNO As Long) As Boolean
         On Error GoTo Err_
@@ -432,7 +432,7 @@ Err_:
         rdr.Close()
         rdr.Dispose()
         'Kıralık mal var ise stokları geri iade etmek gerekir
-        If bTransfer = False Then
+        If bTransfer = False And glb_bOfflineStokBakiyeGuncelle = 1 Then
             BeforStokBakiyeGuncelle(IRSFISREFNO, FisTipi.Irsaliye)
         End If
 
@@ -463,7 +463,7 @@ Err_:
 
     ''' <summary>
     ''' Deletes a stock voucher and its lines. Stock is restored first, and only when bTransfer is
-    ''' 0.
+    ''' 0 and offline stock balance is on.
     ''' </summary>
     Public Function Delete_STKFIS(ByVal STKFISREFNO As Long) As Boolean
         'Kıralık mal var ise stokları geri iade etmek gerekir
@@ -482,7 +482,7 @@ Err_:
         rdr.Dispose()
 
         'bTransfer sıfır ise stoklar geri iade edilir.
-        If bTransfer = False Then
+        If bTransfer = False And glb_bOfflineStokBakiyeGuncelle = 1 Then
             BeforStokBakiyeGuncelle(STKFISREFNO, FisTipi.AmbarFis)
         End If
 
