@@ -308,12 +308,13 @@ hata_olustu:
                            "WHERE CarHarMID = " & CARHARREFNO
 
         DrCe = dbCE.ExecuteReader
-        ' If no row matches, the amounts stay zero, and the delete below removes nothing.
-        If DrCe.Read Then
-            BORC = IfDBNull(DrCe.Item("Borc"), 0)
-            ALACAK = IfDBNull(DrCe.Item("Alacak"), 0)
+        ' Every row of the movement is summed (a cash invoice has its debit and its cash credit),
+        ' as the delete below removes them all. If no row matches, the amounts stay zero.
+        While DrCe.Read
+            BORC += IfDBNull(DrCe.Item("Borc"), 0)
+            ALACAK += IfDBNull(DrCe.Item("Alacak"), 0)
             sCariKod = IfDBNull(DrCe.Item("CariKod"), 0)
-        End If
+        End While
         DrCe.Close()
         DrCe.Dispose()
         If bOnlineCariKart = 0 And glb_bOfflineCariBakiyeGuncelle = 1 Then
