@@ -4,32 +4,6 @@ Imports System.Reflection
 ''' <summary>Issue 10, jobs 23–30: account and stock cards, labels, day-end reports and visit tracking, driven through the
 ''' program's forms as the menus open them, on a local database filled as a download fills it.</summary>
 Public Class CardJobTests
-    ''' <summary>A print template in the program folder, as the template download leaves it (&lt;name&gt;.xml).</summary>
-    Private Shared Sub Template(name As String, header As String, detail As String, footer As String, ParamArray fields As String())
-        IO.File.WriteAllText(sProgramPath & name & ".xml", TemplateXml(header, detail, footer, fields))
-    End Sub
-
-    ''' <summary>A print template's text: a Design row with the bands and a Fields row per "name|number|alignment|format".</summary>
-    Private Shared Function TemplateXml(header As String, detail As String, footer As String, ParamArray fields As String()) As String
-        Dim ds As New DataSet("Report")
-        Dim d = ds.Tables.Add("Design")
-        For Each c In ("ReportHeader Detail ReportFooter GroupHeader GroupFooter PageHeader PageFooter ReportHeaderVisible ReportFooterVisible " &
-                       "PageHeaderVisible PageFooterVisible GroupHeaderVisible GroupFooterVisible DetailVisible GroupFieldNo DetailCount PageFeed " &
-                       "InsertPageStartChr InsertPageEndChr PageHeight PageWidth").Split(" "c)
-            d.Columns.Add(c)
-        Next
-        d.Rows.Add(header, detail, footer, "", "", "", "", "1", "1", "0", "0", "0", "0", "1", "0", "0", "0", "", "", "0", "40")
-        Dim t = ds.Tables.Add("Fields")
-        For Each c In "FieldName FieldNo Alingment OutputFormat FieldFunction".Split(" "c)
-            t.Columns.Add(c)
-        Next
-        For Each f In fields
-            Dim p = f.Split("|"c)
-            t.Rows.Add(p(0), p(1), p(2), p(3), "")
-        Next
-        Return ds.GetXml()
-    End Function
-
     ''' <summary>The printer: COM mode on a port whose bytes the CommDev stand-in writes to a file; returns that file.</summary>
     Private Shared Function ComPrinter() As String
         Dim dir = sProgramPath & "device-out"

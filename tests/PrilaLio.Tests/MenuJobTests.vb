@@ -1,7 +1,3 @@
-Imports System.Net
-Imports System.Net.Sockets
-Imports System.Data.SqlServerCe
-
 ''' <summary>Jobs 2–6 and 8–11 run from the main menu and the register form as a user runs them: each step acts on the
 ''' form it names once that form is the topmost dialog.</summary>
 Public Class MenuJobTests
@@ -19,31 +15,35 @@ Public Class MenuJobTests
     ''' licence server; the program's register address points at it.</summary>
     Private Shared Function StartWeb() As Process
         Dim www = Path.Combine(sProgramPath, "www")
-        Dim l As New TcpListener(IPAddress.Loopback, 0)
-        l.Start()
-        Dim host = "http://127.0.0.1:" & CType(l.LocalEndpoint, IPEndPoint).Port
-        l.Stop()
+        Dim port = FreePort()
+        Dim host = "http://127.0.0.1:" & port
         Directory.CreateDirectory(Path.Combine(www, "register"))
         File.WriteAllText(Path.Combine(www, "register", "register_information.xml"), "<Programs><Program><Program_ismi>PrilaLio</Program_ismi>" &
             "<Register_Url>" & host & "/register/register.aspx</Register_Url><Alternatif_Register_Url>" & host & "/register/register.aspx</Alternatif_Register_Url>" &
             "<VersionUpdate_Url>" & host & "/register/versionupdate.aspx</VersionUpdate_Url><Alternatif_VersionUpdate_Url>" & host &
             "/register/versionupdate.aspx</Alternatif_VersionUpdate_Url></Program></Programs>")
-        Dim p = Process.Start(New ProcessStartInfo("dotnet", """" & Environment.GetEnvironmentVariable("PRILA_WEBSERVER") & """ --port " &
-            host.Substring(17) & " --dir """ & www & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
-        Assert.StartsWith("WebServer:", p.StandardOutput.ReadLine())
+        Dim p = StartWebStandIn(www, port)
         sRegisterInformation = host & "/register/register_information.xml"
         Return p
     End Function
 
-    ''' <summary>The handheld's folders the activation uses: a storage folder (device ID) and \windows (regu.xml); made
-    ''' for the test when missing, and removed after.</summary>
-    Private Shared Function MakeDeviceFolders() As List(Of String)
+    ''' <summary>Runs body on the handheld as activation needs it: its folders, a storage folder (device ID) and \windows
+    ''' (regu.xml), made when missing and removed after, and the licence server (the web stand-in) started, ended after.</summary>
+    Private Shared Sub WithLicenceServer(body As Action)
         Dim made As New List(Of String)
         For Each d In {"/Storage", "/windows"}
             If Not Directory.Exists(d) Then Directory.CreateDirectory(d) : made.Add(d)
         Next
-        Return made
-    End Function
+        Dim web = StartWeb()
+        Try
+            body()
+        Finally
+            web.Kill() : web.WaitForExit()
+            For Each d In made
+                Directory.Delete(d, True)
+            Next
+        End Try
+    End Sub
 
     ''' <summary>Job 2: an unlicensed copy (no register.dat) gets the register form at start; the agreement is accepted,
     ''' the activation asks the licence server, which refuses; after Kapat the check answers False as Main sees it, the
@@ -52,31 +52,24 @@ Public Class MenuJobTests
     Public Sub UnlicensedStartShowsTheRegisterFormAndTheActivationIsRefused()
         Ui.Run(Sub()
                    StartProgram()
-                   Dim made = MakeDeviceFolders()
-                   Dim web = StartWeb()
-                   Try
-                       Dim answer = "", demoShown = True
-                       Go("frmRegister", Sub(f)
-                                             Dim r = CType(f, frmRegister)
-                                             Tap(r.cmdAccept)
-                                             Tap(r.cmdRegister)
-                                             answer = r.txtMSG.Text
-                                             Tap(r.cmdKapat)
-                                         End Sub)
-                       Assert.False(DemoCounter(True, True))
-                       Assert.Equal("Kayıt reddedildi: bu sunucu lisans vermez.", answer)
-                       Assert.False(File.Exists(sProgramPath & "register.dat"))
-                       Assert.False(glb_bDemo)
-                       Assert.Equal("1", modDatabase.GetSetting("glb_AcceptLicense", ""))
-                       Go("frmMainMenu", Sub(f) demoShown = CType(f, frmMainMenu).lblDemo.Visible)
-                       RunMenu()
-                       Assert.False(demoShown)
-                   Finally
-                       web.Kill() : web.WaitForExit()
-                       For Each d In made
-                           Directory.Delete(d, True)
-                       Next
-                   End Try
+                   WithLicenceServer(Sub()
+                                         Dim answer = "", demoShown = True
+                                         Go("frmRegister", Sub(f)
+                                                               Dim r = CType(f, frmRegister)
+                                                               Tap(r.cmdAccept)
+                                                               Tap(r.cmdRegister)
+                                                               answer = r.txtMSG.Text
+                                                               Tap(r.cmdKapat)
+                                                           End Sub)
+                                         Assert.False(DemoCounter(True, True))
+                                         Assert.Equal("Kayıt reddedildi: bu sunucu lisans vermez.", answer)
+                                         Assert.False(File.Exists(sProgramPath & "register.dat"))
+                                         Assert.False(glb_bDemo)
+                                         Assert.Equal("1", modDatabase.GetSetting("glb_AcceptLicense", ""))
+                                         Go("frmMainMenu", Sub(f) demoShown = CType(f, frmMainMenu).lblDemo.Visible)
+                                         RunMenu()
+                                         Assert.False(demoShown)
+                                     End Sub)
                End Sub)
     End Sub
 
@@ -86,28 +79,21 @@ Public Class MenuJobTests
     Public Sub UpgradeFromTheRegisterFormIsRefusedByTheLicenceServer()
         Ui.Run(Sub()
                    StartProgram()
-                   Dim made = MakeDeviceFolders()
-                   Dim web = StartWeb()
                    sUpgradeEXEAdi = sProgramPath & "PrilaLio" : sUpgradeDosya = sProgramPath & "Upgrade.xml"
                    File.WriteAllText(sUpgradeEXEAdi & ".exe", "program")
-                   Try
-                       Go("frmRegister", Sub(f)
-                                             Tap(CType(f, frmRegister).cmdProgramUpgrade)
-                                             f.Close()
-                                         End Sub)
-                       With New frmRegister
-                           .FormShow()
-                           .Dispose()
-                       End With
-                       Assert.Equal({"Kayıt reddedildi: bu sunucu lisans vermez."}, Messages)
-                       Assert.Equal("program", File.ReadAllText(sUpgradeEXEAdi & ".exe"))
-                       Assert.False(File.Exists(sUpgradeDosya))
-                   Finally
-                       web.Kill() : web.WaitForExit()
-                       For Each d In made
-                           Directory.Delete(d, True)
-                       Next
-                   End Try
+                   WithLicenceServer(Sub()
+                                         Go("frmRegister", Sub(f)
+                                                               Tap(CType(f, frmRegister).cmdProgramUpgrade)
+                                                               f.Close()
+                                                           End Sub)
+                                         With New frmRegister
+                                             .FormShow()
+                                             .Dispose()
+                                         End With
+                                         Assert.Equal({"Kayıt reddedildi: bu sunucu lisans vermez."}, Messages)
+                                         Assert.Equal("program", File.ReadAllText(sUpgradeEXEAdi & ".exe"))
+                                         Assert.False(File.Exists(sUpgradeDosya))
+                                     End Sub)
                End Sub)
     End Sub
 
@@ -195,26 +181,11 @@ Public Class MenuJobTests
                End Sub)
     End Sub
 
-    ''' <summary>The local tables a download brings (made as the download makes them) with a sales invoice type and a
-    ''' depot, and the entry to Yerel Ayarlar that Ayarlar grants.</summary>
+    ''' <summary>The local tables a download brings (DocumentTests' data, with the sales invoice type and depot 01), and
+    ''' the entry to Yerel Ayarlar that Ayarlar grants.</summary>
     Private Shared Sub StartWithDocumentTypes()
-        StartProgram()
-        For Each n In ("clsSTKKART clsSTKGENFISTIP clsCARGENFISTIP clsCARFISTIP clsFATGENFISTIP clsKASGENFISTIP clsFATFISTIP clsSTKFISTIP " &
-                       "clsDEPO clsKASAKART clsSTKFIYTIP clsSATPLSKART clsCARKART clsKASFISTIP clsOZELKOD clsADRESLER clsFATFIS clsFATHAR " &
-                       "clsFATFISTOPLAM clsIRSFIS clsSIPFIS clsSTKFIS clsKASAFIS clsDOVTUR clsDOVHAR clsKDVKISIM clsPERSONEL clsCARFIS clsCARHAR " &
-                       "clsSTKHAR clsKASAHAR clsIRSHAR clsSIPHAR clsIRSFISTOPLAM clsSIPFISTOPLAM").Split(" "c)
-            Activator.CreateInstance(GetType(frmFis).Assembly.GetTypes().First(Function(t) t.Name = n), New Object() {False})
-        Next
-        Sql("INSERT INTO tbDEPO (DEPKOD,DEPADI) VALUES ('01','Merkez')")
-        Sql("INSERT INTO tbCARKART (CARKOD,CARUNVAN,CARCALFLAG) VALUES ('C001','Akın Gıda',1)")
-        Sql("INSERT INTO tbSTKFISTIP (STKFTMODUL,STKFTNO,STKFTKOD,STKFTACIKLAMA,STKFTFIYTIP) VALUES (3,1,'AC','Ambar Çıkış',2)")
-        Sql("INSERT INTO tbSTKGENFISTIP (STKGENFTNO,STKGENFTKOD,STKGENFTACIKLAMA,STKGENFTTIP) VALUES (1,'AC','Ambar Çıkış',2)")
-        Sql("INSERT INTO tbCARFISTIP (CARFTMODUL,CARFTNO,CARFTKOD,CARFTACIKLAMA) VALUES (2,1,'CF','Cari Fiş')")
-        Sql("INSERT INTO tbCARGENFISTIP (CARGENFTNO,CARGENFTKOD,CARGENFTACIKLAMA) VALUES (1,'CF','Cari Fiş')")
-        Sql("INSERT INTO tbFATFISTIP (FATFTMODUL,FATFTNO,FATFTKOD,FATFTACIKLAMA,FATFTSTKFTNO,FATFTCARFTNO) VALUES (3,2,'SF','Satış Faturası',1,1)")
-        Sql("INSERT INTO tbFATGENFISTIP (FATGENFTNO,FATGENFTKOD,FATGENFTACIKLAMA,FATGENFTTIP,FATGENFTSTK,FATGENFTCAR) VALUES (2,'SF','Satış Faturası',2,1,1)")
-        modDatabase.SaveSetting("kisit_YerelAyarlarGiris", "1") : modDatabase.SaveSetting("kisit_FaturaYeni", "1")
-        modDatabase.SaveSetting("DepoKod", "01")
+        DocumentTests.StartWithData()
+        modDatabase.SaveSetting("kisit_YerelAyarlarGiris", "1")
         LoadSettings()
     End Sub
 

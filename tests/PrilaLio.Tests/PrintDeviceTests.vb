@@ -8,24 +8,10 @@ Public Class PrintDeviceTests
     Public Sub DocumentPrintedInComModeReachesThePortWithItsLines()
         Ui.Run(Sub()
                    Dim dir = StartProgram()
-                   Dim ds As New DataSet("Report")
-                   Dim d = ds.Tables.Add("Design")
-                   For Each c In ("ReportHeader Detail ReportFooter GroupHeader GroupFooter ReportHeaderVisible ReportFooterVisible " &
-                                  "GroupHeaderVisible GroupFooterVisible DetailVisible GroupFieldNo DetailCount PageFeed PageHeight PageWidth").Split(" "c)
-                       d.Columns.Add(c)
-                   Next
-                   d.Rows.Add("IRSALIYE [F3     ]", "[F1 ] [F2       ]", "SON", "", "", "1", "1", "0", "0", "1", "0", "0", "0", "0", "40")
-                   Dim t = ds.Tables.Add("Fields")
-                   For Each c In "FieldName FieldNo Alingment OutputFormat FieldFunction".Split(" "c)
-                       t.Columns.Add(c)
-                   Next
-                   t.Rows.Add("KOD", "1", "Left", "", "") : t.Rows.Add("ADI", "2", "Left", "", "") : t.Rows.Add("NO", "3", "Left", "", "")
-                   ds.WriteXml(Path.Combine(dir, "IRS.xml"))
+                   Template("IRS", "IRSALIYE [F3     ]", "[F1 ] [F2       ]", "SON", "KOD|1|Left|", "ADI|2|Left|", "NO|3|Left|")
                    For Each s In {"CREATE TABLE tbSatir (KOD NVARCHAR(10), ADI NVARCHAR(30), NO NVARCHAR(10))",
                                   "INSERT INTO tbSatir VALUES ('S001', 'Elma', 'A-42')", "INSERT INTO tbSatir VALUES ('S002', 'Kiraz', 'A-42')"}
-                       Using c As New SqlCeCommand With {.CommandText = s, .Connection = dbConnCE}
-                           c.ExecuteNonQuery()
-                       End Using
+                       Sql(s)
                    Next
                    Environment.SetEnvironmentVariable("PRILA_DEVICE_OUT", Path.Combine(dir, "device-out"))
                    Try

@@ -163,10 +163,7 @@ Public Class SendAndCashTests
                                             listed = CType(CType(f, frmPartiSelect).dgList.DataSource, DataTable).Rows.Count
                                             CType(f, frmPartiSelect).btnSec.PerformClick()
                                         End Sub)
-                   Go("frmFisItem", Sub(f)
-                                        CType(f, frmFisItem).txtMIKTAR.Text = "2"
-                                        CType(f, frmFisItem).btnTamam.PerformClick()
-                                    End Sub)
+                   Quantity("2")
                    Go("frmFis", Sub(f) CType(f, frmFis).btnKaydet.PerformClick())
                    Dim saved As Object() = Nothing
                    Go("frmStokFisleri", Sub(f)
@@ -282,10 +279,7 @@ Public Class SendAndCashTests
                                         placed = CType(CType(f, frmFis).dgDetay.DataSource, DataTable).Rows.Count
                                         Scan(CType(f, frmFis), "8690001")
                                     End Sub)
-                       Go("frmFisItem", Sub(f)
-                                            CType(f, frmFisItem).txtMIKTAR.Text = "5"
-                                            CType(f, frmFisItem).btnTamam.PerformClick()
-                                        End Sub)
+                       Quantity("5")
                        Go("frmFis", Sub(f) CType(f, frmFis).btnKaydet.PerformClick())
                        Go("frmSiparisler", Sub(f)
                                                Press(f, "SisGonder").PerformClick()

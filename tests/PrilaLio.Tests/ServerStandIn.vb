@@ -1,6 +1,4 @@
 Imports System.Data.SqlClient
-Imports System.Net
-Imports System.Net.Sockets
 
 ''' <summary>
 ''' Starts the SQL Server stand-in (stubs/SqlServer) for a test: a free 127.0.0.1 port, a fresh data folder; Dispose
@@ -20,10 +18,7 @@ Public NotInheritable Class ServerStandIn
         Dim dll = Environment.GetEnvironmentVariable("PRILA_SQLSERVER")
         If String.IsNullOrEmpty(dll) Then dll = Path.Combine(Environment.GetEnvironmentVariable("PRILA_OUT"),
             "bin/SqlServerStandIn/Debug/net10.0/SqlServerStandIn.dll")
-        Dim l As New TcpListener(IPAddress.Loopback, 0)
-        l.Start()
-        Port = CType(l.LocalEndpoint, IPEndPoint).Port
-        l.Stop()
+        Port = FreePort()
         DataDir = Path.Combine(Path.GetTempPath(), "prilalio-sql-" & Guid.NewGuid().ToString("N").Substring(0, 8))
         Directory.CreateDirectory(DataDir)
         Proc = Process.Start(New ProcessStartInfo("dotnet", """" & dll & """ --port " & Port & " --data """ & DataDir & """ --parent " & Process.GetCurrentProcess().Id) With

@@ -2,6 +2,8 @@ Imports System.Reflection
 Imports System.Threading
 Imports System.Collections.Concurrent
 Imports System.Data.SqlServerCe
+Imports System.Net
+Imports System.Net.Sockets
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
@@ -181,6 +183,14 @@ Public Module Ui
         f.btnBul.PerformClick()
     End Sub
 
+    ''' <summary>The line dialog that a scan opens: the quantity typed, then Tamam.</summary>
+    Public Sub Quantity(amount As String)
+        Go("frmFisItem", Sub(f)
+                             CType(f, frmFisItem).txtMIKTAR.Text = amount
+                             CType(f, frmFisItem).btnTamam.PerformClick()
+                         End Sub)
+    End Sub
+
     Public Sub PickAccount(f As frmCariKartSelect, code As String)
         f.txtCariKod.Text = code
         f.cmdBul.PerformClick()
@@ -199,6 +209,49 @@ Public Module Ui
 
     Public Function Count(table As String, Optional where As String = "1=1") As Integer
         Return CInt(Sql("SELECT COUNT(*) FROM " & table & " WHERE " & where))
+    End Function
+
+    ''' <summary>A print template in the program folder, as the template download leaves it (&lt;name&gt;.xml).</summary>
+    Public Sub Template(name As String, header As String, detail As String, footer As String, ParamArray fields As String())
+        IO.File.WriteAllText(sProgramPath & name & ".xml", TemplateXml(header, detail, footer, fields))
+    End Sub
+
+    ''' <summary>A print template's text: a Design row with the bands and a Fields row per "name|number|alignment|format".</summary>
+    Public Function TemplateXml(header As String, detail As String, footer As String, ParamArray fields As String()) As String
+        Dim ds As New DataSet("Report")
+        Dim d = ds.Tables.Add("Design")
+        For Each c In ("ReportHeader Detail ReportFooter GroupHeader GroupFooter PageHeader PageFooter ReportHeaderVisible ReportFooterVisible " &
+                       "PageHeaderVisible PageFooterVisible GroupHeaderVisible GroupFooterVisible DetailVisible GroupFieldNo DetailCount PageFeed " &
+                       "InsertPageStartChr InsertPageEndChr PageHeight PageWidth").Split(" "c)
+            d.Columns.Add(c)
+        Next
+        d.Rows.Add(header, detail, footer, "", "", "", "", "1", "1", "0", "0", "0", "0", "1", "0", "0", "0", "", "", "0", "40")
+        Dim t = ds.Tables.Add("Fields")
+        For Each c In "FieldName FieldNo Alingment OutputFormat FieldFunction".Split(" "c)
+            t.Columns.Add(c)
+        Next
+        For Each f In fields
+            Dim p = f.Split("|"c)
+            t.Rows.Add(p(0), p(1), p(2), p(3), "")
+        Next
+        Return ds.GetXml()
+    End Function
+
+    ''' <summary>A free port on 127.0.0.1 for a stand-in to listen on.</summary>
+    Public Function FreePort() As Integer
+        Dim l As New TcpListener(IPAddress.Loopback, 0)
+        l.Start()
+        FreePort = CType(l.LocalEndpoint, IPEndPoint).Port
+        l.Stop()
+    End Function
+
+    ''' <summary>Starts the web stand-in (stubs/WebServer, dll from env PRILA_WEBSERVER) serving www on a port; returns it
+    ''' once it answers.</summary>
+    Public Function StartWebStandIn(www As String, port As Integer) As Process
+        Dim p = Process.Start(New ProcessStartInfo("dotnet", """" & Environment.GetEnvironmentVariable("PRILA_WEBSERVER") &
+            """ --port " & port & " --dir """ & www & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Assert.StartsWith("WebServer:", p.StandardOutput.ReadLine())
+        Return p
     End Function
 
     ''' <summary>A fresh program folder: the program's globals point at it, as Main points them at its own folder.</summary>

@@ -1,6 +1,3 @@
-Imports System.Net
-Imports System.Net.Sockets
-
 ''' <summary>Job 8: the program upgrade (modLisans.UpgradeKontrol) against the web stand-in (stubs/WebServer).</summary>
 Public Class UpgradeTests
     Private Const UpdatePath As String = "/updates/MobileUpdates/"
@@ -8,13 +5,8 @@ Public Class UpgradeTests
     ''' <summary>Starts the stand-in on a free loopback port serving www; the update addresses point at it as Main
     ''' points them (the first address, named by the code, goes to a closed loopback port instead).</summary>
     Private Shared Function StartWeb(www As String) As Process
-        Dim l As New TcpListener(IPAddress.Loopback, 0)
-        l.Start()
-        Dim port = CType(l.LocalEndpoint, IPEndPoint).Port
-        l.Stop()
-        Dim p = Process.Start(New ProcessStartInfo("dotnet", """" & Environment.GetEnvironmentVariable("PRILA_WEBSERVER") &
-            """ --port " & port & " --dir """ & www & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
-        Assert.StartsWith("WebServer:", p.StandardOutput.ReadLine())
+        Dim port = FreePort()
+        Dim p = StartWebStandIn(www, port)
         p.StandardOutput.BaseStream.CopyToAsync(Stream.Null)
         glb_sUpgradeUrl = "127.0.0.1:" & port
         sUpgradeURL = "http://127.0.0.1:1" & UpdatePath & "update_information2005.xml"
