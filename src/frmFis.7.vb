@@ -21,11 +21,6 @@ Partial Public Class frmFis
         Dim sqlCmd As SqlCeCommand
         Dim STKKART1 As clsSTKKART
 
-        ' The stock movement list is rebuilt on every load, so records from a previous invoice are
-        ' not carried over.
-        arrDEPOSTOKMIKTAR = New ArrayList
-        DEPOSTOKMIKTAR1 = New DEPOSTOKMIKTAR
-
         'combolar doldurulur
         cboFISOZELKOD1 = LoadComboOZELKOD(cboFISOZELKOD1, 3, 1)
         cboFISOZELKOD2 = LoadComboOZELKOD(cboFISOZELKOD2, 3, 2)
@@ -211,16 +206,6 @@ Partial Public Class frmFis
                 ' TOPLAMTUT is filled from the VAT base column, not from FATHARTUTAR.
                 .TOPLAMTUT = CType(IfDBNull(dr("FATHARKDVMATRAH"), 0), Double)
                 .TUTAR = CType(IfDBNull(dr("FATHARTUTAR"), 0), Double)
-
-                ' Stock movement records are collected only when offline stock balance updating is
-                ' on. They use the invoice's main warehouse and the form's GCFLAG.
-                If glb_bOfflineStokBakiyeGuncelle = 1 Then
-                    DEPOSTOKMIKTAR1.STOKMIKTAR = CType(IfDBNull(dr("FATHARMIKTAR"), 0), Double)
-                    DEPOSTOKMIKTAR1.STOKKOD = CType(IfDBNull(dr("FATHARSTKKOD"), ""), String)
-                    DEPOSTOKMIKTAR1.DEPOKODKAYNAK = cFATFIS.FATFISANADEPO
-                    DEPOSTOKMIKTAR1.GCFLAG = GCFLAG
-                    arrDEPOSTOKMIKTAR.Add(DEPOSTOKMIKTAR1)
-                End If
 
                 ' Lines without a stock code get no stock figures. If a stock card lookup fails,
                 ' the reader and command are closed and the load stops, but the lines already

@@ -25,10 +25,6 @@ Partial Public Class frmFis
         ' Set first so every early Exit Function reports failure.
         LoadStokFisi = False
 
-        ' New lists on each load, so stock movements from an earlier slip are not carried over.
-        arrDEPOSTOKMIKTAR = New ArrayList
-        DEPOSTOKMIKTAR1 = New DEPOSTOKMIKTAR
-
         'fiş özel kod atamaları
         cboFISOZELKOD1 = LoadComboOZELKOD(cboFISOZELKOD1, 1, 6)
         ' The combo items are filled before the header is read, because SetComboOZELKOD later
@@ -185,16 +181,6 @@ Partial Public Class frmFis
                 .TOPLAMMASRAF = IfDBNull(reader("STKHARTOPLAMMAS"), 0)
                 .TOPLAMTUT = IfDBNull(reader("STKHARKDVMATRAH"), 0)
                 .TUTAR = IfDBNull(reader("STKHARTUTAR"), 0)
-                ' Only when offline balance updating is on does each line record its quantity, the
-                ' source and target warehouses, and the in/out flag.
-                If glb_bOfflineStokBakiyeGuncelle = 1 Then
-                    DEPOSTOKMIKTAR1.STOKMIKTAR = IfDBNull(reader("STKHARMIKTAR"), 0)
-                    DEPOSTOKMIKTAR1.STOKKOD = IfDBNull(reader("STKHARSTKKOD"), "")
-                    DEPOSTOKMIKTAR1.DEPOKODKAYNAK = cSTKFIS.STKFISANADEPO
-                    DEPOSTOKMIKTAR1.DEPOKODHEDEF = cSTKFIS.STKFISKARDEPO
-                    DEPOSTOKMIKTAR1.GCFLAG = GCFLAG
-                    arrDEPOSTOKMIKTAR.Add(DEPOSTOKMIKTAR1)
-                End If
                 ' Lines without a stock code skip the card lookup and keep the default stock
                 ' figures.
                 If IfDBNull(reader("STKHARSTKKOD"), "") <> "" Then

@@ -20,10 +20,6 @@ Partial Public Class frmFis
         Dim STOKKART As clsSTKKART
         LoadIrsaliye = False
 
-        ' Fresh list on every load, so stock entries from an earlier load do not pile up.
-        arrDEPOSTOKMIKTAR = New ArrayList
-        DEPOSTOKMIKTAR1 = New DEPOSTOKMIKTAR
-
         cboFISOZELKOD1 = LoadComboOZELKOD(cboFISOZELKOD1, 6, 1)
         cboFISOZELKOD2 = LoadComboOZELKOD(cboFISOZELKOD2, 6, 2)
         cboFISOZELKOD3 = LoadComboOZELKOD(cboFISOZELKOD3, 6, 3)
@@ -187,15 +183,6 @@ Partial Public Class frmFis
                 .TOPLAMMASRAF = IfDBNull(mydr.Item("IRSHARTOPLAMMAS"), 0)
                 .TOPLAMTUT = IfDBNull(mydr.Item("IRSHARKDVMATRAH"), 0)
                 .TUTAR = IfDBNull(mydr.Item("IRSHARTUTAR"), 0)
-
-                'Stok Bakiye
-                If glb_bOfflineStokBakiyeGuncelle = 1 Then
-                    DEPOSTOKMIKTAR1.STOKMIKTAR = IfDBNull(mydr.Item("IRSHARMIKTAR"), 0)
-                    DEPOSTOKMIKTAR1.STOKKOD = IfDBNull(mydr.Item("IRSHARSTKKOD"), "")
-                    DEPOSTOKMIKTAR1.DEPOKODKAYNAK = cIRSFIS.IRSFISANADEPO
-                    DEPOSTOKMIKTAR1.GCFLAG = CInt(GCFLAG)
-                    arrDEPOSTOKMIKTAR.Add(DEPOSTOKMIKTAR1)
-                End If
 
                 ' Lines with no stock code skip the stock-card lookup and keep their default
                 ' balance fields.

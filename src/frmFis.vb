@@ -235,12 +235,6 @@ Partial Public Class frmFis
     ''' </summary>
     Private cCARKART_KARSI As New clsCARKART(True) ' Cari Kart Class For Stock Changing Receipts Target Account
     Private cKASAKART As New clsKASAKART(True) ' Kasa Kart Class
-    ''' <summary>
-    ''' ArrayList holds items as Object. Each element read back must be cast to DEPOSTOKMIKTAR, and
-    ''' a wrong type shows up only at run time as an InvalidCastException.
-    ''' </summary>
-    Private arrDEPOSTOKMIKTAR As ArrayList
-    Private DEPOSTOKMIKTAR1 As DEPOSTOKMIKTAR
 
     Private cSTKFIS As New clsSTKFIS(True) ' Stok Fis Class
     Private cFATFIS As New clsFATFIS(True) ' Fatura Fis Class

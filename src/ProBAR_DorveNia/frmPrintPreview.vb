@@ -1848,7 +1848,6 @@ L0:
         If nHandle <= 0 Then
             If PrnUse = "COM" Then
                 cboCOMPORT.Visible = True
-                cboCOMPORT.Text = sHandle
                 If glb_PrinterBaudRate <= 0 Then
                     nHandle = 9600
                 Else
