@@ -231,6 +231,9 @@ Public Class clsBASLIKTAN
 ErrorHandler:
         UploadToServer = False
         MsgBox("Hata:" & Err.Number & ErrorToString() & "-" & Err.Description)
+        If RS IsNot Nothing Then RS.Close()
+        commUp.Dispose()
+        If Not bWasConnected AndAlso dbConn.State = ConnectionState.Open Then Call StopDBConn()
         Exit Function
     End Function
     Public Function Download_All_FromServer(Optional ByVal bOnlyModified As Boolean = False) As Boolean
@@ -267,6 +270,8 @@ ErrorHandler:
                     ' server row counts as modified.
                     sWhereDate = " AND dteEditDate>= " & SQLDateTime(IfDBNull(RS_Local("MAX_EDITDATE"), DateSerial(1899, 12, 30))) & " "
                 End If
+                RS_Local.Close()
+                RS_Local.Dispose()
                 .Dispose()
             End With
         End If
@@ -285,7 +290,7 @@ ErrorHandler:
             If RS.Read Then glb_ProsesMaxRecord = IfDBNull(RS.Item("ToplamKayit"), 0)
             RS.Close()
             'sunucudan kayıtları yerel veritabanına aktarıyoruz
-            .CommandText = "SELECT BASMODUL, BASKONU,BASITEMNO,BASKOD,BASACIKTIP,BASACIKBOY FROM BASLIKTAN WHERE 1=1 " & sWhereDate & " "
+            .CommandText = "SELECT BASMODUL, BASKONU,BASITEMNO,BASKOD,BASACIKTIP,BASACIKBOY,dteEditDate FROM BASLIKTAN WHERE 1=1 " & sWhereDate & " "
 
             RS = .ExecuteReader
             While RS.Read
@@ -298,6 +303,7 @@ ErrorHandler:
                 BASKOD = Replace(IfDBNull(RS.Item("BASKOD"), ""), "'", " ")
                 BASACIKTIP = IfDBNull(RS.Item("BASACIKTIP"), 0)
                 BASACIKBOY = IfDBNull(RS.Item("BASACIKBOY"), 0)
+                dteEditDate = IfDBNull(RS.Item("dteEditDate"), DateSerial(1899, 12, 30))
                 If bOnlyModified Then
                     commLocal = New SqlServerCe.SqlCeCommand
                     With commLocal
@@ -311,15 +317,14 @@ ErrorHandler:
                     End With
 
                 End If
-                ' The server query returns no dteEditDate, so each downloaded row is stored with
-                ' whatever dteEditDate this instance holds at that moment.
+                ' Each downloaded row is stored with the dteEditDate read from the server.
                 Insert_Local()
                 ' Lets the form repaint the progress counters during a long download.
                 Application.DoEvents()
             End While
             RS.Close()
             returnValue = True
-            If Not bConnStatusChanged Then Call StopDBConn()
+            If bConnStatusChanged Then Call StopDBConn()
         End With
 
         Return returnValue
