@@ -225,6 +225,12 @@ Public Class clsRENKBEDEN
 ErrHand:
         retValue = False
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
+        If dtr IsNot Nothing AndAlso Not dtr.IsClosed Then
+            dtr.Close()
+        End If
+        If bDBConnOpenFirst = False AndAlso dbConn IsNot Nothing AndAlso dbConn.State = ConnectionState.Open Then
+            StopDBConn()
+        End If
         Return retValue
     End Function
 
@@ -238,9 +244,11 @@ ErrHand:
         retValue = False
         bDBConnOpenFirst = False
 
-        If StartDBConn() = False Then
-            MsgBox("Uzak sunucu bağlantısı yapılamadı!")
-            Exit Function
+        If dbConn.State <> ConnectionState.Open Then
+            If StartDBConn() = False Then
+                MsgBox("Uzak sunucu bağlantısı yapılamadı!")
+                Exit Function
+            End If
         Else
             bDBConnOpenFirst = True
         End If
@@ -264,6 +272,8 @@ ErrHand:
             dtm = cmdMobile.ExecuteReader
             If dtm.Read Then
             End If
+            dtm.Close()
+            dtm.Dispose()
             cmdMobile.Dispose()
 
         End If
