@@ -48,6 +48,7 @@ Partial Public Class clsSIPFIS
                 ' with a later edit date is fetched.
                 sWhere = " AND dteEditDate>= " & SQLDateTime(IfDBNull(dbReaderCE("MAX_EDITDATE"), DateSerial(1899, 12, 30))) & " "
             End If
+            dbReaderCE.Close()
             dbCmdCE.Dispose()
         End If
 
