@@ -188,6 +188,8 @@ L0:
                 sHandle &= ":"
             End If
             nHandle = glb_PrinterBaudRate
+        ElseIf glb_PrnUse = "COM2" Or glb_PrnUse = "COM3" Then
+            nHandle = glb_PrinterBaudRate
         Else
             nHandle = glb_PrinterIPPortNo
         End If
@@ -214,29 +216,30 @@ L0:
         Dim sVariable As String
         Dim nColNo As Integer
 
+        Dim dr As IDataReader = CType(rs_, IDataReader)
         nCount = 1
-        Do While rs.Read
+        Do While dr.Read
             ' Checked before filling, so the 21st row appends a fresh copy of the template and
             ' starts again at slot 1.
             If nCount > 20 Then
                 nCount = 1
                 sCaption &= s
             End If
-            For nColNo = 0 To rs.FieldCount - 1
-                sVariable = "@" & rs.GetName(nColNo) & nCount & "@"
-                sCaption = Replace(sCaption, sVariable, rs(rs.GetName(nColNo)))
+            For nColNo = 0 To dr.FieldCount - 1
+                sVariable = "@" & dr.GetName(nColNo) & nCount & "@"
+                sCaption = Replace(sCaption, sVariable, dr.Item(dr.GetName(nColNo)))
             Next
             nCount += 1
         Loop
 
         For nCount_ = nCount To 20
-            For nColNo = 0 To rs.FieldCount - 1
-                sVariable = "@" & rs.GetName(nColNo) & nCount_ & "@"
+            For nColNo = 0 To dr.FieldCount - 1
+                sVariable = "@" & dr.GetName(nColNo) & nCount_ & "@"
                 sCaption = Replace(sCaption, sVariable, "-")
             Next
         Next
 
-        rs.Close()
+        dr.Close()
 
         txtPrnData.Text = TurkishToEnglish(sCaption)
 
@@ -285,7 +288,7 @@ L0:
                 sHandle &= ":"
             End If
             nHandle = glb_PrinterBaudRate
-        ElseIf glb_PrnUse = "COM2" Then
+        ElseIf glb_PrnUse = "COM2" Or glb_PrnUse = "COM3" Then
             If Mid(sHandle, sHandle.Length, 1) <> ":" Then
                 sHandle &= ":"
             End If
@@ -316,30 +319,31 @@ L0:
 
         ' bKoliEtiketi picks the 20-slot scheme; otherwise placeholders use the
         ' "@name,start,length@" form.
+        Dim dr As IDataReader = CType(rs_, IDataReader)
         If bKoliEtiketi Then
             nCount = 1
-            Do While rs.Read
+            Do While dr.Read
                 If nCount > 20 Then
                     nCount = 1
                     sCaption &= s
                 End If
-                For nColNo = 0 To rs.FieldCount - 1
-                    sVariable = "@" & rs.GetName(nColNo) & nCount & "@"
-                    sCaption = Replace(sCaption, sVariable, rs(rs.GetName(nColNo)))
+                For nColNo = 0 To dr.FieldCount - 1
+                    sVariable = "@" & dr.GetName(nColNo) & nCount & "@"
+                    sCaption = Replace(sCaption, sVariable, dr.Item(dr.GetName(nColNo)))
                 Next
                 nCount += 1
             Loop
 
             For nCount_ = nCount To 20
-                For nColNo = 0 To rs.FieldCount - 1
-                    sVariable = "@" & rs.GetName(nColNo) & nCount_ & "@"
+                For nColNo = 0 To dr.FieldCount - 1
+                    sVariable = "@" & dr.GetName(nColNo) & nCount_ & "@"
                     sCaption = Replace(sCaption, sVariable, "-")
                 Next
             Next
 
-            rs.Close()
+            dr.Close()
         Else
-            sCaption = ReplacePrnVariables(sCaption, rs)
+            sCaption = ReplacePrnVariables(sCaption, dr)
         End If
 
         txtPrnData.Text = ENG(sCaption)
@@ -350,7 +354,7 @@ L0:
             cmdPrint_Click(Nothing, Nothing)
         End If
     End Sub
-    Function ReplacePrnVariables(ByVal sOriginalText As String, ByVal rs As SqlServerCe.SqlCeDataReader) As String
+    Function ReplacePrnVariables(ByVal sOriginalText As String, ByVal rs As IDataReader) As String
         Dim n, h As Integer
         Dim var() As Object
         Dim A As New ArrayList
@@ -382,7 +386,7 @@ L0:
             For h = 0 To rs.FieldCount - 1
                 sFieldName = rs.GetName(h)
                 If sFieldName = oPrnData.sName Then
-                    sOriginalText = Replace(sOriginalText, oPrnData.sVariable, Mid(rs(rs.GetName(h)), oPrnData.nStartCharacter, oPrnData.nLength))
+                    sOriginalText = Replace(sOriginalText, oPrnData.sVariable, Mid(rs.Item(rs.GetName(h)), oPrnData.nStartCharacter, oPrnData.nLength))
                     Exit For
                 End If
             Next
@@ -704,12 +708,11 @@ L0:
                     End If
                 End If
                 If n > 1 And bGroupFooter Then
-                    sGroupFooterText = ReplaceFields(sGroupFooter, rsSQL, Fields)
                     If sFld <> "" Then
                         If sPrevGroupBy <> rsSQL(sFld) Then
                             sDetailText &= sGroupFooterText & vbNewLine
                             sGroupFooterLast = sGroupFooterText
-                            sPrevGroupBy = rsSQL(sFld)
+                            If Not bGroupHeader Then sPrevGroupBy = rsSQL(sFld)
                             bNewGroup = True
                         End If
                     End If
@@ -760,12 +763,11 @@ L0:
                     End If
                 End If
                 If n > 1 And bGroupFooter Then
-                    sGroupFooterText = ReplaceFields(sGroupFooter, rs, Fields)
                     If sFld <> "" Then
                         If sPrevGroupBy <> rs(sFld) Then
                             sDetailText &= sGroupFooterText & vbNewLine
                             sGroupFooterLast = sGroupFooterText
-                            sPrevGroupBy = rs(sFld)
+                            If Not bGroupHeader Then sPrevGroupBy = rs(sFld)
                             bNewGroup = True
                         End If
                     End If
@@ -1541,7 +1543,7 @@ L0:
                 MsgBox("Yazdırma işlemi başarısız oldu!", 64)
             End If
 
-            Do While nResult = bp.WaitUntilPrintEnd() = 3
+            Do While bp.WaitUntilPrintEnd() = 3
                 Sleep(1000)
             Loop
             bp.Close()
@@ -1581,8 +1583,6 @@ L0:
                 Exit Sub
             End If
 
-            prn.Port = sCOM_Port
-            prn.Init()
             Dim a, n As Long
             Dim numArray As Byte()
             n = 0
@@ -1600,7 +1600,7 @@ L0:
             If n = 0 Then
                 Exit Sub
             End If
-            numArray = New Byte(0 To n) {}
+            numArray = New Byte(0 To n - 1) {}
             n = 0
             If s1 <> "" Then
                 For a = 0 To s1.ToCharArray().Length - 1
@@ -1624,6 +1624,8 @@ L0:
             End If
 
 
+            prn.Port = sCOM_Port
+            prn.Init()
             For x = 1 To NumericUpDown1.Value
                 ' Delay mode sends one byte at a time with DoEvents between bytes instead of the
                 ' whole array at once.
@@ -1709,7 +1711,7 @@ L0:
 
             System.GC.Collect()
         ElseIf PrnUse = "COM3" Then
-            If sInsertPageEndChr <> "" Then
+            If sInsertPageEndChr <> "" And s2 = "" Then
                 If Mid(sInsertPageEndChr, sInsertPageEndChr.Length, 1) <> "," Then
                     sInsertPageEndChr &= ","
                 End If
@@ -1777,7 +1779,7 @@ L0:
                 Next
             End If
 
-            sText = sText & s2
+            sText = s1 & sText & s2
 
             For x = 1 To NumericUpDown1.Value
                 sp.Write(sText)
