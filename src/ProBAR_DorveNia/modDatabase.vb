@@ -37,7 +37,9 @@ Partial Module modDatabase
         Return True
 hata:
         CompactDatabase = False
+        If Not (engine Is Nothing) Then engine.Dispose()
         MsgBox("Database compact işlemi sırasında hata oluştu. " & Err.Number & "-" & Err.Description)
+        If dbConnCE.State <> ConnectionState.Open Then dbConnCE = ConnectSQLCe(sLocalDB)
     End Function
 
     Public Function LoadSettings() As Boolean
