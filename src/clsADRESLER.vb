@@ -334,7 +334,7 @@ Public Class clsADRESLER
         End If
         rdr.Close()
         result = True
-        If bServerStartHere = False Then StopDBConn()
+        If bServerStartHere = True Then StopDBConn()
         Return result
     End Function
     Public Function UploadToServer() As Boolean
@@ -358,11 +358,11 @@ Public Class clsADRESLER
         cmd.Connection = dbConn
         cmd.Connection = dbConn
 
-        cmd.CommandText = "SELECT TOP 1 ADRMODUL FROM ADRESLER " & _
+        cmd.CommandText = "SELECT COUNT(*) FROM ADRESLER " & _
  " WHERE ADRKOD1 = @KEYKOD1 AND ADRITEMNO = " & ADRITEMNO
         AddTextParameter(cmd, "@KEYKOD1", ADRKOD1)
-        ' A server row counts as existing only when its ADRMODUL is above zero. No row, or a row
-        ' whose module is 0 or NULL, sends the record down the insert branch.
+        ' A server row counts as existing when any row matches the key. No matching row sends
+        ' the record down the insert branch.
         If IfDBNull(cmd.ExecuteScalar(), 0) > 0 Then
             bNewRecord = False
         End If
@@ -443,11 +443,12 @@ Public Class clsADRESLER
                 .ExecuteNonQuery()
             End With
         End If
-        If bServerStartHere = False Then StopDBConn()
+        If bServerStartHere = True Then StopDBConn()
         UploadToServer = True
         Exit Function
 Err_UploadToServer:
         UploadToServer = False
+        If bServerStartHere = True Then StopDBConn()
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
     End Function
     ''' <summary>
@@ -487,6 +488,7 @@ Err_UploadToServer:
                 ' adds nothing to the query.
                 Datefilter = " AND dteEditDate >= " & SQLDateTime(IfDBNull(local_rdr.Item("MAX_EDITDATE"), DateSerial(1899, 12, 30))) & ""
             End If
+            local_rdr.Close()
             local_cmd.Dispose()
         End If
         cmd.Connection = dbConn
@@ -566,7 +568,7 @@ Err_UploadToServer:
         Loop
         rdr.Close()
         result = True
-        If bServerStartHere = False Then StopDBConn()
+        If bServerStartHere = True Then StopDBConn()
         Return result
     End Function
 
