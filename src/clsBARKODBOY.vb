@@ -320,6 +320,8 @@ Public Class clsBARKODBOY
 HataVar:
         UploadToServer = False
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
+        If SQLReader IsNot Nothing AndAlso Not SQLReader.IsClosed Then SQLReader.Close()
+        If Not bWasOnline Then StopDBConn()
     End Function
 
     ''' <summary>
@@ -339,13 +341,16 @@ HataVar:
 
         CommandR = New SqlClient.SqlCommand
 
-        bWasOnline = False
-        ' The server connection is always opened here, whatever its earlier state.
-        If Not StartDBConn() Then
-            MsgBox("Uzak sunucu bağlantısı yapılamadı!")
-            Return result
+        If dbConn.State <> ConnectionState.Open Then
+            bWasOnline = False
+            ' The server connection is opened here only when it is closed.
+            If Not StartDBConn() Then
+                MsgBox("Uzak sunucu bağlantısı yapılamadı!")
+                Return result
+            End If
+        Else
+            bWasOnline = True
         End If
-        bWasOnline = True
 
         '====>Yerel veri tabanına request yap
         If Not bOnlyModified Then
@@ -373,6 +378,8 @@ HataVar:
                     ' them.
                     strADDCMD = " AND dteEditDate>= " & SQLDateTime(IfDBNull(readerL("MAX_EDITDATE"), DateSerial(1899, 12, 30))) & " "
                 End If
+                readerL.Close()
+                readerL.Dispose()
                 .Dispose()
             End With
         End If
@@ -392,7 +399,7 @@ HataVar:
 
             ' When bOnlyModified is False, strADDCMD is never assigned, and concatenating Nothing
             ' adds no text, so WHERE 1=1 keeps every server row.
-            .CommandText = "SELECT BARBOYNO, BARBOYACIKLAMA,BARBOYSKBAS,BARBOYSKBOY,BARBOY1BAS,BARBOY1BOY,BARBOY2BAS,BARBOY2BOY, BARBOY3BAS,BARBOY3BOY,BARBOY4BAS,BARBOY4BOY,BARBOY5BAS,BARBOY5BOY FROM BARKODBOY WHERE 1=1 " & strADDCMD & " "
+            .CommandText = "SELECT BARBOYNO, BARBOYACIKLAMA,BARBOYSKBAS,BARBOYSKBOY,BARBOY1BAS,BARBOY1BOY,BARBOY2BAS,BARBOY2BOY, BARBOY3BAS,BARBOY3BOY,BARBOY4BAS,BARBOY4BOY,BARBOY5BAS,BARBOY5BOY, dteEditDate FROM BARKODBOY WHERE 1=1 " & strADDCMD & " "
             readerR = .ExecuteReader
 
             While readerR.Read
@@ -412,9 +419,9 @@ HataVar:
                 BARBOY5BAS = IfDBNull(readerR("BARBOY5BAS"), 0)
                 BARBOY5BOY = IfDBNull(readerR("BARBOY5BOY"), 0)
 
-                ' The server query returns no edit date, so each downloaded row is stored with
-                ' 1899-12-30; MAX(dteEditDate) over downloaded rows then yields that date.
-                dteEditDate = DateSerial(1899, 12, 30)
+                ' Each downloaded row keeps the server's edit date, so MAX(dteEditDate) over
+                ' downloaded rows tracks the newest server change.
+                dteEditDate = IfDBNull(readerR("dteEditDate"), DateSerial(1899, 12, 30))
 
                 'Varsa Delete et (Clustered server'dan geldiği için 1-to-1 olmak zorunda)
                 CommandL = New SqlServerCe.SqlCeCommand
