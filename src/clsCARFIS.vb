@@ -304,7 +304,7 @@ Public Class clsCARFIS
             End If
             myRD.Close()
             Select_Online = True
-            If Not bEndDBConn Then
+            If bEndDBConn Then
                 StopDBConn()
             End If
         End With
@@ -368,6 +368,10 @@ Public Class clsCARFIS
 ' shows the error number and text, and the function returns False.
 Err_Renamed:
         UploadToServer = False
+        myCmd.Dispose()
+        If Not bEndDBConn AndAlso dbConn.State = ConnectionState.Open Then
+            StopDBConn()
+        End If
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
         Exit Function
 
@@ -435,6 +439,8 @@ Err_Renamed:
                 myRDCE = .ExecuteReader()
                 If myRDCE.Read Then
                 End If
+                myRDCE.Close()
+                myRDCE.Dispose()
 
                 .Dispose()
             End With
@@ -507,7 +513,7 @@ Err_Renamed:
             myRD.Close()
 
             Download_All_FromServer = True
-            If Not bEndDBConn Then
+            If bEndDBConn Then
                 StopDBConn()
             End If
         End With
