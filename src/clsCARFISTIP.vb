@@ -164,6 +164,7 @@ Public Class clsCARFISTIP
             bConnectionOpenedBefore = True
         End If
 
+        Try
         With Select_Online_Command
             .Connection = dbConn
             ' bTransfer is not selected, so the online read leaves that field as it was.
@@ -192,10 +193,12 @@ Public Class clsCARFISTIP
 
             Select_Online = True
         End With
-
+        Finally
+        If Select_Online_DR IsNot Nothing AndAlso Not Select_Online_DR.IsClosed Then Select_Online_DR.Close()
         If bConnectionOpenedBefore = False Then
             StopDBConn()
         End If
+        End Try
     End Function
 
     Public Function UploadToServer() As Boolean
@@ -296,6 +299,10 @@ Public Class clsCARFISTIP
 ' error number and text.
 ERROR_HANDLER:
         UploadToServer = False
+        If Temp_DR IsNot Nothing AndAlso Not Temp_DR.IsClosed Then Temp_DR.Close()
+        If bConnectionOpenedBefore = False AndAlso dbConn.State = ConnectionState.Open Then
+            StopDBConn()
+        End If
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
         Exit Function
     End Function
@@ -308,11 +315,14 @@ ERROR_HANDLER:
         Download_All_FromServer = False
         bConnectionOpenedBefore = False
 
-        If StartDBConn() = False Then
-            MsgBox("Uzak sunucu bağlantısı yapılamadı!")
-            Exit Function
+        If dbConn.State <> ConnectionState.Open Then
+            If StartDBConn() = False Then
+                MsgBox("Uzak sunucu bağlantısı yapılamadı!")
+                Exit Function
+            End If
+        Else
+            bConnectionOpenedBefore = True
         End If
-        bConnectionOpenedBefore = True
         LocalTemp_Command.Connection = dbConnCE
         ' The local list is emptied before the server is queried, so if any later step fails the
         ' device keeps no rows or only part of the list.
@@ -330,6 +340,7 @@ ERROR_HANDLER:
             ' glb_ProsesMaxRecord.
             .CommandText = "SELECT COUNT(*) ToplamKayit FROM CARFISTIP"
 
+            Try
             Temp_DR = .ExecuteReader()
 
             glb_ProsesMaxRecord = 0
@@ -374,10 +385,12 @@ ERROR_HANDLER:
             Loop
             Temp_DR.Close()
             Download_All_FromServer = True
-
+            Finally
+            If Temp_DR IsNot Nothing AndAlso Not Temp_DR.IsClosed Then Temp_DR.Close()
             If bConnectionOpenedBefore = False Then
                 StopDBConn()
             End If
+            End Try
         End With
     End Function
 
