@@ -185,7 +185,7 @@ Public Class clsCARFIYAT
 
     ''' <summary>
     ''' Adds one row from the current fields. bTransfer is written as the caller left it.
-    ''' dteEditDate is not in the column list, so new rows take the column default. A row with
+    ''' dteEditDate is written from the current field. A row with
     ''' the same key is not replaced.
     ''' </summary>
     Public Function Insert_Local()
@@ -201,11 +201,11 @@ Public Class clsCARFIYAT
                             "(CARFIYKOD, CARFIYKODTIP,CARFIYADI,CARFIYACIKLAMA,CARFIYITEMNO,CARFIYSTKTIP,CARFIYSTKKOD,CARFIYDEPKOD, " & _
                             "CARFIYBASMIKTAR,CARFIYBITMIKTAR,CARFIYNO,CARFIYTUTAR,CARFIYDOVKOD,CARFIYDOVTUR,CARFIYISKYUZ1, " & _
                             "CARFIYISKYUZ2,CARFIYISKYUZ3,CARFIYISKYUZ4,CARFIYISKYUZ5,CARFIYKDVNO,CARFIYKDVFLAG,CARFIYBASTAR, " & _
-                            "CARFIYBASSAAT,CARFIYBITTAR,CARFIYBITSAAT,CARFIYTARTIP,CARFIYTARGUN,CARFIYSAAT1,CARFIYSAAT2 ,bTransfer) " & _
+                            "CARFIYBASSAAT,CARFIYBITTAR,CARFIYBITSAAT,CARFIYTARTIP,CARFIYTARGUN,CARFIYSAAT1,CARFIYSAAT2 ,bTransfer,dteEditDate) " & _
                             "VALUES " & _
                             "(@CARFIYKOD, " & CARFIYKODTIP & ",@CARFIYADI,@CARFIYACIKLAMA," & CARFIYITEMNO & "," & CARFIYSTKTIP & ",@CARFIYSTKKOD,@CARFIYDEPKOD, " & _
                             CommaToPoint(CARFIYBASMIKTAR) & "," & CommaToPoint(CARFIYBITMIKTAR) & ",@CARFIYNO," & CommaToPoint(CARFIYTUTAR) & ",@CARFIYDOVKOD,@CARFIYDOVTUR," & CommaToPoint(CARFIYISKYUZ1) & ", " & _
-                            CommaToPoint(CARFIYISKYUZ2) & "," & CommaToPoint(CARFIYISKYUZ3) & "," & CommaToPoint(CARFIYISKYUZ4) & "," & CommaToPoint(CARFIYISKYUZ5) & "," & CARFIYKDVNO & "," & CARFIYKDVFLAG & "," & SQLDateTime(CARFIYBASTAR) & ", @CARFIYBASSAAT," & SQLDateTime(CARFIYBITTAR) & ",@CARFIYBITSAAT," & CARFIYTARTIP & "," & CARFIYTARGUN & ",@CARFIYSAAT1,@CARFIYSAAT2 ," & bTransfer & ")"
+                            CommaToPoint(CARFIYISKYUZ2) & "," & CommaToPoint(CARFIYISKYUZ3) & "," & CommaToPoint(CARFIYISKYUZ4) & "," & CommaToPoint(CARFIYISKYUZ5) & "," & CARFIYKDVNO & "," & CARFIYKDVFLAG & "," & SQLDateTime(CARFIYBASTAR) & ", @CARFIYBASSAAT," & SQLDateTime(CARFIYBITTAR) & ",@CARFIYBITSAAT," & CARFIYTARTIP & "," & CARFIYTARGUN & ",@CARFIYSAAT1,@CARFIYSAAT2 ," & bTransfer & "," & SQLDateTime(dteEditDate) & ")"
         ' Supplies the @-named text placeholders used above. A placeholder added to the SQL
         ' without a matching AddParameter call makes the command fail.
         AddTextParameters(dbComm)
@@ -366,7 +366,6 @@ Public Class clsCARFIYAT
             MsgBox("Uzak sunucu bağlantısı yapılamadı!")
             Exit Function
         End If
-        bAlreadyOpened = True
 
         dbComm.Connection = dbConn
         dbComm.CommandText = "SELECT CARFIYKOD, CARFIYKODTIP,CARFIYADI,CARFIYACIKLAMA,CARFIYITEMNO,CARFIYSTKTIP,CARFIYSTKKOD,CARFIYDEPKOD, " & _
@@ -451,10 +450,12 @@ Public Class clsCARFIYAT
         dbCommOnline.Connection = dbConn
 
         dbCommOnline.Connection = dbConn
-        ' The server row is looked up by CARFIYKOD alone. Any existing row with this code
-        ' sends the record down the update path, whatever its item number and type.
+        ' The server row is looked up by CARFIYKOD, CARFIYITEMNO and CARFIYKODTIP. An existing
+        ' row with this key sends the record down the update path.
         dbCommOnline.CommandText = "SELECT TOP 1 CARFIYKOD FROM CARFIYAT " & _
-                                             " WHERE CARFIYKOD = @KEYKOD"
+                                             " WHERE CARFIYKOD = @KEYKOD" & _
+                                             " AND CARFIYITEMNO = " & CARFIYITEMNO & _
+                                             " AND CARFIYKODTIP = " & CARFIYKODTIP
         AddParameter(dbCommOnline, "@KEYKOD", If(CARFIYKOD, ""))
 
         dbRead = dbCommOnline.ExecuteReader()
@@ -484,8 +485,8 @@ Public Class clsCARFIYAT
 
         Else
             ' @KEYKOD is not added again. The parameter from the SELECT above stays on the
-            ' reused command. The WHERE clause uses only the code, so every server row with
-            ' this code receives these values, including CARFIYITEMNO and CARFIYKODTIP.
+            ' reused command. The WHERE clause matches code, item number and type, so only
+            ' the server row with this key receives these values.
             dbCommOnline.CommandText = "UPDATE CARFIYAT SET " & _
                                        "CARFIYKOD = @CARFIYKOD," & _
                                        "CARFIYKODTIP = " & CARFIYKODTIP & "," & _
@@ -516,7 +517,9 @@ Public Class clsCARFIYAT
                                        "CARFIYTARGUN = " & CARFIYTARGUN & "," & _
                                        "CARFIYSAAT1 = @CARFIYSAAT1," & _
                                        "CARFIYSAAT2 = @CARFIYSAAT2 " & _
-                                       " WHERE CARFIYKOD = @KEYKOD"
+                                       " WHERE CARFIYKOD = @KEYKOD" & _
+                                       " AND CARFIYITEMNO = " & CARFIYITEMNO & _
+                                       " AND CARFIYKODTIP = " & CARFIYKODTIP
             AddTextParameters(dbCommOnline)
             dbCommOnline.ExecuteNonQuery()
         End If
@@ -555,7 +558,6 @@ L0:
             MsgBox("Uzak sunucu bağlantısı yapılamadı!")
             Exit Function
         End If
-        bAlreadyOpened = True
 
         ' In modified-only mode the starting point is the newest local dteEditDate.
         If bOnlyModified = True Then
@@ -572,6 +574,8 @@ L0:
                 ' before it is reinserted.
                 sAddFilter = " AND dteEditDate >= " & SQLDateTime(IfDBNull(dbReadLocal("MAX_EDITDATE"), DateSerial(1899, 12, 30))) & ""
             End If
+            dbReadLocal.Close()
+            dbReadLocal.Dispose()
             dbCommLocal.Dispose()
         End If
 
@@ -581,11 +585,11 @@ L0:
 
         'First, calculate total record count
         dbComm.CommandText = "SELECT COUNT(*) ToplamKayit " & _
-                             " FROM CARFIYAT INNER JOIN " & _
+                             " FROM CARFIYAT " & If(bOnlyModified, "INNER", "LEFT OUTER") & " JOIN " & _
                              " tbCHANGE_CARKART ON tbCHANGE_CARKART.CARKOD =CARFIYAT.CARFIYKOD" & _
                              " WHERE 1=1 " & sFilterX & sAddFilter & ""
 
-        ' The count always uses the INNER JOIN, in both modes. The result drives the progress
+        ' The count uses the same join as the read below. The result drives the progress
         ' globals: glb_ProsesMaxRecord is the total and glb_ProsesActiveRecord counts rows
         ' read. COUNT(*) never returns NULL, so IfDBNull only guards the type.
         glb_ProsesMaxRecord = IfDBNull(dbComm.ExecuteScalar(), 0)
