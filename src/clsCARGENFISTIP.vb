@@ -308,8 +308,9 @@ ErrHandler:
                 CARGENFTOZELFIS = DR1("CARGENFTOZELFIS")
                 CARGENFTKARSI = DR1("CARGENFTKARSI")
                 CARGENFTMUH = DR1("CARGENFTMUH")
-                ' Insert_Local writes every field, including bTransfer, which this loop never
-                ' sets, so each row gets whatever value it held beforehand.
+                bTransfer = 0
+                ' Insert_Local writes every field, including bTransfer, which this loop sets to
+                ' the column default for each downloaded row.
                 Insert_Local()
 
                 ' Lets the form process messages during a long download, so it stays responsive
