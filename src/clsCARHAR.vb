@@ -557,6 +557,9 @@ Public Class clsCARHAR
         Return True
 vaERR:
         UploadToServer = False
+        If localConnFirst = False And dbConn.State = ConnectionState.Open Then
+            StopDBConn()
+        End If
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
     End Function
 
@@ -609,14 +612,12 @@ vaERR:
         Dim localConnFirst As Boolean
 
         Download_All_FromServer = False
-        localConnFirst = False
+        localConnFirst = (dbConn.State = ConnectionState.Open)
 
         If Not StartDBConn() Then
             MsgBox("Uzak sunucu bağlantısı yapılamadı!")
             Exit Function
         End If
-
-        localConnFirst = True
 
         If bOnlyModified = False Then
             'yöntem silip yeniden yaratma yöntemi
@@ -643,6 +644,8 @@ vaERR:
             If localDtrSQL.Read() Then
             End If
 
+            localDtrSQL.Close()
+            localDtrSQL.Dispose()
             localCmd.Dispose()
         End If
 
