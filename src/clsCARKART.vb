@@ -453,7 +453,7 @@ Public Class clsCARKART
 
             dbReader.Close()
             Select_Online = True
-            If bFlagStartDBConn = False Then
+            If bFlagStartDBConn = True Then
                 StopDBConn()
             End If
         End With
@@ -589,7 +589,7 @@ Public Class clsCARKART
             End If
         End With
 
-        If bFlagStartDBConn = False Then
+        If bFlagStartDBConn = True Then
             StopDBConn()
         End If
 
@@ -597,6 +597,7 @@ Public Class clsCARKART
 
 ErrorHandler:
         UploadToServer = False
+        If bFlagStartDBConn = True Then StopDBConn()
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
         Exit Function
 
@@ -648,7 +649,7 @@ ErrorHandler:
             .Connection = dbConn
 
 
-            .CommandText = "SELECT COUNT(*) ToplamKayit  FROM CARKART INNER JOIN  tbCHANGE_CARKART ON tbCHANGE_CARKART.CARKOD=CARKART.CARKOD WHERE 1=1 " & sEditDate & " " & sFilterX & ""
+            .CommandText = "SELECT COUNT(*) ToplamKayit  FROM CARKART LEFT OUTER JOIN  tbCHANGE_CARKART ON tbCHANGE_CARKART.CARKOD=CARKART.CARKOD WHERE 1=1 " & sEditDate & " " & sFilterX & ""
             glb_ProsesMaxRecord = IfDBNull(.ExecuteScalar(), 0)
             glb_ProsesActiveRecord = 0
 
@@ -770,7 +771,7 @@ ErrorHandler:
 
         End With
 
-        If bFlagStartDBConn = False Then
+        If bFlagStartDBConn = True Then
             StopDBConn()
         End If
 
