@@ -484,6 +484,7 @@ Public Class clsCSNFIS
         Exit Function
 L0:
         UploadToServer = False
+        If bConnected = False Then StopDBConn()
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
     End Function
     ''' <summary>
@@ -501,7 +502,7 @@ L0:
             MsgBox("Uzak sunucu bağlantısı yapılamadı!")
             Exit Function
         Else
-            bConnected = True
+            bConnected = False
         End If
         'tüm tabloyu sil
         With MyCommandCE
