@@ -211,6 +211,7 @@ Public Class clsCSNFISTIP
                           & "FROM CSNFISTIP " _
                           & "WHERE CSNFTMODUL = @WhereMODUL"
             AddParameter(cmd, "@WhereMODUL", CSNFTMODUL)
+            Try
             rs = .ExecuteReader
             If rs.Read Then
                 CSNFTMODUL = rs.Item("CSNFTMODUL")
@@ -231,10 +232,12 @@ Public Class clsCSNFISTIP
             End If
             rs.Close()
             bRet = True
-
+            Finally
+            If rs IsNot Nothing AndAlso Not rs.IsClosed Then rs.Close()
             If Not bOpenedConn Then
                 StopDBConn()
             End If
+            End Try
         End With
         cmd = Nothing
         Return bRet
@@ -322,6 +325,8 @@ Public Class clsCSNFISTIP
 ErrH:
         bRet = False
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
+        If rs IsNot Nothing AndAlso Not rs.IsClosed Then rs.Close()
+        If Not bOpenedConn AndAlso dbConn.State = ConnectionState.Open Then StopDBConn()
         Return bRet
 
     End Function
@@ -339,11 +344,14 @@ ErrH:
 
         bOpenedConn = False
 
-        If Not StartDBConn() Then
-            MsgBox("Uzak sunucu bağlantısı yapılamadı!")
-            Exit Function
+        If Not dbConn.State = ConnectionState.Open Then
+            If Not StartDBConn() Then
+                MsgBox("Uzak sunucu bağlantısı yapılamadı!")
+                Exit Function
+            End If
+        Else
+            bOpenedConn = True
         End If
-        bOpenedConn = True
 
         With cmdCE
             .Connection = dbConnCE
@@ -359,6 +367,7 @@ ErrH:
         ' example, 250 server rows give a maximum of 250, and the active counter rises from 1 to
         ' 250.
         cmd.CommandText = "SELECT COUNT(*) ToplamKayit FROM CSNFISTIP"
+        Try
         rs = cmd.ExecuteReader
         glb_ProsesMaxRecord = 0
         glb_ProsesActiveRecord = 0
@@ -398,10 +407,12 @@ ErrH:
         Loop
         rs.Close()
         bRet = True
-
+        Finally
+        If rs IsNot Nothing AndAlso Not rs.IsClosed Then rs.Close()
         If Not bOpenedConn Then
             StopDBConn()
         End If
+        End Try
         Return bRet
     End Function
 
