@@ -1070,6 +1070,8 @@ ERR_:
                     If .Read Then
 
                     End If
+                    .Close()
+                    .Dispose()
                 End With
                 .Dispose()
             End With
@@ -1094,6 +1096,7 @@ ERR_:
             ' whole loop.
             readerDefault = .ExecuteReader
             With readerDefault
+                Try
                 While .Read
                     ' The loop uses this instance's own fields as the row buffer. After the call
                     ' the object holds the values of the last server row, or its earlier values if
@@ -1187,7 +1190,9 @@ ERR_:
                     ' written, so each row gets that column's default.
                     Call Insert_Local()
                 End While
+                Finally
                 .Close()
+                End Try
             End With
         End With
         ' Reached only when every row was copied without an exception. There is no handler here,
