@@ -250,6 +250,12 @@ Public Class clsCSNPOZTIP
 Hata:
         UploadToServer = False
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
+        If sqlRs IsNot Nothing AndAlso Not sqlRs.IsClosed Then
+            sqlRs.Close()
+        End If
+        If Not bAlreadyConnected Then
+            modUtility.StopDBConn()
+        End If
         Exit Function
     End Function
     ''' <summary>
@@ -264,13 +270,12 @@ Hata:
         Dim rsSqlCe As SqlCeDataReader
         Dim strCriter As String
         Dim bAlreadyConnected As Boolean
-        bAlreadyConnected = False
+        bAlreadyConnected = (modMain.dbConn.State = ConnectionState.Open)
 
-        If Not modUtility.StartDBConn() Then
+        If Not bAlreadyConnected AndAlso Not modUtility.StartDBConn() Then
             MsgBox("Uzak sunucu bağlantısı yapılamadı!")
             Exit Function
         End If
-        bAlreadyConnected = True
 
         'SQLCE
         If Not bOnlyModified Then
@@ -287,6 +292,8 @@ Hata:
             If rsSqlCe.Read Then
 
             End If
+            rsSqlCe.Close()
+            rsSqlCe.Dispose()
             dbCmdLocal.Dispose()
         End If
 
