@@ -265,8 +265,6 @@ Err_:
         If (StartDBConn() = False) Then
             MsgBox("Uzak sunucu bağlantısı yapılamadı!")
             Exit Function
-        Else
-            bBridgeAlive = True
         End If
 
         '1- Clear Local
@@ -286,6 +284,8 @@ Err_:
             rsLocalSQL = cmdLOCAL.ExecuteReader
             If (rsLocalSQL.Read) Then
             End If
+            rsLocalSQL.Close()
+            rsLocalSQL.Dispose()
             cmdLOCAL.Dispose()
         End If
         '--------------------------ToplamKayit------------------------------------
