@@ -240,6 +240,8 @@ Public Class clsDEPO
 
 Err_:
         ret = False
+        If (rsSQL IsNot Nothing) AndAlso (Not rsSQL.IsClosed) Then rsSQL.Close()
+        If (bBridgeAlive = False) Then StopDBConn()
         MsgBox("Hata:" & Err().Number & "-" & Err().Description)
 
     End Function
@@ -260,11 +262,11 @@ Err_:
         Dim szDateCriter As String
         bBridgeAlive = False
 
-        If (StartDBConn() = False) Then
+        If (dbConn.State = ConnectionState.Open) Then
+            bBridgeAlive = True
+        ElseIf (StartDBConn() = False) Then
             MsgBox("Uzak sunucu bağlantısı yapılamadı!")
             Exit Function
-        Else
-            bBridgeAlive = True
         End If
 
         '1- Clear Local
@@ -283,6 +285,8 @@ Err_:
             rsLocalSQL = cmdLOCAL.ExecuteReader
             If (rsLocalSQL.Read) Then
             End If
+            rsLocalSQL.Close()
+            rsLocalSQL.Dispose()
             cmdLOCAL.Dispose()
         End If
         '--------------------------ToplamKayit------------------------------------
