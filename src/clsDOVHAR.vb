@@ -188,12 +188,11 @@ Public Class clsDOVHAR
         Download_All_FromServer = False
 
         Dim bConnFlag As Boolean
-        bConnFlag = False
+        bConnFlag = (dbConn.State = ConnectionState.Open)
         If StartDBConn() = False Then
             MsgBox("Uzak sunucu bağlantısı yapılamadı!")
             Exit Function
         End If
-        bConnFlag = True
         M.Connection = dbConnCE
 
 
