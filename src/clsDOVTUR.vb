@@ -166,12 +166,11 @@ Public Class clsDOVTUR
         Download_All_FromServer = False
 
         Dim bConnFlag As Boolean
-        bConnFlag = False
+        bConnFlag = (dbConn.State = ConnectionState.Open)
         If StartDBConn() = False Then
             MsgBox("Uzak sunucu bağlantısı yapılamadı!")
             Exit Function
         End If
-        bConnFlag = True
         M.Connection = dbConnCE
         ' All local rows are removed before the server is read, so a failure after this point
         ' leaves the table empty or partly filled. The table itself is kept.
