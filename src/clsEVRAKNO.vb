@@ -194,6 +194,7 @@ Public Class clsEVRAKNO
                 "WHERE EVRNOMODUL = @KEY"
             .Parameters.Add(New SqlParameter("@KEY", EVRNOMODUL))
 
+            Try
             dReader = .ExecuteReader()
 
             ' No matching row leaves the fields unchanged. bTransfer is never read from the
@@ -208,10 +209,12 @@ Public Class clsEVRAKNO
             End If
             dReader.Close()
             Select_Online = True
-
+            Finally
+            If dReader IsNot Nothing AndAlso Not dReader.IsClosed Then dReader.Close()
             If bKapat = False Then
                 StopDBConn()
             End If
+            End Try
 
         End With
     End Function
@@ -227,6 +230,7 @@ Public Class clsEVRAKNO
         Dim bKapat As Boolean
         Dim bInsertRecord As Boolean
 
+        bKapat = True
         UploadToServer = False
 
         If dbConnCE.State <> 1 Then
@@ -332,6 +336,8 @@ Public Class clsEVRAKNO
 
 CATCHERROR:
         UploadToServer = False
+        If Not dReaderOnline Is Nothing AndAlso Not dReaderOnline.IsClosed Then dReaderOnline.Close()
+        If bKapat = False AndAlso dbConn.State = 1 Then StopDBConn()
 
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
     End Function
@@ -347,13 +353,15 @@ CATCHERROR:
         Download_All_FromServer = False
         bKapat = False
 
-        ' Opens its own server connection no matter whether one is already open.
-        If StartDBConn() = False Then
-            MsgBox("Uzak sunucu bağlantısı yapılamadı!")
-            Exit Function
+        ' Opens a server connection only when none is open, and closes it again at the end.
+        If (dbConn.State <> 1) Then
+            If StartDBConn() = False Then
+                MsgBox("Uzak sunucu bağlantısı yapılamadı!")
+                Exit Function
+            End If
+        Else
+            bKapat = True
         End If
-
-        bKapat = True
         'ÖNCELIKLE TÜM LISTEYI SIL
         With objCmdCE
             .Connection = dbConnCE
@@ -371,6 +379,7 @@ CATCHERROR:
             ' The total is read in a separate query. glb_ProsesMaxRecord may differ from the rows
             ' actually copied if the server changes between the two queries.
             .CommandText = "SELECT COUNT(*) ToplamKayit FROM EVRAKNO"
+            Try
             dReader = .ExecuteReader()
             glb_ProsesMaxRecord = 0
             glb_ProsesActiveRecord = 0
@@ -410,10 +419,13 @@ CATCHERROR:
             dReader.Close()
 
             Download_All_FromServer = True
+            Finally
+            If dReader IsNot Nothing AndAlso Not dReader.IsClosed Then dReader.Close()
             If bKapat = False Then
                 StopDBConn()
 
             End If
+            End Try
 
         End With
     End Function
