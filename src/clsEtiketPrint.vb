@@ -305,7 +305,7 @@ errSelect:
                 bConnOpenedHere = True
             End If
         Else
-            bConnOpenedHere = True
+            bConnOpenedHere = False
         End If
 
         cmdDb.Connection = dbConn
@@ -359,6 +359,9 @@ errSelect:
 
 errSelect:
         If Not dr Is Nothing Then dr.Close()
+        If bConnOpenedHere And bCloseConnection Then
+            StopDBConn()
+        End If
 
     End Function
 
@@ -489,6 +492,8 @@ errUpload:
 
         If Not dr Is Nothing Then dr.Close()
 
+        If Not bConnOpenedHere Then StopDBConn()
+
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
 
 
@@ -518,9 +523,9 @@ errUpload:
                 MsgBox("Uzak sunucu bağlantısı yapılamadı!", MsgBoxStyle.Information)
                 Exit Function
             End If
+            bConnOpenedHere = True
         Else
         End If
-        bConnOpenedHere = True
 
         If Not bOnlyModified Then
             With cmdLocal
@@ -607,7 +612,7 @@ errUpload:
 
 
             If sFilter = "" Or (bKaldigiYerdenDevanEt And Not bOnlyModified) Then
-                Call Insert_Local()
+                If Not Insert_Local() Then GoTo errDownload
             Else
                 bRecordExist = True
 
@@ -626,7 +631,7 @@ errUpload:
 
                 'insert or update, lokalde yoksa insert et
                 If bRecordExist Then
-                    Call Insert_Local()
+                    If Not Insert_Local() Then GoTo errDownload
                 Else
                     Call Update_Local()
                 End If
@@ -646,7 +651,7 @@ errUpload:
 
         Download_All_FromServer = True
 
-        If Not bConnOpenedHere Then
+        If bConnOpenedHere Then
             StopDBConn()
         End If
 
@@ -657,6 +662,7 @@ errDownload:
         If Not IsNothing(dr) Then dr.Close()
         If Not IsNothing(drLocal2) Then drLocal2.Close()
         If Not IsNothing(drLocal) Then drLocal.Close()
+        If bConnOpenedHere Then StopDBConn()
 
     End Function
 
