@@ -88,7 +88,8 @@ Public Class clsFATFIS
 	''' </summary>
 	Public bTransfer As Long
 	''' <summary>
-	''' Insert_Local and Update_Local never write this field, so the local column keeps its default.
+	''' Insert_Local and Update_Local never write this field. The download sets the local column from
+	''' the server after each insert; other rows keep its default.
 	''' The incremental download takes its maximum from that column, not from this field.
 	''' </summary>
 	Public dteEditDate As Date
@@ -578,6 +579,7 @@ Public Class clsFATFIS
 ErrorHandler:
         UploadToServer = False
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
+        If Not bIsOpen Then StopDBConn()
     End Function
 	
     ''' <summary>
@@ -643,10 +645,9 @@ ErrorHandler:
 		Dim drOnline As SqlDataReader
 		Dim drOnlineCE As SqlCeDataReader
 		Download_All_FromServer = False
-		bIsOpen = False
+		bIsOpen = (dbConn.State = ConnectionState.Open)
         ' The server connection is started here whatever its current state.
         If Not StartDBConn() Then MsgBox("Uzak sunucu bağlantısı yapılamadı!") : Exit Function
-		bIsOpen = True
 		
 		Dim strTempFilter As String
 		' strTempFilter stays Nothing on this path, and concatenating it adds no text, so "WHERE
@@ -671,6 +672,7 @@ ErrorHandler:
 				' Server rows whose dteEditDate is NULL never match this filter.
 				strTempFilter = " AND dteEditDate>= " & SQLDateTime(IfDBNull(drOnlineCE.Item("MAX_EDITDATE"), DateSerial(1899, 12, 30))) & " "
 			End If
+			drOnlineCE.Close()
 			cmdOnlineCE.Dispose()
 		End If
 		
@@ -698,7 +700,7 @@ ErrorHandler:
             "FATFISBRUTTOPLAM,FATFISKDVMATRAHI,FATFISKDVTUTARI,FATFISARATOPLAM,FATFISGENTOPLAM,FATFISDOVTAR,FATFISDOVKOD, " & _
             "FATFISDOVTUR,FATFISDOVKUR,FATFISTOPOTUT,FATFISSEVNO,FATFISANADEPO,FATFISKALINDYTOP,FATFISKALINDTTOP, " & _
             "FATFISSATINDTOP,FATFISSATMASTOP,FATFISKDVALTIINDTOP,FATFISKDVALTIEKTOP,FATFISTEVTUTAR,FATFISGENDOVTOP,FATFISISYKOD, " & _
-            "FATFISTOPOTV,FATFISOZKOD1,FATFISOZKOD2,FATFISOZKOD3,FATFISACIKLAMA2,FATFISACIKLAMA3,FATFISSATKOD " & _
+            "FATFISTOPOTV,FATFISOZKOD1,FATFISOZKOD2,FATFISOZKOD3,FATFISACIKLAMA2,FATFISACIKLAMA3,FATFISSATKOD,dteEditDate " & _
             "FROM FATFIS WHERE 1=1 " & strTempFilter & " "
         drOnline = cmdOnline.ExecuteReader
 
@@ -793,6 +795,11 @@ ErrorHandler:
             ' before this call. Fields not read from the server carry their previous values into
             ' the new local row.
             Insert_Local()
+            cmdOnlineCE = New SqlCeCommand
+            cmdOnlineCE.Connection = dbConnCE
+            cmdOnlineCE.CommandText = "UPDATE tbFATFIS SET dteEditDate = " & SQLDateTime(IfDBNull(drOnline.Item("dteEditDate"), DateSerial(1899, 12, 30))) & " WHERE FATFISREFNO = " & FATFISREFNO
+            cmdOnlineCE.ExecuteNonQuery()
+            cmdOnlineCE.Dispose()
             ' Lets the form repaint the progress between rows. Other UI events can also run at
             ' this point while the server reader is still open.
             System.Windows.Forms.Application.DoEvents()
