@@ -197,6 +197,7 @@ Public FATFTKDVOTVBLOKAJ
             bExistConnection = True
         End If
 
+        Try
         With CMD
             .Connection = dbConn
             .CommandText = "SELECT FATFTMODUL, FATFTNO,FATFTKOD,FATFTACIKLAMA,FATFTONAY,FATFTEVRAKNO,FATFTSTKFTNO,FATFTCARFTNO, FATFTMUHFTNO,FATFTKASFTNO,FATFTBANFTNO,FATFTKDVDAHIL,FATFTKAPALI,FATFTTEVNO,FATFTISLGRPNO, FATFTCARMUHGRUP,FATFTMAXSATIR,FATFTOTVFLAG,FATFTKDVOTVBLOKAJ FROM FATFISTIP WHERE FATFTMODUL = @FATFTMODUL"
@@ -226,10 +227,12 @@ Public FATFTKDVOTVBLOKAJ
             DR.Close()
         End With
         Select_Online = True
-
+        Finally
+        If DR IsNot Nothing AndAlso Not DR.IsClosed Then DR.Close()
         ' The connection is closed only if this method opened it, so a caller's open connection is
         ' left as it was.
         If bExistConnection = False Then Call StopDBConn()
+        End Try
     End Function
 
     ''' <summary>
@@ -341,12 +344,13 @@ Public FATFTKDVOTVBLOKAJ
 hata:
         UploadToServer = False
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
+        If DR IsNot Nothing AndAlso Not DR.IsClosed Then DR.Close()
+        If bExistConnection = False AndAlso dbConn.State = ConnectionState.Open Then Call StopDBConn()
     End Function
 
     ''' <summary>
-    ''' Always calls StartDBConn, even when the server connection is already open, and then sets
-    ''' bExistConnection to True. The StopDBConn step at the end therefore never runs, and the
-    ''' server connection stays open after the download.
+    ''' Calls StartDBConn only when the server connection is closed. The StopDBConn step at the end
+    ''' closes the connection only if this method opened it.
     ''' </summary>
     Public Function Download_All_FromServer() As Boolean
         Dim CMD As New System.Data.SqlClient.SqlCommand
@@ -355,9 +359,12 @@ hata:
         Dim bExistConnection As Boolean
         Download_All_FromServer = False
 
-        bExistConnection = False
-        If StartDBConn() = False Then MsgBox("Uzak sunucu bağlantısı yapılamadı!") : Exit Function
-        bExistConnection = True
+        If dbConn.State <> ConnectionState.Open Then
+            bExistConnection = False
+            If StartDBConn() = False Then MsgBox("Uzak sunucu bağlantısı yapılamadı!") : Exit Function
+        Else
+            bExistConnection = True
+        End If
 
         'Delete All Local Data
         With CMDCE
@@ -370,6 +377,7 @@ hata:
             .Dispose()
         End With
 
+        Try
         CMD.Connection = dbConn
         With CMD
             .Connection = dbConn
@@ -423,8 +431,10 @@ hata:
             DR.Close()
         End With
         Download_All_FromServer = True
-
+        Finally
+        If DR IsNot Nothing AndAlso Not DR.IsClosed Then DR.Close()
         If bExistConnection = False Then Call StopDBConn()
+        End Try
 
     End Function
 ''' <summary>
