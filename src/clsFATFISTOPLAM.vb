@@ -477,6 +477,8 @@ SndErr:
             selRDCE = selCE.ExecuteReader()
             If selRDCE.Read Then
             End If
+            selRDCE.Close()
+            selRDCE.Dispose()
             selCE.Dispose()
         End If
 
