@@ -165,11 +165,12 @@ Public Class clsFATGENFISTIP
         ' True once the query runs, whether or not a row matched. Unmatched fields keep their
         ' earlier values, and bTransfer is never touched here.
         Select_Online = False
+        TmpConn = (dbConn.State = ConnectionState.Open)
         If StartDBConn() = False Then
             MsgBox("Uzak sunucu bağlantısı yapılamadı!")
             Exit Function
         End If
-        TmpConn = True
+        Try
         With cmd
             .Connection = dbConn
             .CommandText = "SELECT FATGENFTNO, FATGENFTKOD,FATGENFTACIKLAMA,FATGENFTKAYONC,FATGENFTIADE,FATGENFTTIP,FATGENFTSTK,FATGENFTCAR, " _
@@ -195,9 +196,11 @@ Public Class clsFATGENFISTIP
             Select_Online = True
         End With
         cmd = Nothing
+        Finally
         If TmpConn = False Then
             StopDBConn()
         End If
+        End Try
     End Function
 
     Public Function UploadToServer() As Boolean
@@ -216,12 +219,11 @@ Public Class clsFATGENFISTIP
             Exit Function
         End If
 
-        TmpConn = False
+        TmpConn = (dbConn.State = ConnectionState.Open)
         If StartDBConn() = False Then
             MsgBox("Uzak sunucu bağlantısı yapılamadı!")
             Exit Function
         End If
-        TmpConn = True
 
         With cmd
             .Connection = dbConn
@@ -287,6 +289,9 @@ Public Class clsFATGENFISTIP
 ErrHandler:
         UploadToServer = False
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
+        If TmpConn = False Then
+            StopDBConn()
+        End If
     End Function
 
     Public Function Download_All_FromServer() As Boolean
@@ -296,11 +301,11 @@ ErrHandler:
         Dim TmpConn As Boolean = False
         Download_All_FromServer = False
 
+        TmpConn = (dbConn.State = ConnectionState.Open)
         If StartDBConn() = False Then
             MsgBox("Uzak sunucu bağlantısı yapılamadı!")
             Exit Function
         End If
-        TmpConn = True
 
         ' The whole local table is emptied before the server is read. The loop below then rebuilds
         ' it solely from server rows, and rows that existed only on the device are gone.
@@ -311,6 +316,7 @@ ErrHandler:
             .Dispose()
         End With
 
+        Try
         With cmd
             .Connection = dbConn
             ' The total is read by a separate query before the rows are fetched. It only feeds the
@@ -353,9 +359,11 @@ ErrHandler:
             Download_All_FromServer = True
         End With
         cmd = Nothing
+        Finally
         If TmpConn = False Then
             StopDBConn()
         End If
+        End Try
     End Function
 
 
