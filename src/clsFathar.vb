@@ -744,6 +744,8 @@ ERR_:
                     ' never pass this filter.
                     strAdd = " AND dteEditDate>= " & SQLDateTime(CDate(IfDBNull(drLocal.Item("MAX_EDITDATE"), DateSerial(1899, 12, 30)))) & " "
                 End If
+                drLocal.Close()
+                drLocal.Dispose()
                 .Dispose()
             End With
         End If
