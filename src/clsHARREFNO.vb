@@ -10,6 +10,7 @@ Public Class clsHARREFNO
     Public HARREFKONU
     Public HARREFDEGER
     Public bTransfer As Long
+    Private trLocal As SqlCeTransaction
 
 
     ''' <summary>
@@ -40,6 +41,7 @@ Public Class clsHARREFNO
 
         With cmdLocal
             .Connection = dbConnCE
+            .Transaction = trLocal
             .CommandText = "INSERT INTO tbHARREFNO (" & _
                 "HARREFMODUL, " & _
                 "HARREFKONU," & _
@@ -156,6 +158,7 @@ Public Class clsHARREFNO
             bCollapse = True
         End If
 
+        Try
         With cmdOnline
             .Connection = dbConn
             .CommandText = "SELECT HARREFMODUL, HARREFKONU,HARREFDEGER FROM HARREFNO WHERE HARREFMODUL = @HARREFMODUL"
@@ -170,10 +173,11 @@ Public Class clsHARREFNO
             drOnline.Close()
             bReturn = True
         End With
-
+        Finally
         If Not bCollapse Then
             StopDBConn()
         End If
+        End Try
 
         Select_Online = bReturn
 
@@ -255,6 +259,9 @@ Public Class clsHARREFNO
 
 err_:
         bReturn = False
+        If Not bCollapse Then
+            StopDBConn()
+        End If
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
 
     End Function
@@ -268,19 +275,20 @@ err_:
         Dim bReturn As Boolean = False
         Dim bCollapse As Boolean
 
-        bCollapse = False
+        bCollapse = dbConn.State = ConnectionState.Open
 
         If Not StartDBConn() Then
             MsgBox("Uzak sunucu bağlantısı yapılamadı!")
             Exit Function
         End If
 
-        bCollapse = True
-
-        ' Local rows are deleted before the server is read, so a failed read leaves the table
-        ' empty or partly filled.
+        ' Local rows are deleted before the server is read, inside a transaction that is rolled
+        ' back if the read or a local insert fails, so the table keeps its earlier rows.
+        trLocal = dbConnCE.BeginTransaction()
+        Try
         With cmdLocal
             .Connection = dbConnCE
+            .Transaction = trLocal
             .CommandText = "DELETE FROM tbHARREFNO"
             .ExecuteNonQuery()
             .Dispose()
@@ -303,10 +311,17 @@ err_:
             drOnline.Close()
             bReturn = True
         End With
-
-        If Not bCollapse Then
-            StopDBConn()
-        End If
+        trLocal.Commit()
+        Catch
+            trLocal.Rollback()
+            Throw
+        Finally
+            trLocal.Dispose()
+            trLocal = Nothing
+            If Not bCollapse Then
+                StopDBConn()
+            End If
+        End Try
 
         Download_All_FromServer = bReturn
 

@@ -26,7 +26,8 @@ namespace System.Data.SqlServerCe
         protected override DbConnection DbConnection { get { return connection; } set { connection = (SqlCeConnection)value; } }
         public new SqlCeParameterCollection Parameters { get { return parameters; } }
         protected override DbParameterCollection DbParameterCollection { get { return parameters; } }
-        protected override DbTransaction DbTransaction { get { return null; } set { } }
+        public new SqlCeTransaction Transaction { get; set; }
+        protected override DbTransaction DbTransaction { get { return Transaction; } set { Transaction = (SqlCeTransaction)value; } }
 
         public override void Cancel() { }
         public override void Prepare() { }

@@ -48,7 +48,8 @@ namespace System.Data.SqlServerCe
         }
 
         public override void ChangeDatabase(string databaseName) { throw new NotSupportedException(); }
-        protected override DbTransaction BeginDbTransaction(IsolationLevel isolationLevel) { throw new NotSupportedException(); }
+        public new SqlCeTransaction BeginTransaction() { return new SqlCeTransaction(this); }
+        protected override DbTransaction BeginDbTransaction(IsolationLevel isolationLevel) { return BeginTransaction(); }
         protected override DbCommand CreateDbCommand() { return new SqlCeCommand { Connection = this }; }
 
         /// <summary>The file named by "Data Source" in a SQL CE connection string (quoted or not; other keys are ignored).</summary>
@@ -83,6 +84,30 @@ namespace System.Data.SqlServerCe
                 c.Dispose();
                 throw new SqlCeException("The database file is not valid: " + e.Message, e);
             }
+        }
+    }
+
+    /// <summary>A local transaction: SQLite's own on the connection, which every command on it then runs in.</summary>
+    public sealed class SqlCeTransaction : DbTransaction
+    {
+        readonly SqlCeConnection connection;
+        readonly SqliteTransaction inner;
+
+        internal SqlCeTransaction(SqlCeConnection connection)
+        {
+            this.connection = connection;
+            inner = connection.Inner.BeginTransaction();
+        }
+
+        public override IsolationLevel IsolationLevel { get { return IsolationLevel.Serializable; } }
+        protected override DbConnection DbConnection { get { return connection; } }
+        public override void Commit() { inner.Commit(); }
+        public override void Rollback() { inner.Rollback(); }
+
+        protected override void Dispose(bool disposing)
+        {
+            if (disposing) inner.Dispose();
+            base.Dispose(disposing);
         }
     }
 
