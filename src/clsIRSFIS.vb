@@ -1137,6 +1137,8 @@ Public Class clsIRSFIS
 					' then reaches back past 1900-01-01.
 					sWHERE = " AND dteEditDate>= " & SQLDateTime(ifDBNull(rsDataCE("MAX_EDITDATE"), DateSerial(1899, 12, 30))) & " "
 				End If
+				rsDataCE.Close()
+				rsDataCE.Dispose()
 				.Dispose()
 			End With
 		End If
