@@ -152,6 +152,7 @@ Public Class clsIRSFISTIP
             .CommandText = "SELECT IRSFTMODUL, IRSFTNO,IRSFTKOD,IRSFTACIKLAMA,IRSFTONAY,IRSFTEVRAKNO,IRSFTSTKFTNO,IRSFTFATFTNO," & _
                 " IRSFTFATKONT,IRSFTKDVDAHIL,IRSFTKAPALI,IRSFTTEVNO,IRSFTMAXSATIR,IRSFTOTVFLAG,IRSFTKDVOTVBLOKAJ  FROM IRSFISTIP WHERE " & _
                 "IRSFTMODUL = " & IRSFTMODUL
+            Try
             dbr = .ExecuteReader
             If dbr.Read Then
                 IRSFTMODUL = dbr("IRSFTMODUL")
@@ -172,7 +173,10 @@ Public Class clsIRSFISTIP
             End If
             dbr.Close()
             Select_Online = True
+            Finally
+            If dbr IsNot Nothing AndAlso Not dbr.IsClosed Then dbr.Close()
             If Not bIsConnected Then StopDBConn()
+            End Try
         End With
     End Function
     Public Function UploadToServer() As Boolean
@@ -253,6 +257,8 @@ Public Class clsIRSFISTIP
         Return (True)
 Err_:
         UploadToServer = False
+        If dbr IsNot Nothing AndAlso Not dbr.IsClosed Then dbr.Close()
+        If Not bIsConnected AndAlso dbConn.State = ConnectionState.Open Then StopDBConn()
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
     End Function
     Public Function Download_All_FromServer() As Boolean
@@ -263,22 +269,17 @@ Err_:
         Dim dbc_local As New SqlServerCe.SqlCeCommand
         Download_All_FromServer = False
         bIsConnected = False
-        If Not StartDBConn() Then
+        If dbConn.State = ConnectionState.Open Then
+            bIsConnected = True
+        ElseIf Not StartDBConn() Then
             MsgBox("Uzak sunucu bağlantısı yapılamadı!")
             Exit Function
-        Else
-            bIsConnected = True
         End If
-        With dbc_local
-            .Connection = dbConnCE
-            .CommandText = "DELETE FROM tbIRSFISTIP"
-            .ExecuteNonQuery()
-            .Dispose()
-        End With
         With dbc
             .Connection = dbConn
             .Connection = dbConn
             .CommandText = "SELECT COUNT(*) ToplamKayit FROM IRSFISTIP"
+            Try
             dbr1 = .ExecuteReader
             glb_ProsesMaxRecord = 0 : glb_ProsesActiveRecord = 0
             If dbr1.Read Then glb_ProsesMaxRecord = IfDBNull(dbr1("ToplamKayit"), 0)
@@ -286,8 +287,14 @@ Err_:
             .CommandText = "SELECT IRSFTMODUL, IRSFTNO,IRSFTKOD,IRSFTACIKLAMA,IRSFTONAY,IRSFTEVRAKNO,IRSFTSTKFTNO,IRSFTFATFTNO," & _
                 " IRSFTFATKONT,IRSFTKDVDAHIL,IRSFTKAPALI,IRSFTTEVNO,IRSFTMAXSATIR,IRSFTOTVFLAG,IRSFTKDVOTVBLOKAJ  FROM IRSFISTIP"
             dbr = .ExecuteReader
+            With dbc_local
+                .Connection = dbConnCE
+                .CommandText = "DELETE FROM tbIRSFISTIP"
+                .ExecuteNonQuery()
+                .Dispose()
+            End With
             Do While dbr.Read
-                glb_ProsesActiveRecord = 1
+                glb_ProsesActiveRecord = glb_ProsesActiveRecord + 1
                 IRSFTMODUL = dbr("IRSFTMODUL")
                 IRSFTNO = dbr("IRSFTNO")
                 IRSFTKOD = dbr("IRSFTKOD")
@@ -308,7 +315,10 @@ Err_:
             Loop
             dbr.Close()
             Download_All_FromServer = True
+            Finally
+            If dbr IsNot Nothing AndAlso Not dbr.IsClosed Then dbr.Close()
             If Not bIsConnected Then StopDBConn()
+            End Try
         End With
     End Function
 
