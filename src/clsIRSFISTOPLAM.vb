@@ -477,6 +477,8 @@ MyErrorHandler:
             If drLocal.Read Then
                 strWhere = " AND dteEditDate>= " & SQLDateTime(IfDBNull(drLocal.Item("MAX_EDITDATE"), DateSerial(1899, 12, 30))) & " "
             End If
+            drLocal.Close()
+            drLocal.Dispose()
             cmdLocal.Dispose()
         End If
 
