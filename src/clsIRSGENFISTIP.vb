@@ -274,20 +274,28 @@ Public Class clsIRSGENFISTIP
                 " WHERE IRSGENFTNO = @IRSGENFTNO"
             .Parameters.AddWithValue("@IRSGENFTNO", IRSGENFTNO)
 
-            dataread = .ExecuteReader()
-            If dataread.Read Then
-                IRSGENFTNO = dataread.Item("IRSGENFTNO")
-                IRSGENFTKOD = dataread.Item("IRSGENFTKOD")
-                IRSGENFTACIKLAMA = dataread.Item("IRSGENFTACIKLAMA")
-                IRSGENFTKAYONC = dataread.Item("IRSGENFTKAYONC")
-                IRSGENFTIADE = dataread.Item("IRSGENFTIADE")
-                IRSGENFTTIP = dataread.Item("IRSGENFTTIP")
-                IRSGENFTSTK = dataread.Item("IRSGENFTSTK")
+            Try
+                dataread = .ExecuteReader()
+                If dataread.Read Then
+                    IRSGENFTNO = dataread.Item("IRSGENFTNO")
+                    IRSGENFTKOD = dataread.Item("IRSGENFTKOD")
+                    IRSGENFTACIKLAMA = dataread.Item("IRSGENFTACIKLAMA")
+                    IRSGENFTKAYONC = dataread.Item("IRSGENFTKAYONC")
+                    IRSGENFTIADE = dataread.Item("IRSGENFTIADE")
+                    IRSGENFTTIP = dataread.Item("IRSGENFTTIP")
+                    IRSGENFTSTK = dataread.Item("IRSGENFTSTK")
 
-            End If
+                End If
 
-            dataread.Close()
-            bFunction = True
+                dataread.Close()
+                bFunction = True
+            Catch
+                If Not dataread Is Nothing AndAlso Not dataread.IsClosed Then dataread.Close()
+                If bWasActiveWCS = False Then
+                    StopDBConn()
+                End If
+                Throw
+            End Try
         End With
 
         If bWasActiveWCS = False Then
@@ -420,6 +428,10 @@ Public Class clsIRSGENFISTIP
 
 Err_Handler:
 
+        If Not dataread Is Nothing AndAlso Not dataread.IsClosed Then dataread.Close()
+        If bWasActiveWCS = False Then
+            StopDBConn()
+        End If
         UploadToServer = False
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
         Exit Function
@@ -444,13 +456,16 @@ Err_Handler:
         Dim bFunction As Boolean = False
         Dim bWasActiveWCS As Boolean
 
-        bWasActiveWCS = False
-        ' The server connection is opened unconditionally here, whatever its state before.
-        If StartDBConn() = False Then
-            MsgBox("Uzak sunucu bağlantısı yapılamadı!")
-            Exit Function
+        ' The server connection is opened here only if it is not already open.
+        If dbConn.State <> ConnectionState.Open Then
+            bWasActiveWCS = False
+            If StartDBConn() = False Then
+                MsgBox("Uzak sunucu bağlantısı yapılamadı!")
+                Exit Function
+            End If
+        Else
+            bWasActiveWCS = True
         End If
-        bWasActiveWCS = True
 
 
         ' The local table is emptied before the server is read. Any failure after this point
@@ -472,6 +487,7 @@ Err_Handler:
             ' The total count is read first so progress has an upper bound. For example, 250
             ' server rows set the maximum to 250, and the active counter then runs from 1 to 250.
             .CommandText = "SELECT COUNT(*) ToplamKayit FROM " & sZENDARIA_MASTER & "..IRSGENFISTIP"
+            Try
             dataRead = .ExecuteReader()
             glb_ProsesMaxRecord = 0
             glb_ProsesActiveRecord = 0
@@ -502,10 +518,12 @@ Err_Handler:
             Loop
             dataRead.Close()
             bFunction = True
-
+            Finally
+            If dataRead IsNot Nothing AndAlso Not dataRead.IsClosed Then dataRead.Close()
             If bWasActiveWCS = False Then
                 StopDBConn()
             End If
+            End Try
         End With
 
         Return bFunction
