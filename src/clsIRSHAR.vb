@@ -426,9 +426,8 @@ SQLDateTime(dteEditDate) & ")"
         With cmdDBCe
             .Connection = dbConnCE
 
-            ' Matches on IRSHARREFNO only. Every local line sharing that reference, whatever its
-            ' IRSHARSIRANO, receives this object's values, including IRSHARSIRANO itself.
-            ' dteEditDate is not in the SET list. Affecting zero rows is not reported.
+            ' Matches on IRSHARREFNO and IRSHARSIRANO, so only this line receives this object's
+            ' values. dteEditDate is not in the SET list. Affecting zero rows is not reported.
             .CommandText = "UPDATE tbIRSHAR SET IRSHARREFNO = " & IRSHARREFNO & _
             ",IRSHARTAR = " & SQLDateTime(IRSHARTAR) & _
             ",IRSHARTIPI = " & IRSHARTIPI & _
@@ -510,7 +509,7 @@ SQLDateTime(dteEditDate) & ")"
             ",IRSHARODEMEKOD = '" & SqlText(IRSHARODEMEKOD) & "'" & _
             ",IRSHAROZKOD = '" & SqlText(IRSHAROZKOD) & "' " & _
             ",bTransfer = " & bTransfer & _
-            " WHERE IRSHARREFNO = " & IRSHARREFNO
+            " WHERE IRSHARREFNO = " & IRSHARREFNO & " AND IRSHARSIRANO = " & IRSHARSIRANO
 
             .ExecuteNonQuery()
             .Dispose()
@@ -1107,6 +1106,8 @@ err_:
                 If drDBCe.Read Then
                     strModifiedQuery = " AND dteEditDate>= " & SQLDateTime(IfDBNull(drDBCe.Item("MAX_EDITDATE"), DateSerial(1899, 12, 30))) & " "
                 End If
+                drDBCe.Close()
+                drDBCe.Dispose()
                 .Dispose()
             End With
 
@@ -1221,11 +1222,11 @@ err_:
             'Silmek istersem
             cmdDBCe = New SqlServerCe.SqlCeCommand
             cmdDBCe.Connection = dbConnCE
-            ' Clears local rows with this reference so the Insert_Local call below replaces any
-            ' old copy. The match is on IRSHARREFNO only, so every local line of that reference is
-            ' removed, whatever its IRSHARSIRANO. The insert stores the server's dteEditDate,
-            ' which keeps the local MAX in step for the next incremental run.
-            cmdDBCe.CommandText = "DELETE FROM tbIRSHAR WHERE IRSHARREFNO ='" & dr("IRSHARREFNO") & "'"
+            ' Clears the local row with this reference and line number so the Insert_Local call
+            ' below replaces any old copy. Other lines of the same reference are kept. The insert
+            ' stores the server's dteEditDate, which keeps the local MAX in step for the next
+            ' incremental run.
+            cmdDBCe.CommandText = "DELETE FROM tbIRSHAR WHERE IRSHARREFNO ='" & dr("IRSHARREFNO") & "' AND IRSHARSIRANO = " & Me.IRSHARSIRANO
             cmdDBCe.ExecuteNonQuery()
             cmdDBCe.Dispose()
 
