@@ -112,8 +112,8 @@ Public Class clsISLEMTIP
         Dim bDbCreated As Boolean
         Select_Online = False
 
-        bDbCreated = StartDBConn()
-        If bDbCreated = False Then
+        bDbCreated = (dbConn.State <> ConnectionState.Open)
+        If StartDBConn() = False Then
             MsgBox("Uzak sunucu bağlantısı yapılamadı!")
             Exit Function
         End If
@@ -137,7 +137,7 @@ Public Class clsISLEMTIP
             End If
             dr.Close()
             bFound = True
-            If bDbCreated = False Then
+            If bDbCreated = True Then
                 StopDBConn()
             End If
         End With
@@ -219,8 +219,8 @@ ERR_HANDLER:
         Dim bDbCreated As Boolean
         Download_All_FromServer = False
 
-        bDbCreated = StartDBConn()
-        If bDbCreated = False Then
+        bDbCreated = (dbConn.State <> ConnectionState.Open)
+        If StartDBConn() = False Then
             MsgBox("Uzak sunucu bağlantısı yapılamadı!")
             Exit Function
         End If
@@ -259,7 +259,7 @@ ERR_HANDLER:
             bFound = True
         End With
 
-        If bDbCreated = False Then
+        If bDbCreated = True Then
             StopDBConn()
         End If
 
