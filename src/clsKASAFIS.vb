@@ -459,6 +459,9 @@ Public Class clsKASAFIS
 ' is False.
 hata:
         UploadToServer = False
+        If SQLDB_Connection = False AndAlso dbConn.State = ConnectionState.Open Then
+            StopDBConn()
+        End If
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
     End Function
 
@@ -492,12 +495,16 @@ hata:
         Dim SQLDB_Reader As SqlClient.SqlDataReader
         Dim SQLCE_Reader As SqlServerCe.SqlCeDataReader
         Dim strDayConstraint As String
+        Dim colClearedTar As New System.Collections.Generic.List(Of Date)
 
         SQLDB_Connection = False
-        ' A new server connection is always requested here, whatever state dbConn was in before.
-        If StartDBConn() = False Then
-            MsgBox("Uzak sunucu bağlantısı yapılamadı!")
-            Exit Function
+        ' As in Select_Online, a connection that was already open stays open, and one opened here
+        ' is closed at the end.
+        If dbConn.State <> ConnectionState.Open Then
+            If StartDBConn() = False Then
+                MsgBox("Uzak sunucu bağlantısı yapılamadı!")
+                Exit Function
+            End If
         Else
             SQLDB_Connection = True
         End If
@@ -526,6 +533,8 @@ hata:
                 strDayConstraint = " AND dteEditDate>= " & _
                     SQLDateTime(IfDBNull(SQLCE_Reader("MAX_EDITDATE"), DateSerial(1899, 12, 30))) & " "
             End If
+            SQLCE_Reader.Close()
+            SQLCE_Reader.Dispose()
             SQLCE.Dispose()
         End If
 
@@ -583,13 +592,16 @@ hata:
 
 
             ' Deleting the matching local KASFISTAR rows before the insert makes a repeated
-            ' download replace rows instead of adding copies. The date here is the server value in
-            ' its default string form, not a SQLDateTime literal.
-            SQLCE = New SqlServerCe.SqlCeCommand
-            SQLCE.Connection = dbConnCE
-            SQLCE.CommandText = "DELETE FROM tbKASAFIS WHERE KASFISTAR ='" & SQLDB_Reader("KASFISTAR") & "'"
-            SQLCE.ExecuteNonQuery()
-            SQLCE.Dispose()
+            ' download replace rows instead of adding copies. The date is written as a SQLDateTime
+            ' literal, and each date is cleared only once per download so vouchers sharing it stay.
+            If Not colClearedTar.Contains(KASFISTAR) Then
+                colClearedTar.Add(KASFISTAR)
+                SQLCE = New SqlServerCe.SqlCeCommand
+                SQLCE.Connection = dbConnCE
+                SQLCE.CommandText = "DELETE FROM tbKASAFIS WHERE KASFISTAR = " & SQLDateTime(KASFISTAR)
+                SQLCE.ExecuteNonQuery()
+                SQLCE.Dispose()
+            End If
 
             ' Insert_Local writes the fields just loaded. bTransfer is not read from the server,
             ' so every row gets the value this object currently holds.
