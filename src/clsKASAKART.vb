@@ -270,6 +270,8 @@ Public Class clsKASAKART
 Err:
         UploadToServer = False
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
+        If Not Reader Is Nothing AndAlso Not Reader.IsClosed Then Reader.Close()
+        If bOldConnection = False Then StopDBConn()
     End Function
 
     ''' <summary>
@@ -287,13 +289,12 @@ Err:
         Dim ReadServerCe As SqlServerCe.SqlCeDataReader
 
         Dim strSQLWhere As String
-        Dim bCloseCE As Boolean = False
+        Dim bCloseCE As Boolean = (dbConn.State <> ConnectionState.Open)
 
         If StartDBConn() = False Then
             MsgBox("Uzak sunucu bağlantısı yapılamadı!")
             Exit Function
         Else
-            bCloseCE = True
             cmd_ce = New SqlServerCe.SqlCeCommand
             With cmd_ce
                 .Connection = dbConnCE
@@ -345,7 +346,7 @@ Err:
             Download_All_FromServer = True
 
 
-            If bCloseCE = False Then StopDBConn()
+            If bCloseCE Then StopDBConn()
 
         End If
 
