@@ -20,6 +20,8 @@ Public Class clsKASFISTIP
 
     Public dteEditDate As Date
 
+    Private trnLocal As SqlServerCe.SqlCeTransaction
+
     Function CreateTable_Local()
         Dim ChkCmd As New SqlServerCe.SqlCeCommand
         With ChkCmd
@@ -50,6 +52,7 @@ Public Class clsKASFISTIP
         Dim ChkCmd As New SqlServerCe.SqlCeCommand
         With ChkCmd
             .Connection = dbConnCE
+            .Transaction = trnLocal
             ' MID and dteEditDate are left out, so they take the identity value and the column
             ' default.
             .CommandText = "INSERT INTO tbKASFISTIP (KASFTMODUL, KASFTNO," _
@@ -153,12 +156,10 @@ Public Class clsKASFISTIP
 
         Select_Online = False
         Dim bWasOpen As Boolean = False
-        bWasOpen = False
+        bWasOpen = dbConn IsNot Nothing AndAlso dbConn.State = ConnectionState.Open
         If Not StartDBConn() Then
             MsgBox("Uzak sunucu bağlantısı yapılamadı!")
             Exit Function
-        Else
-            bWasOpen = True
         End If
 
         With ChkCmd
@@ -166,6 +167,7 @@ Public Class clsKASFISTIP
             .CommandText = "SELECT KASFTMODUL, KASFTNO," _
                              & "KASFTKOD,KASFTACIKLAMA,KASFTONAY,KASFTEVRAKNO,KASFTDIZDOS,KASFTKARFTNO, " _
                              & "KASFTCARFTNO,KASFTMUHFTNO,KASFTMUHGRUP FROM KASFISTIP WHERE KASFTNO = " & KASFTNO
+            Try
             ChkRd = .ExecuteReader
             If ChkRd.Read Then
                 KASFTMODUL = IfDBNull(ChkRd.Item("KASFTMODUL"), 0)
@@ -184,10 +186,12 @@ Public Class clsKASFISTIP
             ChkRd.Close()
 
             Select_Online = True
-
+            Finally
+            If ChkRd IsNot Nothing AndAlso Not ChkRd.IsClosed Then ChkRd.Close()
             If Not bWasOpen Then 'İşlem öncesi açık değilse kapat
                 StopDBConn()
             End If
+            End Try
 
         End With
 
@@ -211,12 +215,10 @@ Public Class clsKASFISTIP
         End If
 
         Dim bWasOpen As Boolean = False
-        bWasOpen = False
+        bWasOpen = dbConn IsNot Nothing AndAlso dbConn.State = ConnectionState.Open
         If Not StartDBConn() Then
             MsgBox("Uzak sunucu bağlantısı yapılamadı!")
             Exit Function
-        Else
-            bWasOpen = True
         End If
 
         ChkCmd.Connection = dbConn
@@ -273,6 +275,8 @@ Public Class clsKASFISTIP
 
 hTAta:
         UploadToServer = False
+        If ChkRd IsNot Nothing AndAlso Not ChkRd.IsClosed Then ChkRd.Close()
+        If Not bWasOpen Then StopDBConn()
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
     End Function
 
@@ -283,17 +287,18 @@ hTAta:
 
         Download_All_FromServer = False
         Dim bWasOpen As Boolean = False
-        bWasOpen = False
+        bWasOpen = dbConn IsNot Nothing AndAlso dbConn.State = ConnectionState.Open
         If Not StartDBConn() Then
             MsgBox("Uzak sunucu bağlantısı yapılamadı!")
             Exit Function
-        Else
-            bWasOpen = True
         End If
 
         Dim ChkCmdLocal As New SqlServerCe.SqlCeCommand
+        trnLocal = dbConnCE.BeginTransaction()
+        Try
         With ChkCmdLocal
             .Connection = dbConnCE
+            .Transaction = trnLocal
             ' The local table is emptied before any server row is read, and the loop below inserts
             ' every server row again. The result is a copy of the server list, not a merge with
             ' local rows.
@@ -350,11 +355,17 @@ hTAta:
             System.Windows.Forms.Application.DoEvents()
         Loop
         ChkRd.Close()
+        trnLocal.Commit()
         Download_All_FromServer = True
-
-        If Not bWasOpen Then 'İşlem öncesi açık değilse kapat
-            StopDBConn()
-        End If
+        Finally
+            If ChkRd IsNot Nothing AndAlso Not ChkRd.IsClosed Then ChkRd.Close()
+            If Not Download_All_FromServer Then trnLocal.Rollback()
+            trnLocal.Dispose()
+            trnLocal = Nothing
+            If Not bWasOpen Then 'İşlem öncesi açık değilse kapat
+                StopDBConn()
+            End If
+        End Try
     End Function
 
     ''' <summary>
