@@ -174,6 +174,7 @@ Public Class clsKASGENFISTIP
             bWasActive = True
         End If
 
+        Try
         With oCMD
 
             .Connection = dbConn
@@ -200,7 +201,10 @@ Public Class clsKASGENFISTIP
 
         End With
         Select_Online = True
+        Finally
+        If oRS IsNot Nothing AndAlso Not oRS.IsClosed Then oRS.Close()
         If bWasActive = False Then StopDBConn()
+        End Try
     End Function
 
     Public Function UploadToServer() As Boolean
@@ -286,6 +290,10 @@ Public Class clsKASGENFISTIP
 hata:
         UploadToServer = False
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
+        If Not oRS Is Nothing Then
+            If Not oRS.IsClosed Then oRS.Close()
+        End If
+        If bWasActive = False And dbConn.State = ConnectionState.Open Then StopDBConn()
 
     End Function
 
@@ -302,11 +310,11 @@ hata:
 
         bWasConnected = False
 
-        If StartDBConn() = False Then
+        If dbConn.State = ConnectionState.Open Then
+            bWasConnected = True
+        ElseIf StartDBConn() = False Then
             MsgBox("Uzak sunucu bağlantısı yapılamadı!")
             Exit Function
-        Else
-            bWasConnected = True
         End If
 
         ' The local table is emptied before the server is read, so if a later server step fails,
@@ -325,6 +333,7 @@ hata:
         ' glb_ProsesActiveRecord rises by one per row. With 250 rows, after the 100th insert
         ' progress reads 100 of 250.
         oCMD.CommandText = "SELECT COUNT(*) ToplamKayit FROM " & sZENDARIA_MASTER & "..KASGENFISTIP"
+        Try
         oRS = oCMD.ExecuteReader
 
         ' Both counters are reset before reading, so an empty result leaves the total at 0.
@@ -370,8 +379,10 @@ hata:
         oRS.Close()
 
         Download_All_FromServer = True
-
+        Finally
+        If oRS IsNot Nothing AndAlso Not oRS.IsClosed Then oRS.Close()
         If bWasConnected = False Then StopDBConn()
+        End Try
 
     End Function
 
