@@ -121,8 +121,8 @@ Public Class clsKDVKISIM
             MsgBox("Uzak sunucu bağlantısı yapılamadı!")
             Exit Function
         End If
-        ' From here on bOpenedConn is True, so the StopDBConn call at the end does not run and the
-        ' server connection stays open after returning.
+        ' From here on bOpenedConn is True, so the StopDBConn call at the end closes the server
+        ' connection before returning.
         bOpenedConn = True
 
         With cmd
@@ -142,12 +142,12 @@ Public Class clsKDVKISIM
             rec.Close()
             Select_Online = True
         End With
-        If bOpenedConn = False Then StopDBConn()
+        If bOpenedConn Then StopDBConn()
     End Function
 
     Public Function UploadToServer() As Boolean
         ' Any failure, including a failed SQL statement, shows the error and returns False.
-        ' StopDBConn is then skipped.
+        ' The server connection is then closed as well.
         On Error GoTo errHandle
         Dim bOpenedConn As Boolean
         Dim bInsertRecord As Boolean
@@ -210,7 +210,7 @@ Public Class clsKDVKISIM
             End If
         End With
 
-        If bOpenedConn = False Then
+        If bOpenedConn Then
             StopDBConn()
         End If
         UploadToServer = True
@@ -219,6 +219,7 @@ Public Class clsKDVKISIM
 errHandle:
         UploadToServer = False
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
+        If bOpenedConn Then StopDBConn()
     End Function
 
     Public Function Download_All_FromServer() As Boolean
@@ -274,7 +275,7 @@ errHandle:
             rec.Close()
         End With
         Download_All_FromServer = True
-        If bOpenedConn = False Then StopDBConn()
+        If bOpenedConn Then StopDBConn()
     End Function
 
     Public Sub New(Optional ByVal bNoControl As Boolean = False)
