@@ -236,7 +236,6 @@ MyError:
             MsgBox("Uzak sunucu bağlantısı yapılamadı!")
             Exit Function
         End If
-        bIsConnectedBefore = True
 
         ' A full download empties the local table before any server row is read. If a later step
         ' throws, the table stays empty.
@@ -257,6 +256,8 @@ MyError:
                 dbReaderCE = .ExecuteReader
                 If dbReaderCE.Read() Then
                 End If
+                dbReaderCE.Close()
+                dbReaderCE.Dispose()
                 .Dispose()
             End With
         End If
