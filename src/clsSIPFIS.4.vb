@@ -207,7 +207,7 @@ Partial Public Class clsSIPFIS
       End With
     End If
 
-    If Not bUzakDBConnAcik Then StopDBConn()
+    If bUzakDBConnAcik Then StopDBConn()
 
     ' Reached only when the chosen INSERT or UPDATE raised no error. The affected row count is not
     ' checked.
@@ -219,6 +219,8 @@ Partial Public Class clsSIPFIS
 hata:
     UploadToServer = False
     MsgBox("Hata:" & Err.Number & "-" & Err.Description)
+    If dbRead IsNot Nothing AndAlso Not dbRead.IsClosed Then dbRead.Close()
+    If bUzakDBConnAcik Then StopDBConn()
 
   End Function
 
