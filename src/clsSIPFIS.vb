@@ -259,9 +259,11 @@ Partial Public Class clsSIPFIS
     & ",dteEditDate DATETIME DEFAULT 0" _
     & ")"
 
-            .ExecuteNonQuery()
-
-            .Dispose()
+            Try
+                .ExecuteNonQuery()
+            Finally
+                .Dispose()
+            End Try
         End With
 
 
@@ -475,9 +477,11 @@ Partial Public Class clsSIPFIS
     & "," & bTransfer _
     & ")"
 
-            .ExecuteNonQuery()
-
-            .Dispose()
+            Try
+                .ExecuteNonQuery()
+            Finally
+                .Dispose()
+            End Try
         End With
 
     End Function
