@@ -421,7 +421,7 @@ hata:
         End If
         bFlag = True
         ' A full download first empties the local table, so the rows pulled below become its only
-        ' contents. A modified-only download keeps the existing rows and only appends.
+        ' contents. A modified-only download keeps the other rows and replaces the fetched ones.
         If Not bOnlyModified Then
             oCeComm = New SqlCeCommand
             With oCeComm
@@ -442,7 +442,8 @@ hata:
                     ' again any rows edited at exactly the latest local time.
                     strSQLDate = " AND dteEditDate>= " & SQLDateTime(IfDBNull(oCeRs("MAX_EDITDATE"), DateSerial(1899, 12, 30))) & " "
                 End If
-
+                oCeRs.Close()
+                oCeRs.Dispose()
                 .Dispose()
             End With
 
@@ -501,6 +502,7 @@ hata:
                 SIPFTKESINSIP = IfDBNull(oRs("SIPFTKESINSIP"), 0)
                 ' Each row goes through the same fields that Insert_Local reads, so it is written
                 ' as a new local row. dteEditDate is not among the columns it inserts.
+                If bOnlyModified Then Delete_Local()
                 Insert_Local()
                 ' This lets the form repaint progress between rows during a long download.
                 Application.DoEvents()
