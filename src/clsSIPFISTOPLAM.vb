@@ -76,8 +76,8 @@ Public Class clsSIPFISTOPLAM
 	End Function
 
 	''' <summary>
-	''' The WHERE clause matches on SPTREFNO alone, so every local line with that reference is
-	''' overwritten with these values, whatever their SPTKONU.
+	''' The WHERE clause matches on SPTREFNO and SPTKONU, so only the local line with that
+	''' reference and subject code is overwritten with these values.
 	''' </summary>
 	Function Update_Local()
         Dim LocalCMD As New SqlCeCommand
@@ -109,7 +109,7 @@ Public Class clsSIPFISTOPLAM
 			"SPTVADETAR = " & SQLDateTime(SPTVADETAR)  & "," & _ 
 			"SPTKOSUL = '" & SqlText(SPTKOSUL) & "' " & _
 			",bTransfer = " & bTransfer & _ 
-			" WHERE SPTREFNO = " & SPTREFNO
+			" WHERE SPTREFNO = " & SPTREFNO & " AND SPTKONU = " & SPTKONU
 			.ExecuteNonQuery()
             .Dispose()
 		End With
@@ -377,6 +377,8 @@ ErrorHandler:
                     ' them from being stored twice.
                     strEditDate = " AND dteEditDate>= " & SQLDateTime(IfDBNull(LocalReader("MAX_EDITDATE"), DateSerial(1899, 12, 30))) & " "
                 End If
+                LocalReader.Close()
+                LocalReader.Dispose()
                 .Dispose()
             End With
         End If
@@ -415,17 +417,25 @@ ErrorHandler:
                 SPTVADETAR = IfDBNull(OnlineReader("SPTVADETAR"), DateSerial(1900, 1, 1))
                 dteEditDate = IfDBNull(OnlineReader("dteEditDate"), DateSerial(1899, 12, 30))
                 SPTKOSUL = Replace(IfDBNull(OnlineReader("SPTKOSUL"), ""), "'", " ")
-                ' Any local lines with this SPTREFNO are removed before Insert_Local writes the
-                ' row from the fields just filled. bTransfer is not read from the server, so it
+                ' Any local lines with this SPTREFNO and SPTKONU are removed before Insert_Local
+                ' writes the row from the fields just filled, and the server edit date is then
+                ' stored on it. bTransfer is not read from the server, so it
                 ' keeps whatever value the object already had.
                 LocalCMD = New SqlCeCommand
                 With LocalCMD
                     .Connection = dbConnCE
-                    .CommandText = "DELETE FROM tbSIPFISTOPLAM WHERE SPTREFNO ='" & OnlineReader("SPTREFNO") & "'"
+                    .CommandText = "DELETE FROM tbSIPFISTOPLAM WHERE SPTREFNO ='" & OnlineReader("SPTREFNO") & "' AND SPTKONU = " & SPTKONU
                     .ExecuteNonQuery()
                     .Dispose()
                 End With
                 Insert_Local()
+                LocalCMD = New SqlCeCommand
+                With LocalCMD
+                    .Connection = dbConnCE
+                    .CommandText = "UPDATE tbSIPFISTOPLAM SET dteEditDate = " & SQLDateTime(dteEditDate) & " WHERE SPTREFNO = " & SPTREFNO & " AND SPTKONU = " & SPTKONU
+                    .ExecuteNonQuery()
+                    .Dispose()
+                End With
             Loop
             OnlineReader.Close()
         End With
