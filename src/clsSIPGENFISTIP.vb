@@ -28,6 +28,7 @@ Public Class clsSIPGENFISTIP
     ''' Exists only in the local table. The server queries neither read nor write it.
     ''' </summary>
     Public bTransfer As Long
+    Private trLocal As SqlServerCe.SqlCeTransaction
     
     Function CreateTable_Local()
 Dim pComm As New SqlServerCe.SqlCeCommand
@@ -49,6 +50,7 @@ Dim pComm As New SqlServerCe.SqlCeCommand
 Dim pComm As New SqlServerCe.SqlCeCommand
         With pComm
             .Connection = dbConnCE
+            .Transaction = trLocal
             ' There is no existence check here. Calling it for a number already stored adds a
             ' second row.
             .CommandText = "INSERT INTO tbSIPGENFISTIP (" &
@@ -159,6 +161,7 @@ Select_Online = False
         Else
             bIsHere = True
         End If
+        Try
         With pComm
             .Connection = dbConn
             .CommandText = "SELECT" & _
@@ -179,9 +182,12 @@ Select_Online = False
             pRs.Close()
         End With
 Select_Online = True
+        Finally
+        If pRs IsNot Nothing AndAlso Not pRs.IsClosed Then pRs.Close()
         If bIsHere = False Then
             StopDBConn()
         End If
+        End Try
         Exit Function
     End Function
     Function UploadToServer() As Boolean
@@ -269,6 +275,10 @@ UploadToServer = False
 err_:
         UploadToServer = False
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
+        If Not pRs Is Nothing Then pRs.Close()
+        If bIsHere = False Then
+            StopDBConn()
+        End If
     End Function
     
     Function Download_All_FromServer() As Boolean
@@ -278,14 +288,20 @@ Dim pRs As SqlClient.SqlDataReader
 Dim bIsHere As Boolean
 Download_All_FromServer = False
         bIsHere = False
-        If StartDBConn() = False Then
+        If dbConn.State = ConnectionState.Open Then
+            bIsHere = True
+        ElseIf StartDBConn() = False Then
             MsgBox("Uzak sunucu bağlantısı yapılamadı!")
             Exit Function
         End If
-        bIsHere = True
+        ' The local rows are replaced inside a local transaction that is rolled back if a step
+        ' fails, so the table keeps its earlier rows.
+        trLocal = dbConnCE.BeginTransaction()
+        Try
         '// Önce local tablodaki veritabanı tablosundaki tüm kayıtlar silinecek.
         With pCommLoc
             .Connection = dbConnCE
+            .Transaction = trLocal
             .CommandText = "DELETE FROM tbSIPGENFISTIP"
             .ExecuteNonQuery()
             .Dispose()
@@ -311,8 +327,8 @@ Download_All_FromServer = False
             Do While pRs.Read
                 glb_ProsesActiveRecord = glb_ProsesActiveRecord + 1
             SIPGENFTNO = (pRs("SIPGENFTNO"))
-            SIPGENFTKOD = (pRs("SIPGENFTKOD"))
-            SIPGENFTACIKLAMA = (pRs("SIPGENFTACIKLAMA"))
+            SIPGENFTKOD = IfDBNull(pRs("SIPGENFTKOD"), "")
+            SIPGENFTACIKLAMA = IfDBNull(pRs("SIPGENFTACIKLAMA"), "")
             SIPGENFTKAYONC = (pRs("SIPGENFTKAYONC"))
             SIPGENFTTIP = (pRs("SIPGENFTTIP"))
             SIPGENFTACKAPA = (pRs("SIPGENFTACKAPA"))
@@ -324,11 +340,20 @@ Download_All_FromServer = False
                 Application.DoEvents()
             Loop
             pRs.Close()
+            trLocal.Commit()
             Download_All_FromServer = True
         End With
-        If bIsHere = False Then
-            StopDBConn()
-        End If
+        Catch
+            trLocal.Rollback()
+            Throw
+        Finally
+            If pRs IsNot Nothing AndAlso Not pRs.IsClosed Then pRs.Close()
+            trLocal.Dispose()
+            trLocal = Nothing
+            If bIsHere = False Then
+                StopDBConn()
+            End If
+        End Try
     End Function
 Public Sub New(Optional ByVal bNoControl As Boolean = False)
 Dim pComm As New SqlServerCe.SqlCeCommand
