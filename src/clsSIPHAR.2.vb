@@ -135,8 +135,11 @@ Partial Public Class clsSIPHAR
             "bTransfer = " & bTransfer & _
             " WHERE SIPHARTAR = " & SQLDateTime(Me.SIPHARTAR)
             ' Database errors are not caught here and reach the caller.
-            .ExecuteNonQuery()
-            .Dispose()
+            Try
+                .ExecuteNonQuery()
+            Finally
+                .Dispose()
+            End Try
         End With
     End Function
 
@@ -151,8 +154,11 @@ Partial Public Class clsSIPHAR
             ' The date is rendered by SQLDateTime exactly as in the WHERE clause of Update_Local,
             ' so both methods select the same rows for the same object.
             .CommandText = "DELETE FROM tbSIPHAR WHERE SIPHARTAR = " & SQLDateTime(Me.SIPHARTAR)
-            .ExecuteNonQuery()
-            .Dispose()
+            Try
+                .ExecuteNonQuery()
+            Finally
+                .Dispose()
+            End Try
         End With
     End Sub
 
