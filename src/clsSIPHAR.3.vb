@@ -23,6 +23,7 @@ Partial Public Class clsSIPHAR
         dbComm.Parameters.AddWithValue("@SIPHARREFNO", SIPHARREFNO)
         dbComm.Parameters.AddWithValue("@SIPHARSIRANO", SIPHARSIRANO)
         dbRead = dbComm.ExecuteReader
+        Try
 
         ' Only the first matching row is copied. Any further rows with the same reference and line
         ' number are ignored.
@@ -145,12 +146,14 @@ Partial Public Class clsSIPHAR
             SIPHAREKORAN2 = dbRead("SIPHAREKORAN2")
             bTransfer = dbRead("bTransfer")
         End If
+        Finally
         ' The reader is closed before the command is disposed, since the command still owns the
         ' open reader.
         dbRead.Close()
         dbRead.Dispose()
 
         dbComm.Dispose()
+        End Try
         ' Set on both the found and not-found paths, so callers cannot tell them apart by this
         ' result.
         Select_Local = True
