@@ -8,7 +8,7 @@ Partial Public Class clsSIPHAR
 
         Dim connWasOpen As Boolean
         Dim mySqlCmd As New SqlClient.SqlCommand
-        Dim myReader As SqlClient.SqlDataReader
+        Dim myReader As SqlClient.SqlDataReader = Nothing
 
         ' This stays the result on the path that jumps to Select_Online_Error.
         Select_Online = False
@@ -25,6 +25,7 @@ Partial Public Class clsSIPHAR
             If StartDBConn() = False Then
                 MsgBox("Uzak sunucu bağlantısı yapılamadı!")
 
+                mySqlCmd.Dispose()
                 GoTo Select_Online_Error
             End If
         End If
@@ -50,6 +51,7 @@ Partial Public Class clsSIPHAR
             "SIPHAREKMIK2,SIPHAREKDOVTUT1,SIPHAREKDOVTUT2,SIPHAREKORAN1,SIPHAREKORAN2 FROM SIPHAR " & _
             "WHERE SIPHARREFNO = " & SIPHARREFNO & " AND SIPHARSIRANO = " & SIPHARSIRANO
 
+        Try
         myReader = mySqlCmd.ExecuteReader
 
         ' Only the first row is read. If no row matches, every field keeps the value it had before
@@ -183,8 +185,14 @@ Partial Public Class clsSIPHAR
         ' must check the fields themselves.
         Select_Online = True
 
-        ' A connection that was open on entry is left open for the caller.
-        If connWasOpen = False Then StopDBConn()
+        Finally
+            If myReader IsNot Nothing Then myReader.Close()
+
+            ' A connection that was open on entry is left open for the caller.
+            If connWasOpen = False Then StopDBConn()
+
+            mySqlCmd.Dispose()
+        End Try
 
 Select_Online_Error:
 
