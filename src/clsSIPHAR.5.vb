@@ -71,7 +71,7 @@ Partial Public Class clsSIPHAR
             .ExecuteNonQuery()
         End With
 
-        If Not TempDBConn Then
+        If TempDBConn Then
             modUtility.StopDBConn()
         End If
         Return True
@@ -81,6 +81,9 @@ Partial Public Class clsSIPHAR
 Hata:
         Result = False
         MsgBox("Hata:" & Err.Number & "-" & Err.Description, MsgBoxStyle.OKOnly)
+        If TempDBConn Then
+            modUtility.StopDBConn()
+        End If
         Return Result
     End Function
 
