@@ -29,7 +29,6 @@ Partial Public Class clsSIPHAR
             Exit Function
         End If
 
-        bWasConnected = True
         ' In full mode the local table is emptied before the server is queried. From then on the
         ' device holds only what the loop below stores.
         If bOnlyModified = False Then
@@ -53,6 +52,7 @@ Partial Public Class clsSIPHAR
                 ' instead of adding to them.
                 SQLStr = " AND dteEditDate>= " & SQLDateTime(IfDBNull(aDataReaderCE("MAX_EDITDATE"), DateSerial(1899, 12, 30))) & " "
             End If
+            aDataReaderCE.Close()
             aCommandCE.Dispose()
         End If
 
@@ -178,6 +178,7 @@ Partial Public Class clsSIPHAR
         ' separate dbConnCE connection.
         aDataReader = aCommand.ExecuteReader()
 
+        Try
         While aDataReader.Read
 
             ' NULL server values are replaced with defaults: dates become 1900-01-01, numbers 0
@@ -318,15 +319,17 @@ Partial Public Class clsSIPHAR
 
         End While
 
-        ' Reached only when the loop completes without an exception.
-        aDataReader.Close()
-
         ' Success is reported for any number of rows, zero included.
         Download_All_FromServer = True
+
+        Finally
+        ' Runs whether or not the loop completes without an exception.
+        aDataReader.Close()
 
         If bWasConnected = False Then
             StopDBConn()
         End If
+        End Try
 
     End Function
 
