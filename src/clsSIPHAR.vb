@@ -188,9 +188,11 @@ Partial Public Class clsSIPHAR
                 ",bTransfer INT DEFAULT 0" & _
                 ",dteEditDate DATETIME DEFAULT 0" & _
                 ")"
-            .ExecuteNonQuery()
-
-            .Dispose()
+            Try
+                .ExecuteNonQuery()
+            Finally
+                .Dispose()
+            End Try
         End With
 
     End Function
@@ -229,10 +231,12 @@ Partial Public Class clsSIPHAR
                 " SIPHAREKMIK2,SIPHAREKDOVTUT1,SIPHAREKDOVTUT2,SIPHAREKORAN1,SIPHAREKORAN2,bTransfer) " & _
                 "VALUES (" & SQLDateTime(SIPHARTAR) & ", " & CStr(SIPHARREFNO) & "," & CStr(SIPHARTIPI) & "," & CStr(SIPHARGCFLAG) & "," & CStr(SIPHARAKFLAG) & "," & CStr(SIPHARKAYONC) & "," & CStr(SIPHARKAYNAK) & ",'" & Replace(Trim(SIPHARCARKOD), "'", "''") & "', '" & Replace(Trim(SIPHAREVRAKNO), "'", "''") & "'," & CStr(SIPHARSIRANO) & "," & CStr(SIPHARKODTIP) & ",'" & Replace(Trim(SIPHARSTKKOD), "'", "''") & "','" & Replace(Trim(SIPHARSTKCINS), "'", "''") & "','" & Replace(Trim(SIPHARSTKBRM), "'", "''") & "','" & Replace(Trim(SIPHARDEPOKOD), "'", "''") & "', '" & Replace(Trim(SIPHARBARKOD), "'", "''") & "','" & Replace(Trim(SIPHAROZDESKOD), "'", "''") & "','" & Replace(Trim(SIPHARBENZERKOD), "'", "''") & "'," & CommaToPoint(SIPHARMIKTAR) & "," & CommaToPoint(SIPHARMIKTAR2) & "," & CommaToPoint(SIPHARMIKTAR3) & "," & CommaToPoint(SIPHARMIKTAR4) & ", " & CommaToPoint(SIPHARMIKTAR5) & ",'" & Replace(Trim(SIPHARFIYTIP), "'", "''") & "'," & CommaToPoint(SIPHARFIYAT) & "," & CommaToPoint(SIPHARTUTAR) & ",'" & Replace(Trim(SIPHARDOVKOD), "'", "''") & "','" & Replace(Trim(SIPHARDOVTUR), "'", "''") & "'," & CommaToPoint(SIPHARDOVTUTAR) & ", '" & Replace(Trim(SIPHAROZKOD), "'", "''") & "','" & Replace(Trim(SIPHARACIKLAMA), "'", "''") & "'," & CommaToPoint(SIPHARKDVYUZ) & "," & CommaToPoint(SIPHARISKYUZ1) & "," & CommaToPoint(SIPHARISKYUZ2) & "," & CommaToPoint(SIPHARISKYUZ3) & "," & CommaToPoint(SIPHARISKYUZ4) & ", " & CommaToPoint(SIPHARISKYUZ5) & "," & CommaToPoint(SIPHARISKYTUT1) & "," & CommaToPoint(SIPHARISKYTUT2) & "," & CommaToPoint(SIPHARISKYTUT3) & "," & CommaToPoint(SIPHARISKYTUT4) & "," & CommaToPoint(SIPHARISKYTUT5) & "," & CommaToPoint(SIPHARISKGTUT1) & ", " & CommaToPoint(SIPHARISKGTUT2) & "," & CommaToPoint(SIPHARISKGTUT3) & "," & CommaToPoint(SIPHARISKGTUT4) & "," & CommaToPoint(SIPHARISKGTUT5) & "," & CommaToPoint(SIPHARDIGERIND) & "," & CommaToPoint(SIPHARTOPLAMIND) & "," & CommaToPoint(SIPHARKDVMATRAH) & ", " & CommaToPoint(SIPHARKDVTUTAR) & "," & CommaToPoint(SIPHARTOPLAMTUT) & "," & SQLDateTime(SIPHARVADETAR) & ",'" & Replace(Trim(SIPHARACIKLAMA1), "'", "''") & "','" & Replace(Trim(SIPHARACIKLAMA2), "'", "''") & "','" & Replace(Trim(SIPHARACIKLAMA3), "'", "''") & "','" & Replace(Trim(SIPHARPARTINO), "'", "''") & "', '" & Replace(Trim(SIPHARMASMER), "'", "''") & "','" & Replace(Trim(SIPHARSERINO1), "'", "''") & "','" & Replace(Trim(SIPHARSERINO2), "'", "''") & "'," & CStr(SIPHARRB1) & "," & CStr(SIPHARRB2) & "," & CStr(SIPHARRB3) & "," & CStr(SIPHARRB4) & ", " & CStr(SIPHARRB5) & ",'" & Replace(Trim(SIPHARSATKOD), "'", "''") & "','" & Replace(Trim(SIPHARODEMEKOD), "'", "''") & "'," & CommaToPoint(SIPHARTOPLAMMAS) & "," & CommaToPoint(SIPHARNETTUTAR) & "," & CommaToPoint(SIPHARNETFIYAT) & "," & SQLDateTime(SIPHARTERMINTAR) & ", " & CStr(SIPHARREZERVFLAG) & "," & CStr(SIPHARKARSILAFLAG) & ",'" & Replace(Trim(SIPHARTAKIPNO), "'", "''") & "'," & CStr(SIPHARTESFLAG) & "," & SQLDateTime(SIPHARTESSONTAR) & "," & CommaToPoint(SIPHARTESMIKTAR) & "," & CommaToPoint(SIPHARTESMIKTAR2) & ", " & CommaToPoint(SIPHARTESMIKTAR3) & "," & CommaToPoint(SIPHARTESMIKTAR4) & "," & CommaToPoint(SIPHARTESMIKTAR5) & "," & CommaToPoint(SIPHARKALMIKTAR) & "," & CommaToPoint(SIPHARKALMIKTAR2) & "," & CommaToPoint(SIPHARKALMIKTAR3) & "," & CommaToPoint(SIPHARKALMIKTAR4) & ", " & CommaToPoint(SIPHARKALMIKTAR5) & "," & CommaToPoint(SIPHAROTVMATRAH) & "," & CommaToPoint(SIPHAROTVORAN) & "," & CommaToPoint(SIPHAROTVFIYAT) & "," & CommaToPoint(SIPHARTOPOTV) & "," & CommaToPoint(SIPHAROTVTUTAR) & "," & CommaToPoint(SIPHARDOVFIYAT) & ", " & CommaToPoint(SIPHAREBTEN) & "," & CommaToPoint(SIPHAREBTBOY) & "," & CommaToPoint(SIPHAREBTYUK) & "," & CommaToPoint(SIPHAREBTHCM) & "," & CommaToPoint(SIPHAREBTAGR) & ",'" & Replace(Trim(SIPHAREKCHAR1), "'", "''") & "','" & Replace(Trim(SIPHAREKCHAR2), "'", "''") & "', " & CStr(SIPHAREKINT1) & "," & CStr(SIPHAREKINT2) & "," & SQLDateTime(SIPHAREKDATE1) & "," & SQLDateTime(SIPHAREKDATE2) & "," & CommaToPoint(SIPHAREKTUT1) & "," & CommaToPoint(SIPHAREKTUT2) & "," & CommaToPoint(SIPHAREKMIK1) & ", " & CommaToPoint(SIPHAREKMIK2) & "," & CommaToPoint(SIPHAREKDOVTUT1) & "," & CommaToPoint(SIPHAREKDOVTUT2) & "," & CommaToPoint(SIPHAREKORAN1) & "," & CommaToPoint(SIPHAREKORAN2) & "," & CStr(bTransfer) & ")"
 
-            .ExecuteNonQuery()
-
-            ' Only the command is disposed. dbConnCE is left open for the next command.
-            .Dispose()
+            Try
+                .ExecuteNonQuery()
+            Finally
+                ' Only the command is disposed. dbConnCE is left open for the next command.
+                .Dispose()
+            End Try
         End With
 
     End Function
