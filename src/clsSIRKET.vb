@@ -277,6 +277,7 @@ HATA:
             .Connection = dbConn
             .CommandText = "SELECT SIRKOD, SIRDONEM,SIRKISAADI,SIRUZUNADI1,SIRUZUNADI2,SIRYASALADI,SIRADRES1,SIRADRES2, SIRADRES3,SIRACIKLAMA1,SIRACIKLAMA2,SIRACIKLAMA3,SIROZELKOD1,SIROZELKOD2,SIROZELKOD3, SIRPATH,SIRDBSERVER,SIRDBNAME,SIRDBALIAS,SIRDBLOCATION,SIRPROGRAM,SIRABAGFIRKOD, SIRDONBASTAR,SIRDONSONTAR,SIRILKISYERI FROM " & sZENDARIA_MASTER & "..SIRKET"
             dr = .ExecuteReader()
+            Try
             ' Each row is loaded into this same object's fields and inserted from them, so after
             ' the loop the object holds the last server row.
             While dr.Read()
@@ -309,7 +310,14 @@ HATA:
                 ' this object had before the loop.
                 Insert_Local()
             End While
-            dr.Close()
+            Catch
+                Dim commandClear As New SqlServerCe.SqlCeCommand("DELETE FROM tbSIRKET", dbConnCE)
+                commandClear.ExecuteNonQuery()
+                commandClear.Dispose()
+                Throw
+            Finally
+                dr.Close()
+            End Try
             Download_All_FromServer = True
             If bConnnected = False Then StopDBConn()
         End With

@@ -15,6 +15,7 @@ namespace System.Data.SqlServerCe
         readonly SqlCeParameterCollection parameters = new SqlCeParameterCollection();
 
         public SqlCeCommand() { }
+        public SqlCeCommand(string commandText, SqlCeConnection connection) { CommandText = commandText; this.connection = connection; }
 
         public override string CommandText { get; set; }
         public override int CommandTimeout { get; set; }
