@@ -254,7 +254,6 @@ Hata:
             MsgBox("Uzak sunucu bağlantısı yapılamadı!")
             Exit Function
         End If
-        bIsAlreadyOnline = True
         'Silmeleri yapalım
         If (bOnlyModified = False) Then
             dbCmdCE = New SqlServerCe.SqlCeCommand
@@ -271,6 +270,8 @@ Hata:
             dbReaderCE = dbCmdCE.ExecuteReader
             If (dbReaderCE.Read) Then
             End If
+            dbReaderCE.Close()
+            dbReaderCE.Dispose()
             dbCmdCE.Dispose()
             dbCmdCE = Nothing
         End If
@@ -302,10 +303,9 @@ Hata:
                 dbCmdCE.Connection = dbConnCE
                 'Ayni kayitlar varsa önce sileriz.
                 dbCmdCE.CommandText = "DELETE FROM tbSTKBIRIM WHERE STKBIRIMKOD = @STKBIRIMKOD"
-                ' Deletes by the raw server code, but Insert_Local writes the trimmed code with
-                ' apostrophes replaced. A code with padding or an apostrophe is therefore not
-                ' removed by this delete.
-                dbCmdCE.Parameters.Add(New SqlServerCe.SqlCeParameter("@STKBIRIMKOD", dbReaderSQL("STKBIRIMKOD").ToString()))
+                ' Deletes by the code in the form Insert_Local writes it: trimmed, with
+                ' apostrophes replaced.
+                dbCmdCE.Parameters.Add(New SqlServerCe.SqlCeParameter("@STKBIRIMKOD", Trim(Me.STKBIRIMKOD)))
                 dbCmdCE.ExecuteNonQuery()
                 dbCmdCE.Dispose()
                 ' Insert_Local reads the fields just set from this row. It also writes whatever
