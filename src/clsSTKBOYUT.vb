@@ -134,15 +134,16 @@ Public Class clsSTKBOYUT
                                                 "STKBOYGIRURTMIK = " & CommaToPoint(STKBOYGIRURTMIK) & "," & _
                                                 "STKBOYCIKURTMIK = " & CommaToPoint(STKBOYCIKURTMIK) & " " & _
                                                   ",bTransfer = " & bTransfer & _
-                                        " WHERE STKBOYSTOKKOD = @KEYSTOKKOD"
+                                        " WHERE STKBOYSTOKKOD = @KEYSTOKKOD AND STKBOYDEPOKOD = @KEYDEPOKOD"
             .Parameters.AddWithValue("@STKBOYSTOKKOD", Trim(STKBOYSTOKKOD))
             .Parameters.AddWithValue("@STKBOYDEPOKOD", Trim(STKBOYDEPOKOD))
             .Parameters.AddWithValue("@STKBOYACIKLAMA", Trim(STKBOYACIKLAMA))
             .Parameters.AddWithValue("@STKBOYOZELKOD", Trim(STKBOYOZELKOD))
             ' The key uses the stock code as held, untrimmed, while the SET clause writes the
-            ' trimmed code. Nothing becomes an empty string so the parameter is never null. Every
-            ' local row with this code is updated, whatever its depot.
+            ' trimmed code. Nothing becomes an empty string so the parameter is never null. Only
+            ' the local row with this code and depot is updated.
             .Parameters.AddWithValue("@KEYSTOKKOD", If(STKBOYSTOKKOD, ""))
+            .Parameters.AddWithValue("@KEYDEPOKOD", If(STKBOYDEPOKOD, ""))
             .ExecuteNonQuery()
             .Dispose()
         End With
@@ -295,11 +296,12 @@ Public Class clsSTKBOYUT
         oCmd.Connection = dbConn
         oCmd.Connection = dbConn
         oCmd.CommandText = "SELECT TOP 1 STKBOYSTOKKOD FROM STKBOYUT " & _
-                           " WHERE STKBOYSTOKKOD = @KEYSTOKKOD"
+                           " WHERE STKBOYSTOKKOD = @KEYSTOKKOD AND STKBOYDEPOKOD = @KEYDEPOKOD"
         oCmd.Parameters.AddWithValue("@KEYSTOKKOD", If(STKBOYSTOKKOD, ""))
+        oCmd.Parameters.AddWithValue("@KEYDEPOKOD", If(STKBOYDEPOKOD, ""))
         oDR = oCmd.ExecuteReader()
-        ' No row with this stock code means insert; any match means update, which changes every
-        ' server row with that code.
+        ' No row with this stock code and depot means insert; a match means update, which
+        ' changes only the server row with that code and depot.
         bUploadToServer = True
         If oDR.Read Then
 
@@ -369,7 +371,7 @@ Public Class clsSTKBOYUT
                                             "STKBOYCIKSIPMIK = " & CommaToPoint(STKBOYCIKSIPMIK) & "," & _
                                             "STKBOYGIRURTMIK = " & CommaToPoint(STKBOYGIRURTMIK) & "," & _
                                             "STKBOYCIKURTMIK = " & CommaToPoint(STKBOYCIKURTMIK) & " " & _
-                                      " WHERE STKBOYSTOKKOD = @KEYSTOKKOD"
+                                      " WHERE STKBOYSTOKKOD = @KEYSTOKKOD AND STKBOYDEPOKOD = @KEYDEPOKOD"
                 .Parameters.Clear()
                 .Parameters.AddWithValue("@STKBOYSTOKKOD", Trim(STKBOYSTOKKOD))
                 .Parameters.AddWithValue("@STKBOYDEPOKOD", Trim(STKBOYDEPOKOD))
@@ -378,6 +380,7 @@ Public Class clsSTKBOYUT
                 ' The key is re-added because Clear removed it; as in Update_Local, it uses the
                 ' untrimmed code, with Nothing becoming an empty string.
                 .Parameters.AddWithValue("@KEYSTOKKOD", If(STKBOYSTOKKOD, ""))
+                .Parameters.AddWithValue("@KEYDEPOKOD", If(STKBOYDEPOKOD, ""))
                 .ExecuteNonQuery()
             End With
         End If
@@ -390,6 +393,8 @@ Public Class clsSTKBOYUT
 
 HataVar:
         UploadToServer = False
+        If oDR IsNot Nothing AndAlso Not oDR.IsClosed Then oDR.Close()
+        If bCnnOpen = False Then StopDBConn()
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
     End Function
 
@@ -405,11 +410,11 @@ HataVar:
         Download_All_FromServer = False
 
         Dim bCnnOpen As Boolean = False, strAdd As String
+        bCnnOpen = (dbConn.State = ConnectionState.Open)
         If StartDBConn() = False Then
             MsgBox("Uzak sunucu bağlantısı yapılamadı!")
             Exit Function
         End If
-        bCnnOpen = True
         ' With a full download strAdd stays Nothing, which concatenates as an empty string, so
         ' both server queries below run unfiltered.
         If bOnlyModified = False Then 'Tüm kayıtlar
@@ -432,6 +437,8 @@ HataVar:
                 strAdd = " AND STKBOYSTOKKOD IN (SELECT STKKOD FROM tbCHANGE_STKKART WHERE " & _
                             " dteEditDate >= " & SQLDateTime(IfDBNull(oDRLocal.Item("MAX_EDITDATE"), DateSerial(1899, 12, 30))) & ")"
             End If
+            oDRLocal.Close()
+            oDRLocal.Dispose()
             oCmdLocal.Dispose()
         End If
 
