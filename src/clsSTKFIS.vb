@@ -575,6 +575,8 @@ LABEL_ERR:
                 MyReaderLocal = .ExecuteReader()
                 If MyReaderLocal.Read() Then
                 End If
+                MyReaderLocal.Close()
+                MyReaderLocal.Dispose()
                 .Dispose()
             End With
         End If
