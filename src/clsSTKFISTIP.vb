@@ -195,6 +195,7 @@ Public Class clsSTKFISTIP
 
         cmdTemp.CommandText = "SELECT STKFTMODUL, STKFTNO,STKFTKOD,STKFTACIKLAMA,STKFTONAY,STKFTEVRAKNO,STKFTFIYTIP,STKFTMAXSATIR, STKFTOTVFLAG FROM STKFISTIP WHERE STKFTMODUL = @STKFTMODUL"
         cmdTemp.Parameters.AddWithValue("@STKFTMODUL", STKFTMODUL)
+        Try
         rdTemp = cmdTemp.ExecuteReader
         ' As with Select_Local, a missing server row leaves the fields unchanged.
         If rdTemp.Read Then
@@ -211,7 +212,10 @@ Public Class clsSTKFISTIP
         End If
         rdTemp.Close()
         bReturn = True
-        If bConnStatus = False Then Call StopDBConn()
+        Finally
+            If rdTemp IsNot Nothing Then rdTemp.Close()
+            If bConnStatus = False Then Call StopDBConn()
+        End Try
         Select_Online = bReturn
     End Function
 
@@ -318,6 +322,8 @@ Public Class clsSTKFISTIP
         UploadToServer = True
         Exit Function
 hata:
+        If rdVeriGonder IsNot Nothing Then rdVeriGonder.Close()
+        If bConnStatus = False AndAlso dbConn.State = ConnectionState.Open Then Call StopDBConn()
         UploadToServer = False
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
     End Function
@@ -330,8 +336,8 @@ hata:
         Dim bConnStatus As Boolean = False
         ' On a failed connection this jumps straight to the return, so the local table is left
         ' untouched and False is returned.
+        bConnStatus = (dbConn.State = ConnectionState.Open)
         If StartDBConn() = False Then MsgBox("Uzak sunucu bağlantısı yapılamadı!") : GoTo CikisYap
-        bConnStatus = True
 
         With cmdTempLocal
             .Connection = dbConnCE
@@ -347,6 +353,7 @@ hata:
         ' The count is read first so glb_ProsesMaxRecord is known before rows arrive and a
         ' progress display can show, for example, 37 of 120.
         cmdTemp.CommandText = "SELECT COUNT(*) ToplamKayit FROM STKFISTIP"
+        Try
         rdTemp = cmdTemp.ExecuteReader
         glb_ProsesMaxRecord = 0
         glb_ProsesActiveRecord = 0
@@ -376,7 +383,10 @@ hata:
         Loop
         rdTemp.Close()
         bReturn = True
+        Finally
+        If rdTemp IsNot Nothing Then rdTemp.Close()
         If bConnStatus = False Then Call StopDBConn()
+        End Try
 CikisYap:
         Download_All_FromServer = bReturn
     End Function
