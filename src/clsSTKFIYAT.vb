@@ -305,7 +305,6 @@ DownloadtoServerErr:
             MsgBox("Uzak sunucu bağlantısı yapılamadı!")
             Exit Function
         End If
-        bInTrans = True
 
         If Not bOnlyModified Then
             cmdLocalCE = New SqlCeCommand
@@ -326,6 +325,12 @@ DownloadtoServerErr:
                 End If
                 MyReaderCE.Close()
                 MyReaderCE.Dispose()
+                ' Local rows of the resumed code are removed, so fetching that code again replaces them.
+                If cmdDB.Parameters.Contains("@RESUMESTKKOD") Then
+                    cmdLocalCE.CommandText = "DELETE FROM tbSTKFIYAT WHERE STKFIYSTKKOD = @RESUMESTKKOD"
+                    cmdLocalCE.Parameters.AddWithValue("@RESUMESTKKOD", cmdDB.Parameters("@RESUMESTKKOD").Value)
+                    cmdLocalCE.ExecuteNonQuery()
+                End If
             End If
             cmdLocalCE.Dispose()
         Else
@@ -340,6 +345,8 @@ DownloadtoServerErr:
                 ' 1900-01-01 placeholder, so every change qualifies.
                 sSearchStr1 = " AND dteEditDate >= " & modUtility.SQLDateTime(CDate(modUtility.IfDBNull(MyReaderCE("MAX_EDITDATE"), DateSerial(1899, 12, 30)))) & ""
             End If
+            MyReaderCE.Close()
+            MyReaderCE.Dispose()
             cmdLocalCE.Dispose()
         End If
 
