@@ -240,7 +240,7 @@ Public Class clsSTKFIYTIP
 
         Dim cmCommand As New SqlClient.SqlCommand
         Dim drRecord As SqlClient.SqlDataReader
-        Dim bConAlreadyOpen As Boolean
+        Dim bConAlreadyOpen As Boolean = True
         Dim bNewRecord As Boolean
         UploadToServer = False
 
@@ -338,6 +338,12 @@ Public Class clsSTKFIYTIP
 err_:
         UploadToServer = False
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
+        If Not drRecord Is Nothing Then
+            If Not drRecord.IsClosed Then drRecord.Close()
+        End If
+        If Not bConAlreadyOpen Then
+            StopDBConn()
+        End If
     End Function
 
     ''' <summary>
@@ -353,12 +359,10 @@ err_:
         Dim bConAlreadOpen As Boolean
         Download_All_FromServer = False
 
-        bConAlreadOpen = False
+        bConAlreadOpen = (dbConn.State = ConnectionState.Open)
         If Not StartDBConn() Then
             MsgBox("Uzak sunucu bağlantısı yapılamadı!")
             Exit Function
-        Else
-            bConAlreadOpen = True
         End If
 
         If Not bOnlyModified Then
@@ -376,6 +380,8 @@ err_:
             drRecordCE = cmCommandCE.ExecuteReader
             If drRecordCE.Read Then
             End If
+            drRecordCE.Close()
+            drRecordCE.Dispose()
             cmCommandCE.Dispose()
         End If
 
