@@ -194,6 +194,7 @@ Public Class clsSTKGENFISTIP
                             " FROM  " & sZENDARIA_MASTER & "..STKGENFISTIP" & _
                             " WHERE STKGENFTNO = @STKGENFTNO"
         dbCmd.Parameters.AddWithValue("@STKGENFTNO", STKGENFTNO)
+        Try
         dbRead = dbCmd.ExecuteReader
         If dbRead.Read Then
             STKGENFTNO = dbRead.Item("STKGENFTNO")
@@ -209,10 +210,12 @@ Public Class clsSTKGENFISTIP
         dbRead.Close()
 
         Select_Online = True
-
+        Finally
+        If dbRead IsNot Nothing AndAlso Not dbRead.IsClosed Then dbRead.Close()
         If bBaglanti = False Then
             StopDBConn()
         End If
+        End Try
     End Function
 
     ''' <summary>
@@ -226,6 +229,7 @@ Public Class clsSTKGENFISTIP
         Dim bBaglanti As Boolean, bInsert As Boolean
 
         UploadToServer = False
+        bBaglanti = True
         dbCmd = New SqlClient.SqlCommand
         If dbConnCE.State <> ConnectionState.Open Then
             MsgBox("Yerel veri tabanı bağlantısı yok!")
@@ -317,6 +321,12 @@ Public Class clsSTKGENFISTIP
 HataVar:
         UploadToServer = False
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
+        If Not dbRead Is Nothing AndAlso Not dbRead.IsClosed Then
+            dbRead.Close()
+        End If
+        If bBaglanti = False Then
+            StopDBConn()
+        End If
 
     End Function
 
@@ -332,14 +342,12 @@ HataVar:
         dbCmd = New SqlClient.SqlCommand
         dbCmdLocal = New SqlServerCe.SqlCeCommand
         Download_All_FromServer = False
-        bBaglanti = False
+        bBaglanti = (dbConn.State = ConnectionState.Open)
 
 
         If StartDBConn() = False Then
             MsgBox("Uzak sunucu bağlantısı yapılamadı!")
             Exit Function
-        Else
-            bBaglanti = True
         End If
 
         ' Every local row is removed before the server is read. The local table then holds only
@@ -360,6 +368,7 @@ HataVar:
         ' example, 250 server rows give a maximum of 250, and the active count climbs from 1 to
         ' 250.
         dbCmd.CommandText = "SELECT COUNT(*) ToplamKayit FROM " & sZENDARIA_MASTER & "..STKGENFISTIP"
+        Try
         dbRead = dbCmd.ExecuteReader
         glb_ProsesMaxRecord = 0
         glb_ProsesActiveRecord = 0
@@ -395,10 +404,12 @@ HataVar:
         dbRead.Close()
 
         Download_All_FromServer = True
-
+        Finally
+        If dbRead IsNot Nothing AndAlso Not dbRead.IsClosed Then dbRead.Close()
         If bBaglanti = False Then
             StopDBConn()
         End If
+        End Try
     End Function
 
 
