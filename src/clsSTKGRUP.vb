@@ -127,7 +127,7 @@ Public Class clsSTKGRUP
     End Function
     Public Function UploadToServer() As Boolean
         On Error GoTo hata
-        Dim bNeedClose As Boolean
+        Dim bNeedClose As Boolean = True
         Dim cmd As New SqlClient.SqlCommand
         Dim rs As SqlClient.SqlDataReader
         Dim bCanInsert As Boolean
@@ -182,6 +182,7 @@ Public Class clsSTKGRUP
         Return True
 hata:
         UploadToServer = False
+        If bNeedClose = False Then StopDBConn()
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
     End Function
     Public Function Download_All_FromServer(Optional ByVal bOnlyModified As Boolean = False) As Boolean
@@ -193,12 +194,16 @@ hata:
         Dim DEVICEID As String
         Dim bNeedClose As Boolean
         Download_All_FromServer = False
-        ' Opens the server connection even if it is already open.
-        If StartDBConn() = False Then
-            MsgBox("Uzak sunucu bağlantısı yapılamadı!")
-            Exit Function
+        ' Opens the server connection only if it is not already open.
+        If dbConn.State <> ConnectionState.Open Then
+            bNeedClose = False
+            If StartDBConn() = False Then
+                MsgBox("Uzak sunucu bağlantısı yapılamadı!")
+                Exit Function
+            End If
+        Else
+            bNeedClose = True
         End If
-        bNeedClose = True
         ' A full download empties the local table first.
         If bOnlyModified = False Then
             cmdCE = New SqlServerCe.SqlCeCommand
@@ -213,6 +218,8 @@ hata:
             rsCE = cmdCE.ExecuteReader
             If rsCE.Read Then
             End If
+            rsCE.Close()
+            rsCE.Dispose()
             cmdCE.Dispose()
         End If
         With cmd
