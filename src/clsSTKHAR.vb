@@ -242,7 +242,7 @@ Public Class clsSTKHAR
 
             ' The column list and the VALUES list match by position, so a column added to one must
             ' go in at the same place in the other. MID is filled by the identity. dteEditDate is
-            ' not listed, so it takes its column default. Each string is trimmed and every single
+            ' written from the field. Each string is trimmed and every single
             ' quote doubled so it stays inside its literal; for example, O'Neil is written as
             ' 'O''Neil'. Strings.Trim returns an empty string for Nothing, so unset string fields
             ' store ''. Every Double goes through CommaToPoint. A Double concatenated directly
@@ -261,7 +261,7 @@ Public Class clsSTKHAR
                              & "STKHAREBTEN,STKHAREBTBOY,STKHAREBTYUK,STKHAREBTHCM,STKHAREBTAGR,STKHARMIKTAR2,STKHARMIKTAR3, " _
                              & "STKHARMIKTAR4,STKHARMIKTAR5,STKHARISKYUZ3,STKHARISKYUZ4,STKHARISKYUZ5,STKHARISKYTUT3,STKHARISKYTUT4, " _
                              & "STKHARISKYTUT5,STKHARISKGTUT1,STKHARISKGTUT2,STKHARISKGTUT3,STKHARISKGTUT4,STKHARISKGTUT5,STKHARDIGERIND, " _
-                             & "STKHARACIKLAMA1,STKHARACIKLAMA2,STKHARACIKLAMA3,STKHAROZKOD,bTransfer) VALUES (" & STKHARREFNO & ", " & SQLDateTime(STKHARTAR) & "," _
+                             & "STKHARACIKLAMA1,STKHARACIKLAMA2,STKHARACIKLAMA3,STKHAROZKOD,bTransfer,dteEditDate) VALUES (" & STKHARREFNO & ", " & SQLDateTime(STKHARTAR) & "," _
                              & "" & STKHARTIPI & "," & STKHARGCFLAG & "," & STKHARKAYONC & "," & STKHARDEPO & "," & STKHAROZELFIS & "," & STKHARIADE & ", " _
                              & "" & STKHARKAYNAK & ",'" & Trim(STKHARCARKOD).Replace("'", "''") & "'," & STKHARREFNO2 & ",'" & Trim(STKHARANADEPO).Replace("'", "''") & "','" & Trim(STKHARKARDEPO).Replace("'", "''") & "','" & Trim(STKHARSTKKOD).Replace("'", "''") & "','" & Trim(STKHARSTKCINS).Replace("'", "''") & "', " _
                              & "'" & Trim(STKHARSTKBRM).Replace("'", "''") & "','" & Trim(STKHARBARKOD).Replace("'", "''") & "','" & Trim(STKHAROZDESKOD).Replace("'", "''") & "','" & Trim(STKHARBENZERKOD).Replace("'", "''") & "'," & CommaToPoint(STKHARMIKTAR) & "," & CommaToPoint(STKHARFIYAT) & "," & CommaToPoint(STKHARTUTAR) & ", " _
@@ -273,7 +273,7 @@ Public Class clsSTKHAR
                              & "" & CommaToPoint(STKHAREBTEN) & "," & CommaToPoint(STKHAREBTBOY) & "," & CommaToPoint(STKHAREBTYUK) & "," & CommaToPoint(STKHAREBTHCM) & "," & CommaToPoint(STKHAREBTAGR) & "," & CommaToPoint(STKHARMIKTAR2) & "," & CommaToPoint(STKHARMIKTAR3) & ", " _
                              & "" & CommaToPoint(STKHARMIKTAR4) & "," & CommaToPoint(STKHARMIKTAR5) & "," & CommaToPoint(STKHARISKYUZ3) & "," & CommaToPoint(STKHARISKYUZ4) & "," & CommaToPoint(STKHARISKYUZ5) & "," & CommaToPoint(STKHARISKYTUT3) & "," & CommaToPoint(STKHARISKYTUT4) & ", " _
                              & "" & CommaToPoint(STKHARISKYTUT5) & "," & CommaToPoint(STKHARISKGTUT1) & "," & CommaToPoint(STKHARISKGTUT2) & "," & CommaToPoint(STKHARISKGTUT3) & "," & CommaToPoint(STKHARISKGTUT4) & "," & CommaToPoint(STKHARISKGTUT5) & "," & CommaToPoint(STKHARDIGERIND) & ", " _
-                             & "'" & Trim(STKHARACIKLAMA1).Replace("'", "''") & "','" & Trim(STKHARACIKLAMA2).Replace("'", "''") & "','" & Trim(STKHARACIKLAMA3).Replace("'", "''") & "','" & Trim(STKHAROZKOD).Replace("'", "''") & "'," & bTransfer & ")"
+                             & "'" & Trim(STKHARACIKLAMA1).Replace("'", "''") & "','" & Trim(STKHARACIKLAMA2).Replace("'", "''") & "','" & Trim(STKHARACIKLAMA3).Replace("'", "''") & "','" & Trim(STKHAROZKOD).Replace("'", "''") & "'," & bTransfer & "," & SQLDateTime(dteEditDate) & ")"
 
             .ExecuteNonQuery()
 
@@ -817,7 +817,7 @@ OnExit:
                                & ",STKHARACIKLAMA2 = '" & Trim(STKHARACIKLAMA2).Replace("'", "''") & "'" _
                                & ",STKHARACIKLAMA3 = '" & Trim(STKHARACIKLAMA3).Replace("'", "''") & "'" _
                                & ",STKHAROZKOD = '" & Trim(STKHAROZKOD).Replace("'", "''") & "'" _
-                               & " WHERE STKHARREFNO = " & STKHARREFNO
+                               & " WHERE STKHARREFNO = " & STKHARREFNO & " AND STKHARSIRANO = " & STKHARSIRANO
 
                 .ExecuteNonQuery()
             End With
@@ -926,6 +926,8 @@ ErrorHandler:
                     ' duplicated.
                     strSQLAddOn = " AND dteEditDate>= " & SQLDateTime(IfDBNull(drLocal.Item("MAX_EDITDATE"), DateSerial(1899, 12, 30))) & " "
                 End If
+                drLocal.Close()
+                drLocal.Dispose()
                 .Dispose()
             End With
         End If
@@ -1044,11 +1046,11 @@ ErrorHandler:
                     cmdLocal = New SqlCeCommand
                     With cmdLocal
                         .Connection = dbConnCE
-                        ' Deletes every local row with this server row's reference number before
+                        ' Deletes every local row with this server row's reference and line number before
                         ' Insert_Local writes the fresh copy. A row fetched a second time
                         ' therefore ends with one local copy instead of two. Rows fetched again
                         ' because of the >= filter rely on this.
-                        .CommandText = "DELETE FROM tbSTKHAR WHERE STKHARREFNO ='" & dr.Item("STKHARREFNO") & "'"
+                        .CommandText = "DELETE FROM tbSTKHAR WHERE STKHARREFNO ='" & dr.Item("STKHARREFNO") & "' AND STKHARSIRANO = " & STKHARSIRANO
                         .ExecuteNonQuery()
                         .Dispose()
                     End With
