@@ -383,7 +383,7 @@ Public Class clsSTKKART
             End If
             sqlDR.Close()
             Select_Online = True
-            If bConnFlag = False Then
+            If bConnFlag Then
                 StopDBConn()
             End If
         End With
@@ -495,21 +495,22 @@ Public Class clsSTKKART
                             "STKFIYDEGSATFLAG = " & STKFIYDEGSATFLAG & "," & _
                             "STKIADEALFLAG = " & STKIADEALFLAG & "," & _
                             "STKIADESATFLAG = " & STKIADESATFLAG & "," & _
-                            "STKBAKIYE3 = " & STKBAKIYE3 & "," & _
-                            "STKBAKIYE4 = " & STKBAKIYE4 & "," & _
-                            "STKBAKIYE5 = " & STKBAKIYE5 & _
+                            "STKBAKIYE3 = " & CommaToPoint(STKBAKIYE3) & "," & _
+                            "STKBAKIYE4 = " & CommaToPoint(STKBAKIYE4) & "," & _
+                            "STKBAKIYE5 = " & CommaToPoint(STKBAKIYE5) & _
                 " WHERE STKKOD = '" & SqlText(STKKOD) & "'"
                 .ExecuteNonQuery()
                 .Dispose()
             End With
         End If
-        If bConnFlag = False Then
+        If bConnFlag Then
             StopDBConn()
         End If
         Return True
 L0:
         UploadToServer = False
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
+        If bConnFlag Then StopDBConn()
     End Function
     Public Function Download_All_FromServer(Optional ByVal bOnlyModified As Boolean = False, Optional ByVal bKaldigiYerdenDevanEt As Boolean = False) As Boolean
         Dim bConnFlag As Boolean
@@ -538,7 +539,7 @@ L0:
                 sqlSelectLocalCMD.CommandText = "SELECT MAX(STKKOD) as MAX_STKKOD FROM tbSTKKART WHERE 1=1 "
                 sqlDRLocal = sqlSelectLocalCMD.ExecuteReader
                 If sqlDRLocal.Read Then
-                    sWhere1 = "AND STKKOD > @MAX_STKKOD"
+                    sWhere1 = "AND STKKART.STKKOD > @MAX_STKKOD"
                     sqlSelectCMD.Parameters.Add("@MAX_STKKOD", SqlDbType.NVarChar).Value = CStr(IfDBNull(sqlDRLocal.Item("MAX_STKKOD"), ""))
                 End If
                 sqlDRLocal.Close()
@@ -553,12 +554,14 @@ L0:
             If sqlDRLocal.Read Then
                 sWhere1 = " AND dteEditDate >= " & SQLDateTime(IfDBNull(sqlDRLocal.Item("MAX_EDITDATE"), DateSerial(1899, 12, 30))) & ""
             End If
+            sqlDRLocal.Close()
+            sqlDRLocal.Dispose()
             sqlSelectLocalCMD.Dispose()
         End If
 
         With sqlSelectCMD
             .Connection = dbConn
-            .CommandText = "SELECT COUNT(*) ToplamKayit  FROM STKKART INNER JOIN  tbCHANGE_STKKART ON tbCHANGE_STKKART.STKKOD =STKKART.STKKOD WHERE 1=1 " & sWhere1 & sFilterX & sWhere2 & ""
+            .CommandText = "SELECT COUNT(*) ToplamKayit  FROM STKKART " & CStr(IIf(bOnlyModified = True, "INNER", "LEFT OUTER")) & " JOIN  tbCHANGE_STKKART ON tbCHANGE_STKKART.STKKOD =STKKART.STKKOD WHERE 1=1 " & sWhere1 & sFilterX & sWhere2 & ""
             glb_ProsesMaxRecord = IfDBNull(.ExecuteScalar, 0)
             glb_ProsesActiveRecord = 0
             If bOnlyModified = True Then
@@ -663,6 +666,8 @@ L0:
                     Catch sqlExp As System.Data.SqlServerCe.SqlCeException
                         MsgBox(sqlExp.Message)
                         sqlSelectLocalCMD.Dispose()
+                        sqlDR.Close()
+                        sqlSelectCMD.Dispose()
                         GoTo L1
                     Finally
                         sqlSelectLocalCMD.Dispose()
@@ -675,10 +680,10 @@ L0:
         End With
         sqlSelectCMD.Dispose()
         Download_All_FromServer = True
-        If bConnFlag = False Then
+L1:
+        If bConnFlag Then
             StopDBConn()
         End If
-L1:
     End Function
 
     Public Sub New(Optional ByVal bNoControl As Boolean = False)
