@@ -247,13 +247,16 @@ Public Class clsSTKMIZDEGER
             .ExecuteNonQuery()
             .Dispose()
         End With
-        If Not bOpened Then
+        If bOpened Then
             StopDBConn()
         End If
         ' Return leaves before PROC_ERR, so the handler only runs after an error.
         Return True
 PROC_ERR:
         UploadToServer = False
+        If bOpened Then
+            StopDBConn()
+        End If
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
     End Function
     ''' <summary>
@@ -286,6 +289,8 @@ PROC_ERR:
             myDataReadCe = mySqlCeCmd.ExecuteReader
             If myDataReadCe.Read Then
             End If
+            myDataReadCe.Close()
+            myDataReadCe.Dispose()
             mySqlCeCmd.Dispose()
 
 
@@ -329,7 +334,7 @@ PROC_ERR:
         End While
         myDataRead.Close()
         Download_All_FromServer = True
-        If Not bOpened Then
+        If bOpened Then
             StopDBConn()
         End If
     End Function
