@@ -132,6 +132,9 @@ PROC_ERR:
         Exit Function
 PROC_ERR:
         MsgBox("HATA(CreateTable_Online): " & Err.Number & " " & Err.Description)
+        If bOpened Then
+            StopDBConn()
+        End If
     End Function
     ''' <summary>
     ''' ID is taken as MAX(ID)+1 from the local table and written back to the object before the
@@ -175,7 +178,7 @@ PROC_ERR:
             .ExecuteNonQuery()
             .Dispose()
         End With
-        Exit Function
+        Return True
 PROC_ERR:
         MsgBox("HATA(Insert_Local): " & Err.Number & " " & Err.Description)
     End Function
@@ -203,7 +206,7 @@ PROC_ERR:
             .ExecuteNonQuery()
             .Dispose()
         End With
-        Exit Function
+        Return True
 PROC_ERR:
         MsgBox("HATA(Update_Local): " & Err.Number & " " & Err.Description)
     End Function
@@ -259,6 +262,12 @@ PROC_ERR:
         Return True
 PROC_ERR:
         MsgBox("HATA(Insert_Online): " & Err.Number & " " & Err.Description)
+        If Not mySqlCmd Is Nothing Then
+            mySqlCmd.Dispose()
+        End If
+        If bOpened Then
+            StopDBConn()
+        End If
     End Function
 
     ''' <summary>
@@ -283,6 +292,7 @@ PROC_ERR:
                 sAciklama = myDataRead("sAciklama")
                 sCariKod = myDataRead("sCariKod")
                 bTransfer = myDataRead("bTransfer")
+                Select_Local = True
             End If
             myDataRead.Close()
             myDataRead.Dispose()
