@@ -57,6 +57,7 @@ Err:
         With New frmListeTasarimEskiStil
             Dim frm As New frmFaturalar
             .FormShow(ListDesignFatura, frm.lwList)
+            frm.Dispose()
             .Dispose()
         End With
     End Sub
@@ -64,6 +65,7 @@ Err:
         With New frmListeTasarimEskiStil
             Dim frm As New frmIrsaliyeler
             .FormShow(ListDesignIrsaliye, frm.lwList)
+            frm.Dispose()
             .Dispose()
         End With
     End Sub
@@ -72,6 +74,7 @@ Err:
         With New frmListeTasarimEskiStil
             Dim frm As New frmStokFisleri
             .FormShow(ListDesignStokFis, frm.lwList)
+            frm.Dispose()
             .Dispose()
         End With
     End Sub
@@ -79,6 +82,7 @@ Err:
         With New frmListeTasarimEskiStil
             Dim frm As New frmSiparisler
             .FormShow(ListDesignSiparis, frm.lwList)
+            frm.Dispose()
             .Dispose()
         End With
     End Sub
@@ -575,6 +579,7 @@ Err:
         With New frmPrintDesigners
             .FormShow(FisTipi.Fatura)
             txtRptFatura.Text = .ReportName
+            .Dispose()
         End With
     End Sub
 
@@ -582,6 +587,7 @@ Err:
         With New frmPrintDesigners
             .FormShow(FisTipi.Irsaliye)
             txtRptIrsaliye.Text = .ReportName
+            .Dispose()
         End With
     End Sub
 
@@ -589,12 +595,14 @@ Err:
         With New frmPrintDesigners
             .FormShow(FisTipi.AmbarFis)
             txtRptAmbarFisi.Text = .ReportName
+            .Dispose()
         End With
     End Sub
     Private Sub btnRptSiparis_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRptSiparis.Click
         With New frmPrintDesigners
             .FormShow(FisTipi.Siparis)
             txtRptSiparis.Text = .ReportName
+            .Dispose()
         End With
     End Sub
     Private Sub btnRptKasaFisi_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRptKasaFisi.Click
@@ -603,6 +611,7 @@ Err:
         With New frmPrintDesigners
             .FormShow(typYazdirmaSablonu.KasaFisi)
             txtRptKasaTahsilatFisi.Text = .ReportName
+            .Dispose()
         End With
     End Sub
 
@@ -610,6 +619,7 @@ Err:
         With New frmPrintDesigners
             .FormShow(typYazdirmaSablonu.CariDokum)
             txtRptCariDokum.Text = .ReportName
+            .Dispose()
         End With
     End Sub
 #End Region
@@ -620,6 +630,7 @@ Err:
         With New frmPrintDesigners
             .FormShow(typYazdirmaSablonu.KoliEtiket)
             txtPrnKoliEtiket.Text = .ReportName
+            .Dispose()
         End With
     End Sub
 
@@ -645,6 +656,7 @@ Err:
         With New frmPrintDesigners
             .FormShow(typYazdirmaSablonu.Etiket)
             txtPrnEtiket.Text = .ReportName
+            .Dispose()
         End With
     End Sub
 
@@ -653,6 +665,7 @@ Err:
         With New frmPrintDesigners
             .FormShow(typYazdirmaSablonu.GunSonuSatisDokum)
             txtRptGunSonuSatisDokum.Text = .ReportName
+            .Dispose()
         End With
     End Sub
 
@@ -660,6 +673,7 @@ Err:
         With New frmPrintDesigners
             .FormShow(typYazdirmaSablonu.DepoStokDokum)
             txtRptDepoStokDokum.Text = .ReportName
+            .Dispose()
         End With
     End Sub
 
