@@ -21,15 +21,15 @@ Public Class frmBarkodTanimla
 
     Private Sub btnStokSelect_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnStokSelect.Click
 
-        ' The list is cleared before the picker opens, so it is emptied even when the selection is
-        ' cancelled.
-        cboSTKBIRIM.Items.Clear()
+        ' The list is cleared only once a new item is chosen, so a cancelled selection keeps it.
 
         With New frmStokKartSelect
 
             .FormSelect()
 
             If .Result = MsgBoxResult.Ok Then
+
+                cboSTKBIRIM.Items.Clear()
 
                 cSTKKART = .cSTKKART
 
@@ -100,8 +100,8 @@ Public Class frmBarkodTanimla
             Exit Sub
         End If
 
-        ' Only empty text is rejected here. The designer default "0" passes.
-        If txtSTKBARKATSAYI.Text = "" Then
+        ' Empty or non-numeric text is rejected here. The designer default "0" passes.
+        If Not IsNumeric(txtSTKBARKATSAYI.Text) Then
             MsgBox("Katsayı sayısal olmak zorunda!", MsgBoxStyle.Information + MsgBoxStyle.ApplicationModal + MsgBoxStyle.OkOnly)
             Exit Sub
         End If
@@ -188,6 +188,8 @@ Public Class frmBarkodTanimla
 
                     If bRecordExist Then
                         MsgBox("Aynı barkod tanımından başka bir kayıt var!", MsgBoxStyle.Information + MsgBoxStyle.ApplicationModal + MsgBoxStyle.OkOnly)
+                        bOpenConn = False
+                        StopDBConn()
                         Exit Sub
                     End If
 
@@ -214,6 +216,9 @@ Public Class frmBarkodTanimla
 
                     .UploadToServer()
 
+                    bOpenConn = False
+                    StopDBConn()
+
             End Select
 
         End With
@@ -226,6 +231,7 @@ Public Class frmBarkodTanimla
         Exit Sub
 
 err_:
+        If bOpenConn Then StopDBConn()
         MsgBox("(btnKaydet) Hata:" & Err.Number & "-" & Err.Description, MsgBoxStyle.Information + MsgBoxStyle.OkOnly + MsgBoxStyle.ApplicationModal)
     End Sub
 
@@ -324,7 +330,7 @@ err_:
 
                 dbs_cmd.Dispose()
 
-                If Not bOpenConn Then StopDBConn()
+                If bOpenConn Then StopDBConn()
 
         End Select
 
