@@ -5,6 +5,10 @@ Partial Class frmCariIslemler
 
     'Form overrides dispose to clean up the component list.
     Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then
+            If ImageList1 IsNot Nothing Then ImageList1.Dispose()
+            If ImageList2 IsNot Nothing Then ImageList2.Dispose()
+        End If
         MyBase.Dispose(disposing)
     End Sub
 
