@@ -425,6 +425,7 @@ L0:
         End If
 
         MsgBox("(LoadCombo_FiyatTipi) Hata:" & Err.Number & "-" & Err.Description)
+        Return cboCombo
     End Function
 
     Private Sub cboCARSTKALISFIYNO_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboCARSTKALISFIYNO.SelectedIndexChanged
@@ -500,7 +501,7 @@ L4:
                               "ORDER BY CARKOD DESC "
             ' Without "%" the LIKE matches only the candidate itself.
             SQL.Parameters.Add(New SqlClient.SqlParameter("@CARKOD", sCARKOD))
-            If modUtility.IfDBNull(SQL.ExecuteScalar(), 0) > 0 Then GoTo L4
+            If modUtility.IfDBNull(SQL.ExecuteScalar(), "") <> "" Then GoTo L4
         Else
             Dim SQL As New SqlCeCommand
             SQL.Connection = dbConnCE
@@ -525,7 +526,8 @@ L0:
 L1:
         If Not DR Is Nothing Then DR.Close()
         If Not DR2 Is Nothing Then DR2.Close()
-        MsgBox("HATA:(GetNextCariKod)", , Err.Number & " " & Err.Description)
+        MsgBox("HATA:(GetNextCariKod) " & Err.Number & " " & Err.Description)
+        Return CARKOD
     End Function
 
     Private Sub cmdKlavye_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnKlavye.Click
