@@ -236,7 +236,8 @@ HataVar:
 
             dbAdapterSrv.Fill(dt)
 
-            If bServerCon = False Then
+            If bServerCon = True Then
+                bServerCon = False
                 StopDBConn()
             End If
         End If
@@ -248,6 +249,9 @@ L0:
 HataVar:
         bListing = False
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
+        If bServerCon = True Then
+            StopDBConn()
+        End If
     End Sub
 
     Private Sub frmCariKartSelect_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
@@ -499,7 +503,7 @@ HataVar:
         If bOnlineCariKart = 0 Then
             If dbConnCE.State <> ConnectionState.Open Then
                 MsgBox("Yerel veri tabanı bağlantı hatası!", MsgBoxStyle.Information)
-                GoTo L1
+                Exit Sub
             End If
             ' Only address rows joined to header rows with BASKONU 41 and BASMODUL 2 are shown,
             ' ordered by ADRADRES1.
@@ -533,17 +537,16 @@ HataVar:
             ' Each row overwrites the same labels, so with several addresses the last one in
             ' ADRADRES1 order is shown. With no rows, the labels keep what they showed before.
             While dataread.Read()
-                ' CStr on a NULL column raises an error. That jumps to L1 after the panel is
-                ' already visible.
-                Me.lblKod.Text = CStr(dataread("BASKOD"))
-                Me.lblAdr1.Text = CStr(dataread("ADRADRES1"))
-                Me.lblYetkili.Text = CStr(dataread("ADRYETKILI"))
-                Me.lblAdr2.Text = CStr(dataread("ADRADRES2"))
-                Me.lblAdr3.Text = CStr(dataread("ADRADRES3"))
-                Me.lblIl.Text = CStr(dataread("ADRIL"))
-                Me.lblIlce.Text = CStr(dataread("ADRILCE"))
-                Me.lblTel1.Text = CStr(dataread("ADRTEL1"))
-                Me.lblTel2.Text = CStr(dataread("ADRTEL2"))
+                ' A NULL column is shown as an empty label.
+                Me.lblKod.Text = dataread("BASKOD").ToString()
+                Me.lblAdr1.Text = dataread("ADRADRES1").ToString()
+                Me.lblYetkili.Text = dataread("ADRYETKILI").ToString()
+                Me.lblAdr2.Text = dataread("ADRADRES2").ToString()
+                Me.lblAdr3.Text = dataread("ADRADRES3").ToString()
+                Me.lblIl.Text = dataread("ADRIL").ToString()
+                Me.lblIlce.Text = dataread("ADRILCE").ToString()
+                Me.lblTel1.Text = dataread("ADRTEL1").ToString()
+                Me.lblTel2.Text = dataread("ADRTEL2").ToString()
             End While
 
             dataread.Close()
@@ -584,24 +587,36 @@ HataVar:
             Me.pnlAdresDetay.BringToFront()
 
             While dataReadSrv.Read()
-                Me.lblKod.Text = CStr(dataReadSrv("BASKOD"))
-                Me.lblAdr1.Text = CStr(dataReadSrv("ADRADRES1"))
-                Me.lblYetkili.Text = CStr(dataReadSrv("ADRYETKILI"))
-                Me.lblAdr2.Text = CStr(dataReadSrv("ADRADRES2"))
-                Me.lblAdr3.Text = CStr(dataReadSrv("ADRADRES3"))
-                Me.lblIl.Text = CStr(dataReadSrv("ADRIL"))
-                Me.lblIlce.Text = CStr(dataReadSrv("ADRILCE"))
-                Me.lblTel1.Text = CStr(dataReadSrv("ADRTEL1"))
-                Me.lblTel2.Text = CStr(dataReadSrv("ADRTEL2"))
+                Me.lblKod.Text = dataReadSrv("BASKOD").ToString()
+                Me.lblAdr1.Text = dataReadSrv("ADRADRES1").ToString()
+                Me.lblYetkili.Text = dataReadSrv("ADRYETKILI").ToString()
+                Me.lblAdr2.Text = dataReadSrv("ADRADRES2").ToString()
+                Me.lblAdr3.Text = dataReadSrv("ADRADRES3").ToString()
+                Me.lblIl.Text = dataReadSrv("ADRIL").ToString()
+                Me.lblIlce.Text = dataReadSrv("ADRILCE").ToString()
+                Me.lblTel1.Text = dataReadSrv("ADRTEL1").ToString()
+                Me.lblTel2.Text = dataReadSrv("ADRTEL2").ToString()
             End While
 
             dataReadSrv.Close()
+            bServerOK = False
+            StopDBConn()
         End If
 
         Exit Sub
 
 L1:
         MsgBox("(btnDetay_Click) Hata:" & Err.Number & "-" & Err.Description)
+        If Not dataread Is Nothing Then
+            dataread.Close()
+            dataread.Dispose()
+        End If
+        If Not dataReadSrv Is Nothing Then
+            dataReadSrv.Close()
+        End If
+        If bServerOK = True Then
+            StopDBConn()
+        End If
     End Sub
 
     Private Sub Button1_Click_1(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button1.Click
