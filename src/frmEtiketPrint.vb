@@ -73,7 +73,10 @@ Public Class frmEtiketPrint
 
         'Önce barkoddan bul
         Dim sBarcode As String = txtBarkod.Text.Trim
-        If sBarcode = "" Then Return
+        If sBarcode = "" Then
+            If bFoundCodeDBOpened = True Then StopDBConn()
+            Return
+        End If
 
 
 
@@ -100,7 +103,7 @@ L0:
             End If
 
             'Yeni barkod tanımlamak için sor
-            If glb_bYeniBarkodTanimlanabilsin = 1 Then
+            If glb_bYeniBarkodTanimlanabilsin = 1 And Not bFoundBarcode Then
 
                 If MsgBox("Barkod bulunamadı! Yeni barkod tanımlamak ister misiniz?", MsgBoxStyle.YesNo, "Yeni Barkod?") = MsgBoxResult.Yes Then
 
@@ -160,6 +163,8 @@ L0:
 
         If IsNumeric(cboFIYAT.Text) Then
             m_mFiyat = CDbl(cboFIYAT.Text)
+        Else
+            m_mFiyat = 0
         End If
 
         If Not bFoundBarcode Then
@@ -345,6 +350,7 @@ L4:
 L0:
 
         If Not myReader Is Nothing Then myReader.Close()
+        If Not EtiketPrint Is Nothing AndAlso EtiketPrint.nEtiketPrintID <> 0 Then EtiketPrint.Delete_Local()
         MsgBox("HATA:(PrintFromID)" & Err.Number & " - " & Err.Description)
 
 
@@ -749,6 +755,9 @@ L0:
 
         If bFoundCodeDB Then
 
+            Me.txtSTKACIK1.Text = cSTKKART.STKACIK1
+            Me.txtSTKACIK2.Text = cSTKKART.STKACIK2
+
             ' A colour row was found only when RBSIRANO is above 0. The combo is loaded only in
             ' that case.
             If nRBSIRANO > 0 Then
@@ -930,6 +939,7 @@ L0:
 
             Else
                 myreader2.Close()
+                If Not bFoundCodeDBOpen Then StopDBConn()
                 Return bReturn
             End If
 
@@ -1396,10 +1406,12 @@ L0:
         'Yeni stok kart ı seçtikten sonra bulacaz. bulmaz ise izin yok.
 
         Dim f As New frmStokKartSelect
+        Dim bSecildi As Boolean = False
         With f
             .FormSelect()
 
             If .Result = MsgBoxResult.Ok Then
+                bSecildi = True
                 cSTKKART = .cSTKKART
                 Me.txtSTKKOD.Text = cSTKKART.STKKOD
                 Me.txtSTKCINSI.Text = cSTKKART.STKCINSI
@@ -1410,7 +1422,7 @@ L0:
 
         ' The chosen card is looked up again through FindCode, so a card outside the STKOZKOD1
         ' filter is not printed or queued.
-        If Trim(cSTKKART.STKKOD) <> "" Then
+        If bSecildi AndAlso Trim(cSTKKART.STKKOD) <> "" Then
             'stok kodu bulundu ise yazdır.
 
             If FindCode(cSTKKART.STKKOD) Then
@@ -1438,6 +1450,8 @@ L0:
 
                 If IsNumeric(cboFIYAT.Text) Then
                     m_mFiyat = CDbl(cboFIYAT.Text)
+                Else
+                    m_mFiyat = 0
                 End If
 
                 If glb_bEtiketiIPdenDogrudanYazdir = 1 Then
@@ -1483,6 +1497,7 @@ L0:
                 btnBul_Click(sender, e)
             End If
 
+            .Dispose()
         End With
 
     End Sub
