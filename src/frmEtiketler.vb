@@ -91,6 +91,9 @@ hata:
         Dim r As SqlServerCe.SqlCeDataReader
         r = cmd.ExecuteReader()
         If Not r.Read() Then
+            r.Close()
+            r.Dispose()
+            cmd.Dispose()
             Exit Sub
         End If
 
@@ -125,6 +128,9 @@ hata:
         Exit Sub
 
 hata:
+        If Not r Is Nothing Then r.Close()
+        If Not frm Is Nothing Then frm.Dispose()
+        cmd.Dispose()
         MsgBox("HATA(Yazdir): " & Err.Number & " " & Err.Description)
     End Sub
 
