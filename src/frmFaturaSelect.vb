@@ -376,7 +376,7 @@ HATA:
                 cSIPHAR.SIPHARSTKKOD = IfDBNull(drdCE("FATHARSTKKOD"), "")
                 cSIPHAR.SIPHARSTKCINS = IfDBNull(drdCE("FATHARSTKCINS"), "")
                 cSIPHAR.SIPHARSTKBRM = IfDBNull(drdCE("FATHARSTKBRM"), "")
-                cSIPHAR.SIPHARMIKTAR = IfDBNull(drdCE("FATHARMIKTAR"), "")
+                cSIPHAR.SIPHARKALMIKTAR = IfDBNull(drdCE("FATHARMIKTAR"), "")
                 cSIPHAR.bTransfer = True
                 clSIPHAR.Add(cSIPHAR)
             End While
