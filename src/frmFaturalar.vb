@@ -48,7 +48,10 @@ Partial Public Class frmFaturalar
 
         ' GetListView builds a new list view from the saved design at the old bounds, and lwList
         ' then points to it. It has to be added to Controls to be shown.
+        Dim eskiListe As ListView = lwList
         lwList = GetListView(ListDesignFatura, lwList.Left, lwList.Top, lwList.Width, lwList.Height, True, ColumnHeaderStyle.Nonclickable)
+        Me.Controls.Remove(eskiListe)
+        eskiListe.Dispose()
         Me.Controls.Add(lwList)
 
         
@@ -154,6 +157,9 @@ hata:
                         GoTo hata
                     End If
 
+                    StopDBConn()
+                    baglantiKuruldu = False
+
                 End If
 
                 RefreshList()
@@ -166,6 +172,9 @@ hata:
         Exit Sub
 ' The list is refreshed even when sending fails, so the newly saved local invoice still appears.
 hata:
+        If baglantiKuruldu = True And dbConn.State = ConnectionState.Open Then
+            StopDBConn()
+        End If
         RefreshList()
         MsgBox("Veriler gönderilemedi!", MsgBoxStyle.Information)
 
@@ -254,17 +263,17 @@ hata:
         GC.Collect()
 
         If SendCariToServer() = False Then
-            Exit Sub
+            GoTo bitir
         End If
         GC.Collect()
 
         If SendStokToServer() = False Then
-            Exit Sub
+            GoTo bitir
         End If
         GC.Collect()
 
         If modZendaria.SendPartiToServer() = False Then
-            Exit Sub
+            GoTo bitir
         End If
 
         GC.Collect()
@@ -275,6 +284,7 @@ hata:
         End If
         GC.Collect()
 
+bitir:
         If baglantiKuruldu Then
             StopDBConn()
         End If
