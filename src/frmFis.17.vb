@@ -25,6 +25,8 @@ Partial Public Class frmFis
 
         On Error GoTo L0
 
+        Dim cOld As clsCARKART = cCARKART
+
         cCARKART = New clsCARKART(True)
 
         ' The default account is used only on the first, automatic call. Passing bReSelect = True
@@ -45,6 +47,10 @@ Partial Public Class frmFis
                 .FormSelect()
                 If .Result = Microsoft.VisualBasic.MsgBoxResult.Ok Then
                     cCARKART = .cCARKART
+                Else
+                    If Not (cOld Is Nothing) Then cCARKART = cOld
+                    .Dispose()
+                    Exit Function
                 End If
                 .Dispose()
             End With
@@ -201,6 +207,14 @@ L0:
 
         If Not (dbReader Is Nothing) Then
             dbReader.Close()
+        End If
+
+        If Not (dbCmd Is Nothing) Then
+            dbCmd.Dispose()
+        End If
+
+        If glb_bOnlineDepoKart <> 0 AndAlso Not (dbConn Is Nothing) AndAlso dbConn.State = ConnectionState.Open Then
+            StopDBConn()
         End If
 
         MsgBox("(LoadComboDepolar) - Hata:" & Err.Number & "-" & Err.Description)
