@@ -200,8 +200,7 @@ Partial Public Class frmFis
                                    "WHERE (BARBOYNO > 1000) AND BARBOYACIKLAMA <> ''"
                     dbsyncRead_getBARKODBOY1 = .ExecuteReader()
 
-                    ' This loop does not stop on a match, so the last matching row read sets the
-                    ' values.
+                    ' This loop stops at the first matching row, as the local lookup does.
                     Do While dbsyncRead_getBARKODBOY1.Read
 
                         sBarkodAciklama = IfDBNull(dbsyncRead_getBARKODBOY1.Item("BARBOYACIKLAMA"), "")
@@ -224,10 +223,9 @@ Partial Public Class frmFis
                             ' give "002" and "50", so 2.5.
                             sBirimCarpanKodu = Mid(sBarkod, clBarkodBoy1.BARBOY1BAS + 1, clBarkodBoy1.BARBOY1BOY - clBarkodBoy1.BARBOY2BAS)
                             sBirimCarpanMiktarKodu = Mid(sBarkod, clBarkodBoy1.BARBOY1BAS + 1 + clBarkodBoy1.BARBOY1BOY - clBarkodBoy1.BARBOY2BAS, clBarkodBoy1.BARBOY2BAS)
-                            ' Digits that do not parse raise an error that goes to ErrHnd.
-                            dKatSayi = CDbl(sBirimCarpanKodu & WhatToUseDecimalPointer() & sBirimCarpanMiktarKodu)
                             ' This slice is what existing lines are searched for.
                             sBarcodeBirim = Mid(sBarkod, clBarkodBoy1.BARBOYSKBAS + 1, clBarkodBoy1.BARBOYSKBOY)
+                            Exit Do
 
                         End If
 
@@ -235,6 +233,7 @@ Partial Public Class frmFis
 
                     'Close the reader.
                     dbsyncRead_getBARKODBOY1.Close()
+                    .Dispose()
 
                 End With
 
@@ -268,7 +267,6 @@ Partial Public Class frmFis
 
                             sBirimCarpanKodu = Mid(sBarkod, clBarkodBoy1.BARBOY1BAS + 1, clBarkodBoy1.BARBOY1BOY - clBarkodBoy1.BARBOY2BAS)
                             sBirimCarpanMiktarKodu = Mid(sBarkod, clBarkodBoy1.BARBOY1BAS + 1 + clBarkodBoy1.BARBOY1BOY - clBarkodBoy1.BARBOY2BAS, clBarkodBoy1.BARBOY2BAS)
-                            dKatSayi = CDbl(sBirimCarpanKodu & WhatToUseDecimalPointer() & sBirimCarpanMiktarKodu)
                             sBarcodeBirim = Mid(sBarkod, clBarkodBoy1.BARBOYSKBAS + 1, clBarkodBoy1.BARBOYSKBOY)
                             ' The local lookup stops at the first matching row.
                             Exit Do
@@ -280,9 +278,14 @@ Partial Public Class frmFis
                     'Close the reader.
                     dbsyncRead_getBARKODBOY1.Close()
                     dbsyncRead_getBARKODBOY1.Dispose()
+                    .Dispose()
                 End With
 
             End If
+
+            ' Parsed after the reader is closed. Digits that do not parse raise an error that goes
+            ' to ErrHnd.
+            If sBirimCarpanKodu IsNot Nothing Then dKatSayi = CDbl(sBirimCarpanKodu & WhatToUseDecimalPointer() & sBirimCarpanMiktarKodu)
 
             ' clBarkodlar is zero-based and Satir is one-based, hence nItem = i + 1.
             For i = 0 To clBarkodlar.Count - 1
@@ -408,8 +411,10 @@ Partial Public Class frmFis
                         Satir(nItem).MIKTAR += dKatSayi
 
                         ' A result below zero resets the whole line instead of storing negative
-                        ' amounts. This path leaves the clBarkodlar entry in place.
+                        ' amounts. This path also clears the clBarkodlar entry, so the line stops
+                        ' matching later scans.
                         If Satir(nItem).MIKTAR < 0 And chkCikar.Enabled = True Then
+                            clBarkodlar.Item(i) = ""
                             With Satir(nItem)
                                 .MIKTAR = 0
                                 .TUTAR = 0
@@ -537,6 +542,7 @@ Devam:
 
 ErrHnd:
         MsgBox("HATA(cmdBul_Click): " & Err.Number & " " & Err.Description)
+        If cmdItem IsNot Nothing Then cmdItem.Dispose()
     End Sub
 
 End Class
