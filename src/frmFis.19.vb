@@ -101,7 +101,7 @@ Partial Public Class frmFis
 
                         ' Only lines still below their order quantity take a share, and lines are
                         ' filled in the order they sit in Satir.
-                        If Satir(SatirIndex).MIKTAR < cTt.mSiparisMiktar Then
+                        If Satir(SatirIndex).MIKTAR < cTt.mSiparisMiktar And cFisSatir.MIKTAR > 0 Then
 
                             If Satir(SatirIndex).MIKTAR + cFisSatir.MIKTAR <= cTt.mSiparisMiktar Then
                                 Satir(SatirIndex).MIKTAR += cFisSatir.MIKTAR
@@ -117,14 +117,14 @@ Partial Public Class frmFis
                                 ' The scan overflows this line, so the line is capped at its order
                                 ' quantity and the rest carries to the next line. Example: 7 of 10
                                 ' on the line, 5 scanned, so the line becomes 10 and 2 carry on.
+                                EklenenMiktar = cTt.mSiparisMiktar - Satir(SatirIndex).MIKTAR
                                 cFisSatir.MIKTAR = Satir(SatirIndex).MIKTAR + cFisSatir.MIKTAR - cTt.mSiparisMiktar
                                 Satir(SatirIndex).MIKTAR = cTt.mSiparisMiktar
                                 Satir(SatirIndex).TUTAR = cTt.mSiparisMiktar * Satir(SatirIndex).FIYAT
-                                EklenenMiktar = cFisSatir.MIKTAR
 
-                                Satir(SatirIndex).ACIKLAMA1 += Replace(cFisSatir.ACIKLAMA1, ":" & FisMiktar, ":" & cTt.mSiparisMiktar)
-                                Satir(SatirIndex).ACIKLAMA2 += Replace(cFisSatir.ACIKLAMA2, ":" & FisMiktar, ":" & cTt.mSiparisMiktar)
-                                Satir(SatirIndex).ACIKLAMA3 += Replace(cFisSatir.ACIKLAMA3, ":" & FisMiktar, ":" & cTt.mSiparisMiktar)
+                                Satir(SatirIndex).ACIKLAMA1 += Replace(cFisSatir.ACIKLAMA1, ":" & FisMiktar, ":" & EklenenMiktar)
+                                Satir(SatirIndex).ACIKLAMA2 += Replace(cFisSatir.ACIKLAMA2, ":" & FisMiktar, ":" & EklenenMiktar)
+                                Satir(SatirIndex).ACIKLAMA3 += Replace(cFisSatir.ACIKLAMA3, ":" & FisMiktar, ":" & EklenenMiktar)
                             End If
 
                             indirimTutar1 = 0
@@ -299,7 +299,7 @@ Partial Public Class frmFis
                            indirimTutar3 = mindirimTutar3 And _
                            indirimTutar4 = mindirimTutar4 And _
                            indirimTutar5 = mindirimTutar5 And _
-                           .bDeleted = 0 Then
+                           .bDeleted = 0 And bUrunGrupladiMi = False Then
 
                             .MIKTAR += cFisSatir.MIKTAR
                             .TUTAR += cFisSatir.TUTAR
@@ -462,6 +462,7 @@ Hata:
                     If .bDeleted = 0 Then
                         SatirSay = SatirSay + 1
                         dr = dt.NewRow()
+                        dr("nID") = i
                         dr("SN") = Format(SatirSay, "00")
                         dr("STKKOD") = .STKKOD
                         dr("STKCINSI") = .STKCINSI
@@ -469,8 +470,8 @@ Hata:
                         dr("STKBIRIM") = .STKBIRIM
                         dr("ACIKLAMA1") = .ACIKLAMA1
                         dr("SIPMIKTAR") = Format(.SipMiktar, MIKTAR_FORMAT)
-                        dr("FIYAT") = Format(.FIYAT, MIKTAR_FORMAT)
-                        dr("TUTAR") = Format(.TUTAR, MIKTAR_FORMAT)
+                        dr("FIYAT") = Format(.FIYAT, PARA_FORMAT)
+                        dr("TUTAR") = Format(.TUTAR, PARA_FORMAT)
                         dr("TARIH") = CStr(.TARIH)
 
                         If Not dt Is Nothing Then
