@@ -243,7 +243,7 @@ Err_:
                    " tbIRSGENFISTIP.IRSGENFTKOD, tbIRSGENFISTIP.IRSGENFTACIKLAMA" & _
                    " FROM         tbIRSFISTIP INNER JOIN" & _
                        "                   tbIRSGENFISTIP ON tbIRSFISTIP.IRSFTNO = tbIRSGENFISTIP.IRSGENFTNO" & _
-                            " WHERE     (tbIRSFISTIP.IRSFTMODUL = " & ModulNo & ") AND tbIRSFISTIP.IRSFTNO =" & FTNO
+                            " WHERE     (tbIRSFISTIP.IRSFTMODUL = " & ModuleNumber & ") AND tbIRSFISTIP.IRSFTNO =" & FTNO
         End With
         Dim dbrFisTip As SqlCeDataReader
         dbrFisTip = cmd.ExecuteReader
