@@ -63,7 +63,8 @@ Partial Public Class frmFis
         GCFLAG = CInt(cSIPGENFISTIP.SIPGENFTTIP)   'giriş-çıkış flag
         Return True
 HataYakala:
-        If Not rsSelect Is Nothing Then rsSelect.Close()
+        If Not rsSelect Is Nothing Then rsSelect.Close() : rsSelect.Dispose()
+        cmd.Dispose()
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
     End Function
 #End Region
@@ -117,6 +118,7 @@ HataYakala:
         Return True
 HataYakala:
         If Not rsSelect Is Nothing Then rsSelect.Close()
+        cmd.Dispose()
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
     End Function
 #End Region
