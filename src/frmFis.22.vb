@@ -185,6 +185,7 @@ Partial Public Class frmFis
             cmdsat.Dispose()
         End If
 
+        If clSIPHAR.Count = 0 Then Exit Sub
         ' The header is handed on with its reference number and transfer flag set to 0, so it no
         ' longer points at the source order. Each line still keeps its own SIPHARREFNO.
         cSIPFIS.SIPFISREFNO = 0
