@@ -94,6 +94,7 @@ Partial Public Class frmFis
         bNoAction = False
         Exit Sub
 LocalHandler:
+        bNoAction = False
         MsgBox("(IskontoHesapla) Hata:" & Err.Number & "-" & Err.Description)
     End Sub
 #End Region
@@ -460,8 +461,8 @@ localHandler:
                                 bUpdate = True
                             End If
                             InsertItemList(.cFisSatir, True, bUpdate, False, "")
-                            .Dispose()
                         End If
+                        .Dispose()
                     End With
                 End If
             Else
