@@ -47,12 +47,14 @@ Partial Public Class frmFis
                 If .Result = MsgBoxResult.Ok Then
                     glb_sPrnKoliEtiket = .ReportName
                 End If
+                .Dispose()
             End With
         End If
 
         cmdKoliEtiketPrint = New SqlCeCommand
         cmdKoliEtiketPrint.Connection = dbConnCE
         cmdKoliEtiketPrint.CommandText = GetRptKoliEtiketQuery(clKoliEtiketPrint, cCARKART, txtEVRAKNO1.Text, txtEVRAKNO2.Text, txtEVRAKNO3.Text, txtACIKLAMA1.Text, txtACIKLAMA2.Text, txtACIKLAMA3.Text, txtADRITEMNO.Text, nKoliNo)
+        If cmdKoliEtiketPrint.CommandText = "" Then cmdKoliEtiketPrint.Dispose() : Exit Sub
 
         drKoliEtiketPrint = cmdKoliEtiketPrint.ExecuteReader
         frmPrint = New frmPrintPreview
@@ -64,10 +66,13 @@ Partial Public Class frmFis
         End With
         drKoliEtiketPrint.Close()
         drKoliEtiketPrint.Dispose()
+        cmdKoliEtiketPrint.Dispose()
         Exit Sub
 L0:
         ' The reader is closed here too, so a failure during printing does not leave it open.
         If Not drKoliEtiketPrint Is Nothing Then drKoliEtiketPrint.Close()
+        If Not frmPrint Is Nothing Then frmPrint.Dispose()
+        If Not cmdKoliEtiketPrint Is Nothing Then cmdKoliEtiketPrint.Dispose()
         MsgBox("(KoliEtiketPrint) " & "Hata:" & Err.Number & "-" & Err.Description)
     End Sub
 
@@ -139,6 +144,8 @@ L0:
                 "FISEVRAKNO2 nVARCHAR(15) DEFAULT ''," & _
                 "FISEVRAKNO3 nVARCHAR(15) DEFAULT '')"
         cmdCreateTable.ExecuteNonQuery()
+        cmdCreateTable.Dispose()
+        oCmd.Dispose()
 
 
         ' This is the current parcel counter, not the parcel passed in. Batch printing therefore
@@ -313,6 +320,7 @@ L0:
 
         Exit Sub
 L0:
+        bNoAction = False
         MsgBox("(txtMasrafOran1_TextChanged) " & "Hata:" & Err.Number & "-" & Err.Description)
     End Sub
 
