@@ -190,11 +190,12 @@ hata2:
             If MAINFIYTIP = "" Then
                 MAINFIYTIP = glb_VarsayilanFiyatTipi
             End If
+            KOMUT.Dispose()
         Else
             If ModulNo = ModuleNumber.Faturalar Then
-                ' For invoices the price type comes from tbSTKGENFISTIP.STKGENFTTIP. The other
-                ' modules read tbSTKFISTIP.STKFTFIYTIP through their own join chain.
-                KOMUT.CommandText = " SELECT tbSTKGENFISTIP.STKGENFTTIP " _
+                ' For invoices the price type comes from tbSTKFISTIP.STKFTFIYTIP. The other
+                ' modules read the same column through their own join chain.
+                KOMUT.CommandText = " SELECT tbSTKFISTIP.STKFTFIYTIP " _
                                     & " FROM         tbFATFISTIP INNER JOIN " _
                                     & "                     tbSTKFISTIP ON tbFATFISTIP.FATFTSTKFTNO = tbSTKFISTIP.STKFTNO INNER JOIN " _
                                     & "                     tbSTKGENFISTIP ON tbSTKFISTIP.STKFTNO = tbSTKGENFISTIP.STKGENFTNO " _
@@ -241,6 +242,7 @@ hata2:
         Return True
 hata:
         MsgBox("HATA:(LoadMainFiyTip) " & Err.Number & " " & Err.Description)
+        KOMUT.Dispose()
         Return False
     End Function
 
