@@ -46,10 +46,12 @@ Partial Public Class frmFis
         ' bOnlineCariKart. A failed lookup aborts the load with no message.
         If bOnlineCariKart = 0 Then
             If cCARKART.Select_Local = False Then
+                sqlCmd.Dispose()
                 Return False
             End If
         Else
             If cCARKART.Select_Online = False Then
+                sqlCmd.Dispose()
                 Return False
             End If
         End If
@@ -63,6 +65,7 @@ Partial Public Class frmFis
         ' fields and the closed-cash box keep their current state.
         If KASFIS1.KASFISREFNO > 0 Then
             If KASFIS1.Select_Local = False Then
+                sqlCmd.Dispose()
                 Return False
             End If
             cKASAKART.KASKOD = KASFIS1.KASFISKASKOD
@@ -137,7 +140,7 @@ Partial Public Class frmFis
         ' The invoice type is taken from the stored invoice. If the type cannot be loaded, the
         ' load stops before any lines are read.
         FTNO = cFATFIS.FATFISTIPI
-        If LoadFATFISTIPI(ModulNo, FTNO) = False Then Return False
+        If LoadFATFISTIPI(ModulNo, FTNO) = False Then sqlCmd.Dispose() : Return False
 
 #Region " FATFIS SATIRLARINI ARRAY ED "
 
@@ -275,6 +278,8 @@ Partial Public Class frmFis
 ' the function returns False.
 hata:
         If Not dr Is Nothing Then dr.Close()
+        If Not dr Is Nothing Then dr.Dispose()
+        If Not sqlCmd Is Nothing Then sqlCmd.Dispose()
         MsgBox("(LoadFatura) Hata:" & CType(Err.Number, String) & "-" & Err.Description)
     End Function
 
