@@ -55,6 +55,7 @@ Partial Public Class frmFisItem
                 'çıkış yap
                 Return bsonuc
             End If
+            bOrac = True
             With oCommand
                 .Connection = dbConn
                 'sql komutu içine kayıtlı bir sorguyu yaz
@@ -66,7 +67,7 @@ Partial Public Class frmFisItem
                 cboSTKBIRIM.Items.Add(CStr(ocmdOutput("STKBIRIMKOD")))
             End While
             ocmdOutput.Close()
-            If bOrac = False Then StopDBConn()
+            If bOrac = True Then StopDBConn()
         End If
         Return True
 ' TypeOf x Is Object is False for Nothing. This way only readers that were actually created get
@@ -198,7 +199,7 @@ hata:
                 End While
                 ocmdOutput.Close()
             End If
-            If bOrac = False Then StopDBConn()
+            If bOrac = True Then StopDBConn()
         End If
         Return True
 hata:
@@ -313,7 +314,7 @@ hata:
                 End While
                 ocmdOutput.Close()
             End If
-            If bOrac = False Then StopDBConn()
+            If bOrac = True Then StopDBConn()
         End If
         Return True
 hata:
@@ -385,7 +386,7 @@ hata:
                 cboRENK.Items.Add(CStr(ocmdOutput("RBNO")) & "-" & CStr(ocmdOutput("RBKOD")) & " " & CStr(ocmdOutput("RBACIKLAMA")))
             End While
             ocmdOutput.Close()
-            If bOrac = False Then StopDBConn()
+            If bOrac = True Then StopDBConn()
         End If
         Return True
 hata:
@@ -458,7 +459,7 @@ hata:
                 cboBEDEN.Items.Add(CStr(ocmdOutput("RBNO")) & "-" & CStr(ocmdOutput("RBKOD")) & " " & CStr(ocmdOutput("RBACIKLAMA")))
             End While
             ocmdOutput.Close()
-            If bOrac = False Then StopDBConn()
+            If bOrac = True Then StopDBConn()
         End If
         Return True
 hata:
