@@ -67,7 +67,7 @@ Partial Public Class frmFisItem
         If glb_bDepodakiStok2denFazlaCikisYapilamasin = 1 And GCFLAG = typGirisCikisFlag.Cikis Then
             If CDbl(txtMIKTAR2.Text) > CDbl(lblBakiye2.Text) And CDbl(txtMIKTAR2.Text) > 0 Then
                 MsgBox("Girilen miktar bakiye 2'den fazla olamaz!", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly)
-                txtMIKTAR.Focus()
+                txtMIKTAR2.Focus()
                 Exit Function
             End If
         End If
