@@ -57,6 +57,7 @@ Partial Public Class frmFisItem
         Exit Sub
 ' Shows the error number and description of the failing step.
 hata:
+        bNoAction = False
         MsgBox("Hata:IndirimHesapla" & Err.Number & "-" & Err.Description)
     End Sub
 
