@@ -136,6 +136,8 @@ Partial Public Class frmFisItem
                 If Local_CeRds.Read Then
                     CarFiyKod = IfDBNull(Local_CeRds("CARFIYSTKKOD"), "")
                 End If
+                Local_CeRds.Close()
+                Local_CeRds.Dispose()
 
                 glb_timer = glb_timer & "-Stok Gruplarına bak carfiyiskkod- " & " " & System.DateTime.Now.TimeOfDay.ToString & Chr(13) + Chr(10)
 
@@ -321,8 +323,16 @@ HrErrH:
         MsgBox("(Apply_CariFiyatIskonto) Hata:" & Err.Number & "-" & Err.Description)
     End Function
 
+    Private bMiktarOdakVerildi As Boolean
+
+    Private Sub frmFisItem_MiktarOdakSifirla(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Deactivate
+        bMiktarOdakVerildi = False
+    End Sub
+
     Private Sub frmFisItem_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
-        ' Runs on every repaint, so each redraw moves focus back to the configured quantity box.
+        ' Moves focus to the configured quantity box on the first repaint after the form becomes active.
+        If bMiktarOdakVerildi Then Exit Sub
+        bMiktarOdakVerildi = True
         If (glb_bFisDetaydaMiktar2SeciliGelsin = 1) Then
             txtMIKTAR2.Focus()
         Else
