@@ -4,6 +4,8 @@ Imports System.Data.SqlServerCe
 Partial Public Class frmFisItem
     Inherits System.Windows.Forms.Form
 
+    Private bListeDovizFiyatAtaniyor As Boolean
+
     Private Sub txtMIKTAR2_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtMIKTAR2.GotFocus
         ' Typing then replaces the old quantity instead of appending to it.
         txtMIKTAR2.SelectAll()
@@ -67,13 +69,14 @@ Hata_Renamed:
                     ' A flag of 1 means the list price includes the rate in txtKDVORAN, which is
                     ' stripped here: 118 at rate 18 gives 118 / 1.18 = 100. A non-numeric rate
                     ' leaves the divisor at 1.
+                    bListeDovizFiyatAtaniyor = True
                     txtDOVIZLIFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / (STKFIYDEGER / 100 + 1)
+                    bListeDovizFiyatAtaniyor = False
                     lblDOVIZKODU.Text = cSTKFIYAT.STKFIYDOVKOD
                     lblDOVIZTURU.Text = cSTKFIYAT.STKFIYDOVTUR
-                    ' This must run after the foreign price is set, because that assignment fires
-                    ' txtDOVIZLIFIYAT_TextChanged, which converts with the customer's currency.
-                    ' This line then overwrites the result with the price list's currency.
-                    txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR * GetDovizKuru(cSTKFIYAT.STKFIYDOVKOD, cSTKFIYAT.STKFIYDOVTUR)
+                    ' txtDOVIZLIFIYAT_TextChanged is skipped for this assignment, so the local
+                    ' price is computed here with the price list's currency.
+                    txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / (STKFIYDEGER / 100 + 1) * GetDovizKuru(cSTKFIYAT.STKFIYDOVKOD, cSTKFIYAT.STKFIYDOVTUR)
                 Else
                     txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / (STKFIYDEGER / 100 + 1)
                     txtDOVIZLIFIYAT.Text = ""
@@ -82,11 +85,12 @@ Hata_Renamed:
                 End If
             Else
                 If Trim(cSTKFIYAT.STKFIYDOVKOD) <> "" Then
+                    bListeDovizFiyatAtaniyor = True
                     txtDOVIZLIFIYAT.Text = cSTKFIYAT.STKFIYTUTAR
+                    bListeDovizFiyatAtaniyor = False
                     lblDOVIZKODU.Text = cSTKFIYAT.STKFIYDOVKOD
                     lblDOVIZTURU.Text = cSTKFIYAT.STKFIYDOVTUR
-                    ' This follows the foreign price for the same reason, so the price list's
-                    ' currency wins.
+                    ' The handler is skipped here too, so the price list's currency is used.
                     txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR * GetDovizKuru(cSTKFIYAT.STKFIYDOVKOD, cSTKFIYAT.STKFIYDOVTUR)
                 Else
                     txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR
@@ -99,6 +103,7 @@ Hata_Renamed:
         frm.Dispose()
         Exit Sub
 Hata:
+        bListeDovizFiyatAtaniyor = False
         MsgBox("HATA(btnFiyatListesi_Click): " & Err.Number & " " & Err.Description)
     End Sub
     Private Sub txtKDVORAN_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtKDVORAN.TextChanged
@@ -144,6 +149,7 @@ Hata:
         On Error GoTo Hata
         Dim STKFIYDEGER As Double
 
+        If bListeDovizFiyatAtaniyor Then Exit Sub
         If Not IsNumeric(txtDOVIZLIFIYAT.Text) Then Exit Sub
         If IsNumeric(txtKDVORAN.Text) Then STKFIYDEGER = txtKDVORAN.Text
         If Trim(cCARKART.CARDOVKOD1) <> "" Then
