@@ -251,12 +251,12 @@ errHandler:
                         frmNewBarkodParam = New frmBarkodTanimla
                         With frmNewBarkodParam
                             .FormNew(sBarcode)
-                            ' If the definition form does not return Ok, the loop searches again
-                            ' and asks once more. It only leaves when the user answers No.
+                            ' Whatever the definition form returns, the loop searches again
+                            ' and, if still not found, asks once more.
                             Select Case .Result
                                 Case MsgBoxResult.Ok
                                     .Dispose()
-                                    Exit Do
+                                    Continue Do
                             End Select
                             .Dispose()
                         End With
