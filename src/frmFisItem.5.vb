@@ -97,9 +97,8 @@ Partial Public Class frmFisItem
                 'barkod boylarını oku
                 .CommandText = "SELECT     BARBOYNO, BARBOYACIKLAMA, BARBOYSKBAS, BARBOYSKBOY, BARBOY1BAS, BARBOY1BOY, BARBOY2BAS FROM tbBARKODBOY WHERE (BARBOYNO > 1000) AND BARBOYACIKLAMA <> ''"
 
-                ' Each layout above 1000 with a non-empty prefix is tried in turn. The loop keeps
-                ' going after a match, and later rows are compared against the already shortened
-                ' code.
+                ' Each layout above 1000 with a non-empty prefix is tried in turn. The loop stops
+                ' at the first match.
                 dr = .ExecuteReader()
                 Do While dr.Read
 
@@ -140,6 +139,7 @@ Partial Public Class frmFisItem
                         ' Only the stock code part is kept for the lookup below. With SKBAS=0 and
                         ' SKBOY=7 it is the first 7 characters.
                         sBarcode = Mid(sBarcode, cBARKODBOY.BARBOYSKBAS + 1, cBARKODBOY.BARBOYSKBOY)
+                        Exit Do
 
                     End If
 
@@ -436,6 +436,7 @@ Partial Public Class frmFisItem
                         dTmpMiktarOz1 = sMiktarKisim1 & WhatToUseDecimalPointer() & sMiktarKisim2
 
                         sBarcode = Mid(sBarcode, cBARKODBOY.BARBOYSKBAS + 1, cBARKODBOY.BARBOYSKBOY)
+                        Exit Do
 
                     End If
 
@@ -474,55 +475,11 @@ Partial Public Class frmFisItem
                 If Not IsDBNull(r("RBKOD2")) Then tmpBEDENKOD = Replace(r("RBKOD2"), "'", " ")
                 If Not IsDBNull(r("RBACIKLAMA")) Then tmpRENKACIKLAMA = Replace(r("RBACIKLAMA"), "'", " ")
                 If Not IsDBNull(r("RBACIKLAMA2")) Then tmpBEDENACIKLAMA = Replace(r("RBACIKLAMA2"), "'", " ")
+                If IsNumeric(IfDBNull(r("STKBARFIYTIP"), 0)) Then tmpSTKFIYTIP = IfDBNull(r("STKBARFIYTIP"), 0)
 
                 txtSTKKOD.Text = cSTKKART.STKKOD
                 txtSTKCINSI.Text = Replace(r("STKCINSI"), "'", " ")
                 cboSTKBIRIM.Text = Replace(r("STKBIRIM"), "'", " ")
-                lblSTKACIKLAMA.Text = cSTKKART.STKACIK1
-
-                If glb_sFisSatirAciklama1 = "" Then
-
-                ElseIf glb_sFisSatirAciklama1 = "STOK_ACIKLAMA1" Then
-                    txtACIKLAMA1.Text = cSTKKART.STKACIK1
-                ElseIf glb_sFisSatirAciklama1 = "STOK_ACIKLAMA2" Then
-                    txtACIKLAMA1.Text = cSTKKART.STKACIK2
-                ElseIf glb_sFisSatirAciklama1 = "STOK_ACIKLAMA3" Then
-                    txtACIKLAMA1.Text = cSTKKART.STKACIK3
-                ElseIf glb_sFisSatirAciklama1 = "STOK_ACIKLAMA4" Then
-                    txtACIKLAMA1.Text = cSTKKART.STKACIK4
-                ElseIf glb_sFisSatirAciklama1 = "STOK_ACIKLAMA5" Then
-                    txtACIKLAMA1.Text = cSTKKART.STKACIK5
-                End If
-
-
-                If glb_sFisSatirAciklama2 = "" Then
-
-                ElseIf glb_sFisSatirAciklama2 = "STOK_ACIKLAMA1" Then
-                    txtACIKLAMA2.Text = cSTKKART.STKACIK1
-                ElseIf glb_sFisSatirAciklama2 = "STOK_ACIKLAMA2" Then
-                    txtACIKLAMA2.Text = cSTKKART.STKACIK2
-                ElseIf glb_sFisSatirAciklama2 = "STOK_ACIKLAMA3" Then
-                    txtACIKLAMA2.Text = cSTKKART.STKACIK3
-                ElseIf glb_sFisSatirAciklama2 = "STOK_ACIKLAMA4" Then
-                    txtACIKLAMA2.Text = cSTKKART.STKACIK4
-                ElseIf glb_sFisSatirAciklama2 = "STOK_ACIKLAMA5" Then
-                    txtACIKLAMA2.Text = cSTKKART.STKACIK5
-                End If
-
-
-                If glb_sFisSatirAciklama3 = "" Then
-
-                ElseIf glb_sFisSatirAciklama3 = "STOK_ACIKLAMA1" Then
-                    txtACIKLAMA3.Text = cSTKKART.STKACIK1
-                ElseIf glb_sFisSatirAciklama3 = "STOK_ACIKLAMA2" Then
-                    txtACIKLAMA3.Text = cSTKKART.STKACIK2
-                ElseIf glb_sFisSatirAciklama3 = "STOK_ACIKLAMA3" Then
-                    txtACIKLAMA3.Text = cSTKKART.STKACIK3
-                ElseIf glb_sFisSatirAciklama3 = "STOK_ACIKLAMA4" Then
-                    txtACIKLAMA3.Text = cSTKKART.STKACIK4
-                ElseIf glb_sFisSatirAciklama3 = "STOK_ACIKLAMA5" Then
-                    txtACIKLAMA3.Text = cSTKKART.STKACIK5
-                End If
 
                 If r("STKBARBRMNO") = 0 Then
                     If glb_bFisMiktardaBarkodKatsayisiniGetir = 1 Then
@@ -575,6 +532,51 @@ Partial Public Class frmFisItem
             If tmpRetVal = True Then
                 ' The full stock card is loaded only when the barcode was found.
                 cSTKKART.Select_Online()
+                lblSTKACIKLAMA.Text = cSTKKART.STKACIK1
+
+                If glb_sFisSatirAciklama1 = "" Then
+
+                ElseIf glb_sFisSatirAciklama1 = "STOK_ACIKLAMA1" Then
+                    txtACIKLAMA1.Text = cSTKKART.STKACIK1
+                ElseIf glb_sFisSatirAciklama1 = "STOK_ACIKLAMA2" Then
+                    txtACIKLAMA1.Text = cSTKKART.STKACIK2
+                ElseIf glb_sFisSatirAciklama1 = "STOK_ACIKLAMA3" Then
+                    txtACIKLAMA1.Text = cSTKKART.STKACIK3
+                ElseIf glb_sFisSatirAciklama1 = "STOK_ACIKLAMA4" Then
+                    txtACIKLAMA1.Text = cSTKKART.STKACIK4
+                ElseIf glb_sFisSatirAciklama1 = "STOK_ACIKLAMA5" Then
+                    txtACIKLAMA1.Text = cSTKKART.STKACIK5
+                End If
+
+
+                If glb_sFisSatirAciklama2 = "" Then
+
+                ElseIf glb_sFisSatirAciklama2 = "STOK_ACIKLAMA1" Then
+                    txtACIKLAMA2.Text = cSTKKART.STKACIK1
+                ElseIf glb_sFisSatirAciklama2 = "STOK_ACIKLAMA2" Then
+                    txtACIKLAMA2.Text = cSTKKART.STKACIK2
+                ElseIf glb_sFisSatirAciklama2 = "STOK_ACIKLAMA3" Then
+                    txtACIKLAMA2.Text = cSTKKART.STKACIK3
+                ElseIf glb_sFisSatirAciklama2 = "STOK_ACIKLAMA4" Then
+                    txtACIKLAMA2.Text = cSTKKART.STKACIK4
+                ElseIf glb_sFisSatirAciklama2 = "STOK_ACIKLAMA5" Then
+                    txtACIKLAMA2.Text = cSTKKART.STKACIK5
+                End If
+
+
+                If glb_sFisSatirAciklama3 = "" Then
+
+                ElseIf glb_sFisSatirAciklama3 = "STOK_ACIKLAMA1" Then
+                    txtACIKLAMA3.Text = cSTKKART.STKACIK1
+                ElseIf glb_sFisSatirAciklama3 = "STOK_ACIKLAMA2" Then
+                    txtACIKLAMA3.Text = cSTKKART.STKACIK2
+                ElseIf glb_sFisSatirAciklama3 = "STOK_ACIKLAMA3" Then
+                    txtACIKLAMA3.Text = cSTKKART.STKACIK3
+                ElseIf glb_sFisSatirAciklama3 = "STOK_ACIKLAMA4" Then
+                    txtACIKLAMA3.Text = cSTKKART.STKACIK4
+                ElseIf glb_sFisSatirAciklama3 = "STOK_ACIKLAMA5" Then
+                    txtACIKLAMA3.Text = cSTKKART.STKACIK5
+                End If
             End If
 
         End If
@@ -665,15 +667,14 @@ Partial Public Class frmFisItem
                     cSTKFIYAT = GetStokFiyat(cSTKKART.STKKOD, GCFLAG, "", cCARFIYAT.CARFIYNO)
 
                     ' KDVFLAG 1 means the list price includes VAT, and net = gross / (1 +
-                    ' rate/100). Example: 118 at 18% gives 100. For a foreign-currency price only
-                    ' the foreign field is reduced; the local price is the gross amount times the
-                    ' exchange rate.
+                    ' rate/100). Example: 118 at 18% gives 100. For a foreign-currency price the
+                    ' local price is the reduced foreign price times the exchange rate.
                     If cSTKFIYAT.STKFIYKDVFLAG = 1 Then
                         If Trim(cSTKFIYAT.STKFIYDOVKOD) <> "" Then
                             txtDOVIZLIFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((dKDVOran / 100) + 1)
                             lblDOVIZKODU.Text = cSTKFIYAT.STKFIYDOVKOD
                             lblDOVIZTURU.Text = cSTKFIYAT.STKFIYDOVTUR
-                            txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR * GetDovizKuru(cSTKFIYAT.STKFIYDOVKOD, cSTKFIYAT.STKFIYDOVTUR)
+                            txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((dKDVOran / 100) + 1) * GetDovizKuru(cSTKFIYAT.STKFIYDOVKOD, cSTKFIYAT.STKFIYDOVTUR)
                         Else
                             txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((dKDVOran / 100) + 1)
                             txtDOVIZLIFIYAT.Text = ""
@@ -699,7 +700,7 @@ Partial Public Class frmFisItem
 
                 End If
 
-            ElseIf GCFLAG = typGirisCikisFlag.Cikis And Trim(cCARKART.CARSTKSATISFIYNO) <> "" Then
+            ElseIf GCFLAG = typGirisCikisFlag.Cikis And Trim(cCARKART.CARSTKSATISFIYNO) <> "" And Not (MAINIADE = typNormalIade.Iade And Trim(cCARKART.CARSTKALISFIYNO) <> "") Then
 
                 cSTKFIYAT = GetStokFiyat(cSTKKART.STKKOD, GCFLAG, "", cCARKART.CARSTKSATISFIYNO)
 
@@ -708,7 +709,7 @@ Partial Public Class frmFisItem
                         txtDOVIZLIFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((dKDVOran / 100) + 1)
                         lblDOVIZKODU.Text = cSTKFIYAT.STKFIYDOVKOD
                         lblDOVIZTURU.Text = cSTKFIYAT.STKFIYDOVTUR
-                        txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR * GetDovizKuru(cSTKFIYAT.STKFIYDOVKOD, cSTKFIYAT.STKFIYDOVTUR)
+                        txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((dKDVOran / 100) + 1) * GetDovizKuru(cSTKFIYAT.STKFIYDOVKOD, cSTKFIYAT.STKFIYDOVTUR)
                     Else
                         txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((dKDVOran / 100) + 1)
                         txtDOVIZLIFIYAT.Text = ""
@@ -732,7 +733,7 @@ Partial Public Class frmFisItem
                 'siparişe fiyat atanacak
                 SIPHARFIYTIP = cCARKART.CARSTKSATISFIYNO
 
-            ElseIf GCFLAG = typGirisCikisFlag.Giris And Trim(cCARKART.CARSTKALISFIYNO) <> "" Then
+            ElseIf GCFLAG = typGirisCikisFlag.Giris And Trim(cCARKART.CARSTKALISFIYNO) <> "" And Not (MAINIADE = typNormalIade.Iade And Trim(cCARKART.CARSTKSATISFIYNO) <> "") Then
 
                 cSTKFIYAT = GetStokFiyat(cSTKKART.STKKOD, GCFLAG, "", cCARKART.CARSTKALISFIYNO)
 
@@ -741,7 +742,7 @@ Partial Public Class frmFisItem
                         txtDOVIZLIFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((dKDVOran / 100) + 1)
                         lblDOVIZKODU.Text = cSTKFIYAT.STKFIYDOVKOD
                         lblDOVIZTURU.Text = cSTKFIYAT.STKFIYDOVTUR
-                        txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR * GetDovizKuru(cSTKFIYAT.STKFIYDOVKOD, cSTKFIYAT.STKFIYDOVTUR)
+                        txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((dKDVOran / 100) + 1) * GetDovizKuru(cSTKFIYAT.STKFIYDOVKOD, cSTKFIYAT.STKFIYDOVTUR)
                     Else
                         txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((dKDVOran / 100) + 1)
                         txtDOVIZLIFIYAT.Text = ""
@@ -773,7 +774,7 @@ Partial Public Class frmFisItem
                         txtDOVIZLIFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((dKDVOran / 100) + 1)
                         lblDOVIZKODU.Text = cSTKFIYAT.STKFIYDOVKOD
                         lblDOVIZTURU.Text = cSTKFIYAT.STKFIYDOVTUR
-                        txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR * GetDovizKuru(cSTKFIYAT.STKFIYDOVKOD, cSTKFIYAT.STKFIYDOVTUR)
+                        txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((dKDVOran / 100) + 1) * GetDovizKuru(cSTKFIYAT.STKFIYDOVKOD, cSTKFIYAT.STKFIYDOVTUR)
                     Else
                         txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((dKDVOran / 100) + 1)
                         txtDOVIZLIFIYAT.Text = ""
@@ -805,7 +806,7 @@ Partial Public Class frmFisItem
                         txtDOVIZLIFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((dKDVOran / 100) + 1)
                         lblDOVIZKODU.Text = cSTKFIYAT.STKFIYDOVKOD
                         lblDOVIZTURU.Text = cSTKFIYAT.STKFIYDOVTUR
-                        txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR * GetDovizKuru(cSTKFIYAT.STKFIYDOVKOD, cSTKFIYAT.STKFIYDOVTUR)
+                        txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((dKDVOran / 100) + 1) * GetDovizKuru(cSTKFIYAT.STKFIYDOVKOD, cSTKFIYAT.STKFIYDOVTUR)
                     Else
                         txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((dKDVOran / 100) + 1)
                         txtDOVIZLIFIYAT.Text = ""
@@ -837,7 +838,7 @@ Partial Public Class frmFisItem
                         txtDOVIZLIFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((dKDVOran / 100) + 1)
                         lblDOVIZKODU.Text = cSTKFIYAT.STKFIYDOVKOD
                         lblDOVIZTURU.Text = cSTKFIYAT.STKFIYDOVTUR
-                        txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR * GetDovizKuru(cSTKFIYAT.STKFIYDOVKOD, cSTKFIYAT.STKFIYDOVTUR)
+                        txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((dKDVOran / 100) + 1) * GetDovizKuru(cSTKFIYAT.STKFIYDOVKOD, cSTKFIYAT.STKFIYDOVTUR)
                     Else
                         txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((dKDVOran / 100) + 1)
                         txtDOVIZLIFIYAT.Text = ""
@@ -871,7 +872,7 @@ Partial Public Class frmFisItem
                         txtDOVIZLIFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((dKDVOran / 100) + 1)
                         lblDOVIZKODU.Text = cSTKFIYAT.STKFIYDOVKOD
                         lblDOVIZTURU.Text = cSTKFIYAT.STKFIYDOVTUR
-                        txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR * GetDovizKuru(cSTKFIYAT.STKFIYDOVKOD, cSTKFIYAT.STKFIYDOVTUR)
+                        txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((dKDVOran / 100) + 1) * GetDovizKuru(cSTKFIYAT.STKFIYDOVKOD, cSTKFIYAT.STKFIYDOVTUR)
                     Else
                         txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((dKDVOran / 100) + 1)
                         txtDOVIZLIFIYAT.Text = ""
