@@ -21,13 +21,12 @@ Partial Public Class frmFisItem
 
         Dim anaSiparisCmd As SqlCommand
         Dim anaSiparisData As SqlDataReader
+        Dim _KapatilacakConnection As Boolean = False
 
         ' Runs only when the option is 1 and either the stock card or the customer card works
         ' online.
         If glb_bOnlineSatisFisindeCariyeAitSonSatisFiyatiGelsin = 1 And _
         (bOnlineStokKart = 1 Or bOnlineCariKart = 1) Then
-
-            Dim _KapatilacakConnection As Boolean = False
 
             anaSiparisCmd = New SqlCommand
 
@@ -202,6 +201,10 @@ HataVar:
         ' The reader is Nothing if the error came before ExecuteReader.
         If Not anaSiparisData Is Nothing Then
             anaSiparisData.Close()
+        End If
+
+        If _KapatilacakConnection = True Then
+            StopDBConn()
         End If
 
     End Sub
