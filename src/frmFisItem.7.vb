@@ -196,6 +196,7 @@ Partial Public Class frmFisItem
                 End If
             Else
                 sdrOnline.Close()
+                If Not bFormEdit Then StopDBConn()
                 Exit Function
             End If
             ' The remote connection is closed after the lookup. The barcode step further down
@@ -251,7 +252,7 @@ Partial Public Class frmFisItem
                             txtDOVIZLIFIYAT.Text = cFIYAT.STKFIYTUTAR / ((dbKDVOran / 100) + 1)
                             lblDOVIZKODU.Text = cFIYAT.STKFIYDOVKOD
                             lblDOVIZTURU.Text = cFIYAT.STKFIYDOVTUR
-                            txtFIYAT.Text = CDbl(cFIYAT.STKFIYTUTAR) * GetDovizKuru(cFIYAT.STKFIYDOVKOD, cFIYAT.STKFIYDOVTUR)
+                            txtFIYAT.Text = CDbl(cFIYAT.STKFIYTUTAR) / ((dbKDVOran / 100) + 1) * GetDovizKuru(cFIYAT.STKFIYDOVKOD, cFIYAT.STKFIYDOVTUR)
                         Else
                             txtFIYAT.Text = cFIYAT.STKFIYTUTAR / ((dbKDVOran / 100) + 1)
                             txtDOVIZLIFIYAT.Text = ""
@@ -277,14 +278,14 @@ Partial Public Class frmFisItem
                     ' SIPHARFIYTIP records which price list number supplied the price.
                     SIPHARFIYTIP = cCARFIYAT.CARFIYNO
                 End If
-            ElseIf GCFLAG = typGirisCikisFlag.Cikis And Trim(cCARKART.CARSTKSATISFIYNO) <> "" Then
+            ElseIf GCFLAG = typGirisCikisFlag.Cikis And Trim(cCARKART.CARSTKSATISFIYNO) <> "" And Not (MAINIADE = typNormalIade.Iade And Trim(cCARKART.CARSTKALISFIYNO) <> "") Then
                 cFIYAT = GetStokFiyat(cSTKKART.STKKOD, GCFLAG, "", cCARKART.CARSTKSATISFIYNO)
                 If cFIYAT.STKFIYKDVFLAG = 1 Then
                     If Trim(cFIYAT.STKFIYDOVKOD) <> "" Then
                         txtDOVIZLIFIYAT.Text = cFIYAT.STKFIYTUTAR / ((dbKDVOran / 100) + 1)
                         lblDOVIZKODU.Text = cFIYAT.STKFIYDOVKOD
                         lblDOVIZTURU.Text = cFIYAT.STKFIYDOVTUR
-                        txtFIYAT.Text = CDbl(cFIYAT.STKFIYTUTAR) * GetDovizKuru(cFIYAT.STKFIYDOVKOD, cFIYAT.STKFIYDOVTUR)
+                        txtFIYAT.Text = CDbl(cFIYAT.STKFIYTUTAR) / ((dbKDVOran / 100) + 1) * GetDovizKuru(cFIYAT.STKFIYDOVKOD, cFIYAT.STKFIYDOVTUR)
                     Else
                         txtFIYAT.Text = cFIYAT.STKFIYTUTAR / ((dbKDVOran / 100) + 1)
                         txtDOVIZLIFIYAT.Text = ""
@@ -306,14 +307,14 @@ Partial Public Class frmFisItem
                 End If
                 SIPHARFIYTIP = cCARKART.CARSTKSATISFIYNO
 
-            ElseIf GCFLAG = typGirisCikisFlag.Giris And Trim(cCARKART.CARSTKALISFIYNO) <> "" Then
+            ElseIf GCFLAG = typGirisCikisFlag.Giris And Trim(cCARKART.CARSTKALISFIYNO) <> "" And Not (MAINIADE = typNormalIade.Iade And Trim(cCARKART.CARSTKSATISFIYNO) <> "") Then
                 cFIYAT = GetStokFiyat(cSTKKART.STKKOD, GCFLAG, "", cCARKART.CARSTKALISFIYNO)
                 If cFIYAT.STKFIYKDVFLAG = 1 Then
                     If Trim(cFIYAT.STKFIYDOVKOD) <> "" Then
                         txtDOVIZLIFIYAT.Text = cFIYAT.STKFIYTUTAR / ((dbKDVOran / 100) + 1)
                         lblDOVIZKODU.Text = cFIYAT.STKFIYDOVKOD
                         lblDOVIZTURU.Text = cFIYAT.STKFIYDOVTUR
-                        txtFIYAT.Text = CDbl(cFIYAT.STKFIYTUTAR) * GetDovizKuru(cFIYAT.STKFIYDOVKOD, cFIYAT.STKFIYDOVTUR)
+                        txtFIYAT.Text = CDbl(cFIYAT.STKFIYTUTAR) / ((dbKDVOran / 100) + 1) * GetDovizKuru(cFIYAT.STKFIYDOVKOD, cFIYAT.STKFIYDOVTUR)
                     Else
                         txtFIYAT.Text = cFIYAT.STKFIYTUTAR / ((dbKDVOran / 100) + 1)
                         txtDOVIZLIFIYAT.Text = ""
@@ -335,15 +336,15 @@ Partial Public Class frmFisItem
                 End If
                 SIPHARFIYTIP = cCARKART.CARSTKALISFIYNO
             ElseIf GCFLAG = typGirisCikisFlag.Giris And Trim(cCARKART.CARSTKSATISFIYNO) <> "" And MAINIADE = typNormalIade.Iade Then
-                ' Reached only on return entry slips whose customer has no purchase list number,
-                ' because a purchase list number is caught by the branch above.
+                ' Return entry slips take the sales list, even when the customer also has a
+                ' purchase list number.
                 cFIYAT = GetStokFiyat(cSTKKART.STKKOD, GCFLAG, "", cCARKART.CARSTKSATISFIYNO)
                 If cFIYAT.STKFIYKDVFLAG = 1 Then
                     If Trim(cFIYAT.STKFIYDOVKOD) <> "" Then
                         txtDOVIZLIFIYAT.Text = cFIYAT.STKFIYTUTAR / ((dbKDVOran / 100) + 1)
                         lblDOVIZKODU.Text = cFIYAT.STKFIYDOVKOD
                         lblDOVIZTURU.Text = cFIYAT.STKFIYDOVTUR
-                        txtFIYAT.Text = CDbl(cFIYAT.STKFIYTUTAR) * GetDovizKuru(cFIYAT.STKFIYDOVKOD, cFIYAT.STKFIYDOVTUR)
+                        txtFIYAT.Text = CDbl(cFIYAT.STKFIYTUTAR) / ((dbKDVOran / 100) + 1) * GetDovizKuru(cFIYAT.STKFIYDOVKOD, cFIYAT.STKFIYDOVTUR)
                     Else
                         txtFIYAT.Text = cFIYAT.STKFIYTUTAR / ((dbKDVOran / 100) + 1)
                         txtDOVIZLIFIYAT.Text = ""
@@ -365,15 +366,15 @@ Partial Public Class frmFisItem
                 End If
                 SIPHARFIYTIP = cCARKART.CARSTKSATISFIYNO
             ElseIf GCFLAG = typGirisCikisFlag.Cikis And Trim(cCARKART.CARSTKALISFIYNO) <> "" And MAINIADE = typNormalIade.Iade Then
-                ' Reached only on return exit slips whose customer has no sales list number,
-                ' because a sales list number is caught by the earlier exit branch.
+                ' Return exit slips take the purchase list, even when the customer also has a
+                ' sales list number.
                 cFIYAT = GetStokFiyat(cSTKKART.STKKOD, GCFLAG, "", cCARKART.CARSTKALISFIYNO)
                 If cFIYAT.STKFIYKDVFLAG = 1 Then
                     If Trim(cFIYAT.STKFIYDOVKOD) <> "" Then
                         txtDOVIZLIFIYAT.Text = cFIYAT.STKFIYTUTAR / ((dbKDVOran / 100) + 1)
                         lblDOVIZKODU.Text = cFIYAT.STKFIYDOVKOD
                         lblDOVIZTURU.Text = cFIYAT.STKFIYDOVTUR
-                        txtFIYAT.Text = CDbl(cFIYAT.STKFIYTUTAR) * GetDovizKuru(cFIYAT.STKFIYDOVKOD, cFIYAT.STKFIYDOVTUR)
+                        txtFIYAT.Text = CDbl(cFIYAT.STKFIYTUTAR) / ((dbKDVOran / 100) + 1) * GetDovizKuru(cFIYAT.STKFIYDOVKOD, cFIYAT.STKFIYDOVTUR)
                     Else
                         txtFIYAT.Text = cFIYAT.STKFIYTUTAR / ((dbKDVOran / 100) + 1)
                         txtDOVIZLIFIYAT.Text = ""
@@ -402,7 +403,7 @@ Partial Public Class frmFisItem
                         txtDOVIZLIFIYAT.Text = cFIYAT.STKFIYTUTAR / ((dbKDVOran / 100) + 1)
                         lblDOVIZKODU.Text = cFIYAT.STKFIYDOVKOD
                         lblDOVIZTURU.Text = cFIYAT.STKFIYDOVTUR
-                        txtFIYAT.Text = CDbl(cFIYAT.STKFIYTUTAR) * GetDovizKuru(cFIYAT.STKFIYDOVKOD, cFIYAT.STKFIYDOVTUR)
+                        txtFIYAT.Text = CDbl(cFIYAT.STKFIYTUTAR) / ((dbKDVOran / 100) + 1) * GetDovizKuru(cFIYAT.STKFIYDOVKOD, cFIYAT.STKFIYDOVTUR)
                     Else
                         txtFIYAT.Text = cFIYAT.STKFIYTUTAR / ((dbKDVOran / 100) + 1)
                         txtDOVIZLIFIYAT.Text = ""
@@ -480,6 +481,7 @@ Partial Public Class frmFisItem
                     End If
                     ObjectOnlineReader.Close()
                     cmdOnlineBarkod.Dispose()
+                    If Not bFormEdit Then StopDBConn()
                 End If
                 txtMIKTAR.Text = CStr(dMikKatSayi)
             Else
