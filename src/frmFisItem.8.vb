@@ -122,11 +122,11 @@ vbErrHandler:
     Private Sub txtFIYAT_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtFIYAT.KeyPress
         On Error GoTo vbErrHandler
 
-        ' Only characters equal to the typed key are replaced with WhatToUseDecimalPointer(). For
-        ' example, pressing "." on "12.5" rewrites that existing ".". e.Handled is not set, so the
-        ' pressed key is still inserted afterwards.
+        ' The typed key is inserted at the caret as WhatToUseDecimalPointer(), replacing any
+        ' selection. e.Handled is set, so the pressed key itself is not inserted afterwards.
         If e.KeyChar = "." Or e.KeyChar = "," Then
-            txtFIYAT.Text = Replace(txtFIYAT.Text, CType(e.KeyChar, String), WhatToUseDecimalPointer())
+            txtFIYAT.SelectedText = WhatToUseDecimalPointer()
+            e.Handled = True
         End If
 
         Exit Sub
