@@ -93,6 +93,9 @@ Partial Public Class frmFisItem
 ' quantity step.
 CariFiyatGiris: If cCARFIYAT.CARFIYTUTAR <> 0 Then GoTo 1855 Else GoTo 1858
 1855:           txtFIYAT.Text = cCARFIYAT.CARFIYTUTAR
+                txtDOVIZLIFIYAT.Text = ""
+                lblDOVIZKODU.Text = ""
+                lblDOVIZTURU.Text = ""
 
                 GoTo 2160
 1858:           cSTKFIYAT = GetStokFiyat(cSTKKART.STKKOD, GCFLAG, "", cCARFIYAT.CARFIYNO)
@@ -104,9 +107,9 @@ CariFiyatGiris: If cCARFIYAT.CARFIYTUTAR <> 0 Then GoTo 1855 Else GoTo 1858
 1862:           txtDOVIZLIFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((d / 100) + 1)
                 lblDOVIZKODU.Text = cSTKFIYAT.STKFIYDOVKOD
                 lblDOVIZTURU.Text = cSTKFIYAT.STKFIYDOVTUR
-                ' The local price is the stored amount times the rate for its currency code and
+                ' The local price is the amount without VAT times the rate for its currency code and
                 ' type. For example, 10 at a rate of 30 gives 300.
-                txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR * GetDovizKuru(cSTKFIYAT.STKFIYDOVKOD, cSTKFIYAT.STKFIYDOVTUR)
+                txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((d / 100) + 1) * GetDovizKuru(cSTKFIYAT.STKFIYDOVKOD, cSTKFIYAT.STKFIYDOVTUR)
                 GoTo 1880
 1864:           txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((d / 100) + 1)
                 txtDOVIZLIFIYAT.Text = ""
@@ -130,8 +133,9 @@ CariFiyatGiris: If cCARFIYAT.CARFIYTUTAR <> 0 Then GoTo 1855 Else GoTo 1858
 1880:           SIPHARFIYTIP = cCARFIYAT.CARFIYNO
                 GoTo 2160
 1900:
-                ' Without a usable customer price, an exit uses the customer's sale price list.
-                If (GCFLAG = typGirisCikisFlag.Cikis) And (Trim(cCARKART.CARSTKSATISFIYNO) <> "") Then GoTo OnlineFiyatGenel1 Else GoTo 1950
+                ' Without a usable customer price, an exit uses the customer's sale price list,
+                ' except a return that the purchase list below takes.
+                If (GCFLAG = typGirisCikisFlag.Cikis) And (Trim(cCARKART.CARSTKSATISFIYNO) <> "") And Not (MAINIADE = typNormalIade.Iade And Trim(cCARKART.CARSTKALISFIYNO) <> "") Then GoTo OnlineFiyatGenel1 Else GoTo 1950
 
 OnlineFiyatGenel1:
                 cSTKFIYAT = GetStokFiyat(cSTKKART.STKKOD, GCFLAG, "", cCARKART.CARSTKSATISFIYNO)
@@ -140,7 +144,7 @@ OnlineFiyatGenel1:
 1912:           txtDOVIZLIFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((d / 100) + 1)
                 lblDOVIZKODU.Text = cSTKFIYAT.STKFIYDOVKOD
                 lblDOVIZTURU.Text = cSTKFIYAT.STKFIYDOVTUR
-                txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR * GetDovizKuru(cSTKFIYAT.STKFIYDOVKOD, cSTKFIYAT.STKFIYDOVTUR)
+                txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((d / 100) + 1) * GetDovizKuru(cSTKFIYAT.STKFIYDOVKOD, cSTKFIYAT.STKFIYDOVTUR)
                 GoTo 1930
 1914:           txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((d / 100) + 1)
                 txtDOVIZLIFIYAT.Text = ""
@@ -165,9 +169,9 @@ OnlineFiyatGenel1:
 
                 'giriş alış
 1950:
-                ' An entry uses the customer's purchase price list. This is checked before the
-                ' return rule below.
-                If (GCFLAG = typGirisCikisFlag.Giris) And (Trim(cCARKART.CARSTKALISFIYNO) <> "") Then GoTo OnlineFiyatGenel2 Else GoTo 2000
+                ' An entry uses the customer's purchase price list, except a return that the
+                ' sales list below takes.
+                If (GCFLAG = typGirisCikisFlag.Giris) And (Trim(cCARKART.CARSTKALISFIYNO) <> "") And Not (MAINIADE = typNormalIade.Iade And Trim(cCARKART.CARSTKSATISFIYNO) <> "") Then GoTo OnlineFiyatGenel2 Else GoTo 2000
 
 OnlineFiyatGenel2:
 
@@ -177,7 +181,7 @@ OnlineFiyatGenel2:
 1962:           txtDOVIZLIFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((d / 100) + 1)
                 lblDOVIZKODU.Text = cSTKFIYAT.STKFIYDOVKOD
                 lblDOVIZTURU.Text = cSTKFIYAT.STKFIYDOVTUR
-                txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR * GetDovizKuru(cSTKFIYAT.STKFIYDOVKOD, cSTKFIYAT.STKFIYDOVTUR)
+                txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((d / 100) + 1) * GetDovizKuru(cSTKFIYAT.STKFIYDOVKOD, cSTKFIYAT.STKFIYDOVTUR)
                 GoTo 1980
 1964:           txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((d / 100) + 1)
                 txtDOVIZLIFIYAT.Text = ""
@@ -201,8 +205,8 @@ OnlineFiyatGenel2:
 
 
 2000:
-                ' An entry return uses the sale list only when the customer has no purchase list,
-                ' because the check above already takes every entry that has one.
+                ' An entry return uses the sale list, even when the customer also has a purchase
+                ' list.
                 If (GCFLAG = typGirisCikisFlag.Giris) And (Trim(cCARKART.CARSTKSATISFIYNO) <> "") And MAINIADE = typNormalIade.Iade Then GoTo OnlineFiyatGenel3 Else GoTo 2050
 
 OnlineFiyatGenel3:
@@ -213,7 +217,7 @@ OnlineFiyatGenel3:
 2012:           txtDOVIZLIFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((d / 100) + 1)
                 lblDOVIZKODU.Text = cSTKFIYAT.STKFIYDOVKOD
                 lblDOVIZTURU.Text = cSTKFIYAT.STKFIYDOVTUR
-                txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR * GetDovizKuru(cSTKFIYAT.STKFIYDOVKOD, cSTKFIYAT.STKFIYDOVTUR)
+                txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((d / 100) + 1) * GetDovizKuru(cSTKFIYAT.STKFIYDOVKOD, cSTKFIYAT.STKFIYDOVTUR)
                 GoTo 2030
 2014:           txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((d / 100) + 1)
                 txtDOVIZLIFIYAT.Text = ""
@@ -237,8 +241,8 @@ OnlineFiyatGenel3:
 
                 'iade burada çıkış alış sorgulanacak
 2050:
-                ' An exit return uses the purchase list only when the customer has no sale list,
-                ' because the exit check above already takes those.
+                ' An exit return uses the purchase list, even when the customer also has a sale
+                ' list.
                 If (GCFLAG = typGirisCikisFlag.Cikis) And (Trim(cCARKART.CARSTKALISFIYNO) <> "") And MAINIADE = typNormalIade.Iade Then GoTo OnlineFiyatGenel4 Else GoTo 2100
 
 OnlineFiyatGenel4:
@@ -248,7 +252,7 @@ OnlineFiyatGenel4:
 2062:           txtDOVIZLIFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((d / 100) + 1)
                 lblDOVIZKODU.Text = cSTKFIYAT.STKFIYDOVKOD
                 lblDOVIZTURU.Text = cSTKFIYAT.STKFIYDOVTUR
-                txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR * GetDovizKuru(cSTKFIYAT.STKFIYDOVKOD, cSTKFIYAT.STKFIYDOVTUR)
+                txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((d / 100) + 1) * GetDovizKuru(cSTKFIYAT.STKFIYDOVKOD, cSTKFIYAT.STKFIYDOVTUR)
                 GoTo 2080
 2064:           txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((d / 100) + 1)
                 txtDOVIZLIFIYAT.Text = ""
@@ -281,7 +285,7 @@ OnlineFiyatGenel4:
 2112:           txtDOVIZLIFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((d / 100) + 1)
                 lblDOVIZKODU.Text = cSTKFIYAT.STKFIYDOVKOD
                 lblDOVIZTURU.Text = cSTKFIYAT.STKFIYDOVTUR
-                txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR * GetDovizKuru(cSTKFIYAT.STKFIYDOVKOD, cSTKFIYAT.STKFIYDOVTUR)
+                txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((d / 100) + 1) * GetDovizKuru(cSTKFIYAT.STKFIYDOVKOD, cSTKFIYAT.STKFIYDOVTUR)
                 GoTo 2130
 2114:           txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((d / 100) + 1)
                 txtDOVIZLIFIYAT.Text = ""
@@ -337,6 +341,8 @@ Exit Sub
 
 Hata_Renamed:
         MsgBox("(btnStokSelect_Click) Hata:" & Err.Number & "-" & Err.Description)
+        If frm IsNot Nothing Then frm.Dispose()
+        bNoAction = False
     End Sub
 
 
