@@ -170,6 +170,7 @@ Partial Public Class frmFisTipSelect
 ' again, and the dialog still opens with whatever rows were added before the error.
 hata:
         If Not dtr Is Nothing Then dtr.Close()
+        If Not cmd Is Nothing Then cmd.Dispose()
         MsgBox("HATA(FormLoad): " & Err().Number & " " & Err().Description)
 
     End Sub
