@@ -137,6 +137,7 @@ hata_:
         Dim sSQL As String
         Dim wSTKFIYAT As String = ""
         Dim wSTKFATHAR As String = ""
+        Dim bConnFlag As Boolean = False
 
         ' While this is True, the Closing handler refuses to close the form.
         bListing = True
@@ -169,7 +170,6 @@ hata_:
 
         Else
 
-            Dim bConnFlag As Boolean = False
             If StartDBConn() = False Then
                 MsgBox("Uzak sunucu bağlantısı yapılamadı!", MsgBoxStyle.Information)
                 GoTo cikis_
@@ -192,14 +192,15 @@ hata_:
             cmd.Connection = dbConn
             sSQL = "SELECT TOP 1 FATHARNETFIYAT FROM FATHAR " & _
                   " WHERE FATHARTIPI = 1 AND FATHARGCFLAG = 1 " & wSTKFATHAR & _
-                  " ORDER BY FATHARTAR,FATHARREFNO DESC"
+                  " ORDER BY FATHARTAR DESC,FATHARREFNO DESC"
             cmd.CommandText = sSQL
             cmd.Parameters.Add(New SqlClient.SqlParameter("@STKKOD", If(STKKOD, "")))
             ' Only purchase lines with type 1 and flag 1 for this stock code count, and the first
             ' row of the ordered result is shown.
             lblSonAlisFiyati.Text = Format(IfDBNull(cmd.ExecuteScalar, 0), PARA_FORMAT)
 
-            If bConnFlag = False Then
+            If bConnFlag = True Then
+                bConnFlag = False
                 StopDBConn()
             End If
         End If
@@ -216,6 +217,10 @@ cikis_:
 ' The flag is cleared here too, so the form can still close after an error.
 hata_:
         bListing = False
+        If bConnFlag = True Then
+            bConnFlag = False
+            StopDBConn()
+        End If
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
     End Sub
 
