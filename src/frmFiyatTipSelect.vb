@@ -144,7 +144,7 @@ ehInitialize_DataGrid:
             Dim dtAdpt As New SqlClient.SqlDataAdapter(sSQL, dbConn)
             dtAdpt.Fill(dt)
 
-            If bConnOpened = False Then
+            If bConnOpened = True Then
                 StopDBConn()
             End If
         End If
