@@ -557,6 +557,7 @@ ZENDARIA_MASTER_KDVKISIM:
         txtState.Text = "ZENDARIA_MASTER..KDVKISIM ..." & vbCrLf & txtState.Text
         Application.DoEvents()
         clsKDVKISIM.Download_All_FromServer()
+        bTableProsessing = False
         Application.DoEvents()
         If bStopProses = True Then GoTo L43
 
@@ -912,7 +913,7 @@ PARTI:
 
         If StartDBConn() = False Then
             MsgBox("Uzak sunucu bağlantısı yapılamadı!", MsgBoxStyle.Information)
-            Exit Sub
+            GoTo L41
         End If
         ' All code and type pairs are read into a list first and the reader is closed, because
         ' each pair needs a second query on the same connection. That connection cannot serve a
@@ -1500,6 +1501,7 @@ L1:
     End Sub
 
     Private Sub cmdDepoStoguIndir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDepoStoguIndir.Click
+        On Error GoTo L0
         Dim clsDEPSTKKART As clsDEPSTKKART = New clsDEPSTKKART(False)
         Dim Counter As Integer
         Dim ArrDEPOKODKisit As ArrayList
@@ -1530,6 +1532,12 @@ L1:
         ProgressBar1.Value = 0
         EnableControls()
         Application.DoEvents()
+        Exit Sub
+L0:
+        Timer1.Enabled = False
+        ProgressBar1.Value = 0
+        EnableControls()
+        MsgBox("(cmdDepoStoguIndir) Hata:" & Err.Number & "-" & Err.Description, MsgBoxStyle.OkOnly)
     End Sub
 
     ''' <summary>
@@ -1646,6 +1654,7 @@ L0:
 
         Return True
 L0:
+        If Not sqlCompact Is Nothing Then sqlCompact.Dispose()
         DBServis = False
         If bShowError = True Then
             MsgBox("DBServis işlemi sırasında hata oluştu. " & Err.Number & "-" & Err.Description, MsgBoxStyle.OkOnly)
