@@ -25,6 +25,7 @@ Partial Public Class frmInputPanel
     ''' </summary>
     Public Sub FormInput()
         txtValue.Text = Value
+        bFiyatSeparator = InStr(txtValue.Text, OndalikAyrac) > 0
         bIlktus = True
         ShowDialog()
     End Sub
@@ -47,6 +48,7 @@ Partial Public Class frmInputPanel
             If Not sKey = "SIL" And Not sKey = "." Then
                 'Sil basıldığında  ve işlem girişinde . basılınca text silinmesin!
                 txtValue.Text = ""
+                bFiyatSeparator = False
             End If
         End If
 
