@@ -47,6 +47,7 @@ Public Class frmIrsaliyeler
         Dim rCmd As New SqlCeCommand, l As Long, i As Integer
         Dim arrList As New ArrayList
         Dim lstItem As ListViewItem
+        Dim lwEski As ListView
         ' If no saved layout exists yet, one is created from the current list before its indexes
         ' are read.
         If IsListExists(ListDesignIrsaliye) = False Then
@@ -60,8 +61,10 @@ Public Class frmIrsaliyeler
         ' lwList is reassigned to the ListView that GetListView returns, and the next line adds it
         ' to the form. The button handlers read FocusedItem from whatever control lwList holds
         ' after this.
+        lwEski = lwList
         lwList = GetListView(ListDesignIrsaliye, lwList.Left, lwList.Top, lwList.Width, lwList.Height, True, System.Windows.Forms.ColumnHeaderStyle.Nonclickable)
         Me.Controls.Add(lwList)
+        Me.Controls.Remove(lwEski) : lwEski.Dispose()
 
         rCmd.Connection = dbConnCE
         ' The INNER JOIN means a note whose IRSFISTIPI has no matching tbIRSFISTIP row does not
@@ -141,6 +144,7 @@ HataYakala:
                     ' dispose it.
                     If Not SendCariToServer() Then .Dispose() : GoTo HataYakala
                     If Not Send_tbIRSFIS() Then .Dispose() : GoTo HataYakala
+                    StopDBConn()
                 End If
                 RefreshList()
             End If
@@ -148,6 +152,7 @@ HataYakala:
         End With
         Exit Sub
 HataYakala:
+        If bConn Then StopDBConn()
         RefreshList()
         MsgBox("Veriler gönderilemedi!", MsgBoxStyle.Information)
 
