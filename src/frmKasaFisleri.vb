@@ -359,6 +359,12 @@ L0:
 
 L0:
         bRet = False
+        If Not sqldr Is Nothing Then
+            sqldr.Close()
+        End If
+        If Not sqlcmd Is Nothing Then
+            sqlcmd.Dispose()
+        End If
         MsgBox("(Send_KasaFisleri) Hata:" & CStr(Err.Number) & "-" & Err.Description)
         Return bRet
     End Function
