@@ -49,7 +49,7 @@ Public Class frmListeTasarimEskiStil
                 .Connection = dbConnCE
                 ' Index 0 is the ID row written by ListeSira. It is left out so that column cannot
                 ' be moved.
-                .CommandText = "SELECT nColumnWidth,nColumnIndex,sColumnName FROM tbLists WHERE sListName = @sListName AND nColumnIndex <>0"
+                .CommandText = "SELECT nColumnWidth,nColumnIndex,sColumnName FROM tbLists WHERE sListName = @sListName AND nColumnIndex <>0 ORDER BY nColumnPosition"
                 .Parameters.AddWithValue("@sListName", If(ListName, ""))
                 Dim dbReader As SqlServerCe.SqlCeDataReader = .ExecuteReader
                 Dim ListViewItem As ListViewItem
