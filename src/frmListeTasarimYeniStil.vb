@@ -36,17 +36,19 @@ Partial Public Class frmListeTasarimYeniStil
         Dim ColumnProperty As New clsDataGridColumns
         Dim lwItem As System.Windows.Forms.ListViewItem
 
+        Dim cmd As SqlCeCommand = Nothing
+        Dim drCmd As SqlCeDataReader = Nothing
         If IsDataGridListExists(ListName) = True Then
-            Dim cmd As New SqlCeCommand
+            cmd = New SqlCeCommand
             With cmd
                 .Connection = dbConnCE
 
                 .CommandText = "SELECT nColumnWidth,sMappingName,sHeaderText,bVisible,sType FROM tbDataGridColumnLists " & _
-                                "WHERE sListName = @sListName AND sMappingName <>'ID'"
+                                "WHERE sListName = @sListName AND sMappingName <>'ID' ORDER BY nColumnPosition"
                 ' A Nothing list name is matched as an empty string, the same way ListeSira stores
                 ' it.
                 .Parameters.AddWithValue("@sListName", If(ListName, ""))
-                Dim drCmd As SqlCeDataReader = .ExecuteReader
+                drCmd = .ExecuteReader
 
                 While drCmd.Read = True
                     lwItem = New System.Windows.Forms.ListViewItem
@@ -93,6 +95,13 @@ Partial Public Class frmListeTasarimYeniStil
 ' Any load error shows this message, the dialog is never shown, and Result stays Cancel.
 L1:
         MsgBox("HATA:(FormShow): " & Err.Number & " " & Err.Description)
+        If drCmd IsNot Nothing AndAlso Not drCmd.IsClosed Then
+            drCmd.Close()
+            drCmd.Dispose()
+        End If
+        If cmd IsNot Nothing Then
+            cmd.Dispose()
+        End If
     End Function
 
     Private Sub cmdUp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdUp.Click
