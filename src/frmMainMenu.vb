@@ -382,7 +382,9 @@ errHand:    MsgBox("Hata:" & Err.Number & "-" & Err.Description)
     End Sub
 
     Private Sub btnInternetAc_pClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnInternetAc.pClick
-        InternetAc(sRegisterInformation)
+        If InternetAc(sRegisterInformation) = False Then
+            MsgBox("Bağlantı başarısız!!!")
+        End If
     End Sub
 
     ''' <summary>
