@@ -39,31 +39,31 @@ HATA:
         Dim Sayi As Integer
         Dim sqlCmd As SqlClient.SqlCommand
         Dim sqlCmdCE As SqlCeCommand
+        Dim bDBOpen As Boolean = True
+        If txtPARTIKOD.Text = "" Then
+            MsgBox("Lütfen parti kodunu giriniz!", MsgBoxStyle.Information)
+            Exit Function
+        End If
         ' Zero checks and saves in the local tbPARTI table; any other value uses the remote PARTI
         ' table.
         If (bOnlineStokKart = 0) Then
             sqlCmdCE = New SqlCeCommand
             sqlCmdCE.Connection = dbConnCE
             sqlCmdCE.CommandText = "SELECT COUNT(*) FROM tbPARTI " & _
-                "WHERE (PARTIKOD = @PARTIKOD" & " OR " & _
-                "PARTIKOD ='')"
+                "WHERE PARTIKOD = @PARTIKOD"
             sqlCmdCE.Parameters.Add(New SqlCeParameter("@PARTIKOD", txtPARTIKOD.Text))
             Sayi = IfDBNull(sqlCmdCE.ExecuteScalar(), 0)
         Else
-            Dim bDBOpen As Boolean
-            bDBOpen = False
+            bDBOpen = (dbConn IsNot Nothing AndAlso dbConn.State = System.Data.ConnectionState.Open)
             If Not StartDBConn() Then
                 MsgBox("Uzak sunucu bağlantısı yapılamadı!", MsgBoxStyle.Information)
                 ' No server connection means no save, and the form stays open.
                 Exit Function
-            Else
-                bDBOpen = True
             End If
             sqlCmd = New SqlClient.SqlCommand
             sqlCmd.Connection = dbConn
             sqlCmd.CommandText = "SELECT COUNT(*) FROM PARTI " & _
-                "WHERE (PARTIKOD = @PARTIKOD" & " OR " & _
-                "PARTIKOD ='')"
+                "WHERE PARTIKOD = @PARTIKOD"
             sqlCmd.Parameters.Add(New SqlClient.SqlParameter("@PARTIKOD", txtPARTIKOD.Text))
             Sayi = IfDBNull(sqlCmd.ExecuteScalar(), 0)
             If Not bDBOpen Then StopDBConn()
@@ -105,5 +105,6 @@ HATA:
         Return True
 HATA:
         MsgBox("HATA(Kaydet): " & Err.Number & " " & Err.Description, MsgBoxStyle.OkOnly)
+        If Not bDBOpen AndAlso dbConn IsNot Nothing AndAlso dbConn.State <> System.Data.ConnectionState.Closed Then StopDBConn()
     End Function
 End Class
