@@ -84,6 +84,7 @@ errHandle:
   Private Sub RefreshList()
     On Error GoTo errHandle
     Dim sSQL As String = ""
+    Dim bOnlineStarted As Boolean = False
     bListing = True
     ' Clearing the rows lets the list be reloaded after a new lot without duplicate rows.
     Me.dt.Rows.Clear()
@@ -104,7 +105,6 @@ errHandle:
       adp.SelectCommand.Parameters.Add(New SqlServerCe.SqlCeParameter("@PARTIKAYKOD", If(STKKOD, "")))
       adp.Fill(dt)
     Else
-      Dim bOnlineStarted As Boolean = False
       If StartDBConn() = False Then
         MsgBox("Uzak sunucu bağlantısı yapılamadı!", MsgBoxStyle.Information)
         Exit Sub
@@ -116,7 +116,10 @@ errHandle:
       Dim adp As New SqlClient.SqlDataAdapter(sSQL_SELECT, dbConn)
       adp.SelectCommand.Parameters.Add(New SqlClient.SqlParameter("@PARTIKAYKOD", If(STKKOD, "")))
       adp.Fill(dt)
-      If bOnlineStarted = False Then StopDBConn()
+      If bOnlineStarted Then
+        StopDBConn()
+        bOnlineStarted = False
+      End If
     End If
     Me.dgList.DataSource = dt
 errExit:
@@ -124,6 +127,7 @@ errExit:
     Exit Sub
 errHandle:
     bListing = False
+    If bOnlineStarted Then StopDBConn()
     MsgBox("Hata:" & Err.Number & "-" & Err.Description, 0)
   End Sub
 
