@@ -195,6 +195,8 @@ Err_Renamed:
         Dim rdr As SqlCeDataReader
         Dim Dizayn_ismi As String
         Dim Son_degistirme_tarihi As DateTime
+        Dim Tx As SqlCeTransaction
+        Dim Tarihler As New System.Collections.Generic.Dictionary(Of String, DateTime)
 
         Kayit_Varmi = False
 
@@ -202,28 +204,29 @@ Err_Renamed:
             .Connection = dbConnCE
             .CommandText = "SELECT prn_dizayn_adi,prn_lastup_date FROM tbPrintDesigns WHERE prn_ana_evrak_turu = " & Me.ana_evrak_turu & ""
 
+            Tx = dbConnCE.BeginTransaction()
+            .Transaction = Tx
             rdr = .ExecuteReader
+            While rdr.Read
+                Dizayn_ismi = IfDBNull(rdr("prn_dizayn_adi"), "")
+                Son_degistirme_tarihi = IfDBNull(rdr("prn_lastup_date"), 0)
+                If Not Tarihler.ContainsKey(Dizayn_ismi) Then Tarihler.Add(Dizayn_ismi, Son_degistirme_tarihi)
+            End While
+            rdr.Close()
 
-            ' Every row for this document type is deleted and rebuilt from the list. The reader
-            ' above was opened before this delete, and the loop below takes the old dates from it.
+            ' Every row for this document type is deleted and rebuilt from the list. The old dates
+            ' were read into memory above, before this delete.
             .CommandText = "DELETE FROM tbPrintDesigns WHERE prn_ana_evrak_turu = " & Me.ana_evrak_turu & ""
             .ExecuteNonQuery()
 
             For i = 0 To Me.lwList.Items.Count - 1
-                ' The reader only moves forward, so each item is matched against the rows not yet
-                ' read by earlier items.
-                While rdr.Read
-                    Dizayn_ismi = IfDBNull(rdr("prn_dizayn_adi"), "")
-                    Son_degistirme_tarihi = IfDBNull(rdr("prn_lastup_date"), 0)
-
-                    If Me.lwList.Items(i).SubItems(1).Text = Dizayn_ismi Then
-                        Kayit_Varmi = True
-                        Exit While
-                    End If
-                End While
+                ' Each item is matched against all rows read above, in any order.
+                Kayit_Varmi = Tarihler.ContainsKey(Me.lwList.Items(i).SubItems(1).Text)
 
                 If Kayit_Varmi Then
                     Kayit_Varmi = False
+                    Dizayn_ismi = Me.lwList.Items(i).SubItems(1).Text
+                    Son_degistirme_tarihi = Tarihler(Dizayn_ismi)
                 Else
                     Dizayn_ismi = Me.lwList.Items(i).SubItems(1).Text
                     ' Names with no matching row get 1 Jan 1900 as their last update date.
@@ -245,6 +248,8 @@ Err_Renamed:
             rdr.Dispose()
             rdr.Dispose()
 
+            Tx.Commit()
+            Tx = Nothing
             .Dispose()
         End With
 
@@ -257,6 +262,9 @@ Err_Renamed:
         End If
         If Not IsNothing(rdr) Then
             rdr.Close()
+        End If
+        If Not IsNothing(Tx) Then
+            Tx.Rollback()
         End If
         MsgBox("(Kaydet) HATA:" & Err.Number & " " & Err.Description)
     End Function
@@ -282,6 +290,7 @@ Err_Renamed:
         ' ReportName has a row in tbPrintDesigns.
         If Not IsReportSaved(Me.ReportName) Then
             Call Kaydet()
+            If Not IsReportSaved(Me.ReportName) Then Exit Sub
         End If
 
         Me.Result = MsgBoxResult.Ok
