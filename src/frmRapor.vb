@@ -315,6 +315,7 @@ hata:
         End With
 
         da.Dispose()
+        cm.Dispose()
 
         ' The label is written only after the grid query has been built. GunSonuSatisQuery reads
         ' lblToplam.Text back into its GENTOPLAM column, so the grid's rows carry the label's
@@ -322,6 +323,8 @@ hata:
         lblToplam.Text = Format(dToplamTutar, PARA_FORMAT)
         Exit Sub
 hata:
+        If Not da Is Nothing Then da.Dispose()
+        If Not cm Is Nothing Then cm.Dispose()
         MsgBox("(RefreshList) HATA: " & Err.Number & " " & Err.Description)
     End Sub
 
@@ -350,6 +353,7 @@ hata:
                     If .Result = MsgBoxResult.Ok Then
                         glb_sRptGunSonuSatisDokum = .ReportName
                     End If
+                    .Dispose()
                 End With
             End If
         ElseIf rapor = Raporlar.DepoStokDurum Then
@@ -361,6 +365,7 @@ hata:
                     If .Result = MsgBoxResult.Ok Then
                         glb_sRptDepoStokDokum = .ReportName
                     End If
+                    .Dispose()
                 End With
             End If
         End If
