@@ -175,6 +175,7 @@ HATA:
             ' Local orders with source 17 that are not yet transferred block the online list.
             ' Leaving here skips ShowDialog, so Result stays Cancel.
             Dim nEvrakCount As Long = CInt(cmd.ExecuteScalar)
+            cmd.Dispose()
             If nEvrakCount > 0 Then
                 MsgBox("Siparişseçebilmeniz için önce gönderilmemiş siparişleri göndermeniz gerekmektedir!", MsgBoxStyle.Information)
                 Exit Sub
