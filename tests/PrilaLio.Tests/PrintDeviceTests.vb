@@ -28,4 +28,37 @@ Public Class PrintDeviceTests
                    Assert.StartsWith("IRSALIYE A-42     " & vbCrLf & "S001  ELMA       " & vbCrLf & "S002  KIRAZ      " & vbCrLf & "SON" & vbCrLf, printed)
                End Sub)
     End Sub
+
+    ''' <summary>Printer: a design with group header and footer prints each group's header before its lines and its
+    ''' footer, from the group's own last line, after them.</summary>
+    <Fact>
+    Public Sub DocumentPrintedWithGroupBandsPrintsEachGroupsHeaderAndFooter()
+        Ui.Run(Sub()
+                   Dim dir = StartProgram()
+                   Dim ds As New DataSet
+                   ds.ReadXml(New StringReader(TemplateXml("", "[F2 ]", "", "GRP|1|Left|", "KOD|2|Left|")))
+                   With ds.Tables("Design").Rows(0)
+                       .Item("GroupHeader") = "GRUP [F1]" : .Item("GroupFooter") = "SON [F1] [F2 ]" : .Item("GroupFieldNo") = "1"
+                       .Item("GroupHeaderVisible") = "1" : .Item("GroupFooterVisible") = "1"
+                   End With
+                   File.WriteAllText(sProgramPath & "GRP.xml", ds.GetXml())
+                   For Each s In {"CREATE TABLE tbGrup (GRP NVARCHAR(10), KOD NVARCHAR(10))", "INSERT INTO tbGrup VALUES ('A', 'S1')",
+                                  "INSERT INTO tbGrup VALUES ('A', 'S2')", "INSERT INTO tbGrup VALUES ('B', 'S3')"}
+                       Sql(s)
+                   Next
+                   Environment.SetEnvironmentVariable("PRILA_DEVICE_OUT", Path.Combine(dir, "device-out"))
+                   Try
+                       glb_PrnUse = "COM" : sPrinterPort = "COM3" : glb_PrinterBaudRate = 9600 : glb_nPrintCount = 1
+                       Using c As New SqlCeCommand With {.CommandText = "SELECT GRP, KOD FROM tbGrup ORDER BY KOD", .Connection = dbConnCE}, rd = c.ExecuteReader(), f As New frmPrintPreview
+                           f.FormPrint("GRP", rd, True, False, False)
+                       End Using
+                   Finally
+                       Environment.SetEnvironmentVariable("PRILA_DEVICE_OUT", Nothing)
+                   End Try
+                   Assert.Empty(Messages)
+                   Dim printed = File.ReadAllText(Path.Combine(dir, "device-out", "COM3.txt"), Text.Encoding.GetEncoding(28591))
+                   Assert.StartsWith("GRUP A   " & vbCrLf & "S1   " & vbCrLf & "S2   " & vbCrLf & "SON A    S2   " & vbCrLf &
+                                     "GRUP B   " & vbCrLf & "S3   " & vbCrLf & "SON B    S3   " & vbCrLf, printed)
+               End Sub)
+    End Sub
 End Class
