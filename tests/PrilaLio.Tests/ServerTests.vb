@@ -161,6 +161,29 @@ Public Class ServerTests
                End Sub)
     End Sub
 
+    ''' <summary>An address that came from the server (module 0 there) and was edited on the handheld (bTransfer 3) is
+    ''' updated on the server with the next send, not added a second time.</summary>
+    <Fact>
+    Public Sub EditedAddressIsUpdatedOnTheServerNotAddedAgain()
+        Ui.Run(Sub()
+                   StartProgram()
+                   Using srv As New ServerStandIn()
+                       srv.PointProgramAtIt()
+                       srv.Exec("INSERT INTO ADRESLER (ADRMODUL, ADRKOD1, ADRITEMNO, ADRADRES1) VALUES (0, 'C1', 1, 'Eski Sok. 1')")
+                       With New clsADRESLER(False)
+                           .ADRKOD1 = "C1" : .ADRITEMNO = 1 : .ADRADRES1 = "Yeni Cad. 2" : .bTransfer = 3
+                           .Insert_Local()
+                       End With
+                       Assert.True(SendCariToServer())
+                       Assert.Empty(Messages)
+                       Assert.Equal("", srv.Errors)
+                       Assert.Equal(1, CInt(srv.Exec("SELECT COUNT(*) FROM ADRESLER WHERE ADRKOD1 = 'C1' AND ADRITEMNO = 1")))
+                       Assert.Equal("Yeni Cad. 2", srv.Exec("SELECT ADRADRES1 FROM ADRESLER WHERE ADRKOD1 = 'C1' AND ADRITEMNO = 1"))
+                       Assert.Equal(0, LocalScalar("SELECT COUNT(*) FROM tbADRESLER WHERE bTransfer <> 0"))
+                   End Using
+               End Sub)
+    End Sub
+
     ''' <summary>Issue 7: a stock-out slip made on the handheld is sent (Send_tbSTKFIS, after the server procedures are
     ''' set up as Sis. Gönder does): header and line are on the server under the next HARREFNO reference and the number
     ''' EVRAKNO gives, the procedures take the quantity off the stock card and the depot stock, the slip is marked sent.</summary>
