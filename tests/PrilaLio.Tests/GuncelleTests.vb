@@ -154,6 +154,61 @@ Public Class GuncelleTests
                End Sub, 300)
     End Sub
 
+    ''' <summary>DURDUR during the STKKART step: the resumed run goes on in the stock card table after its last card
+    ''' and brings the card added since.</summary>
+    <Fact>
+    Public Sub DownloadStoppedInTheStockCardStepResumesThere()
+        Ui.Run(Sub()
+                   StartProgram()
+                   Using srv As New ServerStandIn()
+                       srv.PointProgramAtIt()
+                       PutServerRows(srv)
+                       ClickInGuncelle(Function(g) g.btnTumunuIndir, True,
+                                       Sub(g, line)
+                                           If line.StartsWith("STKKART") Then g.btnDURDUR.PerformClick()
+                                       End Sub)
+                       Assert.Equal("16", modDatabase.GetSetting("DownServerTumKart", ""))
+
+                       srv.Exec("INSERT INTO STKKART (STKKOD, STKCINSI) VALUES ('S2', 'Sonra eklenen')")
+                       Messages.Clear()
+                       Answers.Enqueue(DialogResult.Yes)
+                       ClickInGuncelle(Function(g) g.btnTumunuIndir)
+                       Assert.Equal("Bir önceki güncelleme işlemi yarıda kesilmiş. Adım No: 16." & vbCrLf & "Kaldığı yerden devam etmek ister misiniz?",
+                                    String.Join(" | ", Messages))
+                       Assert.Contains("Güncelleme işlemi tamamlandı", State)
+                       Assert.Equal(1, LocalCount("SELECT COUNT(*) FROM tbSTKKART WHERE STKKOD = 'S1'"))
+                       Assert.Equal(1, LocalCount("SELECT COUNT(*) FROM tbSTKKART WHERE STKKOD = 'S2'"))
+                       Assert.Equal("", srv.Errors)
+                   End Using
+               End Sub, 300)
+    End Sub
+
+    ''' <summary>DURDUR during the STKFIYAT step: the resumed run fetches the last stock code's prices again and keeps
+    ''' one local row for each.</summary>
+    <Fact>
+    Public Sub DownloadStoppedInThePriceStepResumesWithoutDoublePrices()
+        Ui.Run(Sub()
+                   StartProgram()
+                   Using srv As New ServerStandIn()
+                       srv.PointProgramAtIt()
+                       PutServerRows(srv)
+                       ClickInGuncelle(Function(g) g.btnTumunuIndir, True,
+                                       Sub(g, line)
+                                           If line.StartsWith("STKFIYAT") Then g.btnDURDUR.PerformClick()
+                                       End Sub)
+                       Assert.Equal("24", modDatabase.GetSetting("DownServerTumKart", ""))
+
+                       Messages.Clear()
+                       Answers.Enqueue(DialogResult.Yes)
+                       ClickInGuncelle(Function(g) g.btnTumunuIndir)
+                       Assert.Contains("Güncelleme işlemi tamamlandı", State)
+                       Assert.Equal(1, LocalCount("SELECT COUNT(*) FROM tbSTKFIYAT WHERE STKFIYSTKKOD = 'S1' AND STKFIYTUTAR = 12.5"))
+                       Assert.Equal(1, LocalCount("SELECT COUNT(*) FROM tbSTKFIYAT"))
+                       Assert.Equal("", srv.Errors)
+                   End Using
+               End Sub, 300)
+    End Sub
+
     ''' <summary>Issue 7: after the trigger set-up of a download, a stock card changed on the server (and one added)
     ''' comes down with Değişenleri İndir.</summary>
     <Fact>
