@@ -209,6 +209,34 @@ Public Class GuncelleTests
                End Sub, 300)
     End Sub
 
+    ''' <summary>A full run stopped before the stock card step and then resumed rebuilds the stock cards: a card added
+    ''' on the server since the last full run comes down even when its code sorts below the local ones.</summary>
+    <Fact>
+    Public Sub FullDownloadResumedBeforeTheStockStepBringsEveryStockCard()
+        Ui.Run(Sub()
+                   StartProgram()
+                   Using srv As New ServerStandIn()
+                       srv.PointProgramAtIt()
+                       PutServerRows(srv)
+                       ClickInGuncelle(Function(g) g.btnTumunuIndir)
+                       Assert.Equal(1, LocalCount("SELECT COUNT(*) FROM tbSTKKART WHERE STKKOD = 'S1'"))
+
+                       srv.Exec("INSERT INTO STKKART (STKKOD, STKCINSI, STKCALFLAG) VALUES ('A1', 'Sonra eklenen', 1)")
+                       ClickInGuncelle(Function(g) g.btnTumunuIndir, True,
+                                       Sub(g, line)
+                                           If line.StartsWith("ISLEMTIP") Then g.btnDURDUR.PerformClick()
+                                       End Sub)
+                       Assert.Equal("3", modDatabase.GetSetting("DownServerTumKart", ""))
+                       Answers.Enqueue(DialogResult.Yes)
+                       ClickInGuncelle(Function(g) g.btnTumunuIndir)
+                       Assert.Contains("Güncelleme işlemi tamamlandı", State)
+                       Assert.Equal(1, LocalCount("SELECT COUNT(*) FROM tbSTKKART WHERE STKKOD = 'A1'"))
+                       Assert.Equal(1, LocalCount("SELECT COUNT(*) FROM tbSTKKART WHERE STKKOD = 'S1'"))
+                       Assert.Equal("", srv.Errors)
+                   End Using
+               End Sub, 300)
+    End Sub
+
     ''' <summary>Issue 7: after the trigger set-up of a download, a stock card changed on the server (and one added)
     ''' comes down with Değişenleri İndir.</summary>
     <Fact>
