@@ -98,6 +98,9 @@ Public Module Ui
     Private ReadOnly Steps As New Queue(Of KeyValuePair(Of String, Action(Of Form)))
     Private StepFailure As Exception
     Private LastTop As Form, TopSince As Date
+    ''' <summary>Forms whose step still runs (a click the program works on, letting messages through): the next step
+    ''' on the same form waits for it, as a user waits for the screen.</summary>
+    Private ReadOnly Busy As New HashSet(Of Form)
 
     Public Sub Go(formName As String, act As Action(Of Form))
         Steps.Enqueue(New KeyValuePair(Of String, Action(Of Form))(formName, act))
@@ -109,10 +112,11 @@ Public Module Ui
         Dim top As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) Not x.InvokeRequired AndAlso x.Visible)
         If top IsNot LastTop Then LastTop = top : TopSince = Date.Now
         If Date.Now < TopSince.AddMilliseconds(150) Then Return False
-        If f IsNot top OrElse Steps.Count = 0 OrElse Steps.Peek().Key <> f.GetType().Name Then Return False
+        If f IsNot top OrElse Steps.Count = 0 OrElse Steps.Peek().Key <> f.GetType().Name OrElse Busy.Contains(f) Then Return False
         Dim act = Steps.Dequeue().Value
         f.BeginInvoke(Sub()
                           Try
+                              Busy.Add(f)
                               act(f)
                           Catch ex As Exception
                               ' A failed step ends the run: the forms close, the test body sees the failure.
@@ -120,6 +124,8 @@ Public Module Ui
                               For Each o As Form In Application.OpenForms.Cast(Of Form).Reverse().ToList()
                                   If o.Modal Then o.Close()
                               Next
+                          Finally
+                              Busy.Remove(f)
                           End Try
                       End Sub)
         Return True
