@@ -187,8 +187,6 @@ Public Class clsDEPSTKKART
             Exit Function
         End If
 
-        bOK = True
-
         With cmd
             .Connection = dbConn
 
@@ -273,7 +271,6 @@ Public Class clsDEPSTKKART
             MsgBox("Uzak sunucu bağlantısı yapılamadı!")
             Exit Function
         End If
-        bOK = True
 
         With cmd
             .Connection = dbConn
@@ -341,7 +338,6 @@ Err_Renamed:
             MsgBox("Uzak sunucu bağlantısı yapılamadı!")
             Exit Function
         End If
-        bOK = True
         If bOnlyModified = False Then
             cmdLocal = New SqlServerCe.SqlCeCommand
             With cmdLocal

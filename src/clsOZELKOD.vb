@@ -208,8 +208,6 @@ Public Class clsOZELKOD
             Exit Function
         End If
 
-        bTransStart = True
-
         With cmd
             .Connection = dbConn
             .CommandText = "SELECT OZKODMODUL, OZKODKONU,OZKODITEMNO,OZKODKODU,OZKODACIKLAMA,dteEditDate" & _
@@ -267,8 +265,6 @@ Public Class clsOZELKOD
             MsgBox("Uzak sunucu bağlantısı yapılamadı!")
             Exit Function
         End If
-
-        bTransStart = True
 
         cmd.Connection = dbConn
         cmd.Connection = dbConn
@@ -345,8 +341,6 @@ herror:
             MsgBox("Uzak sunucu bağlantısı yapılamadı!")
             Exit Function
         End If
-
-        bTransStart = True
 
         cmdCE = New SqlServerCe.SqlCeCommand
         cmdCE.Connection = dbConnCE

@@ -326,8 +326,6 @@ hata:
         If StartDBConn() = False Then
             MsgBox("Uzak sunucu bağlantısı yapılamadı!", MsgBoxStyle.Information)
             Exit Function
-        Else
-            bConnInheader = True
         End If
 
         If bOnlyModified = False Then

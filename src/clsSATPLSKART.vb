@@ -334,13 +334,10 @@ ErrHandler:
         Download_All_FromServer = False
         bOnline = False
 
-        ' Opens the server connection whatever its current state. bOnline is True whenever
-        ' execution continues past this point.
+        ' Opens the server connection whatever its current state, and closes it at the end.
         If StartDBConn() = False Then
             MsgBox("Uzak sunucu bağlantısı yapılamadı!")
             Exit Function
-        Else
-            bOnline = True
         End If
 
         ' Full download. Every local row is removed before any server row is read.

@@ -345,13 +345,10 @@ Err_Renang:
 
         Dim sFilterEDT As String
 
-        ' StartDBConn is called unconditionally, and bOpenConnection ends up True on every path
-        ' that continues.
+        ' StartDBConn is called unconditionally, and the connection it opens is closed at the end.
         If StartDBConn() = False Then
             MsgBox("Uzak sunucu bağlantısı yapılamadı!")
             Exit Function
-        Else
-            bOpenConnection = True
         End If
 
         If bOnlyModified = False Then

@@ -219,7 +219,6 @@ ERR_:
             MsgBox("Uzak sunucu bağlantısı yapılamadı!", MsgBoxStyle.Information)
             Exit Function
         End If
-        bDB = True
         With ceCmdSub
             .Connection = dbConnCE
         End With
@@ -275,7 +274,6 @@ ERR_:
             MsgBox("Uzak sunucu bağlantısı yapılamadı!", MsgBoxStyle.Information)
             Exit Function
         End If
-        bDB = True
         With ceCmdSub
             .Connection = dbConnCE
         End With
