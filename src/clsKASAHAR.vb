@@ -685,6 +685,7 @@ hh:
             If dbReadCE.Read Then
                 SQLWhere = " AND dteEditDate>= " & modUtility.SQLDateTime(IfDBNull(dbReadCE("MAX_EDITDATE"), DateSerial(1899, 12, 30))) & " "
             End If
+            dbReadCE.Close()
             dbCommCE.Dispose()
         End If
 

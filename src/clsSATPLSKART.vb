@@ -360,6 +360,7 @@ ErrHandler:
                 ' per-code delete below keeps them from being duplicated.
                 OnlyModified = " AND dteEditDate>= " & SQLDateTime(IfDBNull(sqlDrCE("MAX_EDITDATE"), DateSerial(1899, 12, 30))) & " "
             End If
+            sqlDrCE.Close()
             sqlCmdCE.Dispose()
         End If
 

@@ -388,6 +388,7 @@ Err_Renang:
                 ' 10:00 re-fetches the 10:00 rows together with everything later.
                 sFilterEDT = " AND dteEditDate >= " & SQLDateTime(IfDBNull(dReLocal.Item("MAX_EDITDATE"), #12/30/1899#)) & ""
             End If
+            dReLocal.Close()
             cmdLocal.Dispose()
         End If
 
