@@ -662,6 +662,7 @@ hh:
         Dim dbReadCE As SqlCeDataReader
         Dim dbConnOpened As Boolean
         Dim SQLWhere As String
+        Dim colClearedTar As New System.Collections.Generic.List(Of Date)
 
         Download_All_FromServer = False
         dbConnOpened = False
@@ -778,11 +779,15 @@ hh:
             KASHARDOVKUR2 = IfDBNull(dbRead("KASHARDOVKUR2"), 0)
             KASHARVADETAR = IfDBNull(dbRead("KASHARVADETAR"), DateSerial(1900, 1, 1))
 
-            dbCommCE = New SqlCeCommand()
-            dbCommCE.Connection = dbConnCE
-            dbCommCE.CommandText = "DELETE FROM tbKASAHAR WHERE KASHARTAR ='" & Replace(IfDBNull(dbRead("KASHARTAR"), ""), "'", " ") & "'"
-            dbCommCE.ExecuteNonQuery()
-            dbCommCE.Dispose()
+            ' Each date is cleared only once per download, so lines sharing it stay.
+            If Not colClearedTar.Contains(KASHARTAR) Then
+                colClearedTar.Add(KASHARTAR)
+                dbCommCE = New SqlCeCommand()
+                dbCommCE.Connection = dbConnCE
+                dbCommCE.CommandText = "DELETE FROM tbKASAHAR WHERE KASHARTAR = " & modUtility.SQLDateTime(KASHARTAR)
+                dbCommCE.ExecuteNonQuery()
+                dbCommCE.Dispose()
+            End If
 
             Insert_Local()
 
