@@ -482,8 +482,8 @@ HataLoadCombo:
 
     ''' <summary>
     ''' Finds the highest code starting with the given prefix, then steps it with IncBelgeNo until
-    ''' it reaches a code that no row has. On a connection failure or error it returns Nothing,
-    ''' which empties the code box.
+    ''' it reaches a code that no row has. On a connection failure or error it returns the given
+    ''' text unchanged.
     ''' </summary>
     Private Function GetNEXTSTKKOD(ByVal STKKOD As String) As String
         On Error GoTo HataGetNEXTSTKKOD
@@ -497,7 +497,7 @@ HataLoadCombo:
 
             If Not StartDBConn() Then
                 MsgBox("Uzak sunucu bağlantısı yapılamadı!", MsgBoxStyle.Information)
-                Exit Function
+                Return STKKOD
             End If
 
             cmd = New SqlClient.SqlCommand
@@ -536,7 +536,7 @@ HataLoadCombo:
                 ' No "%" here, so LIKE looks for this exact code.
                 cmd.Parameters.Add(New SqlClient.SqlParameter("@STKKOD", sOldSTKKOD))
 
-                If IfDBNull(cmd.ExecuteScalar, 0) > 0 Then
+                If IfDBNull(cmd.ExecuteScalar, "") <> "" Then
                     'Var
                 Else
                     ' The remote path returns from inside the loop, so only the local path reaches
@@ -571,5 +571,6 @@ HataGetNEXTSTKKOD:
         If Not drCE Is Nothing Then drCE.Close()
         If Not dr Is Nothing Then dr.Close()
         MsgBox("HATA:(GetNEXTSTKKOD) " & Err.Number & " " & Err.Description)
+        Return STKKOD
     End Function
 End Class
