@@ -141,7 +141,7 @@ ERR_:
 #Region "GENERIC"
     ''' <summary>
     ''' Items are appended, so a box that is loaded again must be cleared first. The first item
-    ''' always has ID 0 and acts as a "none chosen" entry. On error the function returns Nothing.
+    ''' always has ID 0 and acts as a "none chosen" entry. On error the box is returned as loaded.
     ''' </summary>
     Public Function LoadComboOZELKOD(ByVal cmb As ComboBox, ByVal OZKODMODUL As Int64, ByVal OZKODKONU As Int64) As ComboBox
         On Error GoTo ERR_
@@ -170,6 +170,7 @@ ERR_:
             CEdr.Close()
         End If
         MsgBox("HATA:()" & Err.Number & " - " & Err.Description)
+        Return cmb
     End Function
     ''' <summary>
     ''' Returns the display text of the matching special code, or Nothing when no row matches.
