@@ -25,6 +25,7 @@ Partial Module modPrint
                 If .Result = MsgBoxResult.Ok Then
                     glb_RptAmbarFisi = .ReportName
                 End If
+                .Dispose()
             End With
         End If
         SSCEDataReader = SSCECommand.ExecuteReader

@@ -29,6 +29,7 @@ Partial Module modPrint
                 If .Result = MsgBoxResult.Ok Then
                     glb_RptFatura = .ReportName
                 End If
+                .Dispose()
             End With
         End If
         RD = cmd.ExecuteReader
@@ -73,6 +74,7 @@ ErrHandler:
                 If .Result = MsgBoxResult.Ok Then
                     glb_RptCariDokum = .ReportName
                 End If
+                .Dispose()
             End With
         End If
         RD = cmd.ExecuteReader

@@ -24,6 +24,7 @@ Partial Module modPrint
                     ' prints.
                     glb_RptIrsaliye = .ReportName
                 End If
+                .Dispose()
             End With
         End If
         ' Opened after the dialog, so no reader stays open while the user chooses.

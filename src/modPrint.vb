@@ -27,6 +27,7 @@ Partial Module modPrint
                     glb_RptKasaTahsilatFisi = .ReportName
                 End If
 
+                .Dispose()
             End With
         End If
         ' The reader must stay open until FormPrint returns, so it is closed only after the form
@@ -171,6 +172,7 @@ Err_Renamed:
                     glb_RptSiparis = .ReportName
                 End If
 
+                .Dispose()
             End With
         End If
         ' The reader is closed only after the form has been disposed.
