@@ -70,7 +70,10 @@ Public Class frmSiparisler
         lwList.Columns.Clear()
         lwList.Items.Clear()
         'set listview parameters
+        Dim eskiListe As ListView = lwList
         lwList = GetListView(ListDesignSiparis, lwList.Left, lwList.Top, lwList.Width, lwList.Height, True, ColumnHeaderStyle.Nonclickable)
+        Me.Controls.Remove(eskiListe)
+        eskiListe.Dispose()
         Me.Controls.Add(lwList)
 
 

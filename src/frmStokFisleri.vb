@@ -38,7 +38,10 @@ Public Class frmStokFisleri
         lwList.Items.Clear()
         ' lwList now points at the control GetListView returns, which is added to Controls;
         ' everything after this line works on that new instance.
+        Dim eskiListe As ListView = lwList
         lwList = GetListView(ListDesignStokFis, lwList.Left, lwList.Top, lwList.Width, lwList.Height, True, System.Windows.Forms.ColumnHeaderStyle.Nonclickable)
+        Me.Controls.Remove(eskiListe)
+        eskiListe.Dispose()
         Me.Controls.Add(lwList)
 
         dbCmd.Connection = dbConnCE
