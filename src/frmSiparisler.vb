@@ -183,6 +183,7 @@ Hata:
                     Call versiyon_kontrol_server()
                     If SendCariToServer() = False Then .Dispose() : GoTo Hata
                     If Send_tbSIPFIS() = False Then .Dispose() : GoTo Hata
+                    StopDBConn()
                 End If
                 Call refreshList()
             End If
@@ -193,6 +194,7 @@ Hata:
         Exit Sub
 ' Reached only when a send returns False. The list is refreshed so the new slip still shows.
 Hata:
+        If dbConnected Then StopDBConn()
         Call refreshList()
         Call MsgBox("Veriler gönderilemedi!", MsgBoxStyle.Information)
     End Sub

@@ -133,6 +133,7 @@ LocalError:
                     ' already saved locally.
                     If Not SendCariToServer() Then .Dispose() : GoTo ErrorLoc
                     If Not Send_tbSTKFIS() Then .Dispose() : GoTo ErrorLoc
+                    StopDBConn()
                 End If
 
                 RefreshList()
@@ -142,6 +143,7 @@ LocalError:
         End With
         Return
 ErrorLoc:
+        StopDBConn()
         RefreshList()
         MsgBox("Veriler gönderilemedi!", MsgBoxStyle.Information)
 
