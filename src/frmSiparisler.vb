@@ -353,14 +353,15 @@ Hata:
         GC.Collect()
         Call SendNewBarcodesToServer()
         GC.Collect()
-        If SendPartiToServer() = False Then Exit Sub
+        If SendPartiToServer() = False Then GoTo bitir
         GC.Collect()
-        If SendCariToServer() = False Then Exit Sub
+        If SendCariToServer() = False Then GoTo bitir
         GC.Collect()
-        If SendStokToServer() = False Then Exit Sub
+        If SendStokToServer() = False Then GoTo bitir
         GC.Collect()
         If Send_tbSIPFIS() = False Then MsgBox("Sipariş Fişleri sisteme gönderilirken hata oluştu!", MsgBoxStyle.Exclamation)
         GC.Collect()
+bitir:
         If dbConnected = True Then Call StopDBConn()
 
         refreshList()

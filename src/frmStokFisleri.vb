@@ -188,15 +188,15 @@ ErrorLoc:
         GC.Collect()
 
         ' Cari verilerimizi gönderiyoruz
-        If Not SendCariToServer() Then Exit Sub
+        If Not SendCariToServer() Then GoTo bitir
         GC.Collect()
 
         ' Stok verilerimizi gönderiyoruz
-        If Not SendStokToServer() Then Exit Sub
+        If Not SendStokToServer() Then GoTo bitir
         GC.Collect()
 
         ' Parti verilerimizi gönderiyoruz
-        If Not SendPartiToServer() Then Exit Sub
+        If Not SendPartiToServer() Then GoTo bitir
         GC.Collect()
 
         ' STK FIS verilerimizi gönderiyoruz
@@ -204,6 +204,7 @@ ErrorLoc:
             MsgBox("Stok Fişleri sisteme gönderilirken hata oluştu!", MsgBoxStyle.Information)
         End If
         GC.Collect()
+bitir:
         If bStopConn Then StopDBConn()
 
         RefreshList()
