@@ -237,11 +237,12 @@ Partial Public Class frmFis
         Exit Function
 
 L0:
-        ' Only the reader is closed here. The error is shown, and the function returns whatever
-        ' LoadSiparis was last set to.
+        ' The reader is closed and the command disposed here. The error is shown, and the
+        ' function returns whatever LoadSiparis was last set to.
         If Not dr Is Nothing Then
             dr.Close()
         End If
+        If Not dt Is Nothing Then dt.Dispose()
         MsgBox("(LoadSiparis) Hata:" & Err.Number & "-" & Err.Description)
     End Function
 

@@ -223,6 +223,7 @@ Partial Public Class frmFis
 hata:
 
         If Not reader Is Nothing Then reader.Close()
+        If Not command Is Nothing Then command.Dispose()
 
         MsgBox("(LoadStokFisi) Hata:" + CStr(Err.Number) + "-" + Err.Description)
 

@@ -243,6 +243,7 @@ Partial Public Class frmFis
 Hata:
         ' mydr is Nothing if the error came before the first ExecuteReader.
         If Not mydr Is Nothing Then mydr.Close()
+        If Not mycmd Is Nothing Then mycmd.Dispose()
         MsgBox("(LoadIrsaliye) Hata:" & Err.Number & "-" & Err.Description)
     End Function
 #End Region
