@@ -121,6 +121,24 @@ Public Class GuncelleTests
                End Sub, 300)
     End Sub
 
+    ''' <summary>Tümünü İndir with an order type that has no description on the server: it comes down with an empty
+    ''' one and the run finishes.</summary>
+    <Fact>
+    Public Sub FullDownloadTakesAnOrderTypeWithoutDescription()
+        Ui.Run(Sub()
+                   StartProgram()
+                   Using srv As New ServerStandIn()
+                       srv.PointProgramAtIt()
+                       PutServerRows(srv)
+                       srv.Exec("INSERT INTO ZENDARIA_MASTER..SIPGENFISTIP (SIPGENFTNO, SIPGENFTKOD, SIPGENFTACIKLAMA, SIPGENFTTIP) VALUES (1, 'AS', NULL, 1)")
+                       ClickInGuncelle(Function(g) g.btnTumunuIndir)
+                       Assert.Equal("", String.Join(" | ", Messages) & srv.Errors)
+                       Assert.Contains("Güncelleme işlemi tamamlandı", State)
+                       Assert.Equal(1, LocalCount("SELECT COUNT(*) FROM tbSIPGENFISTIP WHERE SIPGENFTNO = 1 AND SIPGENFTKOD = 'AS' AND SIPGENFTACIKLAMA = ''"))
+                   End Using
+               End Sub, 300)
+    End Sub
+
     ''' <summary>DURDUR during the CARKART step stops the run after that step; the next run offers to resume there and
     ''' goes on from CARKART without rebuilding the stock tables.</summary>
     <Fact>
