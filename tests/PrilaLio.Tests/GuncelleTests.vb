@@ -42,6 +42,20 @@ Public Class GuncelleTests
         Assert.True(clicked)
     End Sub
 
+    ''' <summary>Tümünü İndir, stopped with DURDUR as the progress reaches the step of the given table.</summary>
+    Private Shared Sub StopFullDownloadAt(table As String)
+        ClickInGuncelle(Function(g) g.btnTumunuIndir, True,
+                        Sub(g, line)
+                            If line.StartsWith(table) Then g.btnDURDUR.PerformClick()
+                        End Sub)
+    End Sub
+
+    ''' <summary>Tümünü İndir again after a stop, answering Yes to resuming where it stopped.</summary>
+    Private Shared Sub ResumeFullDownload()
+        Answers.Enqueue(DialogResult.Yes)
+        ClickInGuncelle(Function(g) g.btnTumunuIndir)
+    End Sub
+
     Private Shared Function LocalCount(sql As String) As Integer
         Using c As New SqlServerCe.SqlCeCommand With {.Connection = dbConnCE, .CommandText = sql}
             Return CInt(c.ExecuteScalar())
@@ -148,18 +162,14 @@ Public Class GuncelleTests
                    Using srv As New ServerStandIn()
                        srv.PointProgramAtIt()
                        PutServerRows(srv)
-                       ClickInGuncelle(Function(g) g.btnTumunuIndir, True,
-                                       Sub(g, line)
-                                           If line.StartsWith("CARKART") Then g.btnDURDUR.PerformClick()
-                                       End Sub)
+                       StopFullDownloadAt("CARKART")
                        Assert.StartsWith("İşlem durduruldu", State)
                        Assert.Equal("17", modDatabase.GetSetting("DownServerTumKart", ""))
                        Assert.Equal(1, LocalCount("SELECT COUNT(*) FROM tbCARKART WHERE CARKOD = 'C1'"))
                        Assert.Equal(0, LocalCount("SELECT COUNT(*) FROM tbDEPO"))
 
                        srv.Exec("INSERT INTO STKKART (STKKOD, STKCINSI) VALUES ('S2', 'Sonra eklenen')")
-                       Answers.Enqueue(DialogResult.Yes)
-                       ClickInGuncelle(Function(g) g.btnTumunuIndir)
+                       ResumeFullDownload()
                        Assert.Equal("Bir önceki güncelleme işlemi yarıda kesilmiş. Adım No: 17." & vbCrLf & "Kaldığı yerden devam etmek ister misiniz?",
                                     String.Join(" | ", Messages))
                        Assert.DoesNotContain("STKKART ...", State)
@@ -181,16 +191,12 @@ Public Class GuncelleTests
                    Using srv As New ServerStandIn()
                        srv.PointProgramAtIt()
                        PutServerRows(srv)
-                       ClickInGuncelle(Function(g) g.btnTumunuIndir, True,
-                                       Sub(g, line)
-                                           If line.StartsWith("STKKART") Then g.btnDURDUR.PerformClick()
-                                       End Sub)
+                       StopFullDownloadAt("STKKART")
                        Assert.Equal("16", modDatabase.GetSetting("DownServerTumKart", ""))
 
                        srv.Exec("INSERT INTO STKKART (STKKOD, STKCINSI) VALUES ('S2', 'Sonra eklenen')")
                        Messages.Clear()
-                       Answers.Enqueue(DialogResult.Yes)
-                       ClickInGuncelle(Function(g) g.btnTumunuIndir)
+                       ResumeFullDownload()
                        Assert.Equal("Bir önceki güncelleme işlemi yarıda kesilmiş. Adım No: 16." & vbCrLf & "Kaldığı yerden devam etmek ister misiniz?",
                                     String.Join(" | ", Messages))
                        Assert.Contains("Güncelleme işlemi tamamlandı", State)
@@ -210,15 +216,11 @@ Public Class GuncelleTests
                    Using srv As New ServerStandIn()
                        srv.PointProgramAtIt()
                        PutServerRows(srv)
-                       ClickInGuncelle(Function(g) g.btnTumunuIndir, True,
-                                       Sub(g, line)
-                                           If line.StartsWith("STKFIYAT") Then g.btnDURDUR.PerformClick()
-                                       End Sub)
+                       StopFullDownloadAt("STKFIYAT")
                        Assert.Equal("24", modDatabase.GetSetting("DownServerTumKart", ""))
 
                        Messages.Clear()
-                       Answers.Enqueue(DialogResult.Yes)
-                       ClickInGuncelle(Function(g) g.btnTumunuIndir)
+                       ResumeFullDownload()
                        Assert.Contains("Güncelleme işlemi tamamlandı", State)
                        Assert.Equal(1, LocalCount("SELECT COUNT(*) FROM tbSTKFIYAT WHERE STKFIYSTKKOD = 'S1' AND STKFIYTUTAR = 12.5"))
                        Assert.Equal(1, LocalCount("SELECT COUNT(*) FROM tbSTKFIYAT"))
@@ -240,13 +242,9 @@ Public Class GuncelleTests
                        Assert.Equal(1, LocalCount("SELECT COUNT(*) FROM tbSTKKART WHERE STKKOD = 'S1'"))
 
                        srv.Exec("INSERT INTO STKKART (STKKOD, STKCINSI, STKCALFLAG) VALUES ('A1', 'Sonra eklenen', 1)")
-                       ClickInGuncelle(Function(g) g.btnTumunuIndir, True,
-                                       Sub(g, line)
-                                           If line.StartsWith("ISLEMTIP") Then g.btnDURDUR.PerformClick()
-                                       End Sub)
+                       StopFullDownloadAt("ISLEMTIP")
                        Assert.Equal("3", modDatabase.GetSetting("DownServerTumKart", ""))
-                       Answers.Enqueue(DialogResult.Yes)
-                       ClickInGuncelle(Function(g) g.btnTumunuIndir)
+                       ResumeFullDownload()
                        Assert.Contains("Güncelleme işlemi tamamlandı", State)
                        Assert.Equal(1, LocalCount("SELECT COUNT(*) FROM tbSTKKART WHERE STKKOD = 'A1'"))
                        Assert.Equal(1, LocalCount("SELECT COUNT(*) FROM tbSTKKART WHERE STKKOD = 'S1'"))

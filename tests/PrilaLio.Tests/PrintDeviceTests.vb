@@ -9,21 +9,9 @@ Public Class PrintDeviceTests
         Ui.Run(Sub()
                    Dim dir = StartProgram()
                    Template("IRS", "IRSALIYE [F3     ]", "[F1 ] [F2       ]", "SON", "KOD|1|Left|", "ADI|2|Left|", "NO|3|Left|")
-                   For Each s In {"CREATE TABLE tbSatir (KOD NVARCHAR(10), ADI NVARCHAR(30), NO NVARCHAR(10))",
-                                  "INSERT INTO tbSatir VALUES ('S001', 'Elma', 'A-42')", "INSERT INTO tbSatir VALUES ('S002', 'Kiraz', 'A-42')"}
-                       Sql(s)
-                   Next
-                   Environment.SetEnvironmentVariable("PRILA_DEVICE_OUT", Path.Combine(dir, "device-out"))
-                   Try
-                       glb_PrnUse = "COM" : sPrinterPort = "COM3" : glb_PrinterBaudRate = 9600 : glb_nPrintCount = 1
-                       Using c As New SqlCeCommand With {.CommandText = "SELECT KOD, ADI, NO FROM tbSatir ORDER BY KOD", .Connection = dbConnCE}, rd = c.ExecuteReader(), f As New frmPrintPreview
-                           f.FormPrint("IRS", rd, True, False, False)
-                       End Using
-                   Finally
-                       Environment.SetEnvironmentVariable("PRILA_DEVICE_OUT", Nothing)
-                   End Try
-                   Assert.Empty(Messages)
-                   Dim printed = File.ReadAllText(Path.Combine(dir, "device-out", "COM3.txt"), Text.Encoding.GetEncoding(28591))
+                   Dim printed = PrintedOnCom3(dir, "IRS", "SELECT KOD, ADI, NO FROM tbSatir ORDER BY KOD",
+                                               "CREATE TABLE tbSatir (KOD NVARCHAR(10), ADI NVARCHAR(30), NO NVARCHAR(10))",
+                                               "INSERT INTO tbSatir VALUES ('S001', 'Elma', 'A-42')", "INSERT INTO tbSatir VALUES ('S002', 'Kiraz', 'A-42')")
                    ' Each field fills its bracketed area ("[F2       ]" is 11 wide); the engine upper-cases the text.
                    Assert.StartsWith("IRSALIYE A-42     " & vbCrLf & "S001  ELMA       " & vbCrLf & "S002  KIRAZ      " & vbCrLf & "SON" & vbCrLf, printed)
                End Sub)
@@ -42,23 +30,30 @@ Public Class PrintDeviceTests
                        .Item("GroupHeaderVisible") = "1" : .Item("GroupFooterVisible") = "1"
                    End With
                    File.WriteAllText(sProgramPath & "GRP.xml", ds.GetXml())
-                   For Each s In {"CREATE TABLE tbGrup (GRP NVARCHAR(10), KOD NVARCHAR(10))", "INSERT INTO tbGrup VALUES ('A', 'S1')",
-                                  "INSERT INTO tbGrup VALUES ('A', 'S2')", "INSERT INTO tbGrup VALUES ('B', 'S3')"}
-                       Sql(s)
-                   Next
-                   Environment.SetEnvironmentVariable("PRILA_DEVICE_OUT", Path.Combine(dir, "device-out"))
-                   Try
-                       glb_PrnUse = "COM" : sPrinterPort = "COM3" : glb_PrinterBaudRate = 9600 : glb_nPrintCount = 1
-                       Using c As New SqlCeCommand With {.CommandText = "SELECT GRP, KOD FROM tbGrup ORDER BY KOD", .Connection = dbConnCE}, rd = c.ExecuteReader(), f As New frmPrintPreview
-                           f.FormPrint("GRP", rd, True, False, False)
-                       End Using
-                   Finally
-                       Environment.SetEnvironmentVariable("PRILA_DEVICE_OUT", Nothing)
-                   End Try
-                   Assert.Empty(Messages)
-                   Dim printed = File.ReadAllText(Path.Combine(dir, "device-out", "COM3.txt"), Text.Encoding.GetEncoding(28591))
+                   Dim printed = PrintedOnCom3(dir, "GRP", "SELECT GRP, KOD FROM tbGrup ORDER BY KOD",
+                                               "CREATE TABLE tbGrup (GRP NVARCHAR(10), KOD NVARCHAR(10))", "INSERT INTO tbGrup VALUES ('A', 'S1')",
+                                               "INSERT INTO tbGrup VALUES ('A', 'S2')", "INSERT INTO tbGrup VALUES ('B', 'S3')")
                    Assert.StartsWith("GRUP A   " & vbCrLf & "S1   " & vbCrLf & "S2   " & vbCrLf & "SON A    S2   " & vbCrLf &
                                      "GRUP B   " & vbCrLf & "S3   " & vbCrLf & "SON B    S3   " & vbCrLf, printed)
                End Sub)
     End Sub
+
+    ''' <summary>Fills a table, prints the query's rows with the design through the print engine in COM mode (COM3)
+    ''' and returns what the CommDev stand-in wrote; the engine shows no message.</summary>
+    Private Function PrintedOnCom3(dir As String, design As String, query As String, ParamArray table As String()) As String
+        For Each s In table
+            Sql(s)
+        Next
+        Environment.SetEnvironmentVariable("PRILA_DEVICE_OUT", Path.Combine(dir, "device-out"))
+        Try
+            glb_PrnUse = "COM" : sPrinterPort = "COM3" : glb_PrinterBaudRate = 9600 : glb_nPrintCount = 1
+            Using c As New SqlCeCommand With {.CommandText = query, .Connection = dbConnCE}, rd = c.ExecuteReader(), f As New frmPrintPreview
+                f.FormPrint(design, rd, True, False, False)
+            End Using
+        Finally
+            Environment.SetEnvironmentVariable("PRILA_DEVICE_OUT", Nothing)
+        End Try
+        Assert.Empty(Messages)
+        Return File.ReadAllText(Path.Combine(dir, "device-out", "COM3.txt"), Text.Encoding.GetEncoding(28591))
+    End Function
 End Class
