@@ -278,6 +278,7 @@ TryAgain:
 
             da = New SqlClient.SqlDataAdapter(sSQL, dbConn)
             da.Fill(dt)
+            If dt.Rows.Count > 0 Then bOk = True
 
             If Not bConnected Then
                 StopDBConn()
