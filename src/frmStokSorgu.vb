@@ -154,7 +154,7 @@ Public Class frmStokSorgu
             dbRead_Sql.Close()
             cmd_Sql.Dispose()
 
-            If bLocalConnStarted = False Then
+            If bLocalConnStarted = True Then
                 modUtility.StopDBConn()
             End If
 
@@ -600,7 +600,12 @@ ErrHnd:
 perraSek:
             ' The handler is reset first, so a failure of the rerun goes to ErrHnd and cannot loop
             ' back into perraSek.
+            On Error GoTo -1
             On Error GoTo ErrHnd
+
+            If Not dbRead_Sql Is Nothing Then
+                dbRead_Sql.Close()
+            End If
 
             With cmd_Sql
                 .CommandText = "SELECT     " & sZENDARIA_MASTER & "..KDVKISIM.KDVKISORAN,STKFIYAT.STKFIYTUTAR, STKFIYTIP.STKFTFIYADI, " & _
@@ -635,7 +640,7 @@ perraSek:
             End With
 
 neref:
-            If bLocalConnStarted = False Then
+            If bLocalConnStarted = True Then
                 modUtility.StopDBConn()
             End If
 
