@@ -426,6 +426,7 @@ L0:
 L0:
         If Not r Is Nothing Then r.Close()
         If Not rs Is Nothing Then rs.Close()
+        If glb_bOnlineDepoKart <> 0 Then StopDBConn()
         MsgBox("(LoadComboDepolar) - Hata:" & Err.Number & "-" & Err.Description, vbOKOnly)
     End Sub
 
