@@ -172,6 +172,7 @@ Public Class frmZiyaretTakip
 HELL:
         If Not rd Is Nothing Then rd.Close()
         If Not rd2 Is Nothing Then rd2.Close()
+        If bRes = True Then StopDBConn()
         MsgBox("(RefreshList) HELL:" & Err.Number & " " & Err.Description)
 
     End Sub
