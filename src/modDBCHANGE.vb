@@ -1,5 +1,7 @@
 Module modDBCHANGE
 
+    Private bSetupFailed As Boolean
+
     ''' <summary>
     ''' Prepares the back-office database for change tracking. It makes sure the settings table
     ''' exists. Then, unless the V8 marker is set, it creates the change log tables and triggers and
@@ -69,6 +71,8 @@ Module modDBCHANGE
         '*****************************************************************************************************
         If bExists = False Then
 
+            bSetupFailed = False
+
             ' The log tables are created before the triggers that write to them. A trigger whose
             ' log table is missing makes each write to its source table fail.
             Create_tbCHANGE_PARTI()
@@ -91,6 +95,13 @@ Module modDBCHANGE
 
             Create_tbCHANGE_DEPSTKKART() '(07.06.2014)
             Create_Triggers_DEPSTKKART("DEPSTKKART", "DEPSTKSTKKOD", "DEPSTKDEPOKOD") '(07.06.2014)
+
+            ' A failed helper has shown its error. The marker is not written, so setup runs again on
+            ' the next start.
+            If bSetupFailed = True Then
+                If bOpenDB = True Then StopDBConn()
+                Exit Sub
+            End If
 
             ' The helpers above open and close the shared dbConn on their own, so the connection
             ' is started again before the marker is written.
@@ -176,6 +187,7 @@ err_:
 
         Exit Sub
 err_:
+        bSetupFailed = True
         MsgBox("(Create_tbCHANGE_STKKART) Hata:" & Err.Number & "-" & Err.Description)
     End Sub
     ''' <summary>
@@ -222,6 +234,7 @@ err_:
 
         Exit Sub
 err_:
+        bSetupFailed = True
         MsgBox("(Create_tbCHANGE_CARKART) Hata:" & Err.Number & "-" & Err.Description)
     End Sub
 
@@ -266,6 +279,7 @@ err_:
 
         Exit Sub
 err_:
+        bSetupFailed = True
         MsgBox("(Create_tbCHANGE_PARTI) Hata:" & Err.Number & "-" & Err.Description)
     End Sub
 
@@ -324,6 +338,7 @@ err_:
 
         Exit Sub
 err_:
+        bSetupFailed = True
         MsgBox("(Create_tbCHANGE_DEPSTKKART) Hata:" & Err.Number & "-" & Err.Description)
     End Sub
 
@@ -370,6 +385,7 @@ err_:
 
         Exit Sub
 err_:
+        bSetupFailed = True
         MsgBox("(Create_tbCHANGE_CARKART) Hata:" & Err.Number & "-" & Err.Description)
     End Sub
 
@@ -418,15 +434,11 @@ err_:
             sSQL = sSQL & "BEGIN " & vbNewLine
             sSQL = sSQL & "DECLARE @STKKOD VARCHAR(40) " & vbNewLine
             sSQL = sSQL & "DECLARE @MID INT " & vbNewLine
-            sSQL = sSQL & "SELECT @STKKOD = " & sFieldName & " FROM inserted " & vbNewLine
-            sSQL = sSQL & "IF Exists(SELECT * FROM tbCHANGE_STKKART WHERE STKKOD = @STKKOD) " & vbNewLine
-            sSQL = sSQL & "BEGIN " & vbNewLine
             ' Any logged edit sets bDeleted back to 0.
-            sSQL = sSQL & vbTab & "UPDATE tbCHANGE_STKKART SET dteEditDate = GETDATE(),bDeleted = 0  WHERE STKKOD = @STKKOD " & vbNewLine
-            sSQL = sSQL & "END ELSE BEGIN " & vbNewLine
+            sSQL = sSQL & vbTab & "UPDATE tbCHANGE_STKKART SET dteEditDate = GETDATE(),bDeleted = 0  WHERE STKKOD IN (SELECT " & sFieldName & " FROM inserted) " & vbNewLine
             sSQL = sSQL & vbTab & "INSERT tbCHANGE_STKKART(STKKOD,dteCreateDate,dteEditDate,bDeleted)  " & vbNewLine
-            sSQL = sSQL & vbTab & "VALUES(@STKKOD,GETDATE(),GETDATE(),0) " & vbNewLine
-            sSQL = sSQL & "END " & vbNewLine
+            sSQL = sSQL & vbTab & "SELECT DISTINCT " & sFieldName & ",GETDATE(),GETDATE(),0 FROM inserted " & _
+                                  "WHERE NOT EXISTS(SELECT * FROM tbCHANGE_STKKART WHERE STKKOD = inserted." & sFieldName & ") " & vbNewLine
             sSQL = sSQL & "END " & vbNewLine
             'BURAYA eklendi - son
             myCommand.CommandText = sSQL
@@ -503,6 +515,7 @@ err_:
         Exit Sub
 
 err_:
+        bSetupFailed = True
         MsgBox("HATA(Create_Triggers_STKKART): " & Err.Number & " " & Err.Description)
     End Sub
     ''' <summary>
@@ -601,6 +614,7 @@ err_:
         Exit Sub
 
 err_:
+        bSetupFailed = True
         MsgBox("HATA(Create_Triggers_CARKART): " & Err.Number & " " & Err.Description)
     End Sub
 
@@ -695,6 +709,7 @@ err_:
         Exit Sub
 
 err_:
+        bSetupFailed = True
         MsgBox("HATA(Create_Triggers_PARTI): " & Err.Number & " " & Err.Description)
     End Sub
 
@@ -833,6 +848,7 @@ err_:
         Exit Sub
 
 err_:
+        bSetupFailed = True
         MsgBox("HATA(Create_Triggers_CARFIYAT): " & Err.Number & " " & Err.Description)
     End Sub
 
@@ -932,6 +948,7 @@ err_:
         Exit Function
 
 err_:
+        bSetupFailed = True
         MsgBox("HATA(Create_Triggers_DEPSTKKART): " & Err.Number & " " & Err.Description)
     End Function
     ''' <summary>
