@@ -260,6 +260,7 @@ hata:
         ' This runs after the loop, so rows that were not sent stay in the table.
         oCommCE.ExecuteNonQuery()
         oCommCE.Dispose()
+        SendZiyaretToServer = True
 
         Exit Function
 
