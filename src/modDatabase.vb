@@ -315,6 +315,7 @@ DB_ERR:
 
             ' A freshly created server table is empty, so nothing is downloaded and the call still
             ' counts as success.
+            If (bStartDBConn) Then StopDBConn()
             Return True
         Else
 
@@ -370,6 +371,7 @@ DB_ERR:
         Dim dbDR As SqlClient.SqlDataReader
 
         Dim dbCmdLocal As New SqlServerCe.SqlCeCommand
+        Dim RS As SqlServerCe.SqlCeDataReader
         Dim dbUpdate As SqlServerCe.SqlCeCommand
 
         Dim bStartDBConn As Boolean
@@ -422,18 +424,18 @@ DB_ERR:
 
             dbCmd.ExecuteNonQuery()
 
+            If (bStartDBConn) Then StopDBConn()
             Return True
         Else
 
             dbCmdLocal.Connection = dbConnCE
             dbCmdLocal.CommandText = "SELECT prn_RECno,prn_dizayn_adi,prn_lastup_date,prn_ana_evrak_turu FROM tbPrintDesigns"
-            Dim RS As SqlServerCe.SqlCeDataReader
             RS = dbCmdLocal.ExecuteReader
 
             While RS.Read
 
                 sRptName = IfDBNull(RS("prn_dizayn_adi"), "")
-                LastUpdate = IfDBNull(RS("prn_lastup_date"), 0)
+                LastUpdate = IfDBNull(RS("prn_lastup_date"), #1/1/1900#)
                 nRptType = IfDBNull(RS("prn_ana_evrak_turu"), 0)
 
                 With dbCmd
@@ -517,7 +519,7 @@ DB_ERR:
             RS.Dispose()
             dbCmdLocal.Dispose()
 
-            ' The connection is stopped only on the download path.
+            ' The connection is stopped here on the download path.
             If (bStartDBConn) Then StopDBConn()
 
         End If
@@ -525,6 +527,9 @@ DB_ERR:
         Return True
 
 DB_ERR:
+        If Not RS Is Nothing Then RS.Close()
+        If Not dbDR Is Nothing Then dbDR.Close()
+        If (bStartDBConn) Then StopDBConn()
 
         bResult = False
 
@@ -598,6 +603,7 @@ DB_ERR:
 
         ' The server connection is released before the file is written.
         If bStartDBConn Then StopDBConn()
+        bStartDBConn = False
 
         If nDesignExists Then
 
@@ -642,6 +648,7 @@ DB_ERR:
 
 DB_ERR:
         If Not dbDR Is Nothing Then dbDR.Close()
+        If bStartDBConn Then StopDBConn()
 
         bResult = False
 
@@ -662,21 +669,24 @@ DB_ERR:
         On Error GoTo DB_ERR
 
         Dim selCMD As New SqlServerCe.SqlCeCommand
+        Dim dropCMD As New SqlServerCe.SqlCeCommand
         Dim RS As SqlServerCe.SqlCeDataReader
 
         selCMD.Connection = dbConnCE
+        dropCMD.Connection = dbConnCE
         selCMD.CommandText = "Select INDEX_NAME FROM INFORMATION_SCHEMA.INDEXES WHERE TABLE_NAME = '" & TableName & "'"
         RS = selCMD.ExecuteReader
 
         Do While RS.Read
             ' SQL Server Compact takes the index as Table.Index here.
-            selCMD.CommandText = "DROP INDEX " & TableName & "." & RS("INDEX_NAME")
-            selCMD.ExecuteNonQuery()
+            dropCMD.CommandText = "DROP INDEX " & TableName & "." & RS("INDEX_NAME")
+            dropCMD.ExecuteNonQuery()
         Loop
 
         RS.Close()
         RS = Nothing
         selCMD.Dispose()
+        dropCMD.Dispose()
 
         Exit Function
 
@@ -764,12 +774,12 @@ DB_ERR:
         & "                      sysindexkeys ik ON ik.id = i.id AND ik.indid = i.indid INNER JOIN" & vbNewLine _
         & "                      syscolumns c ON c.id = ik.id AND c.colid = ik.colid" & vbNewLine _
         & "WHERE     (i.indid BETWEEN 1 AND 254) AND (INDEXPROPERTY(o.id, i.name, 'IsStatistics') = 0) AND (INDEXPROPERTY(o.id, i.name, 'IsHypothetical') = 0) AND " & vbNewLine _
-        & "                      (i.name = '" & TableName & "')" & vbNewLine _
+        & "                      (o.name = '" & TableName & "')" & vbNewLine _
         & "GROUP BY o.name, i.name" & vbNewLine _
         & "ORDER BY i.name DESC" & vbNewLine
         RS = selCMD.ExecuteReader
         If RS.Read Then
-            sqlIndexName = IfDBNull(RS("INDEX_NAME"), "")
+            sqlIndexName = IfDBNull(RS("name"), "")
         End If
         RS.Close()
         If sqlIndexName = "" Then
