@@ -172,6 +172,7 @@ Hata:
 		Exit Function
 Hata:
 		MsgBox("(UpgradeKontrol) Hata:" & Err.Number & "-" & Err.Description)
+		If frmMesaj IsNot Nothing Then frmMesaj.Dispose()
 		UpgradeKontrol = bYeniVersiyonYuklendi
 	End Function
 
@@ -180,14 +181,17 @@ Hata:
 	Optional ByVal Mesaj As String = "", _
 	Optional ByVal frmMesaj1 As frmMesaj = Nothing) As Boolean
 		WebDosyaKopyala = False
+		Dim response As System.Net.HttpWebResponse = Nothing
+		Dim sChunks As System.IO.Stream = Nothing
+		Dim fs As System.IO.FileStream = Nothing
 		Try
 			Dim request As System.Net.HttpWebRequest = System.Net.HttpWebRequest.Create(Url)
-			Dim response As System.Net.HttpWebResponse = request.GetResponse
-			Dim sChunks As System.IO.Stream = response.GetResponseStream
+			response = request.GetResponse
+			sChunks = response.GetResponseStream
 			Dim bReadByte(10000) As Byte
 			Dim nCount As Integer
 			Dim nReadingChunkLen As Integer = bReadByte.Length
-			Dim fs As New System.IO.FileStream(HedefDosya, System.IO.FileMode.Create, System.IO.FileAccess.Write)
+			fs = New System.IO.FileStream(HedefDosya, System.IO.FileMode.Create, System.IO.FileAccess.Write)
 			Dim i As Integer = 0
 			While True
 				nCount = sChunks.Read(bReadByte, 0, nReadingChunkLen)
@@ -204,6 +208,10 @@ Hata:
 			WebDosyaKopyala = True
 		Catch ex As Exception
 			WebDosyaKopyala = False
+		Finally
+			If fs IsNot Nothing Then fs.Close()
+			If sChunks IsNot Nothing Then sChunks.Close()
+			If response IsNot Nothing Then response.Close()
 		End Try
 	End Function
 
