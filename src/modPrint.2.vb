@@ -201,9 +201,9 @@ Partial Module modPrint
 
             ' Values are concatenated into the SQL text. In text values, apostrophes become spaces
             ' so a quote cannot end the literal. Numbers pass through CommaToPoint and dates
-            ' through SQLDateTime. TMPSIPFISADRESNO and SIRANO are written without quotes, so they
-            ' must hold numeric text. The column list and the value list must stay in the same
-            ' order when either one changes.
+            ' through SQLDateTime. TMPSIPFISADRESNO (NULL when empty) and SIRANO are written
+            ' without quotes, so they must hold numeric text. The column list and the value list
+            ' must stay in the same order when either one changes.
             Komutum.CommandText = "INSERT INTO " & tmpSiparisPrint & " (SIPFISREFNO,       SIPFISEVRAKNO1," & _
                 "SIPFISMALTOP,        SIPFISKALINDYTOP, SIPFISKALINDTTOP," & _
                     "SIPFISSATINDTOP,SIPFISGENINDTOP,SIPFISGENMASTOP," & _
@@ -274,7 +274,7 @@ Partial Module modPrint
                     Replace(TMPSIPFISILCE, "'", " ") & "', '" & _
                     Replace(TMPSIPFISVERDAIRE, "'", " ") & "', '" & _
                     Replace(TMPSIPFISVERHESNO, "'", " ") & "'," & _
-                    Replace(TMPSIPFISADRESNO, "'", " ") & "," & _
+                    IIf(TMPSIPFISADRESNO = "", "NULL", Replace(TMPSIPFISADRESNO, "'", " ")) & "," & _
                     CommaToPoint(ISKGTUT1) & "," & _
                     CommaToPoint(ISKGTUT2) & ",'" & _
                     Replace(TMPSIPFISHAZKOD, "'", " ") & "','" & _
@@ -354,6 +354,9 @@ Partial Module modPrint
 hata:
         If Not Reader Is Nothing Then
             Reader.Close()
+        End If
+        If Not Komutum Is Nothing Then
+            Komutum.Dispose()
         End If
 
         MsgBox("GetRptSiparisQuery:" & Err.Number & " " & Err.Description)
