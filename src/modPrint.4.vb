@@ -157,6 +157,7 @@ Partial Module modPrint
         cmd3.CommandText = sFrom & sWhere
         Dim ceDR = cmd3.ExecuteReader
         While ceDR.Read
+            RBKOD1 = "" : RBACIKLAMA1 = "" : RBKOD2 = "" : RBACIKLAMA2 = ""
             ' With bOnlineStokKart = 1 the names come from RENKBEDEN on the central server through
             ' dbConn. Otherwise they come from tbRENKBEDEN in the local database. StartDBConn is
             ' called again for every line.
@@ -165,6 +166,7 @@ Partial Module modPrint
                     MsgBox("Uzak sunucu bağlantısı kurulamadı!", MsgBoxStyle.Information)
                     ' Leaving here gives the caller Nothing, keeps the rows already inserted in
                     ' the table and writes no totals.
+                    ceDR.Close() : ceDR.Dispose() : cmd3.Dispose() : cTable.Dispose()
                     Exit Function
                 End If
                 bWebTableExists = True
@@ -177,8 +179,8 @@ Partial Module modPrint
                     cmd.CommandText = "SELECT     RBKOD, RBACIKLAMA FROM         RENKBEDEN WHERE      (RBBOYUT = 1) " & _
                      " AND RBNO = " & IfDBNull(ceDR("STKHARRB1"), 0) & ""
                     dr = cmd.ExecuteReader
-                    ' When no row matches, RBKOD1 and RBACIKLAMA1 keep whatever value they held
-                    ' before this line.
+                    ' When no row matches, RBKOD1 and RBACIKLAMA1 keep the empty values set at
+                    ' the start of this line.
                     If dr.Read Then
                         RBKOD1 = IfDBNull(dr("RBKOD"), "").ToString
                         RBACIKLAMA1 = IfDBNull(dr("RBACIKLAMA"), "").ToString
