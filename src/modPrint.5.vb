@@ -65,6 +65,10 @@ ErrHandler:
         cmd.Connection = dbConnCE
         ' This call drops and refills tbRprCariDokum before any printing starts.
         cmd.CommandText = GetRptCariDokumQuery(CAROKOD)
+        If String.IsNullOrEmpty(cmd.CommandText) Then
+            cmd.Dispose()
+            Exit Sub
+        End If
         ' As with invoices, a template picked here is kept globally, and cancelling keeps the
         ' current one.
         If glb_bRptCariDokumSorulsun = 1 Then
@@ -207,11 +211,14 @@ ErrHandler:
                 IcmdCE.ExecuteNonQuery()
             Loop
 
+            IrdCE.Close()
+            IrdCE.Dispose()
             CMDCE.Dispose()
 
         Else
             If StartDBConn() = False Then
                 MsgBox("Uzak sunucu bağlantısı kurulamadı!", MsgBoxStyle.Information)
+                IcmdCE.Dispose()
                 Exit Function
             End If
             ' This is set only after StartDBConn succeeds, so the error handler closes only a
