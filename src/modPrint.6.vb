@@ -186,15 +186,23 @@ Partial Module modPrint
             ' When bOnlineStokKart is 1, colour and size names come from the remote RENKBEDEN
             ' table. Otherwise they come from the local tbRENKBEDEN. StartDBConn is called once
             ' per line. If it fails, the rows inserted so far stay in the table.
+            sFATHARRENKKOD1 = ""
+            sFATHARRENKBASLIK1 = ""
+            sFATHARRENKKOD2 = ""
+            sFATHARRENKBASLIK2 = ""
             If bOnlineStokKart = 1 Then 'Online stok kart varsa
                 If Not StartDBConn() Then
+                    drCE.Close()
+                    drCE.Dispose()
+                    scmdCE.Dispose()
+                    scmdCE2.Dispose()
                     MsgBox("Uzak sunucu bağlantısı kurulamadı!", MsgBoxStyle.Information)
                     Exit Function
                 Else
                     mIsOnlineStokKarttaAranacak = True
                 End If
                 ' A value of 0 or NULL skips the lookup. FATHARRB1 is looked up with RBBOYUT 1 and
-                ' FATHARRB2 with RBBOYUT 2. If no row matches, the names stay as they were.
+                ' FATHARRB2 with RBBOYUT 2. If no row matches, the names stay empty for this line.
                 If IfDBNull(drCE("FATHARRB1"), 0) > 0 Then
                     cmdSQL = New SqlCommand
                     cmdSQL.Connection = dbConn
