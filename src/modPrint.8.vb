@@ -282,6 +282,9 @@ Partial Module modPrint
                 ' earlier lines already inserted and returns Nothing.
                 If Not StartDBConn() Then
                     MsgBox("Uzak sunucu bağlantısı kurulamadı!", MsgBoxStyle.Information)
+                    sdr.Close()
+                    sdr.Dispose()
+                    cmdTmp.Dispose()
                     Exit Function
                 End If
                 bTempTableCreated = True
@@ -547,6 +550,10 @@ L0:
         If sdr IsNot Nothing Then sdr.Close()
         If sdrOnline IsNot Nothing Then sdrOnline.Close()
         If sdrx IsNot Nothing Then sdrx.Close()
+        If cmdTmp IsNot Nothing Then cmdTmp.Dispose()
+        If sCmdCE IsNot Nothing Then sCmdCE.Dispose()
+        If sCmdOnline IsNot Nothing Then sCmdOnline.Dispose()
+        If scmdx IsNot Nothing Then scmdx.Dispose()
 
 
         ' The message names the function and shows the error number, so a report failure on the
