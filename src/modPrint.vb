@@ -52,6 +52,8 @@ Partial Module modPrint
 Err_Renamed:
         ' If the failure happened before the reader was opened, reader is still Nothing here.
         If Not reader Is Nothing Then reader.Close()
+        If Not frm Is Nothing Then frm.Dispose()
+        cmd.Dispose()
         MsgBox("(PrintKasaTahsilatFisi) Hata:" & Err.Number & "-" & Err.Description)
     End Sub
 
@@ -140,6 +142,7 @@ Err_Renamed:
         reader.Close()
         reader.Dispose()
         cmd.Dispose()
+        wrtr.Dispose()
 
         ' Callers run this exact text against the table filled above.
         GetRptKasaTahsilatFisiQuery = "SELECT * FROM tmpKasaTahsilatFisiPrint ORDER BY MID"
@@ -148,6 +151,7 @@ Err_Renamed:
         Exit Function
 Err_Renamed:
         If Not reader Is Nothing Then reader.Close()
+        If Not wrtr Is Nothing Then wrtr.Dispose()
         MsgBox("GetRptKasaTahsilatFisiQuery:" & Err.Number & " " & Err.Description)
         Exit Function
 
