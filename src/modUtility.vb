@@ -122,11 +122,15 @@ Hata:
         Dim thisDataset As DataSet = New DataSet("New DataSet")
 
         fs = New System.IO.FileStream(xmlFileName, IO.FileMode.Open)
-        r = New Xml.XmlTextReader(fs)
-        ' With no resolver, the reader does not load external resources named in the file.
-        r.XmlResolver = Nothing
-        thisDataset.ReadXml(r)
-        r.Close()
+        Try
+            r = New Xml.XmlTextReader(fs)
+            ' With no resolver, the reader does not load external resources named in the file.
+            r.XmlResolver = Nothing
+            thisDataset.ReadXml(r)
+        Finally
+            If Not r Is Nothing Then r.Close()
+            fs.Close()
+        End Try
         Return thisDataset.Tables(0)
     End Function
 
@@ -291,7 +295,7 @@ Hata:
         lv.HeaderStyle = CHS
         lv.FullRowSelect = FullRowSelect
 
-        For indx = 0 To al.Count - 1 Step 2
+        For indx = 0 To al.Count - 1 Step 1
             ' The entry after a header text is read as that column's width.
             lv.Columns.Add(CStr(al(indx)), CInt(al(indx + 1)), HorizontalAlignment.Center)
             indx += 1
@@ -1009,9 +1013,13 @@ Hata:
         End If
         ' The third fractional digit rounds the kuruş half up: a 5 or more adds one.
         If CInt(Right(CStr(xx), 1)) >= 5 Then
-            DecPrt = CLng(Mid(CStr(xx), Len(CStr(xx)) - 2, 2)) + 1
+            DecPrt = CLng(Mid(Right("00" & CStr(xx), 3), 1, 2)) + 1
         Else
-            DecPrt = CLng(Mid(CStr(xx), Len(CStr(xx)) - 2, 2))
+            DecPrt = CLng(Mid(Right("00" & CStr(xx), 3), 1, 2))
+        End If
+        If DecPrt = 100 Then
+            DecPrt = 0
+            IntPrt = IntPrt + 1
         End If
         IntFlag = True
         Str1 = ""
@@ -1058,7 +1066,7 @@ Hata:
                             Str1 = Str1 + Onlar(Val(Mid(CStr(IntPrt), IStr + 1, 1)))
                         Case 1, 4, 7, 10, 13
                             Str1 = Str1 + Birler(Val(Mid(CStr(IntPrt), IStr + 1, 1)), Lastx Mod 3, IntDig, Lastx)
-                            Str1 = Str1 + Desimal(Lastx, IntDig)
+                            If Val(Left(CStr(IntPrt), IStr + 1)) Mod 1000 <> 0 Then Str1 = Str1 + Desimal(Lastx, IntDig)
                     End Select
                 Next IStr
         End Select
@@ -1487,6 +1495,7 @@ Hata:
             .ShowDialog()
             LoadKeyboard = .sGetText
         End With
+        frm.Dispose()
     End Function
 
 #End Region
