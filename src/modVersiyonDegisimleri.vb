@@ -471,8 +471,15 @@ Err:
     End Function
     Private Function V1_35() As Boolean
         V1_35 = False
-        ' ListUpdate inserts without checking for rows that already exist. This full layout is
-        ' added on top of the ListDesignStokSatir rows that V1_19 and V1_32 inserted earlier.
+        ' ListUpdate inserts without checking for rows that already exist, so the
+        ' ListDesignStokSatir rows that V1_19 and V1_32 inserted earlier are removed before this
+        ' full layout is added.
+        Dim cmd As New SqlCeCommand
+        cmd.Connection = dbConnCE
+        cmd.CommandText = "DELETE FROM tbLists WHERE sListName = @sListName"
+        cmd.Parameters.AddWithValue("@sListName", ListDesignStokSatir)
+        cmd.ExecuteNonQuery()
+        cmd.Dispose()
         Call ListUpdate(ListDesignStokSatir, "ID", 1, 0, 0)
         Call ListUpdate(ListDesignStokSatir, "SN", 2, 30, 1)
         Call ListUpdate(ListDesignStokSatir, "S.Kod", 3, 80, 2)
@@ -505,8 +512,8 @@ Err:
     End Function
     Private Function V1_32() As Boolean
         V1_32 = False
-        ' The arguments are position 9, width 120 and index 8. V1_35 later inserts "Tarih" again
-        ' with 10, 120 and 9.
+        ' The arguments are position 9, width 120 and index 8. V1_35 later replaces the layout,
+        ' with "Tarih" at 10, 120 and 9.
         Call ListUpdate(ListDesignStokSatir, "Tarih", 9, 120, 8)
         V1_32 = True
     End Function
@@ -1049,6 +1056,11 @@ Err:
         V1_1 = True
         Exit Function
 Err:
+        If rec2 IsNot Nothing Then rec2.Dispose()
+        If rec3 IsNot Nothing Then rec3.Dispose()
+        If cmd IsNot Nothing Then cmd.Dispose()
+        If cmd2 IsNot Nothing Then cmd2.Dispose()
+        If cmd3 IsNot Nothing Then cmd3.Dispose()
         MsgBox("(V1_1) Hata:" & Err.Number & "-" & Err.Description)
         V1_1 = False
     End Function
