@@ -148,7 +148,9 @@ Partial Module modZendaria
                 Else
                     mAFiyat = mEPSFIYAT
                 End If
-                mYOAFIYAT = ((mEskiBAkiyeNEw * mYOAFIYAT) + (mMiktar * mFiyat)) / (mMiktar + (mEskiBAkiyeNEw))
+                If mMiktar + CDbl(mEskiBAkiyeNEw) <> 0 Then
+                    mYOAFIYAT = ((mEskiBAkiyeNEw * mYOAFIYAT) + (mMiktar * mFiyat)) / (mMiktar + (mEskiBAkiyeNEw))
+                End If
                 If mFiyat < mEUAFIYAT Or mEUAFIYAT = 0 Then
                     mUAFIYAT = mFiyat
                 Else
@@ -199,6 +201,7 @@ Partial Module modZendaria
         Exit Function
 Err:
         ' Errors are shown to the user and then swallowed, so the caller gets no sign of failure.
+        If Not rsSeLocal Is Nothing Then rsSeLocal.Close()
         MsgBox("Kaydet_StokKart_Stokfis: Hata:" & Err.Number & "-" & Err.Description)
         Exit Function
     End Function
@@ -237,6 +240,7 @@ Err:
 
             ' Balance is debit minus credit. For example, debit 500 and credit 200 give 300.
             mKasBAKIYE = mKasBORCTOP - mKasALACAKTOP
+            rsSeLocal.Close()
 
             cmdUpdLocal.Connection = dbConn
             cmdUpdLocal.CommandText = "UPDATE KASAKART SET " & _
@@ -410,7 +414,9 @@ Err:
                 With cmd_Sql
                     .Connection = dbConn
 
-                    .CommandText = "SELECT TOP 1 STKFIYTUTAR,STKFIYKDVFLAG,STKFIYDOVKOD,STKFIYDOVTUR FROM STKFIYAT WHERE STKFIYSTKKOD = @STKFIYSTKKOD " & ScriptIlave & " "
+                    ' STKFIYAT has no MID here. The download fills tbSTKFIYAT in STKFIYITEMNO order, so
+                    ' the highest STKFIYITEMNO is the row the local path picks.
+                    .CommandText = "SELECT TOP 1 STKFIYTUTAR,STKFIYKDVFLAG,STKFIYDOVKOD,STKFIYDOVTUR FROM STKFIYAT WHERE STKFIYSTKKOD = @STKFIYSTKKOD " & ScriptIlave & " ORDER BY STKFIYITEMNO DESC"
                     .Parameters.Add(New SqlParameter("@STKFIYSTKKOD", Trim(STKKOD)))
                     If (Trim(STKFIYDOVKOD) <> "") Then .Parameters.Add(New SqlParameter("@STKFIYDOVKOD", STKFIYDOVKOD))
                     rs_Sql = .ExecuteReader
@@ -428,6 +434,8 @@ Err:
         Exit Function
 Err:
         If Not rs Is Nothing Then rs.Close()
+        If Not rs_Sql Is Nothing Then rs_Sql.Close()
+        If Not cmd_Sql Is Nothing AndAlso Not cmd_Sql.Connection Is Nothing AndAlso Not blnSql Then StopDBConn()
 
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
         Exit Function
@@ -517,6 +525,7 @@ Err:
         End If
         Exit Function
 Err:
+        If Not cmd_Sql Is Nothing AndAlso Not cmd_Sql.Connection Is Nothing AndAlso Not blnSql Then StopDBConn()
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
         Exit Function
     End Function
