@@ -31,7 +31,7 @@ Partial Module modZendaria
             Case IrsaliyeFTNO.KonsinyeGirisIrsaliyesi
                 Return CType(FTNO, Integer).ToString & "-KGI"
             Case IrsaliyeFTNO.KonsinyeGirisIadeIrsaliyesi
-                Return CType(FTNO, Integer).ToString & "-KCI"
+                Return CType(FTNO, Integer).ToString & "-KGII"
             Case IrsaliyeFTNO.KonsinyeCikisIrsaliyesi
                 Return CType(FTNO, Integer).ToString & "-KCI"
             Case IrsaliyeFTNO.KonsinyeCikisIadeIrsaliyesi
