@@ -150,13 +150,14 @@ HATA:
         rsSipFis.Dispose()
         cmdCE.Dispose()
 
-        If Not bConnectionToBeClosed Then StopDBConn()
+        If bConnectionToBeClosed Then StopDBConn()
 
         Send_tbSIPFIS = True
 
         Exit Function
 HATA:
         If Not rsSipFis Is Nothing Then rsSipFis.Close()
+        If bConnectionToBeClosed Then StopDBConn()
         MsgBox("Send_tbSIPFIS: Hata:" & Err.Number & "-" & Err.Description)
     End Function
 
