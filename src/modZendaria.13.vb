@@ -122,6 +122,10 @@ Partial Module modZendaria
                 ' 'ABC000042'. REPLACE also turns any inner spaces of the prefix into zeros.
                 SQL_Text += vbTab & "SET @SIPFISEVRAKNO1=RTRIM(@EVRONTAKI) + SPACE(@EVRHANEBOY-LEN(@EVRNO)) + CAST(@EVRNO as VARCHAR(10))" & vbNewLine
                 SQL_Text += vbTab & "SET @SIPFISEVRAKNO1=REPLACE(@SIPFISEVRAKNO1,' ','0')" & vbNewLine
+                ' Without a counter row @EVRNO stays NULL and the default number is kept.
+                SQL_Text += "END  ELSE IF @EVRNO IS NOT NULL BEGIN " & vbNewLine
+                SQL_Text += vbTab & "SET @SIPFISEVRAKNO1=RTRIM(@EVRONTAKI) + CAST(@EVRNO as VARCHAR(10))" & vbNewLine
+                SQL_Text += vbTab & "SET @SIPFISEVRAKNO1=REPLACE(@SIPFISEVRAKNO1,' ','0')" & vbNewLine
                 SQL_Text += "END " & vbNewLine
                 ' The counter is advanced inside the same transaction, so a rollback also returns
                 ' the number.
@@ -406,5 +410,13 @@ hata:
         End If
         INSERT_SIPFIS = 0
         MsgBox("Hata(INSERT_SIPFIS):" & Err.Number & "-" & Err.Description, MsgBoxStyle.OkOnly)
+        ' Any transaction left open by an aborted batch is rolled back and the session settings
+        ' are restored for later commands on the same connection.
+        On Error GoTo -1
+        On Error Resume Next
+        If dbConn.State = System.Data.ConnectionState.Open Then
+            cmdSQL.CommandText = "IF @@TRANCOUNT > 0 ROLLBACK TRAN" & vbNewLine & "SET TRANSACTION ISOLATION LEVEL READ COMMITTED" & vbNewLine & "set implicit_transactions off"
+            cmdSQL.ExecuteNonQuery()
+        End If
     End Function
 End Module
