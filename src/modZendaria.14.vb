@@ -26,6 +26,7 @@ Partial Module modZendaria
         Dim STKFIS As New clsSTKFIS(True)
         Dim STKHAR As New clsSTKHAR(True)
         Dim nResult As Long = 0
+        Dim bSvrBatch As Boolean = False
 
         RsCmd3 = New SqlCeCommand
         RsCmd3.Connection = dbConnCE
@@ -97,7 +98,7 @@ Partial Module modZendaria
             ' If no numbering row matches, @EVRNO stays NULL, the "@EVRNO > 0" test fails, and the
             ' slip keeps the default number set below.
             sSQL2 = sSQL2 & "SELECT     @STKFTNO=STKFISTIP.STKFTNO, @EVRONTAKI=EVRAKNO.EVRONTAKI, @EVRNO=EVRAKNO.EVRNO, @EVRHANEBOY=EVRAKNO.EVRHANEBOY,@EVRSIRANO=EVRAKNO.EVRSIRANO " & vbNewLine
-            sSQL2 = sSQL2 & "FROM         STKFISTIP INNER JOIN  EVRAKNO ON STKFISTIP.STKFTEVRAKNO = EVRAKNO.EVRSIRANO " & vbNewLine
+            sSQL2 = sSQL2 & "FROM         STKFISTIP INNER JOIN  EVRAKNO WITH (UPDLOCK, HOLDLOCK) ON STKFISTIP.STKFTEVRAKNO = EVRAKNO.EVRSIRANO " & vbNewLine
             sSQL2 = sSQL2 & "WHERE     (EVRAKNO.EVRNOMODUL = 1) AND STKFISTIP.STKFTNO=@STKFTNO" & vbNewLine
             sSQL2 = sSQL2 & "ORDER BY STKFISTIP.STKFTNO" & vbNewLine
 
@@ -140,7 +141,7 @@ Partial Module modZendaria
             ' ISNULL makes an empty STKFIS give 1 here, so the SET to 1 above is always
             ' overwritten. For example, MAX 500 gives 501 for the slip and 502 for the mirror
             ' slip.
-            sSQL2 = sSQL2 & "SELECT @MAX_STKFISREFNO=ISNULL(MAX(STKFISREFNO), 0) FROM STKFIS" & vbNewLine
+            sSQL2 = sSQL2 & "SELECT @MAX_STKFISREFNO=ISNULL(MAX(STKFISREFNO), 0) FROM STKFIS WITH (UPDLOCK, HOLDLOCK)" & vbNewLine
             sSQL2 = sSQL2 & "SET @MAX_STKFISREFNO = @MAX_STKFISREFNO + 1" & vbNewLine
             sSQL2 = sSQL2 & "SET @MAX_STKFISREFNO2 = @MAX_STKFISREFNO + 1" & vbNewLine
 
@@ -496,7 +497,9 @@ Partial Module modZendaria
         RsCmdSvr.CommandText = sSQL2
         ' 900 seconds allows for long slips, since each line adds statements and procedure calls.
         RsCmdSvr.CommandTimeout = 900
+        bSvrBatch = True
         Dim nLastKey As Long = CLng(IfDBNull(RsCmdSvr.ExecuteScalar(), 0))
+        bSvrBatch = False
         nResult = nLastKey
 
         '0=Hata ,-1= TEKRAR DENEMELİ - 0<Kayıt var
@@ -526,10 +529,22 @@ L1:
             RsCE2.Dispose()
         End If
         nResult = 0
+        If bSvrBatch Then RESET_SVR_SESSION()
         MsgBox("Hata(INSERT_STKFIS_SQL):" & Err.Number & "-" & Err.Description)
         INSERT_STKFIS_SQL = nResult
 
     End Function
+
+    ' Rolls back any open server transaction and restores the session settings after an
+    ' interrupted batch.
+    Private Sub RESET_SVR_SESSION()
+        Try
+            Dim cmd As New SqlCommand("IF @@TRANCOUNT > 0 ROLLBACK TRAN" & vbNewLine & "SET TRANSACTION ISOLATION LEVEL READ COMMITTED" & vbNewLine & "set implicit_transactions off", dbConn)
+            cmd.ExecuteNonQuery()
+            cmd.Dispose()
+        Catch
+        End Try
+    End Sub
 
 
 End Module
