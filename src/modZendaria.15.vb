@@ -16,6 +16,7 @@ Partial Module modZendaria
 
         Dim CmdInsert As New SqlClient.SqlCommand
         Dim _Result As String = ""
+        Dim dr As SqlCeDataReader = Nothing
         Dim Cmd3 As New SqlCeCommand
         Cmd3.Connection = dbConnCE
         CmdInsert.Connection = dbConn
@@ -53,13 +54,13 @@ Partial Module modZendaria
             sql = sql & "FROM         STKFISTIP INNER JOIN  EVRAKNO ON STKFISTIP.STKFTEVRAKNO = EVRAKNO.EVRSIRANO " & vbNewLine
             sql = sql & "WHERE     (EVRAKNO.EVRNOMODUL = 1) AND STKFISTIP.STKFTNO=@STKFTNO" & vbNewLine
             sql = sql & "ORDER BY STKFISTIP.STKFTNO" & vbNewLine
-            ' Default used when @STKEVRNO is 0, or when the counter already fills EVRHANEBOY
+            ' Default used when @STKEVRNO is 0, or when the counter has more than EVRHANEBOY
             ' digits.
             sql = sql & "SET @STKFISEVRAKNO1='XXX-000001'" & vbNewLine
             sql = sql & "If @STKEVRNO > 0 BEGIN" & vbNewLine
             ' Example: prefix A, EVRHANEBOY 6, EVRNO 42 gives "A" + 4 spaces + "42", and REPLACE
             ' turns that into A000042. Spaces inside the prefix also become zeros.
-            sql = sql & "IF @STKEVRHANEBOY>LEN(@STKEVRNO) BEGIN" & vbNewLine
+            sql = sql & "IF @STKEVRHANEBOY>=LEN(@STKEVRNO) BEGIN" & vbNewLine
             sql = sql & vbTab & "SET @STKFISEVRAKNO1=RTRIM(@STKEVRONTAKI) + SPACE(@STKEVRHANEBOY-LEN(@STKEVRNO)) + CAST(@STKEVRNO as VARCHAR(10))" & vbNewLine
             sql = sql & vbTab & "SET @STKFISEVRAKNO1=REPLACE(@STKFISEVRAKNO1,' ','0')" & vbNewLine
             sql = sql & "END " & vbNewLine
@@ -83,13 +84,14 @@ Partial Module modZendaria
             ' quoted. Any other field holding the same text would be replaced too.
             STKFIS.STKFISREFNO = 1111999119
             STKFIS.STKFISEVRAKNO1 = "4444155519"
+            Dim EVRAKNO2 As String = STKFIS.STKFISEVRAKNO2
             STKFIS.STKFISEVRAKNO2 = "4444155520"
             Dim _InsertSQL As String = STKFIS.InsertQuery
 
 
             _InsertSQL = _InsertSQL.Replace("1111999119", "@MAX_STKFISREFNO")
             _InsertSQL = _InsertSQL.Replace("'4444155519'", "@STKFISEVRAKNO1")
-            _InsertSQL = _InsertSQL.Replace("'4444155520'", "@STKFISEVRAKNO2")
+            _InsertSQL = _InsertSQL.Replace("'4444155520'", "'" & Replace(EVRAKNO2, "'", "''") & "'")
             sql = sql & _InsertSQL & vbNewLine
 
             sql = sql & " IF @@ERROR <> 0 GOTO FAILURE " & vbNewLine
@@ -116,7 +118,7 @@ Partial Module modZendaria
             CmdSelect.CommandText = "SELECT * FROM tbSTKHAR  WHERE bTransfer=0 AND " & _
                                         " STKHARREFNO=" & REFNO
             '----------- Her bir KAYDI DÖNÜYORUM -------------------
-            Dim dr As SqlCeDataReader = CmdSelect.ExecuteReader
+            dr = CmdSelect.ExecuteReader
             Dim ANADEPO, KARDEPO, STKKOD As String
             Dim MIKTAR, FIYAT, TUTAR As Double
 
@@ -225,6 +227,10 @@ Partial Module modZendaria
 ' Reached through On Error, or when Select_Local fails. The caller must treat the empty result as
 ' a failure.
 HataVar:
+        If dr IsNot Nothing Then dr.Close() : dr.Dispose()
+        CmdSelect.Dispose()
+        If drX IsNot Nothing Then drX.Close() : drX.Dispose()
+        CmdSelectX.Dispose()
         _Result = ""
         MsgBox("Hata (INSERT_STKFIS_ALT):" & Err.Number & "-" & Err.Description)
         Return _Result
