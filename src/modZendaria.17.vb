@@ -87,7 +87,7 @@ Partial Module modZendaria
             End If
 
             ' This update runs whether or not the numbering branch above ran.
-            sm_cmd.CommandText = "update EVRAKNO set EVRNO=" & lEvrakNo + 1 & " where EVRNOMODUL=" & kasafis1.KASFISKAYNAK & " and EVRSIRANO= " & lEvrahSiraNo & ""
+            sm_cmd.CommandText = "update EVRAKNO set EVRNO=" & lEvrakNo + 1 & " where EVRNOMODUL=38 and EVRSIRANO= " & lEvrahSiraNo & ""
             sm_cmd.ExecuteNonQuery()
 
             If kasafis1.UploadToServer = False Then
@@ -194,9 +194,11 @@ Partial Module modZendaria
 
 Hata:
 
-        ' A rollback is sent only while the connection is still open.
+        If ds_rdr IsNot Nothing Then ds_rdr.Close()
+        If czcmd IsNot Nothing Then czcmd.Dispose()
+        ' A rollback is sent only while the connection is still open and a transaction is pending.
         If dbConn.State = ConnectionState.Open Then
-            sm_cmd.CommandText = "ROLLBACK TRANSACTION"
+            sm_cmd.CommandText = "IF @@TRANCOUNT > 0 ROLLBACK TRANSACTION"
             sm_cmd.ExecuteNonQuery()
         End If
         If cOwnConn Then
@@ -298,6 +300,8 @@ Eski:
 
         Exit Function
 Hata:
+        If ds_rdr2 IsNot Nothing Then ds_rdr2.Close()
+        If ds_cmd IsNot Nothing Then ds_cmd.Dispose()
         MsgBox("(Load_KASAHAR) Hata: " & Err.Number & "-" & Err.Description)
     End Function
 
