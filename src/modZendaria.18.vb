@@ -34,6 +34,7 @@ Partial Module modZendaria
         Dim dTupBakiye As Double
         dTupBakiye = 0
         Dim dbCECari As New SqlCeCommand
+        Dim trCe As SqlCeTransaction = Nothing
 
         If Not StartDBConn() Then
             MsgBox("Uzak sunucu bağlantısı kurulamadı!", MsgBoxStyle.Information)
@@ -48,21 +49,25 @@ Partial Module modZendaria
         dbCECari.Parameters.Add(New SqlCeParameter("@CariKod", CariKod))
 
 
+        trCe = dbConnCE.BeginTransaction()
+        dbCECari.Transaction = trCe
         'cari hareketlerini sil....
         dbCECari.CommandText = "DELETE FROM tbCariHareket WHERE CariKod = @CariKod"
         dbCECari.ExecuteNonQuery()
 
 
         ' The carry-forward sums every server movement except the newest MaxActionCount ones. The
-        ' NOT IN subquery must keep the same ORDER BY as the TOP query below, so each movement is
+        ' subtracted TOP subquery must keep the same ORDER BY as the TOP query below, so each movement is
         ' counted exactly once: either in this total or as a downloaded row.
-        dbC.CommandText = " SELECT  SUM(CASE CARHARGCFLAG WHEN 1 THEN CARHARTUTAR ELSE 0 END) as BORC, " & _
-                                " SUM(CASE CARHARGCFLAG WHEN 1 THEN 0 ELSE CARHARTUTAR  END) as ALACAK  FROM CARHAR WITH (NOLOCK) " & _
+        dbC.CommandText = " SELECT SUM(BORC) as BORC, SUM(ALACAK) as ALACAK FROM ( " & _
+                                " SELECT CASE CARHARGCFLAG WHEN 1 THEN CARHARTUTAR ELSE 0 END as BORC, " & _
+                                " CASE CARHARGCFLAG WHEN 1 THEN 0 ELSE CARHARTUTAR  END as ALACAK  FROM CARHAR WITH (NOLOCK) " & _
                                 " WHERE CARHARCARKOD = @CariKod " & _
-                                " AND CARHARREFNO NOT IN ( " & _
-                                " SELECT TOP " + CStr(MaxActionCount) + " CARHARREFNO FROM CARHAR WITH (NOLOCK) " & _
+                                " UNION ALL SELECT -BORC, -ALACAK FROM ( " & _
+                                " SELECT TOP " + CStr(MaxActionCount) + " CASE CARHARGCFLAG WHEN 1 THEN CARHARTUTAR ELSE 0 END as BORC, " & _
+                                " CASE CARHARGCFLAG WHEN 1 THEN 0 ELSE CARHARTUTAR  END as ALACAK FROM CARHAR WITH (NOLOCK) " & _
                                 " WHERE CARHARCARKOD = @CariKod " & _
-                                " ORDER BY CARHARTAR DESC, CARHARKAYONC DESC, CARHARREFNO DESC, CARHARSIRANO DESC)"
+                                " ORDER BY CARHARTAR DESC, CARHARKAYONC DESC, CARHARREFNO DESC, CARHARSIRANO DESC) t) u"
 
         dr = dbC.ExecuteReader()
 
@@ -132,12 +137,15 @@ Partial Module modZendaria
             dbCECari.ExecuteNonQuery()
         End While
         dr.Close()
+        trCe.Commit()
+        trCe = Nothing
 
 2:      If bDBConnStarted Then StopDBConn()
         Return True
 err:
         If Not drCe Is Nothing Then drCe.Close()
         If Not dr Is Nothing Then dr.Close()
+        If Not trCe Is Nothing Then trCe.Rollback()
 
         If bDBConnStarted Then StopDBConn()
         MsgBox("DownloadCariHareket) Hata:" & Err.Number & "-" & Err.Description)
