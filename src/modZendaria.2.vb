@@ -56,9 +56,11 @@ Partial Module modZendaria
                           " MID=" & MID
 
     Dim RD As SqlServerCe.SqlCeDataReader = sqlComm.ExecuteReader
-    Dim RD_STK As SqlClient.SqlDataReader
-    Dim RD_STK_DET As SqlServerCe.SqlCeDataReader
+    Dim RD_STK As SqlClient.SqlDataReader = Nothing
+    Dim RD_STK_DET As SqlServerCe.SqlCeDataReader = Nothing
+    Dim RD_Detay As SqlServerCe.SqlCeDataReader = Nothing
 
+    Try
     If RD.Read Then
       oRecord = New clsFATFIS(True)
       With oRecord
@@ -111,8 +113,10 @@ Partial Module modZendaria
       STKYeniID = 1
 
       ' Advances the module 3 counter so the next invoice of this type gets the following number.
-      sqlComm_STK.CommandText = "update EVRAKNO set EVRNO=" & EVRNO + 1 & " where EVRNOMODUL=3 and EVRSIRANO=" & EVRSIRANO & ""
-      sqlComm_STK.ExecuteNonQuery()
+      If EVRNO > 0 And oRecord.FATFISIADEFLAG = 0 Then
+        sqlComm_STK.CommandText = "update EVRAKNO set EVRNO=" & EVRNO + 1 & " where EVRNOMODUL=3 and EVRSIRANO=" & EVRSIRANO & ""
+        sqlComm_STK.ExecuteNonQuery()
+      End If
 
       ' The server header reference is MAX+1, e.g. 57 gives 58; an empty table gives 2.
       sqlComm_STK.CommandText = "SELECT MAX(FATFISREFNO) AS MAX_FATFISREFNO FROM FATFIS"
@@ -217,7 +221,7 @@ Partial Module modZendaria
       sqlComm_Detay.CommandText = "SELECT * FROM tbFATHAR " & _
                                   " WHERE bTransfer=0 AND FATHARREFNO=" & YeniID
 
-      Dim RD_Detay As SqlServerCe.SqlCeDataReader = sqlComm_Detay.ExecuteReader
+      RD_Detay = sqlComm_Detay.ExecuteReader
       Dim STKKOD As String
       Dim DEPOKOD As String
       Dim MIKTAR As Double
@@ -324,10 +328,16 @@ Partial Module modZendaria
       sqlComm_Detay.Dispose()
 
     End If
-    RD.Close()
-    RD.Dispose()
+    Finally
+      If RD_Detay IsNot Nothing AndAlso Not RD_Detay.IsClosed Then RD_Detay.Close()
+      If RD_STK_DET IsNot Nothing AndAlso Not RD_STK_DET.IsClosed Then RD_STK_DET.Close()
+      If RD_STK IsNot Nothing AndAlso Not RD_STK.IsClosed Then RD_STK.Close()
+      RD.Close()
+      RD.Dispose()
 
-    sqlComm.Dispose()
+      sqlComm_STK.Dispose()
+      sqlComm.Dispose()
+    End Try
     INSERT_FATFIS = STKYeniID
   End Function
 
