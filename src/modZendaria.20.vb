@@ -15,6 +15,7 @@ Partial Module modZendaria
         Dim cmdDB As New SqlServerCe.SqlCeCommand
         Dim cmdDBKK As New SqlClient.SqlCommand
         Dim bDurum As Boolean = False
+        Dim bUzakBaglanti As Boolean = False
         If bLocal = True Then
             cmdDB = New SqlServerCe.SqlCeCommand
             cmdDB.Connection = dbConnCE
@@ -29,7 +30,7 @@ Partial Module modZendaria
                 MsgBox("Uzak sunucu bağlantısı kurulamadı!", 64)
                 Exit Function
             End If
-            Dim bUzakBaglanti As Boolean = True
+            bUzakBaglanti = True
             cmdDBKK.Connection = dbConn
             cmdDBKK.CommandText = "SELECT COUNT(*) as ToplamKayit FROM CARKART WHERE CARKOD = @CARKOD"
             cmdDBKK.Parameters.Add(New SqlClient.SqlParameter("@CARKOD", Trim(sCariKod)))
@@ -40,6 +41,7 @@ Partial Module modZendaria
         Return bDurum
 Hata_Yakalama:
         MsgBox("HATA(CariKodVarMi): modZendaria" & Err.Number & " - " & Err.Description)
+        If bUzakBaglanti = True Then StopDBConn()
         Return bDurum
     End Function
 
@@ -52,6 +54,7 @@ Hata_Yakalama:
         Dim cmdDB As New SqlServerCe.SqlCeCommand
         Dim cmdDBKK As New SqlClient.SqlCommand
         Dim bDurum As Boolean = False
+        Dim bUzakBaglanti As Boolean = False
         If bLocal = True Then
             cmdDB = New SqlServerCe.SqlCeCommand
             cmdDB.Connection = dbConnCE
@@ -65,7 +68,7 @@ Hata_Yakalama:
                 MsgBox("Uzak sunucu bağlantısı kurulamadı!", 64)
                 Exit Function
             End If
-            Dim bUzakBaglanti As Boolean = True
+            bUzakBaglanti = True
             cmdDBKK.Connection = dbConn
             cmdDBKK.CommandText = "SELECT COUNT(*) as ToplamKayit FROM STKKART WHERE STKKOD = @STKKOD"
             cmdDBKK.Parameters.Add(New SqlClient.SqlParameter("@STKKOD", Trim(sStokKod)))
@@ -76,6 +79,7 @@ Hata_Yakalama:
         Return bDurum
 Hata_Yakalama:
         MsgBox("HATA(StokKodVarMi): modZendaria" & Err.Number & " - " & Err.Description)
+        If bUzakBaglanti = True Then StopDBConn()
         Return bDurum
     End Function
 
@@ -250,10 +254,10 @@ Hata_Yakalama:
         cmdDB.ExecuteNonQuery()
 
 
-        cmdDB.CommandText = "SET QUOTED_IDENTIFIER OFF"
+        cmdDB.CommandText = "SET QUOTED_IDENTIFIER ON"
         cmdDB.ExecuteNonQuery()
 
-        cmdDB.CommandText = "SET ANSI_NULLS OFF"
+        cmdDB.CommandText = "SET ANSI_NULLS ON"
         cmdDB.ExecuteNonQuery()
 
         cmdDB.Dispose()
@@ -354,10 +358,10 @@ Hata_Yakalama:
         cmdDB.CommandText = sSQL
         cmdDB.ExecuteNonQuery()
 
-        cmdDB.CommandText = "SET QUOTED_IDENTIFIER OFF"
+        cmdDB.CommandText = "SET QUOTED_IDENTIFIER ON"
         cmdDB.ExecuteNonQuery()
 
-        cmdDB.CommandText = "SET ANSI_NULLS OFF"
+        cmdDB.CommandText = "SET ANSI_NULLS ON"
         cmdDB.ExecuteNonQuery()
 
         cmdDB.Dispose()
