@@ -367,6 +367,11 @@ Partial Module modZendaria
         "BEGIN " & vbCrLf & _
         "SET @enpahalialisfiyat = @mEpaFiyatEski " & vbCrLf & _
         "End " & vbCrLf & _
+        "SET @enucuzsatisfiyat = @mEusFiyatEski " & vbCrLf & _
+        "SET @enpahalisatisfiyat = @mEpsFiyatEski " & vbCrLf & _
+        "SET @enucuzalisfiyat = @mEuaFiyatEski " & vbCrLf & _
+        "SET @enpahalialisfiyat = @mEpaFiyatEski " & vbCrLf & _
+        "SET @ortalamaalisfiyat = @mOrtalamaalisfiyatEski " & vbCrLf & _
         "End " & vbCrLf & _
         "ELSE IF @bOzel =1 " & vbCrLf & _
         "BEGIN " & vbCrLf & _
