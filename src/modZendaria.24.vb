@@ -17,6 +17,7 @@ Partial Module modZendaria
         ' Starts as False so the result stays False unless the last line is reached.
         CreateStoredProcedure_spSaveStokMiz_Fatura = False
         Dim cmd As New SqlCommand
+        Try
         ' This is SqlClient, so the routine is created on the SQL Server behind dbConn, not in the
         ' local Compact database. This function neither opens nor closes dbConn.
         cmd.Connection = dbConn
@@ -50,6 +51,7 @@ Partial Module modZendaria
         Sql = Sql & "DECLARE @yil As INT" & vbCrLf
         Sql = Sql & "DECLARE @ay As INT" & vbCrLf
         Sql = Sql & "DECLARE @bIslendi As INT" & vbCrLf
+        Sql = Sql & "set @bIslendi = 0 " & vbCrLf
         Sql = Sql & "DECLARE @dt As DATETIME " & vbCrLf
         ' With @bStkHar = 0 the call records nothing and returns 0 before any table access.
         Sql = Sql & "If (@bStkHar = 0) begin " & vbCrLf
@@ -74,8 +76,8 @@ Partial Module modZendaria
         Sql = Sql & "SELECT @STKYIL=STKYIL,@STKAY=STKAY,@STKRAKTIP=STKRAKTIP,@STKBORC=STKBORC,@STKALACAK=STKALACAK,@STKDEPO=STKDEPO  " & vbCrLf
         Sql = Sql & "FROM STKMIZDEGER WHERE STKKOD = @StkKod  AND STKYIL = Year(@dt)   " & vbCrLf
         Sql = Sql & "AND STKAY = Month(@dt) AND STKDEPO = @Depo AND STKRAKTIP < 10  " & vbCrLf
-        Sql = Sql & "set @FETCHROOT=1 " & vbCrLf
         Sql = Sql & "SELECT @ROWCOUNT = @@ROWCOUNT  " & vbCrLf
+        Sql = Sql & "set @FETCHROOT=1 " & vbCrLf
         Sql = Sql & "End " & vbCrLf
         ' If @bIade is neither 0 nor 1, neither read runs. @ROWCOUNT and @FETCHROOT then stay
         ' NULL, every later IF on them is false, and the call changes nothing.
@@ -83,8 +85,8 @@ Partial Module modZendaria
         Sql = Sql & "SELECT @STKYIL=STKYIL,@STKAY=STKAY,@STKRAKTIP=STKRAKTIP,@STKBORC=STKBORC,@STKALACAK=STKALACAK,@STKDEPO=STKDEPO " & vbCrLf
         Sql = Sql & "FROM STKMIZDEGER WHERE STKKOD = @StkKod  AND STKYIL = Year(@dt) " & vbCrLf
         Sql = Sql & "AND STKAY = Month(@dt) AND STKDEPO = @Depo AND STKRAKTIP > 10 " & vbCrLf
-        Sql = Sql & "set @FETCHROOT=2 " & vbCrLf
         Sql = Sql & "SELECT @ROWCOUNT = @@ROWCOUNT  " & vbCrLf
+        Sql = Sql & "set @FETCHROOT=2 " & vbCrLf
         Sql = Sql & "End " & vbCrLf
         Sql = Sql & "----------------------------	@FETCHROOT=1 " & vbCrLf
         ' Walks every below-10 row of the month and writes each one back with the line added.
@@ -310,7 +312,7 @@ Partial Module modZendaria
         Sql = Sql & "IF (@ROWCOUNT = 0)  begin " & vbCrLf
         ' The insert blocks run only when @bIade = 0. They create both groups at once: rows 6, 1
         ' and 8, plus rows 16, 11 and 18, all for the current month. With @bIade = 1 no insert
-        ' block matches, so nothing is created here.
+        ' block matches; the jump at the end repeats the call with @bIade = 0.
         Sql = Sql & "If (@bGiris = 2) And (@bIade = 0) And (@bStkHar = 1) begin -- 'Satış '  (bGiris = False) " & vbCrLf
         Sql = Sql & "--'''''''''''''''''''''''TOPLAM TUTAR İNSERT'''''''''''''''''' " & vbCrLf
         Sql = Sql & "set @alacak = 0 " & vbCrLf
@@ -413,7 +415,9 @@ Partial Module modZendaria
         cmd.CommandText = Sql
         cmd.ExecuteNonQuery()
 
-        cmd.Dispose()
+        Finally
+            cmd.Dispose()
+        End Try
         ' Reached only if neither ExecuteNonQuery threw. Any error is passed to the caller instead
         ' of returning False.
         CreateStoredProcedure_spSaveStokMiz_Fatura = True
