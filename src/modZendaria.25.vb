@@ -21,9 +21,11 @@ Partial Module modZendaria
         cmd.ExecuteNonQuery()
 
         sSql = "SET ANSI_NULLS ON"
+        cmd.CommandText = sSql
         cmd.ExecuteNonQuery()
 
         sSql = "SET QUOTED_IDENTIFIER ON"
+        cmd.CommandText = sSql
         cmd.ExecuteNonQuery()
 
         ' CREATE PROCEDURE must be the only statement in its batch, so it goes out in its own
@@ -89,15 +91,15 @@ Partial Module modZendaria
         sSql += "BEGIN" & vbNewLine
         sSql += "SELECT @STKYIL=STKYIL,@STKAY=STKAY,@STKRAKTIP=STKRAKTIP,@STKBORC=STKBORC,@STKALACAK=STKALACAK,@STKDEPO=STKDEPO" & vbNewLine
         sSql += "FROM STKMIZDEGER WHERE STKKOD = @sStkKod AND STKYIL = Year(@dt) AND STKAY = Month(@dt) AND STKDEPO = @sDepo AND STKRAKTIP < 10" & vbNewLine
-        sSql += "SET @FETCHROOT=1" & vbNewLine
         sSql += "SELECT @ROWCOUNT = @@ROWCOUNT" & vbNewLine
+        sSql += "SET @FETCHROOT=1" & vbNewLine
         sSql += "End" & vbNewLine
         sSql += "ELSE IF(@bIade = 1) And (@bOzel = 0) --'Satış İade ''''''" & vbNewLine
         sSql += "BEGIN" & vbNewLine
         sSql += "SELECT @STKYIL=STKYIL,@STKAY=STKAY,@STKRAKTIP=STKRAKTIP,@STKBORC=STKBORC,@STKALACAK=STKALACAK,@STKDEPO=STKDEPO " & vbNewLine
         sSql += "FROM STKMIZDEGER WHERE STKKOD = @sStkKod AND STKYIL = Year(@dt) AND STKAY = Month(@dt) AND STKDEPO = @sDepo AND STKRAKTIP > 10 AND STKRAKTIP < 20" & vbNewLine
-        sSql += "SET @FETCHROOT=2" & vbNewLine
         sSql += "SELECT @ROWCOUNT = @@ROWCOUNT" & vbNewLine
+        sSql += "SET @FETCHROOT=2" & vbNewLine
         sSql += "End" & vbNewLine
         ' @bOzel = 1 is taken whatever @bIade is. With @bOzel other than 0 or 1, or @bIade other
         ' than 0 or 1 while @bOzel is 0, no branch runs. @ROWCOUNT and @FETCHROOT then stay NULL,
@@ -106,8 +108,8 @@ Partial Module modZendaria
         sSql += "BEGIN" & vbNewLine
         sSql += "SELECT @STKYIL=STKYIL,@STKAY=STKAY,@STKRAKTIP=STKRAKTIP,@STKBORC=STKBORC,@STKALACAK=STKALACAK,@STKDEPO=STKDEPO" & vbNewLine
         sSql += "FROM STKMIZDEGER WHERE STKKOD = @sStkKod AND STKYIL = Year(@dt) AND STKAY = Month(@dt) AND STKDEPO = @sDepo AND STKRAKTIP > 100 AND STKRAKTIP < 110" & vbNewLine
-        sSql += "SET @FETCHROOT=3" & vbNewLine
         sSql += "SELECT @ROWCOUNT = @@ROWCOUNT" & vbNewLine
+        sSql += "SET @FETCHROOT=3" & vbNewLine
         sSql += "End" & vbNewLine
         sSql += "----------------------------	@FETCHROOT=1 " & vbNewLine
         ' Only the block whose @FETCHROOT matches runs, so the cursor name is declared once per
@@ -655,7 +657,7 @@ Partial Module modZendaria
         sSql += "SET @bGiris = 1" & vbNewLine
         sSql += "GoTo Tekrar" & vbNewLine
         sSql += "End" & vbNewLine
-        sSql += "IF (@bIade = 1) And (@bIslendi = 0)" & vbNewLine
+        sSql += "IF (@bIade = 1) And (@bIslendi = 0) And (@bOzel = 0)" & vbNewLine
         sSql += "BEGIN" & vbNewLine
         sSql += "SET @bIslendi = 1" & vbNewLine
         ' With @bOzel 0, the second pass reads the below-10 band. A return is therefore posted to
@@ -819,7 +821,7 @@ Partial Module modZendaria
         sSql += "End" & vbNewLine
         ' A return pass runs only if no transfer pass was taken, because the transfer step sets
         ' @bIslendi first.
-        sSql += "If (@bIade = 1) And (@bIslendi = 0)" & vbNewLine
+        sSql += "If (@bIade = 1) And (@bIslendi = 0) And (@bOzel = 0)" & vbNewLine
         sSql += "BEGIN" & vbNewLine
         sSql += "SET @bIslendi = 1" & vbNewLine
         sSql += "SET @bIade = 0" & vbNewLine
