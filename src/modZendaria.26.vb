@@ -66,6 +66,7 @@ Partial Module modZendaria
         ' month, even if the server clock crosses a month end during the call. The month comes
         ' from the server clock; no parameter carries a date.
         sSQL = sSQL & "set @dt=getdate() " & vbNewLine
+        sSQL = sSQL & "set @bIslendi = 0 " & vbNewLine
 
         sSQL = sSQL & "DECLARE @STKYIL as int " & vbNewLine
         sSQL = sSQL & "DECLARE @STKAY  as int " & vbNewLine
@@ -90,18 +91,18 @@ Partial Module modZendaria
         sSQL = sSQL & "SELECT @STKYIL=STKYIL,@STKAY=STKAY,@STKRAKTIP=STKRAKTIP,@STKBORC=STKBORC,@STKALACAK=STKALACAK,@STKDEPO=STKDEPO  " & vbNewLine
         sSQL = sSQL & "FROM STKMIZDEGER WHERE STKKOD = @StkKod  AND STKYIL = Year(@dt)   " & vbNewLine
         sSQL = sSQL & "AND STKAY = Month(@dt) AND STKDEPO = @Depo AND STKRAKTIP < 10  " & vbNewLine
-        sSQL = sSQL & "set @FETCHROOT=1 " & vbNewLine
         ' @ROWCOUNT chooses the path below: above 0 updates the month's existing rows through a
         ' cursor, and 0 inserts a fresh set. If @bIade is neither 0 nor 1, neither probe runs and
         ' @ROWCOUNT stays NULL, so neither path runs.
         sSQL = sSQL & "SELECT @ROWCOUNT = @@ROWCOUNT  " & vbNewLine
+        sSQL = sSQL & "set @FETCHROOT=1 " & vbNewLine
         sSQL = sSQL & "End " & vbNewLine
         sSQL = sSQL & "If (@bIade = 1) And (@bStkHar = 1) begin    --'Satış İade '(bGiris = True) And " & vbNewLine
         sSQL = sSQL & "SELECT @STKYIL=STKYIL,@STKAY=STKAY,@STKRAKTIP=STKRAKTIP,@STKBORC=STKBORC,@STKALACAK=STKALACAK,@STKDEPO=STKDEPO " & vbNewLine
         sSQL = sSQL & "FROM STKMIZDEGER WHERE STKKOD = @StkKod  AND STKYIL = Year(@dt) " & vbNewLine
         sSQL = sSQL & "AND STKAY = Month(@dt) AND STKDEPO = @Depo AND STKRAKTIP > 10 " & vbNewLine
-        sSQL = sSQL & "set @FETCHROOT=2 " & vbNewLine
         sSQL = sSQL & "SELECT @ROWCOUNT = @@ROWCOUNT  " & vbNewLine
+        sSQL = sSQL & "set @FETCHROOT=2 " & vbNewLine
         sSQL = sSQL & "End " & vbNewLine
 
         sSQL = sSQL & "----------------------------	@FETCHROOT=1 " & vbNewLine
