@@ -82,10 +82,10 @@ Partial Module modZendaria
         strSQL = strSQL + "if @bBulundu = 1" & vbCrLf
         strSQL = strSQL + "begin" & vbCrLf
         strSQL = strSQL + "---------------------------------------" & vbCrLf
-        ' The loop visits only rows with KASISLTIP = 2 for the current register and month.
+        ' The loop visits only rows with KASISLTIP = 1 for the current register and month.
         strSQL = strSQL + "DECLARE CUR_KASMIZDEGER CURSOR FOR  " & vbCrLf
         strSQL = strSQL + "SELECT KASYIL,KASAY,KASRAKTIP,KASBORC,KASALACAK,KASISLTIP FROM KASMIZDEGER " & vbCrLf
-        strSQL = strSQL + "WHERE KASKOD = @KasaKod  AND KASYIL =  year(@dt)  AND KASAY = Month(@dt)  AND KASISLTIP = 2 " & vbCrLf
+        strSQL = strSQL + "WHERE KASKOD = @KasaKod  AND KASYIL =  year(@dt)  AND KASAY = Month(@dt)  AND KASISLTIP = 1 " & vbCrLf
         strSQL = strSQL + "OPEN CUR_KASMIZDEGER " & vbCrLf
         strSQL = strSQL + "FETCH CUR_KASMIZDEGER INTO @yil , @ay , @raktip , @borc , @alacak , @isltip " & vbCrLf
         strSQL = strSQL + "WHILE (@@FETCH_STATUS = 0)" & vbCrLf
