@@ -15,6 +15,7 @@ Partial Module modZendaria
         On Error GoTo Hata
         Dim dt As Date
         Dim bAktar As Boolean = True
+        Dim bBatchRun As Boolean = False
         Dim GUIDKULLANICI As String = ""
 
         Dim cmdTMP As New SqlCeCommand
@@ -185,7 +186,7 @@ Partial Module modZendaria
             SQLBATCH = SQLBATCH & "-- HARREFERANS NO" & vbCrLf
 
             SQLBATCH = SQLBATCH & "SET @MAX_FATFISREFNO = 1" & vbCrLf
-            SQLBATCH = SQLBATCH & "SELECT @MAX_FATFISREFNO=ISNULL(MAX(FATFISREFNO), 0)  FROM FATFIS" & vbCrLf
+            SQLBATCH = SQLBATCH & "SELECT @MAX_FATFISREFNO=ISNULL(MAX(FATFISREFNO), 0)  FROM FATFIS WITH (UPDLOCK, HOLDLOCK)" & vbCrLf
             ' The new header ref is the server maximum plus one: a maximum of 1520 gives 1521, and
             ' an empty FATFIS gives 1. Every later insert and update refers to this variable.
             SQLBATCH = SQLBATCH & "SET @MAX_FATFISREFNO = @MAX_FATFISREFNO + 1" & vbCrLf
@@ -339,7 +340,7 @@ Partial Module modZendaria
                 SQLBATCH = SQLBATCH & " IF @@ERROR <> 0 GOTO FAILURE " & vbCrLf
 
                 'KASAMIZIN KAYDEDİLMESİ
-                SQLBATCH = SQLBATCH & "SET @mKasaTutar =" & CommaToPoint(objKASAFIS.KASFISBORCTOP) & CommaToPoint(objKASAFIS.KASFISALACAKTOP) & vbCrLf
+                SQLBATCH = SQLBATCH & "SET @mKasaTutar =" & CommaToPoint(objKASAFIS.KASFISBORCTOP) & " + " & CommaToPoint(objKASAFIS.KASFISALACAKTOP) & vbCrLf
                 SQLBATCH = SQLBATCH & "SET @sKasaKod ='" & Replace(objKASAFIS.KASFISKASKOD, "'", "''") & "'" & vbCrLf
                 SQLBATCH = SQLBATCH & "EXECUTE dbo.spSaveKasaMiz_Fatura @sKasaKod, @mKasaTutar,@FATGENFTIADE,@FATGENFTTIP,@FATGENFTSTK,@FATGENFTKAS " & vbCrLf
                 SQLBATCH = SQLBATCH & " IF @@ERROR <> 0 GOTO FAILURE " & vbCrLf
@@ -552,6 +553,7 @@ Partial Module modZendaria
         ' ExecuteScalar reads the first column of the first result set. No statement or procedure
         ' in the batch may return rows before the closing SELECT. SELECTs that only assign
         ' variables return none.
+        bBatchRun = True
         Dim i As Integer = IfDBNull(cmdHARTMP.ExecuteScalar, 0)
         ' Only a positive ref marks the local invoice as sent. A result of -1 or 0 leaves
         ' bTransfer at 0, so the invoice can be sent again.
@@ -566,6 +568,10 @@ Partial Module modZendaria
 
             cmdCAR.ExecuteNonQuery()
             cmdCAR.Dispose()
+        ElseIf i < 0 Then
+            cmdHARTMP.Dispose()
+            MsgBox("Hata(INSERT_FATFIS_SQL):" & i)
+            Return ""
         End If
 
         cmdHARTMP.Dispose()
@@ -592,6 +598,7 @@ Hata:
         INSERT_FATFIS_SQL = ""
 
         MsgBox("Hata(INSERT_FATFIS_SQL):" & Err.Number & "-" & Err.Description)
+        If bBatchRun Then RESET_SVR_SESSION()
 
     End Function
 
