@@ -30,6 +30,10 @@ Partial Module modZendaria
         Dim CARFISREFNO, MAX_CARFISREFNO As Long
         Dim EVRSIRANO, EVRNO, EVRHANEBOY, EVRSIRA As Long
         Dim EVRONTAKI As String
+        Dim dbReadCE_CAREVR As SqlDataReader = Nothing
+        Dim dbReadCE_CAR_MAX_HAREFNO As SqlDataReader = Nothing
+        Dim dbReadCE_HAREFNO As SqlDataReader = Nothing
+        Dim dbReadCE_CARHAR As SqlCeDataReader = Nothing
         MAX_CARFISREFNO = 0
         dbCmdCE.Connection = dbConnCE
         dbCmd.Connection = dbConn
@@ -37,6 +41,7 @@ Partial Module modZendaria
         dbCmdCE2.CommandText = "SELECT * FROM tbCARFIS " & " WHERE " & _
         " MID=" & MID
         Dim dbReadCE2 As SqlCeDataReader
+        Try
         dbReadCE2 = dbCmdCE2.ExecuteReader
         If dbReadCE2.Read() Then
             stCARFIS = New clsCARFIS(True)
@@ -52,7 +57,6 @@ Partial Module modZendaria
             " WHERE     (EVRAKNO.EVRNOMODUL = 2)" & _
             " AND CARFISTIP.CARFTNO=" & stCARFIS.CARFISTIPI & "" & _
             " ORDER BY CARFISTIP.CARFTNO"
-            Dim dbReadCE_CAREVR As SqlDataReader
             dbReadCE_CAREVR = dbCmd.ExecuteReader
             If dbReadCE_CAREVR.Read() Then
                 EVRNO = dbReadCE_CAREVR("EVRNO")
@@ -79,7 +83,7 @@ Partial Module modZendaria
             ' Advances the counter so the next voucher takes the following number. For example,
             ' EVRNO 42 is stored as 43.
             dbCmd.CommandText = "update EVRAKNO set EVRNO=" & EVRNO + 1 & _
-            " where EVRNOMODUL=" & stCARFIS.CARFISKAYNAK & _
+            " where EVRNOMODUL=2" & _
             " and EVRSIRANO= " & EVRSIRANO & ""
             dbCmd.ExecuteNonQuery()
 
@@ -89,7 +93,6 @@ Partial Module modZendaria
             '' HARREFERANS NO 
             MAX_CARFISREFNO = 1
             dbCmd.CommandText = "SELECT MAX(CARFISREFNO) AS MAX_CARFISREFNO FROM CARFIS"
-            Dim dbReadCE_CAR_MAX_HAREFNO As SqlDataReader
             dbReadCE_CAR_MAX_HAREFNO = dbCmd.ExecuteReader
             If dbReadCE_CAR_MAX_HAREFNO.Read() Then
                 If Not IsDBNull(dbReadCE_CAR_MAX_HAREFNO("MAX_CARFISREFNO")) Then
@@ -117,8 +120,7 @@ Partial Module modZendaria
             ' HAR REFERANS NO
             Dim HARREFDEGER As Long
             HARREFDEGER = 0
-            dbCmd.CommandText = "SELECT HARREFDEGER FROM HARREFNO WHERE HARREFKONU=1 AND HARREFMODUL=1 "
-            Dim dbReadCE_HAREFNO As SqlDataReader
+            dbCmd.CommandText = "SELECT HARREFDEGER FROM HARREFNO WHERE HARREFKONU=1 AND HARREFMODUL=2 "
             dbReadCE_HAREFNO = dbCmd.ExecuteReader
             If dbReadCE_HAREFNO.Read() Then
                 HARREFDEGER = dbReadCE_HAREFNO("HARREFDEGER")
@@ -138,7 +140,7 @@ Partial Module modZendaria
             ' voucher's number with the server one. Using stCARFIS.CARFISREFNO here would find no
             ' local lines.
             dbCmdCE_CARHAR.CommandText = "SELECT * FROM tbCARHAR " & " WHERE bTransfer=0 AND CARHARREFNO=" & CARFISREFNO
-            Dim dbReadCE_CARHAR = dbCmdCE_CARHAR.ExecuteReader
+            dbReadCE_CARHAR = dbCmdCE_CARHAR.ExecuteReader
             ' Only lines not yet transferred are sent. Already flagged lines of the same voucher
             ' are skipped.
             Do While dbReadCE_CARHAR.Read()
@@ -208,9 +210,18 @@ Partial Module modZendaria
             dbReadCE_CARHAR.Dispose()
             dbCmdCE_CARHAR.Dispose()
         End If
+        Finally
+        If dbReadCE_CAREVR IsNot Nothing Then dbReadCE_CAREVR.Close()
+        If dbReadCE_CAR_MAX_HAREFNO IsNot Nothing Then dbReadCE_CAR_MAX_HAREFNO.Close()
+        If dbReadCE_HAREFNO IsNot Nothing Then dbReadCE_HAREFNO.Close()
+        If dbReadCE_CARHAR IsNot Nothing Then dbReadCE_CARHAR.Dispose()
+        If dbCmdCE_CARHAR IsNot Nothing Then dbCmdCE_CARHAR.Dispose()
+        If dbReadCE2 IsNot Nothing Then
         dbReadCE2.Close()
         dbReadCE2.Dispose()
+        End If
         dbCmdCE2.Dispose()
+        End Try
         ' Stays 0 when the MID had no local voucher.
         INSERT_CARFIS = MAX_CARFISREFNO
     End Function
