@@ -225,6 +225,7 @@ Partial Module modZendaria
 
         Return MAX_CARFISREFNO
 HATA:
+        If drSQL_EVRAKNO Is Nothing = False Then drSQL_EVRAKNO.Close()
         If drCE_CARFIS Is Nothing = False Then drCE_CARFIS.Close()
         If drCE_CARHAR Is Nothing = False Then drCE_CARHAR.Close()
         ' The message is shown and the function returns 0.
@@ -276,9 +277,9 @@ HATA:
         drCE_STKFIS.Dispose()
         cmdCE_STKFIS.Dispose()
 
-        ' StartConnStatus is always True at this point, so the remote connection stays open after
+        ' StartConnStatus is always True at this point, so the remote connection is stopped after
         ' success.
-        If StartConnStatus = False Then StopDBConn()
+        If StartConnStatus = True Then StopDBConn()
 
         Return True
 ' The first failing voucher ends the loop, and the vouchers after it are not sent.
@@ -290,8 +291,9 @@ SUB_HATA:
         End If
         MsgBox("RollBack:Send_tbSTKFIS: Hata:" & Err.Number & "-" & Err.Description)
         Exit Function
-' Errors raised before the loop do not stop the remote connection.
+' Errors raised before the loop stop the remote connection only if it was started.
 HATA:
+        If StartConnStatus = True Then StopDBConn()
         If drCE_STKFIS Is Nothing = False Then
             drCE_STKFIS.Close()
         End If
