@@ -271,7 +271,7 @@ Partial Module modZendaria
         ' The slip type does not affect stock, so the item card is left as it is.
         If Not Stok_Mst Then Exit Function
         oCmd_SQL.Connection = dbConn
-        oCmd_SQL.CommandText = "SELECT STKBAKIYE,STKBAKIYE2,STKEUAFIYAT,STKEPAFIYAT,STKEUSFIYAT,STKEPSFIYAT,STKYAOFIYAT FROM STKKART WHERE STKKOD = @STKKOD"
+        oCmd_SQL.CommandText = "SELECT STKBAKIYE,STKBAKIYE2,STKBAKIYE3,STKBAKIYE4,STKBAKIYE5,STKEUAFIYAT,STKEPAFIYAT,STKEUSFIYAT,STKEPSFIYAT,STKYAOFIYAT FROM STKKART WHERE STKKOD = @STKKOD"
         oCmd_SQL.Parameters.AddWithValue("@STKKOD", sStokKod)
         Dim oREader_SQL As SqlDataReader = oCmd_SQL.ExecuteReader
         ' If no item matches, bKayit stays False and nothing is written. If several match, the
@@ -279,9 +279,9 @@ Partial Module modZendaria
         While oREader_SQL.Read
             s_Kalan1 = CDbl(oREader_SQL("STKBAKIYE"))
             s_Kalan2 = CDbl(oREader_SQL("STKBAKIYE2"))
-            s_Kalan3 = CDbl(oREader_SQL("STKBAKIYE2"))
-            s_Kalan4 = CDbl(oREader_SQL("STKBAKIYE2"))
-            s_Kalan5 = CDbl(oREader_SQL("STKBAKIYE2"))
+            s_Kalan3 = CDbl(oREader_SQL("STKBAKIYE3"))
+            s_Kalan4 = CDbl(oREader_SQL("STKBAKIYE4"))
+            s_Kalan5 = CDbl(oREader_SQL("STKBAKIYE5"))
             s_mESatisO = CDbl(oREader_SQL("STKEUSFIYAT"))
             s_mESatisSon = CDbl(oREader_SQL("STKEPSFIYAT"))
             s_mEAlisO = CDbl(oREader_SQL("STKEUAFIYAT"))
@@ -361,10 +361,12 @@ Partial Module modZendaria
         End If
 boyle:
         Exit Function
-' The error is only shown. The function then returns normally, so the caller carries on, and a
+' The error is shown and raised again to the caller, and a
 ' write made before the error stays in place.
 HataVar:
+        If oREader_SQL IsNot Nothing AndAlso Not oREader_SQL.IsClosed Then oREader_SQL.Close()
         MsgBox("Kaydet_StokKart_Irsaliye: Hata:" & Err.Number & "-" & Err.Description)
+        Err.Raise(Err.Number, Err.Source, Err.Description)
     End Function
 
     ''' <summary>
@@ -476,9 +478,11 @@ HataVar:
         End If
 boyle:
         Exit Function
-' As in the dispatch version, the error is shown and swallowed, and the caller continues.
+' As in the dispatch version, the error is shown and raised again to the caller.
 HataVar:
+        If oREader_SQL IsNot Nothing AndAlso Not oREader_SQL.IsClosed Then oREader_SQL.Close()
         MsgBox("Kaydet_StokKart_Fatura: Hata:" & Err.Number & "-" & Err.Description)
+        Err.Raise(Err.Number, Err.Source, Err.Description)
     End Function
 
 End Module
