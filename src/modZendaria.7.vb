@@ -15,9 +15,10 @@ Partial Module modZendaria
     Private Function Kaydet_StokMiz_Fatura(ByVal FTNO As Long, ByVal sDepo As String, _
                            ByVal sStkKod As String, ByVal mToplamTutar As Double, _
                            ByVal mMiktar As Double)
-        ' Any error shows a message box and returns normally, so the caller gets no failure
-        ' signal. Updates and inserts that already ran are not undone here.
+        ' Any error shows a message box, undoes the updates and inserts made here and returns
+        ' False. A completed save returns True.
         On Error GoTo err_
+        Dim tr As SqlTransaction = Nothing
 
         Dim cmdStkMizDegerSelect As New SqlCommand
         Dim cmdStkMizDegerUpdate As New SqlCommand
@@ -73,13 +74,21 @@ Partial Module modZendaria
 
         ' Invoice types whose FATGENFTSTK is not 1 leave the summary untouched.
         If nStoktanGelen = False Then
+            Kaydet_StokMiz_Fatura = True
             Exit Function
         End If
+
+        tr = dbConn.BeginTransaction()
 
         ' Islem tarihinden yil ve ay bilgisini aliriz
         Dim mTarih As DateTime = Now()
 
         cmdStkMizDegerSelect.Connection = dbConn
+        cmdStkMizDegerSelect.Transaction = tr
+        cmdStkMizDegerUpdate.Transaction = tr
+        cmdStkMizDegerInsertBorc.Transaction = tr
+        cmdStkMizDegerInsertMiktar.Transaction = tr
+        cmdStkMizDegerInsertAdet.Transaction = tr
         cmdStkMizDegerSelect.Parameters.AddWithValue("@STKKOD", If(sStkKod, ""))
         cmdStkMizDegerSelect.Parameters.AddWithValue("@STKDEPO", If(sDepo, ""))
         cmdStkMizDegerUpdate.Parameters.AddWithValue("@STKKOD", If(sStkKod, ""))
@@ -458,11 +467,23 @@ Partial Module modZendaria
 FirstLoop:
         Loop
 
+        tr.Commit()
+        Kaydet_StokMiz_Fatura = True
         Exit Function
 err_:
+        GeriAl(tr)
         MsgBox("Kaydet_StokMiz_Fatura: Hata:" & Err.Number & "-" & Err.Description)
+        Kaydet_StokMiz_Fatura = False
         Exit Function
     End Function
+
+    Private Sub GeriAl(ByVal tr As SqlTransaction)
+        If tr Is Nothing Then Exit Sub
+        Try
+            tr.Rollback()
+        Catch
+        End Try
+    End Sub
 
 #End Region
 End Module
