@@ -388,7 +388,7 @@ SecincBas:
                 ' to the normal range (types below 10) of the same warehouse. A return therefore
                 ' lands in both ranges. When a return is also a transfer, the transfer branch
                 ' above takes the single second pass instead.
-                If HarDepYap = True And HarDep2 = False Then
+                If HarDepYap = True And HarDep2 = False And ozf = False Then
 
                     HarDep2 = True
                     HarDepYap = False
@@ -654,7 +654,7 @@ SecincBas:
 
         Else
 
-            If HarDepYap = True And HarDep2 = False Then
+            If HarDepYap = True And HarDep2 = False And ozf = False Then
 
                 HarDep2 = True
                 HarDepYap = False
@@ -672,6 +672,7 @@ SecincBas:
 ErrLabel:
         ' The function sets no return value on either path, so a caller learns of a failure only
         ' through this message box.
+        If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         MsgBox("Kaydet_StokMiz_Stokfis: " & "Hata:" & Err.Number & "-" & Err.Description)
     End Function
 
