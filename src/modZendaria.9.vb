@@ -510,6 +510,8 @@ hata_Renamed:
         End With
 
 ForEvery_sDepoKod:
+        yenikayit = False
+        mYeniOzelBakiye = 0
         iCmd1.Connection = dbConn
         iCmd1.CommandText = "SELECT DEPSTKBAKIYE,DEPSTKSTKKOD,DEPSTKDEPOKOD,DEPSTKYAOFIYAT,DEPSTKOZELBAKIYE FROM DEPSTKKART WHERE DEPSTKSTKKOD = @STKKOD AND DEPSTKDEPOKOD = @DEPOKOD"
         ' The parameters are cleared because the same command objects are reused on the second
@@ -569,6 +571,10 @@ ForEvery_sDepoKod:
                 mYeniDepFiyat = 0
 
             ElseIf mSatisFlag = True And TransferFlag = False And OzelFisFlag = False Then
+                mYeniDepMiktar = mStkMiktar
+                mYeniDepFiyat = mStkFiyat
+
+            ElseIf mSatisFlag = True And TransferFlag = True And OzelFisFlag = False Then
                 mYeniDepMiktar = mStkMiktar
                 mYeniDepFiyat = mStkFiyat
 
