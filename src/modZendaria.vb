@@ -220,6 +220,7 @@ ERR_:
             MsgBox("Uzak sunucu bağlantısı yapılamadı!", MsgBoxStyle.Information)
             Exit Function
         End If
+        bDB = True
         With ceCmdSub
             .Connection = dbConnCE
         End With
@@ -238,7 +239,7 @@ ERR_:
             CEdr.Dispose()
             .Dispose()
         End With
-        If Not bDB Then StopDBConn()
+        If bDB Then StopDBConn()
         Send_tbIRSFIS = True
         Exit Function
 ' This handler closes the remote connection before closing the local reader.
@@ -275,6 +276,7 @@ ERR_:
             MsgBox("Uzak sunucu bağlantısı yapılamadı!", MsgBoxStyle.Information)
             Exit Function
         End If
+        bDB = True
         With ceCmdSub
             .Connection = dbConnCE
         End With
@@ -292,7 +294,7 @@ ERR_:
             CEdr.Dispose()
             .Dispose()
         End With
-        If Not bDB Then StopDBConn()
+        If bDB Then StopDBConn()
         Send_tbFATFIS = True
         Exit Function
 ONCEKI_:
