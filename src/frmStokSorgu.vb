@@ -326,7 +326,7 @@ ErrHnd:
 
             cmd_Sql.Dispose()
 
-            If bLocalConnStarted = False Then
+            If bLocalConnStarted = True Then
                 modUtility.StopDBConn()
             End If
 
@@ -421,7 +421,7 @@ ErrHnd:
 
             cmd_Sql.Dispose()
 
-            If bLocalConnStarted = False Then
+            If bLocalConnStarted = True Then
                 modUtility.StopDBConn()
             End If
 
