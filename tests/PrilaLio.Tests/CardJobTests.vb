@@ -438,6 +438,31 @@ Public Class CardJobTests
         End Using
     End Sub
 
+    ''' <summary>Job 27 online: a code search in the stock picker on the server shows just the card with that very code
+    ''' when there is one, as the local search does.</summary>
+    <Fact>
+    Public Sub StockPickerOnlineShowsTheExactCode()
+        Using srv As New ServerStandIn
+            Ui.Run(Sub()
+                       StartWithData()
+                       srv.PointProgramAtIt()
+                       SeedServer(srv)
+                       srv.Exec("INSERT INTO STKKART (STKKOD,STKCINSI,STKBIRIM,STKBAKIYE,STKCALFLAG) VALUES ('SS10','Sunucu Ayva','AD',2,1)")
+                       bOnlineStokKart = 1
+                       Dim got = ""
+                       Go("frmStokKartSelect", Sub(f)
+                                                   Dim s = CType(f, frmStokKartSelect)
+                                                   s.txtKod.Text = "SS1"
+                                                   s.btnBul.PerformClick()
+                                                   got = Rows(s.grList) & " " & Cell(s.grList, 0, "STKKOD")
+                                                   s.btnVazgec.PerformClick()
+                                               End Sub)
+                       Play(New frmStokKartSelect, Sub(f) f.FormSelect())
+                       Assert.Equal("1 SS1", got)
+                   End Sub)
+        End Using
+    End Sub
+
     ''' <summary>Job 28: Araçlar → Etiketler → Yeni finds items by barcode and by code and queues their labels (an unknown
     ''' barcode first), prints one at once; the queue prints a label, deletes one and is cleared. The templates are the
     ''' shipped EAN8.PRN / EAN13.PRN, picked by barcode length.</summary>
