@@ -452,13 +452,12 @@ err_:
 
             sSQL = sSQL & "AS " & vbNewLine
             sSQL = sSQL & "DECLARE @STKKOD VARCHAR(40) " & vbNewLine
-            sSQL = sSQL & "SELECT @STKKOD = " & sFieldName & " FROM inserted " & vbNewLine
             ' A new stock card replaces any earlier log row for the same code, including one
             ' marked deleted. The code therefore reappears with a fresh create date and bDeleted
             ' 0.
-            sSQL = sSQL & "DELETE FROM tbCHANGE_STKKART WHERE STKKOD = @STKKOD " & vbNewLine
+            sSQL = sSQL & "DELETE FROM tbCHANGE_STKKART WHERE STKKOD IN (SELECT " & sFieldName & " FROM inserted) " & vbNewLine
             sSQL = sSQL & "INSERT tbCHANGE_STKKART(STKKOD,dteCreateDate,dteEditDate,bDeleted)  " & vbNewLine
-            sSQL = sSQL & "VALUES(@STKKOD,GETDATE(),GETDATE(),0) " & vbNewLine
+            sSQL = sSQL & "SELECT DISTINCT " & sFieldName & ",GETDATE(),GETDATE(),0 FROM inserted " & vbNewLine
             myCommand.CommandText = sSQL
             myCommand.ExecuteNonQuery()
 
@@ -473,14 +472,10 @@ err_:
             sSQL = sSQL & "DECLARE @MID INT " & vbNewLine
             ' A deletion is recorded by setting bDeleted to 1 instead of removing the log row, so
             ' anything reading the log by dteEditDate also sees deleted codes.
-            sSQL = sSQL & "SELECT @STKKOD = " & sFieldName & " FROM deleted " & vbNewLine
-            sSQL = sSQL & "IF Exists(SELECT * FROM tbCHANGE_STKKART WHERE STKKOD = @STKKOD) " & vbNewLine
-            sSQL = sSQL & "BEGIN " & vbNewLine
-            sSQL = sSQL & vbTab & "UPDATE tbCHANGE_STKKART SET dteEditDate = GETDATE(),bDeleted =1  WHERE STKKOD = @STKKOD " & vbNewLine
-            sSQL = sSQL & "END ELSE BEGIN " & vbNewLine
+            sSQL = sSQL & vbTab & "UPDATE tbCHANGE_STKKART SET dteEditDate = GETDATE(),bDeleted =1  WHERE STKKOD IN (SELECT " & sFieldName & " FROM deleted) " & vbNewLine
             sSQL = sSQL & vbTab & "INSERT tbCHANGE_STKKART(STKKOD,dteCreateDate,dteEditDate,bDeleted)  " & vbNewLine
-            sSQL = sSQL & vbTab & "VALUES(@STKKOD,GETDATE(),GETDATE(),1) " & vbNewLine
-            sSQL = sSQL & "END " & vbNewLine
+            sSQL = sSQL & vbTab & "SELECT DISTINCT " & sFieldName & ",GETDATE(),GETDATE(),1 FROM deleted " & _
+                                  "WHERE NOT EXISTS(SELECT * FROM tbCHANGE_STKKART WHERE STKKOD = deleted." & sFieldName & ") " & vbNewLine
             myCommand.CommandText = sSQL
             myCommand.ExecuteNonQuery()
 
@@ -500,14 +495,10 @@ err_:
             sSQL = sSQL & "AS " & vbNewLine 'p1
             sSQL = sSQL & "DECLARE @STKKOD VARCHAR(40) " & vbNewLine
             sSQL = sSQL & "DECLARE @MID INT " & vbNewLine
-            sSQL = sSQL & "SELECT @STKKOD = " & sFieldName & " FROM inserted " & vbNewLine
-            sSQL = sSQL & "IF Exists(SELECT * FROM tbCHANGE_STKKART WHERE STKKOD = @STKKOD) " & vbNewLine
-            sSQL = sSQL & "BEGIN " & vbNewLine
-            sSQL = sSQL & vbTab & "UPDATE tbCHANGE_STKKART SET dteEditDate = GETDATE(),bDeleted = 0  WHERE STKKOD = @STKKOD " & vbNewLine
-            sSQL = sSQL & "END ELSE BEGIN " & vbNewLine
+            sSQL = sSQL & vbTab & "UPDATE tbCHANGE_STKKART SET dteEditDate = GETDATE(),bDeleted = 0  WHERE STKKOD IN (SELECT " & sFieldName & " FROM inserted) " & vbNewLine
             sSQL = sSQL & vbTab & "INSERT tbCHANGE_STKKART(STKKOD,dteCreateDate,dteEditDate,bDeleted)  " & vbNewLine
-            sSQL = sSQL & vbTab & "VALUES(@STKKOD,GETDATE(),GETDATE(),0) " & vbNewLine
-            sSQL = sSQL & "END " & vbNewLine
+            sSQL = sSQL & vbTab & "SELECT DISTINCT " & sFieldName & ",GETDATE(),GETDATE(),0 FROM inserted " & _
+                                  "WHERE NOT EXISTS(SELECT * FROM tbCHANGE_STKKART WHERE STKKOD = inserted." & sFieldName & ") " & vbNewLine
             myCommand.CommandText = sSQL
             myCommand.ExecuteNonQuery()
         End If
@@ -559,14 +550,10 @@ err_:
 
         sSQL = sSQL & "DECLARE @CARKOD VARCHAR(40) " & vbNewLine
         sSQL = sSQL & "DECLARE @MID INT " & vbNewLine
-        sSQL = sSQL & "SELECT @CARKOD = " & sFieldName & " FROM inserted " & vbNewLine
-        sSQL = sSQL & "IF Exists(SELECT * FROM tbCHANGE_CARKART WHERE CARKOD = @CARKOD) " & vbNewLine
-        sSQL = sSQL & "BEGIN " & vbNewLine
-        sSQL = sSQL & vbTab & "UPDATE tbCHANGE_CARKART SET dteEditDate = GETDATE(),bDeleted = 0  WHERE CARKOD = @CARKOD " & vbNewLine
-        sSQL = sSQL & "END ELSE BEGIN " & vbNewLine
+        sSQL = sSQL & vbTab & "UPDATE tbCHANGE_CARKART SET dteEditDate = GETDATE(),bDeleted = 0  WHERE CARKOD IN (SELECT " & sFieldName & " FROM inserted) " & vbNewLine
         sSQL = sSQL & vbTab & "INSERT tbCHANGE_CARKART(CARKOD,dteCreateDate,dteEditDate,bDeleted)  " & vbNewLine
-        sSQL = sSQL & vbTab & "VALUES(@CARKOD,GETDATE(),GETDATE(),0) " & vbNewLine
-        sSQL = sSQL & "END " & vbNewLine
+        sSQL = sSQL & vbTab & "SELECT DISTINCT " & sFieldName & ",GETDATE(),GETDATE(),0 FROM inserted " & _
+                              "WHERE NOT EXISTS(SELECT * FROM tbCHANGE_CARKART WHERE CARKOD = inserted." & sFieldName & ") " & vbNewLine
         sSQL = sSQL & "END " & vbNewLine
         'BURAYA eklendi - Son
         myCommand.CommandText = sSQL
@@ -581,12 +568,11 @@ err_:
 
             sSQL = sSQL & "AS " & vbNewLine
             sSQL = sSQL & "DECLARE @CARKOD VARCHAR(40) " & vbNewLine
-            sSQL = sSQL & "SELECT @CARKOD = " & sFieldName & " FROM inserted " & vbNewLine
             ' A new customer card replaces any earlier log row for the same code, so it restarts
             ' with bDeleted 0.
-            sSQL = sSQL & "DELETE FROM tbCHANGE_CARKART WHERE CARKOD = @CARKOD " & vbNewLine
+            sSQL = sSQL & "DELETE FROM tbCHANGE_CARKART WHERE CARKOD IN (SELECT " & sFieldName & " FROM inserted) " & vbNewLine
             sSQL = sSQL & "INSERT tbCHANGE_CARKART(CARKOD,dteCreateDate,dteEditDate,bDeleted)  " & vbNewLine
-            sSQL = sSQL & "VALUES(@CARKOD,GETDATE(),GETDATE(),0) " & vbNewLine
+            sSQL = sSQL & "SELECT DISTINCT " & sFieldName & ",GETDATE(),GETDATE(),0 FROM inserted " & vbNewLine
             myCommand.CommandText = sSQL
             myCommand.ExecuteNonQuery()
 
@@ -599,14 +585,10 @@ err_:
             sSQL = sSQL & "AS " & vbNewLine
             sSQL = sSQL & "DECLARE @CARKOD VARCHAR(40) " & vbNewLine
             sSQL = sSQL & "DECLARE @MID INT " & vbNewLine
-            sSQL = sSQL & "SELECT @CARKOD = " & sFieldName & " FROM deleted " & vbNewLine
-            sSQL = sSQL & "IF Exists(SELECT * FROM tbCHANGE_CARKART WHERE CARKOD = @CARKOD) " & vbNewLine
-            sSQL = sSQL & "BEGIN " & vbNewLine
-            sSQL = sSQL & vbTab & "UPDATE tbCHANGE_CARKART SET dteEditDate = GETDATE(),bDeleted =1  WHERE CARKOD = @CARKOD " & vbNewLine
-            sSQL = sSQL & "END ELSE BEGIN " & vbNewLine
+            sSQL = sSQL & vbTab & "UPDATE tbCHANGE_CARKART SET dteEditDate = GETDATE(),bDeleted =1  WHERE CARKOD IN (SELECT " & sFieldName & " FROM deleted) " & vbNewLine
             sSQL = sSQL & vbTab & "INSERT tbCHANGE_CARKART(CARKOD,dteCreateDate,dteEditDate,bDeleted)  " & vbNewLine
-            sSQL = sSQL & vbTab & "VALUES(@CARKOD,GETDATE(),GETDATE(),1) " & vbNewLine
-            sSQL = sSQL & "END " & vbNewLine
+            sSQL = sSQL & vbTab & "SELECT DISTINCT " & sFieldName & ",GETDATE(),GETDATE(),1 FROM deleted " & _
+                                  "WHERE NOT EXISTS(SELECT * FROM tbCHANGE_CARKART WHERE CARKOD = deleted." & sFieldName & ") " & vbNewLine
             myCommand.CommandText = sSQL
             myCommand.ExecuteNonQuery()
         End If
@@ -657,14 +639,10 @@ err_:
         sSQL = sSQL & "BEGIN " & vbNewLine
         sSQL = sSQL & "DECLARE @PARTIKOD VARCHAR(40) " & vbNewLine
         sSQL = sSQL & "DECLARE @MID INT " & vbNewLine
-        sSQL = sSQL & "SELECT @PARTIKOD = " & sFieldName & " FROM inserted " & vbNewLine
-        sSQL = sSQL & "IF Exists(SELECT * FROM tbCHANGE_PARTI WHERE PARTIKOD = @PARTIKOD) " & vbNewLine
-        sSQL = sSQL & "BEGIN " & vbNewLine
-        sSQL = sSQL & vbTab & "UPDATE tbCHANGE_PARTI SET dteEditDate = GETDATE(),bDeleted = 0  WHERE PARTIKOD = @PARTIKOD " & vbNewLine
-        sSQL = sSQL & "END ELSE BEGIN " & vbNewLine
+        sSQL = sSQL & vbTab & "UPDATE tbCHANGE_PARTI SET dteEditDate = GETDATE(),bDeleted = 0  WHERE PARTIKOD IN (SELECT " & sFieldName & " FROM inserted) " & vbNewLine
         sSQL = sSQL & vbTab & "INSERT tbCHANGE_PARTI(PARTIKOD,dteCreateDate,dteEditDate,bDeleted)  " & vbNewLine
-        sSQL = sSQL & vbTab & "VALUES(@PARTIKOD,GETDATE(),GETDATE(),0) " & vbNewLine
-        sSQL = sSQL & "END " & vbNewLine
+        sSQL = sSQL & vbTab & "SELECT DISTINCT " & sFieldName & ",GETDATE(),GETDATE(),0 FROM inserted " & _
+                              "WHERE NOT EXISTS(SELECT * FROM tbCHANGE_PARTI WHERE PARTIKOD = inserted." & sFieldName & ") " & vbNewLine
         sSQL = sSQL & "END " & vbNewLine
         myCommand.CommandText = sSQL
         myCommand.ExecuteNonQuery()
@@ -678,10 +656,9 @@ err_:
 
             sSQL = sSQL & "AS " & vbNewLine
             sSQL = sSQL & "DECLARE @PARTIKOD VARCHAR(40) " & vbNewLine
-            sSQL = sSQL & "SELECT @PARTIKOD = " & sFieldName & " FROM inserted " & vbNewLine
-            sSQL = sSQL & "DELETE FROM tbCHANGE_PARTI WHERE PARTIKOD = @PARTIKOD " & vbNewLine
+            sSQL = sSQL & "DELETE FROM tbCHANGE_PARTI WHERE PARTIKOD IN (SELECT " & sFieldName & " FROM inserted) " & vbNewLine
             sSQL = sSQL & "INSERT tbCHANGE_PARTI(PARTIKOD,dteCreateDate,dteEditDate,bDeleted)  " & vbNewLine
-            sSQL = sSQL & "VALUES(@PARTIKOD,GETDATE(),GETDATE(),0) " & vbNewLine
+            sSQL = sSQL & "SELECT DISTINCT " & sFieldName & ",GETDATE(),GETDATE(),0 FROM inserted " & vbNewLine
             myCommand.CommandText = sSQL
             myCommand.ExecuteNonQuery()
 
@@ -694,14 +671,10 @@ err_:
             sSQL = sSQL & "AS " & vbNewLine
             sSQL = sSQL & "DECLARE @PARTIKOD VARCHAR(40) " & vbNewLine
             sSQL = sSQL & "DECLARE @MID INT " & vbNewLine
-            sSQL = sSQL & "SELECT @PARTIKOD = " & sFieldName & " FROM deleted " & vbNewLine
-            sSQL = sSQL & "IF Exists(SELECT * FROM tbCHANGE_PARTI WHERE PARTIKOD = @PARTIKOD) " & vbNewLine
-            sSQL = sSQL & "BEGIN " & vbNewLine
-            sSQL = sSQL & vbTab & "UPDATE tbCHANGE_PARTI SET dteEditDate = GETDATE(),bDeleted =1  WHERE PARTIKOD = @PARTIKOD " & vbNewLine
-            sSQL = sSQL & "END ELSE BEGIN " & vbNewLine
+            sSQL = sSQL & vbTab & "UPDATE tbCHANGE_PARTI SET dteEditDate = GETDATE(),bDeleted =1  WHERE PARTIKOD IN (SELECT " & sFieldName & " FROM deleted) " & vbNewLine
             sSQL = sSQL & vbTab & "INSERT tbCHANGE_PARTI(PARTIKOD,dteCreateDate,dteEditDate,bDeleted)  " & vbNewLine
-            sSQL = sSQL & vbTab & "VALUES(@PARTIKOD,GETDATE(),GETDATE(),1) " & vbNewLine
-            sSQL = sSQL & "END " & vbNewLine
+            sSQL = sSQL & vbTab & "SELECT DISTINCT " & sFieldName & ",GETDATE(),GETDATE(),1 FROM deleted " & _
+                                  "WHERE NOT EXISTS(SELECT * FROM tbCHANGE_PARTI WHERE PARTIKOD = deleted." & sFieldName & ") " & vbNewLine
             myCommand.CommandText = sSQL
             myCommand.ExecuteNonQuery()
         End If
@@ -784,16 +757,10 @@ err_:
         sSQL = sSQL & "DECLARE @CARFIYITEMNO INTEGER " & vbNewLine
         sSQL = sSQL & "DECLARE @CARFIYKODTIP INTEGER " & vbNewLine
         sSQL = sSQL & "DECLARE @MID INT " & vbNewLine
-        sSQL = sSQL & "SELECT @CARFIYKOD = " & sFieldName1 & _
-                                    ",@CARFIYITEMNO = " & sFieldName2 & _
-                    ",@CARFIYKODTIP = " & sFieldName3 & " FROM inserted " & vbNewLine
-        sSQL = sSQL & "IF Exists(SELECT * FROM tbCHANGE_CARFIYAT WHERE CARFIYKOD = @CARFIYKOD AND CARFIYITEMNO = @CARFIYITEMNO AND CARFIYKODTIP = @CARFIYKODTIP) " & vbNewLine
-        sSQL = sSQL & "BEGIN " & vbNewLine
-        sSQL = sSQL & vbTab & "UPDATE tbCHANGE_CARFIYAT SET dteEditDate = GETDATE(),bDeleted = 0  WHERE  CARFIYKOD = @CARFIYKOD AND CARFIYITEMNO = @CARFIYITEMNO AND CARFIYKODTIP = @CARFIYKODTIP " & vbNewLine
-        sSQL = sSQL & "END ELSE BEGIN " & vbNewLine
+        sSQL = sSQL & vbTab & "UPDATE tbCHANGE_CARFIYAT SET dteEditDate = GETDATE(),bDeleted = 0  WHERE EXISTS(SELECT * FROM inserted WHERE inserted." & sFieldName1 & " = tbCHANGE_CARFIYAT.CARFIYKOD AND inserted." & sFieldName2 & " = tbCHANGE_CARFIYAT.CARFIYITEMNO AND inserted." & sFieldName3 & " = tbCHANGE_CARFIYAT.CARFIYKODTIP) " & vbNewLine
         sSQL = sSQL & vbTab & "INSERT tbCHANGE_CARFIYAT(CARFIYKOD,CARFIYITEMNO,CARFIYKODTIP,dteCreateDate,dteEditDate,bDeleted)  " & vbNewLine
-        sSQL = sSQL & vbTab & "VALUES(@CARFIYKOD,@CARFIYITEMNO,@CARFIYKODTIP,GETDATE(),GETDATE(),0) " & vbNewLine
-        sSQL = sSQL & "END " & vbNewLine
+        sSQL = sSQL & vbTab & "SELECT DISTINCT " & sFieldName1 & "," & sFieldName2 & "," & sFieldName3 & ",GETDATE(),GETDATE(),0 FROM inserted " & _
+                              "WHERE NOT EXISTS(SELECT * FROM tbCHANGE_CARFIYAT WHERE CARFIYKOD = inserted." & sFieldName1 & " AND CARFIYITEMNO = inserted." & sFieldName2 & " AND CARFIYKODTIP = inserted." & sFieldName3 & ") " & vbNewLine
         myCommand.CommandText = sSQL
         myCommand.ExecuteNonQuery()
 
@@ -809,14 +776,10 @@ err_:
             sSQL = sSQL & "DECLARE @CARFIYITEMNO INTEGER " & vbNewLine
             sSQL = sSQL & "DECLARE @CARFIYKODTIP INTEGER " & vbNewLine
 
-            sSQL = sSQL & "SELECT @CARFIYKOD = " & sFieldName1 & _
-                                        ",@CARFIYITEMNO = " & sFieldName2 & _
-                        ",@CARFIYKODTIP = " & sFieldName3 & " FROM inserted " & vbNewLine
-
             ' A new price row replaces any earlier log row with the same three key values.
-            sSQL = sSQL & "DELETE FROM tbCHANGE_CARFIYAT WHERE CARFIYKOD = @CARFIYKOD AND CARFIYITEMNO = @CARFIYITEMNO AND CARFIYKODTIP = @CARFIYKODTIP " & vbNewLine
+            sSQL = sSQL & "DELETE FROM tbCHANGE_CARFIYAT WHERE EXISTS(SELECT * FROM inserted WHERE inserted." & sFieldName1 & " = tbCHANGE_CARFIYAT.CARFIYKOD AND inserted." & sFieldName2 & " = tbCHANGE_CARFIYAT.CARFIYITEMNO AND inserted." & sFieldName3 & " = tbCHANGE_CARFIYAT.CARFIYKODTIP) " & vbNewLine
             sSQL = sSQL & "INSERT tbCHANGE_CARFIYAT(CARFIYKOD,CARFIYITEMNO,CARFIYKODTIP,dteCreateDate,dteEditDate,bDeleted)  " & vbNewLine
-            sSQL = sSQL & "VALUES(@CARFIYKOD,@CARFIYITEMNO,@CARFIYKODTIP,GETDATE(),GETDATE(),0) " & vbNewLine
+            sSQL = sSQL & "SELECT DISTINCT " & sFieldName1 & "," & sFieldName2 & "," & sFieldName3 & ",GETDATE(),GETDATE(),0 FROM inserted " & vbNewLine
             myCommand.CommandText = sSQL
             myCommand.ExecuteNonQuery()
 
@@ -831,16 +794,10 @@ err_:
             sSQL = sSQL & "DECLARE @CARFIYITEMNO INTEGER " & vbNewLine
             sSQL = sSQL & "DECLARE @CARFIYKODTIP INTEGER " & vbNewLine
             sSQL = sSQL & "DECLARE @MID INT " & vbNewLine
-            sSQL = sSQL & "SELECT  @CARFIYKOD = " & sFieldName1 & _
-                                        ",@CARFIYITEMNO = " & sFieldName2 & _
-                        ",@CARFIYKODTIP = " & sFieldName3 & " FROM deleted " & vbNewLine
-            sSQL = sSQL & "IF Exists(SELECT * FROM tbCHANGE_CARFIYAT WHERE CARFIYKOD = @CARFIYKOD AND CARFIYITEMNO=@CARFIYITEMNO AND CARFIYKODTIP = @CARFIYKODTIP) " & vbNewLine
-            sSQL = sSQL & "BEGIN " & vbNewLine
-            sSQL = sSQL & vbTab & "UPDATE tbCHANGE_CARFIYAT SET dteEditDate = GETDATE(),bDeleted =1  WHERE CARFIYKOD = @CARFIYKOD AND CARFIYITEMNO=@CARFIYITEMNO AND CARFIYKODTIP = @CARFIYKODTIP " & vbNewLine
-            sSQL = sSQL & "END ELSE BEGIN " & vbNewLine
+            sSQL = sSQL & vbTab & "UPDATE tbCHANGE_CARFIYAT SET dteEditDate = GETDATE(),bDeleted =1  WHERE EXISTS(SELECT * FROM deleted WHERE deleted." & sFieldName1 & " = tbCHANGE_CARFIYAT.CARFIYKOD AND deleted." & sFieldName2 & " = tbCHANGE_CARFIYAT.CARFIYITEMNO AND deleted." & sFieldName3 & " = tbCHANGE_CARFIYAT.CARFIYKODTIP) " & vbNewLine
             sSQL = sSQL & vbTab & "INSERT tbCHANGE_CARFIYAT(CARFIYKOD,CARFIYITEMNO,CARFIYKODTIP,dteCreateDate,dteEditDate,bDeleted)  " & vbNewLine
-            sSQL = sSQL & vbTab & "VALUES(@CARFIYKOD,@CARFIYITEMNO,@CARFIYKODTIP,GETDATE(),GETDATE(),1) " & vbNewLine
-            sSQL = sSQL & "END " & vbNewLine
+            sSQL = sSQL & vbTab & "SELECT DISTINCT " & sFieldName1 & "," & sFieldName2 & "," & sFieldName3 & ",GETDATE(),GETDATE(),1 FROM deleted " & _
+                                  "WHERE NOT EXISTS(SELECT * FROM tbCHANGE_CARFIYAT WHERE CARFIYKOD = deleted." & sFieldName1 & " AND CARFIYITEMNO = deleted." & sFieldName2 & " AND CARFIYKODTIP = deleted." & sFieldName3 & ") " & vbNewLine
             myCommand.CommandText = sSQL
             myCommand.ExecuteNonQuery()
         End If
@@ -888,17 +845,12 @@ err_:
         sSQL = sSQL & "DECLARE @DEPSTKSTKKOD VARCHAR(40) " & vbNewLine
         sSQL = sSQL & "DECLARE @DEPSTKDEPOKOD VARCHAR(40) " & vbNewLine
         sSQL = sSQL & "DECLARE @MID INT " & vbNewLine
-        sSQL = sSQL & "SELECT @DEPSTKSTKKOD = " & sFieldName1 & _
-                                    ",@DEPSTKDEPOKOD = " & sFieldName2 & " FROM inserted " & vbNewLine
         ' The log table name is built from sTableName, so a table named tbCHANGE_ plus that name
         ' must already exist. For DEPSTKKART that is tbCHANGE_DEPSTKKART.
-        sSQL = sSQL & "IF Exists(SELECT * FROM tbCHANGE_" & sTableName & " WHERE DEPSTKSTKKOD = @DEPSTKSTKKOD AND DEPSTKDEPOKOD = @DEPSTKDEPOKOD) " & vbNewLine
-        sSQL = sSQL & "BEGIN " & vbNewLine
-        sSQL = sSQL & vbTab & "UPDATE tbCHANGE_" & sTableName & " SET dteEditDate = GETDATE(),bDeleted = 0  WHERE  DEPSTKSTKKOD = @DEPSTKSTKKOD AND DEPSTKDEPOKOD = @DEPSTKDEPOKOD " & vbNewLine
-        sSQL = sSQL & "END ELSE BEGIN " & vbNewLine
+        sSQL = sSQL & vbTab & "UPDATE tbCHANGE_" & sTableName & " SET dteEditDate = GETDATE(),bDeleted = 0  WHERE EXISTS(SELECT * FROM inserted WHERE inserted." & sFieldName1 & " = tbCHANGE_" & sTableName & ".DEPSTKSTKKOD AND inserted." & sFieldName2 & " = tbCHANGE_" & sTableName & ".DEPSTKDEPOKOD) " & vbNewLine
         sSQL = sSQL & vbTab & "INSERT tbCHANGE_" & sTableName & "(DEPSTKSTKKOD,DEPSTKDEPOKOD,dteCreateDate,dteEditDate,bDeleted)  " & vbNewLine
-        sSQL = sSQL & vbTab & "VALUES(@DEPSTKSTKKOD,@DEPSTKDEPOKOD,GETDATE(),GETDATE(),0) " & vbNewLine
-        sSQL = sSQL & "END " & vbNewLine
+        sSQL = sSQL & vbTab & "SELECT DISTINCT " & sFieldName1 & "," & sFieldName2 & ",GETDATE(),GETDATE(),0 FROM inserted " & _
+                              "WHERE NOT EXISTS(SELECT * FROM tbCHANGE_" & sTableName & " WHERE DEPSTKSTKKOD = inserted." & sFieldName1 & " AND DEPSTKDEPOKOD = inserted." & sFieldName2 & ") " & vbNewLine
         myCommand.CommandText = sSQL
         myCommand.ExecuteNonQuery()
 
@@ -913,12 +865,9 @@ err_:
             sSQL = sSQL & "DECLARE @DEPSTKSTKKOD VARCHAR(40) " & vbNewLine
             sSQL = sSQL & "DECLARE @DEPSTKDEPOKOD VARCHAR(40) " & vbNewLine
 
-            sSQL = sSQL & "SELECT @DEPSTKSTKKOD = " & sFieldName1 & _
-                                        ",@DEPSTKDEPOKOD = " & sFieldName2 & " FROM inserted " & vbNewLine
-
-            sSQL = sSQL & "DELETE FROM tbCHANGE_" & sTableName & " WHERE DEPSTKSTKKOD = @DEPSTKSTKKOD AND DEPSTKDEPOKOD = @DEPSTKDEPOKOD " & vbNewLine
+            sSQL = sSQL & "DELETE FROM tbCHANGE_" & sTableName & " WHERE EXISTS(SELECT * FROM inserted WHERE inserted." & sFieldName1 & " = tbCHANGE_" & sTableName & ".DEPSTKSTKKOD AND inserted." & sFieldName2 & " = tbCHANGE_" & sTableName & ".DEPSTKDEPOKOD) " & vbNewLine
             sSQL = sSQL & "INSERT tbCHANGE_" & sTableName & "(DEPSTKSTKKOD,DEPSTKDEPOKOD,dteCreateDate,dteEditDate,bDeleted)  " & vbNewLine
-            sSQL = sSQL & "VALUES(@DEPSTKSTKKOD,@DEPSTKDEPOKOD,GETDATE(),GETDATE(),0) " & vbNewLine
+            sSQL = sSQL & "SELECT DISTINCT " & sFieldName1 & "," & sFieldName2 & ",GETDATE(),GETDATE(),0 FROM inserted " & vbNewLine
             myCommand.CommandText = sSQL
             myCommand.ExecuteNonQuery()
 
@@ -932,15 +881,10 @@ err_:
             sSQL = sSQL & "DECLARE @DEPSTKSTKKOD VARCHAR(40) " & vbNewLine
             sSQL = sSQL & "DECLARE @DEPSTKDEPOKOD VARCHAR(40) " & vbNewLine
             sSQL = sSQL & "DECLARE @MID INT " & vbNewLine
-            sSQL = sSQL & "SELECT  @DEPSTKSTKKOD = " & sFieldName1 & _
-                                        ",@DEPSTKDEPOKOD = " & sFieldName2 & " FROM deleted " & vbNewLine
-            sSQL = sSQL & "IF Exists(SELECT * FROM tbCHANGE_" & sTableName & " WHERE DEPSTKSTKKOD = @DEPSTKSTKKOD AND DEPSTKDEPOKOD=@DEPSTKDEPOKOD ) " & vbNewLine
-            sSQL = sSQL & "BEGIN " & vbNewLine
-            sSQL = sSQL & vbTab & "UPDATE tbCHANGE_" & sTableName & " SET dteEditDate = GETDATE(),bDeleted =1  WHERE DEPSTKSTKKOD = @DEPSTKSTKKOD AND DEPSTKDEPOKOD=@DEPSTKDEPOKOD " & vbNewLine
-            sSQL = sSQL & "END ELSE BEGIN " & vbNewLine
+            sSQL = sSQL & vbTab & "UPDATE tbCHANGE_" & sTableName & " SET dteEditDate = GETDATE(),bDeleted =1  WHERE EXISTS(SELECT * FROM deleted WHERE deleted." & sFieldName1 & " = tbCHANGE_" & sTableName & ".DEPSTKSTKKOD AND deleted." & sFieldName2 & " = tbCHANGE_" & sTableName & ".DEPSTKDEPOKOD) " & vbNewLine
             sSQL = sSQL & vbTab & "INSERT tbCHANGE_" & sTableName & "(DEPSTKSTKKOD,DEPSTKDEPOKOD,dteCreateDate,dteEditDate,bDeleted)  " & vbNewLine
-            sSQL = sSQL & vbTab & "VALUES(@DEPSTKSTKKOD,@DEPSTKDEPOKOD,GETDATE(),GETDATE(),1) " & vbNewLine
-            sSQL = sSQL & "END " & vbNewLine
+            sSQL = sSQL & vbTab & "SELECT DISTINCT " & sFieldName1 & "," & sFieldName2 & ",GETDATE(),GETDATE(),1 FROM deleted " & _
+                                  "WHERE NOT EXISTS(SELECT * FROM tbCHANGE_" & sTableName & " WHERE DEPSTKSTKKOD = deleted." & sFieldName1 & " AND DEPSTKDEPOKOD = deleted." & sFieldName2 & ") " & vbNewLine
             myCommand.CommandText = sSQL
             myCommand.ExecuteNonQuery()
         End If
