@@ -276,6 +276,26 @@ Public Class GuncelleTests
                End Sub, 300)
     End Sub
 
+    ''' <summary>Issue 22: after the trigger set-up of a download, one statement that changes several stock cards or
+    ''' account cards on the server logs each changed card, not only one.</summary>
+    <Fact>
+    Public Sub ChangeOfSeveralCardsInOneStatementLogsEveryCard()
+        Ui.Run(Sub()
+                   StartProgram()
+                   Using srv As New ServerStandIn()
+                       srv.PointProgramAtIt()
+                       PutServerRows(srv)
+                       srv.Exec("INSERT INTO STKKART (STKKOD, STKCINSI, STKBIRIM, STKCALFLAG) VALUES ('S2', 'Stok İki', 'AD', 1);" &
+                                "INSERT INTO CARKART (CARKOD, CARUNVAN, CARCALFLAG) VALUES ('C2', 'Cari İki', 1)")
+                       ClickInGuncelle(Function(g) g.btnTumunuIndir)
+                       srv.Exec("UPDATE STKKART SET STKCINSI = 'Stok';UPDATE CARKART SET CARUNVAN = 'Cari'")
+                       Assert.Equal(2, srv.Exec("SELECT COUNT(*) FROM tbCHANGE_STKKART"))
+                       Assert.Equal(2, srv.Exec("SELECT COUNT(*) FROM tbCHANGE_CARKART"))
+                       Assert.Equal("", String.Join(" | ", Messages) & srv.Errors)
+                   End Using
+               End Sub, 300)
+    End Sub
+
     ''' <summary>Sip. Sevk İndir, Cari Har. İndir and Depo stoğu indir: the open order with its line and total, the
     ''' account's movements with their running balance, the depot stock (after a first download, which makes the local
     ''' order tables: on a database never updated, Sip. Sevk İndir meets "no such table: tbSIPFIS").</summary>
