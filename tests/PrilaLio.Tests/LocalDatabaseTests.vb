@@ -115,4 +115,16 @@ Public Class LocalDatabaseTests
                    Assert.Equal("1.47", GetSetting("glb_Versiyon"))
                End Sub, 300)
     End Sub
+
+    ''' <summary>Issue 22: after the same upgrade the stock-row list layout (V1_19, V1_32, V1_35) holds each of its
+    ''' ten columns once.</summary>
+    <Fact>
+    Public Sub SchemaUpgradeLeavesTheStockRowListWithEachColumnOnce()
+        Ui.Run(Sub()
+                   NewDatabase()
+                   glb_Versiyon = "1.3"
+                   versiyon_kontrol()
+                   Assert.Equal(10, GetListIndexes(ListDesignStokSatir).Count)
+               End Sub, 300)
+    End Sub
 End Class
