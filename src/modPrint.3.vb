@@ -48,6 +48,8 @@ Partial Module modPrint
 ErrHandle:
         ' The reader is still Nothing if the error happened before ExecuteReader ran.
         If Not SSCEDataReader Is Nothing Then SSCEDataReader.Close()
+        If Not OBJPPW Is Nothing Then OBJPPW.Dispose()
+        SSCECommand.Dispose()
         MsgBox("(PrintFatura) Hata:" & Err.Number & "-" & Err.Description)
     End Sub
 
