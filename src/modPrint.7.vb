@@ -48,6 +48,8 @@ hata:
         If Not dr Is Nothing Then
             dr.Close()
         End If
+        If Not printPre Is Nothing Then printPre.Dispose()
+        CMD.Dispose()
         MsgBox("(PrintIrsaliye) Hata:" & Err.Number & "-" & Err.Description)
     End Sub
 #End Region
