@@ -406,6 +406,8 @@ hata:
         ' dr is Nothing if the failure happened before ExecuteReader, so it is only closed when it
         ' was opened.
         If Not dr Is Nothing Then dr.Close()
+        If Not PreviewPopup Is Nothing Then PreviewPopup.Dispose()
+        If Not cm Is Nothing Then cm.Dispose()
         MsgBox("Yazdır", 64)
     End Sub
 

@@ -53,6 +53,8 @@ Partial Module modPrint
 ErrHandler:
         ' RD is still Nothing when the error comes before ExecuteReader.
         If Not RD Is Nothing Then RD.Close()
+        If Not frm Is Nothing Then frm.Dispose()
+        cmd.Dispose()
         MsgBox("(PrintFatura) Hata:" & Err.Number & "-" & Err.Description)
     End Sub
 
@@ -101,6 +103,8 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If Not RD Is Nothing Then RD.Close()
+        If Not frm Is Nothing Then frm.Dispose()
+        cmd.Dispose()
         MsgBox("(PrintCariDokum) Hata:" & Err.Number & "-" & Err.Description)
     End Sub
 

@@ -199,6 +199,8 @@ Err_Renamed:
         Exit Sub
 Err_Renamed:
         If Not reader Is Nothing Then reader.Close()
+        If Not frm Is Nothing Then frm.Dispose()
+        cmd.Dispose()
         MsgBox("(PrintSiparis) Hata:" & Err.Number & "-" & Err.Description)
     End Sub
 
