@@ -12,6 +12,10 @@ Partial Module modPrint
         bIsPrintPreView = False
         SSCECommand.Connection = dbConnCE
         SSCECommand.CommandText = GetRptStokFisQuery(STKFISREFNO)
+        If String.IsNullOrEmpty(SSCECommand.CommandText) Then
+            SSCECommand.Dispose()
+            Exit Sub
+        End If
         Dim OBJPPW As frmPrintPreview
         Dim SSCEDataReader As SqlCeDataReader
         Dim SSCEPrinting As frmPrintDesigners

@@ -20,6 +20,10 @@ Partial Module modPrint
         cmd.Connection = dbConnCE
         ' The query is built before the template picker opens.
         cmd.CommandText = GetRptFaturaQuery(FATFISREFNO)
+        If String.IsNullOrEmpty(cmd.CommandText) Then
+            cmd.Dispose()
+            Exit Sub
+        End If
         ' The picker opens only when the flag is 1. On cancel, the template chosen earlier is
         ' kept. A chosen template is stored globally and stays in use for later prints.
         If glb_bRptFaturaSorulsun = 1 Then

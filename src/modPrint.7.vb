@@ -15,6 +15,10 @@ Partial Module modPrint
         Dim isPreview As Boolean = False
         CMD.Connection = dbConnCE
         CMD.CommandText = GetRptIrsaliyeQuery(FATFISREFNO)
+        If String.IsNullOrEmpty(CMD.CommandText) Then
+            CMD.Dispose()
+            Exit Sub
+        End If
         If glb_bRptIrsaliyeSorulsun = 1 Then
             Dim PrintDesigner As New frmPrintDesigners
             With PrintDesigner
