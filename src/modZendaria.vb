@@ -255,6 +255,7 @@ ERR_:
         If Not CEdr Is Nothing Then
             CEdr.Close()
         End If
+        If bDB Then StopDBConn()
         MsgBox("Send_tbSTKFIS: Hata:" & Err.Number & "-" & Err.Description)
     End Function
     ''' <summary>
@@ -309,6 +310,7 @@ ERR_:
         If Not CEdr Is Nothing Then
             CEdr.Close()
         End If
+        If bDB Then StopDBConn()
         MsgBox("Send_tbSTKFIS: Hata:" & Err.Number & "-" & Err.Description)
     End Function
 #End Region
