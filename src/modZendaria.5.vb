@@ -119,14 +119,13 @@ Partial Module modZendaria
             'REFERANS NOLARI AL
             MAX_STKHARREFNO = 0
 
-            cmdSQL_EVRAKNO.CommandText = "SELECT HARREFDEGER FROM HARREFNO WHERE HARREFKONU=1 AND HARREFMODUL=1 "
+            cmdSQL_EVRAKNO.CommandText = "SELECT HARREFDEGER FROM HARREFNO WHERE HARREFKONU=1 AND HARREFMODUL=2 "
             drSQL_EVRAKNO = cmdSQL_EVRAKNO.ExecuteReader
             If drSQL_EVRAKNO.Read = True Then MAX_STKHARREFNO = drSQL_EVRAKNO("HARREFDEGER")
             drSQL_EVRAKNO.Close()
             MAX_STKHARREFNO = MAX_STKHARREFNO + 1
 
-            ' Delete followed by insert keeps a single module-2 row, set to the module-1 value
-            ' plus one.
+            ' Delete followed by insert keeps a single module-2 row, set to its value plus one.
             cmdSQL_EVRAKNO.CommandText = "DELETE FROM HARREFNO WHERE HARREFKONU=1 AND HARREFMODUL=2 "
             cmdSQL_EVRAKNO.ExecuteNonQuery()
             cmdSQL_EVRAKNO.CommandText = "INSERT INTO HARREFNO (HARREFMODUL,HARREFKONU,HARREFDEGER) VALUES(2,1," & MAX_STKHARREFNO & ")"
