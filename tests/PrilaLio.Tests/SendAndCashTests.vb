@@ -243,6 +243,31 @@ Public Class SendAndCashTests
                End Sub, 120)
     End Sub
 
+    ''' <summary>Job 15: a cash-paid invoice (cash slip of 100 on the debit side) is sent; the register's month takes
+    ''' its total, 100.</summary>
+    <Fact>
+    Public Sub CashPaidInvoiceBooksItsTotalToTheRegisterMonth()
+        Ui.Run(Sub()
+                   DocumentTests.StartWithData() : glb_Versiyon_Server = "1.0"
+                   With New clsFATFIS(True) : .FATFISREFNO = 1 : .FATFISTAR = Today : .FATFISTIPI = 2 : .FATFISKAYNAK = 3 : .FATFISCARKOD = "C001"
+                       .FATFISGENTOPLAM = 100 : .FATFISKAPFLAG = 1 : .FATFISKASREFNO = 1 : .Insert_Local() : End With
+                   With New clsKASAFIS(True) : .KASFISREFNO = 1 : .KASFISTAR = Today : .KASFISTIPI = 1 : .KASFISKAYNAK = 3 : .KASFISGCFLAG = 1
+                       .KASFISKASKOD = "K01" : .KASFISBORCTOP = 100 : .Insert_Local() : End With
+                   With New clsKASAHAR(True) : .KASHARREFNO = 1 : .KASHARTAR = Today : .KASHARKASKOD = "K01" : .KASHARGCFLAG = 1 : .KASHARTUTAR = 100 : .Insert_Local() : End With
+                   Using srv As New ServerStandIn()
+                       srv.PointProgramAtIt()
+                       srv.Exec("INSERT INTO KASAKART (KASKOD, KASADI) VALUES ('K01', 'Merkez Kasa');" &
+                                "INSERT INTO ZENDARIA_MASTER..FATGENFISTIP (FATGENFTNO, FATGENFTTIP, FATGENFTIADE, FATGENFTSTK, FATGENFTCAR, FATGENFTKAS) VALUES (2, 2, 0, 0, 0, 1)")
+                       Assert.True(StartDBConn())
+                       versiyon_kontrol_server()
+                       Assert.True(Send_tbFATFIS())
+                       Assert.Empty(Messages)
+                       Assert.Equal("", srv.Errors)
+                       Assert.Equal(100.0, CDbl(srv.Exec("SELECT KASBORC FROM KASMIZDEGER WHERE KASKOD = 'K01' AND KASRAKTIP = 1 AND KASISLTIP = 1")))
+                   End Using
+               End Sub, 120)
+    End Sub
+
     ''' <summary>Job 20: an order closing slip takes the account's open orders (or the one picked in frmSiparisSelect)
     ''' downloaded from the server stand-in, places their lines, is filled by scanning, saved and sent; the server's
     ''' order line is then delivered.</summary>
