@@ -471,6 +471,7 @@ FirstLoop:
         Kaydet_StokMiz_Fatura = True
         Exit Function
 err_:
+        If rdrStkMiz IsNot Nothing AndAlso Not rdrStkMiz.IsClosed Then rdrStkMiz.Close()
         GeriAl(tr)
         MsgBox("Kaydet_StokMiz_Fatura: Hata:" & Err.Number & "-" & Err.Description)
         Kaydet_StokMiz_Fatura = False
