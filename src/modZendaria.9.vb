@@ -211,6 +211,7 @@ Partial Module modZendaria
 ' Errors are shown to the user and the function returns Nothing. Statements already executed, such
 ' as the amount insert, are not undone here.
 hata_Renamed:
+        If Not dr Is Nothing AndAlso Not dr.IsClosed Then dr.Close()
         MsgBox("Kaydet_CariMiz_Fatura: Hata:" & Err.Number & "-" & Err.Description)
     End Function
 
@@ -332,6 +333,7 @@ hata_Renamed:
         Exit Function
 
 hata_Renamed:
+        If Not dr Is Nothing AndAlso Not dr.IsClosed Then dr.Close()
         MsgBox("Kaydet_DepoStokKart_Fatura: Hata:" & Err.Number & "-" & Err.Description)
     End Function
 
@@ -464,6 +466,7 @@ hata_Renamed:
         Exit Function
 
 hata_Renamed:
+        If Not dr Is Nothing AndAlso Not dr.IsClosed Then dr.Close()
         MsgBox("Kaydet_DepoStokKart_Irsaliye: Hata:" & Err.Number & "-" & Err.Description)
     End Function
 
@@ -604,6 +607,7 @@ ForEvery_sDepoKod:
 
 ' An error on the second pass leaves the first warehouse already written.
 hata_Renamed:
+        If Not dr Is Nothing AndAlso Not dr.IsClosed Then dr.Close()
         MsgBox("Kaydet_DepoStokKart_Stokfis: Hata:" & Err.Number & "-" & Err.Description)
     End Function
 End Module
