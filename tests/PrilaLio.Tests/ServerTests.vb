@@ -129,6 +129,25 @@ Public Class ServerTests
                End Sub)
     End Sub
 
+    ''' <summary>Online, of two prices of one item in one price list, the one with the higher STKFIYITEMNO is read: the
+    ''' row the local copy gives (its download writes STKFIYITEMNO in order, and the local lookup takes the newest MID).</summary>
+    <Fact>
+    Public Sub OnlinePriceIsTheRowTheLocalCopyGives()
+        Ui.Run(Sub()
+                   StartProgram()
+                   Using srv As New ServerStandIn()
+                       srv.PointProgramAtIt()
+                       modDatabase.SaveSetting("bOnlineStokKart", "1")
+                       Assert.True(LoadSettings())
+                       srv.Exec("INSERT INTO STKFIYAT (STKFIYSTKKOD, STKFIYNO, STKFIYITEMNO, STKFIYTUTAR) VALUES ('S1', 2, 1, 10);" &
+                                "INSERT INTO STKFIYAT (STKFIYSTKKOD, STKFIYNO, STKFIYITEMNO, STKFIYTUTAR) VALUES ('S1', 2, 2, 12.5)")
+                       Assert.Equal(12.5, GetStokFiyat("S1", -1, "", "2").STKFIYTUTAR)
+                       Assert.Empty(Messages)
+                       Assert.Equal("", srv.Errors)
+                   End Using
+               End Sub)
+    End Sub
+
     ''' <summary>An account card made on the handheld (as the card editor saves it: bTransfer 2) reaches CARKART with the
     ''' next send and is marked sent; a code the server already has is moved on to a free one.</summary>
     <Fact>
