@@ -113,9 +113,9 @@ Partial Module modZendaria
                 ' Pads the counter to EVRHANEBOY digits after the prefix. For example, prefix
                 ' 'AB', width 6 and counter 42 give 'AB' + four spaces + '42', which becomes
                 ' 'AB000042'. Any space inside the prefix also becomes 0. If the counter is
-                ' already at least as long as the width, the default number is kept, but the
-                ' counter is still advanced.
-                sSQL2 = sSQL2 & "IF @EVRHANEBOY>LEN(@EVRNO) BEGIN" & vbNewLine
+                ' longer than the width, the default number is kept, but the counter is still
+                ' advanced.
+                sSQL2 = sSQL2 & "IF @EVRHANEBOY>=LEN(@EVRNO) BEGIN" & vbNewLine
                 sSQL2 = sSQL2 & vbTab & "SET @STKFISEVRAKNO1=RTRIM(@EVRONTAKI) + SPACE(@EVRHANEBOY-LEN(@EVRNO)) + CAST(@EVRNO as VARCHAR(10))" & vbNewLine
                 sSQL2 = sSQL2 & vbTab & "SET @STKFISEVRAKNO1=REPLACE(@STKFISEVRAKNO1,' ','0')" & vbNewLine
                 sSQL2 = sSQL2 & "END " & vbNewLine
