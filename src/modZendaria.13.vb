@@ -113,7 +113,7 @@ Partial Module modZendaria
 
             If glb_bSiparisEvrakno1ElleVerilebilsin = 0 Then
                 SQL_Text += "SELECT TOP 1 @EVRONTAKI=EVRAKNO.EVRONTAKI, @EVRNO=EVRAKNO.EVRNO, @EVRHANEBOY=EVRAKNO.EVRHANEBOY,@EVRSIRANO = EVRAKNO.EVRSIRANO" & vbNewLine
-                SQL_Text += "FROM SIPFISTIP INNER JOIN  EVRAKNO ON SIPFISTIP.SIPFTEVRAKNO = EVRAKNO.EVRSIRANO " & vbNewLine
+                SQL_Text += "FROM SIPFISTIP INNER JOIN  EVRAKNO WITH (UPDLOCK, HOLDLOCK) ON SIPFISTIP.SIPFTEVRAKNO = EVRAKNO.EVRSIRANO " & vbNewLine
                 SQL_Text += "WHERE (EVRAKNO.EVRNOMODUL = 17) AND SIPFISTIP.SIPFTNO=@SIPFTNO" & vbNewLine
                 SQL_Text += "SET @SIPFISEVRAKNO1='XXX-000001'" & vbNewLine
                 SQL_Text += "IF @EVRHANEBOY>LEN(@EVRNO) BEGIN" & vbNewLine
@@ -143,7 +143,7 @@ Partial Module modZendaria
             ' The server assigns the new slip number as MAX + 1. The same variable then links the
             ' header, every line and every total row.
             SQL_Text += "SET @MAX_SIPFISREFNO = 1" & vbNewLine
-            SQL_Text += "SELECT @MAX_SIPFISREFNO=ISNULL(MAX(SIPFISREFNO),0) FROM SIPFIS" & vbNewLine
+            SQL_Text += "SELECT @MAX_SIPFISREFNO=ISNULL(MAX(SIPFISREFNO),0) FROM SIPFIS WITH (UPDLOCK, HOLDLOCK)" & vbNewLine
             SQL_Text += "SET @MAX_SIPFISREFNO = @MAX_SIPFISREFNO + 1" & vbNewLine
             With clsSF
                 .SIPFISREFNO = 1111999111

@@ -50,7 +50,7 @@ Partial Module modZendaria
             lCariKartMID = kasafis1.KASFISREFNO
             lKasaFisRefNo__ = 0
             ' The new server reference is MAX + 1, so an empty KASAFIS table gives 1.
-            sm_cmd.CommandText = "SELECT MAX(KASFISREFNO) MAX_KASFISREFNO FROM KASAFIS"
+            sm_cmd.CommandText = "SELECT MAX(KASFISREFNO) MAX_KASFISREFNO FROM KASAFIS WITH (UPDLOCK, HOLDLOCK)"
             rdr = sm_cmd.ExecuteReader()
             If rdr.Read Then
                 lKasaFisRefNo__ = IfDBNull(rdr.Item("MAX_KASFISREFNO"), 0)
@@ -61,7 +61,7 @@ Partial Module modZendaria
             lEvrakNo = 0
             lEvrakHaneBoy = 6
 
-            sm_cmd.CommandText = "SELECT     EVRAKNO.EVRONTAKI,EVRAKNO.EVRSIRANO, EVRAKNO.EVRNO, EVRAKNO.EVRHANEBOY, KASFISTIP.KASFTEVRAKNO, KASFISTIP.KASFTNO, EVRAKNO.EVRACIKLAMA  FROM         EVRAKNO INNER JOIN                     KASFISTIP ON EVRAKNO.EVRSIRANO = KASFISTIP.KASFTEVRAKNO  WHERE     (EVRAKNO.EVRNOMODUL = 38) AND (KASFISTIP.KASFTNO = " & kasafis1.KASFISTIPI & ")"
+            sm_cmd.CommandText = "SELECT     EVRAKNO.EVRONTAKI,EVRAKNO.EVRSIRANO, EVRAKNO.EVRNO, EVRAKNO.EVRHANEBOY, KASFISTIP.KASFTEVRAKNO, KASFISTIP.KASFTNO, EVRAKNO.EVRACIKLAMA  FROM         EVRAKNO WITH (UPDLOCK, HOLDLOCK) INNER JOIN                     KASFISTIP ON EVRAKNO.EVRSIRANO = KASFISTIP.KASFTEVRAKNO  WHERE     (EVRAKNO.EVRNOMODUL = 38) AND (KASFISTIP.KASFTNO = " & kasafis1.KASFISTIPI & ")"
             rdr = sm_cmd.ExecuteReader()
 
 
