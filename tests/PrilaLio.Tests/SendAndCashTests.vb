@@ -268,6 +268,26 @@ Public Class SendAndCashTests
                End Sub, 120)
     End Sub
 
+    ''' <summary>Job 15: an order whose type's counter already has the full width of digits is sent with the prefix
+    ''' and the counter as its number, not the placeholder.</summary>
+    <Fact>
+    Public Sub OrderWithAFullWidthCounterIsSentWithItsNumber()
+        Ui.Run(Sub()
+                   DocumentTests.StartWithData()
+                   Using srv As New ServerStandIn()
+                       srv.PointProgramAtIt()
+                       srv.Exec("INSERT INTO SIPFISTIP (SIPFTNO, SIPFTEVRAKNO) VALUES (1, 4);" &
+                                "INSERT INTO EVRAKNO (EVRNOMODUL, EVRSIRANO, EVRONTAKI, EVRHANEBOY, EVRNO) VALUES (17, 4, 'SP', 6, 123456)")
+                       With New clsSIPFIS(True) : .SIPFISREFNO = 1 : .SIPFISTAR = Today : .SIPFISTIPI = 1 : .SIPFISKAYNAK = 17 : .SIPFISCARKOD = "C001" : .Insert_Local() : End With
+                       With New clsSIPHAR(True) : .SIPHARREFNO = 1 : .SIPHARSIRANO = 1 : .SIPHARTAR = Today : .SIPHARSTKKOD = "S001" : .SIPHARMIKTAR = 2 : .Insert_Local() : End With
+                       Assert.True(Send_tbSIPFIS())
+                       Assert.Equal("", String.Join(" | ", Messages) & srv.Errors)
+                       Assert.Equal("SP123456", CStr(srv.Exec("SELECT SIPFISEVRAKNO1 FROM SIPFIS")))
+                       Assert.Equal(123457, CInt(srv.Exec("SELECT EVRNO FROM EVRAKNO WHERE EVRSIRANO = 4")))
+                   End Using
+               End Sub, 90)
+    End Sub
+
     ''' <summary>Job 20: an order closing slip takes the account's open orders (or the one picked in frmSiparisSelect)
     ''' downloaded from the server stand-in, places their lines, is filled by scanning, saved and sent; the server's
     ''' order line is then delivered.</summary>
