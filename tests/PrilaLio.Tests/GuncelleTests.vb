@@ -333,6 +333,25 @@ Public Class GuncelleTests
                End Sub, 300)
     End Sub
 
+    ''' <summary>Job 7: an account's movements where the newest ones split a reference number's lines: the older line of
+    ''' that reference goes into the carry-forward, so the running balance ends at the account's balance.</summary>
+    <Fact>
+    Public Sub MovementsSplitInsideAReferenceKeepTheBalance()
+        Ui.Run(Sub()
+                   StartProgram()
+                   Using srv As New ServerStandIn()
+                       srv.PointProgramAtIt()
+                       srv.Exec("INSERT INTO CARHAR (CARHARCARKOD, CARHARREFNO, CARHARSIRANO, CARHARTAR, CARHARGCFLAG, CARHARTUTAR, CARHAREVRAKNO) VALUES ('C1', 1, 1, '2025-01-01', 1, 100, 'F1');" &
+                                "INSERT INTO CARHAR (CARHARCARKOD, CARHARREFNO, CARHARSIRANO, CARHARTAR, CARHARGCFLAG, CARHARTUTAR, CARHAREVRAKNO) VALUES ('C1', 2, 1, '2025-01-02', 1, 50, 'F2');" &
+                                "INSERT INTO CARHAR (CARHARCARKOD, CARHARREFNO, CARHARSIRANO, CARHARTAR, CARHARGCFLAG, CARHARTUTAR, CARHAREVRAKNO) VALUES ('C1', 2, 2, '2025-01-03', 2, 30, 'T2')")
+                       Assert.True(CreateCariHareket(True))
+                       Assert.True(DownloadCariHareket("C1", 1))
+                       Assert.Equal("", String.Join(" | ", Messages) & srv.Errors)
+                       Assert.Equal(120, LocalCount("SELECT Bakiye FROM tbCariHareket WHERE CariKod = 'C1' AND EvrakNo = 'T2'"))
+                   End Using
+               End Sub)
+    End Sub
+
     ''' <summary>Database optimize compacts db.sdf in place: the downloaded rows stay.</summary>
     <Fact>
     Public Sub CompactKeepsTheDownloadedTables()
