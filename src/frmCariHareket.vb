@@ -112,18 +112,19 @@ hata:
             drd_sql.Close()
 
             ''''''''NAKLİ YEKÜN
-            cmdCari.CommandText = " SELECT  " & _
-            "SUM(CASE CARHARGCFLAG WHEN 1 THEN CARHARTUTAR ELSE 0 END) as BORC, " & _
-            " SUM(CASE CARHARGCFLAG WHEN 1 THEN 0 ELSE CARHARTUTAR  END) as ALACAK " & _
+            cmdCari.CommandText = " SELECT SUM(BORC) as BORC, SUM(ALACAK) as ALACAK FROM ( " & _
+            " SELECT CASE CARHARGCFLAG WHEN 1 THEN CARHARTUTAR ELSE 0 END as BORC, " & _
+            " CASE CARHARGCFLAG WHEN 1 THEN 0 ELSE CARHARTUTAR  END as ALACAK " & _
             " FROM CARHAR  WHERE CARHARCARKOD = @CARKOD " & _
-            " AND CARHARREFNO NOT IN ( " & _
-            " SELECT TOP 100 CARHARREFNO FROM CARHAR " & _
+            " UNION ALL SELECT -BORC, -ALACAK FROM ( " & _
+            " SELECT TOP 100 CASE CARHARGCFLAG WHEN 1 THEN CARHARTUTAR ELSE 0 END as BORC, " & _
+            " CASE CARHARGCFLAG WHEN 1 THEN 0 ELSE CARHARTUTAR  END as ALACAK FROM CARHAR " & _
             " WHERE CARHARCARKOD = @CARKOD " & _
-            " ORDER BY CARHARTAR DESC, CARHARKAYONC DESC, CARHARREFNO DESC, CARHARSIRANO DESC)"
+            " ORDER BY CARHARTAR DESC, CARHARKAYONC DESC, CARHARREFNO DESC, CARHARSIRANO DESC) t) u"
 
 
             ' The nakli yekün is debit minus credit over every entry except the latest 100. For
-            ' example, older debits of 5000 and credits of 3200 show 1800. The NOT IN subquery
+            ' example, older debits of 5000 and credits of 3200 show 1800. The subtracted TOP subquery
             ' must keep the same ORDER BY as the list query below. If it does not, some entries
             ' are counted twice or left out. The @CARKOD parameter added above is still on cmdCari
             ' and serves both uses.
