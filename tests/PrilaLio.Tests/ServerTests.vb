@@ -245,4 +245,26 @@ Public Class ServerTests
                    End Using
                End Sub)
     End Sub
+
+    ''' <summary>Job 15: the month figures the send procedures keep on the server. An item's first sale of the month in a
+    ''' depot (invoice, dispatch note) makes its month rows, and an invoice's cash total reaches the register's month row.</summary>
+    <Fact>
+    Public Sub SendProceduresRecordTheMonthsFirstSaleAndCashTotal()
+        Ui.Run(Sub()
+                   StartProgram()
+                   Using srv As New ServerStandIn()
+                       srv.PointProgramAtIt()
+                       Assert.True(StartDBConn())
+                       glb_Versiyon_Server = "1.0"
+                       versiyon_kontrol_server()
+                       srv.Exec("EXECUTE dbo.spSaveStokMiz_Fatura '01', 'S1', 25, 4, 0, 2, 1, 1")
+                       srv.Exec("EXECUTE dbo.spSaveStokMiz_Irsaliye '01', 'S2', 30, 3, 0, 0, 0, 0, 0, 2, 1")
+                       srv.Exec("EXECUTE dbo.spSaveKasaMiz_Fatura 'K1', 25, 0, 2, 1, 1")
+                       Assert.Equal("", srv.Errors)
+                       Assert.Equal(25.0, srv.Exec("SELECT STKALACAK FROM STKMIZDEGER WHERE STKKOD = 'S1' AND STKDEPO = '01' AND STKRAKTIP = 6"))
+                       Assert.Equal(3.0, srv.Exec("SELECT STKALACAK FROM STKMIZDEGER WHERE STKKOD = 'S2' AND STKDEPO = '01' AND STKRAKTIP = 1"))
+                       Assert.Equal(25.0, srv.Exec("SELECT KASBORC FROM KASMIZDEGER WHERE KASKOD = 'K1' AND KASRAKTIP = 1 AND KASISLTIP = 1"))
+                   End Using
+               End Sub)
+    End Sub
 End Class
