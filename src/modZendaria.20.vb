@@ -92,6 +92,7 @@ Hata_Yakalama:
     Public Function CreateStoredProcedure_spSaveDepoStokKartIrsaliye() As Boolean
         Dim bDurum As Boolean = False
         Dim cmdDB As SqlClient.SqlCommand = New SqlClient.SqlCommand
+        Try
         cmdDB.Connection = dbConn
         Dim sSQL As String
 
@@ -260,7 +261,9 @@ Hata_Yakalama:
         cmdDB.CommandText = "SET ANSI_NULLS ON"
         cmdDB.ExecuteNonQuery()
 
-        cmdDB.Dispose()
+        Finally
+            cmdDB.Dispose()
+        End Try
 
         bDurum = True
         Return bDurum
@@ -370,6 +373,7 @@ Hata_Yakalama:
         Return True
 Hata_Yakalama:
         MsgBox("HATA(CreateStoredProcedure_spSaveDepoStokKartSiparis): " & Err.Number & " " & Err.Description)
+        cmdDB.Dispose()
         Return bDurum
     End Function
 

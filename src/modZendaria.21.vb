@@ -13,6 +13,7 @@ Partial Module modZendaria
     Function CreateStoredProcedure_spSaveDepoStokKartStokFis() As Boolean
         Dim blnResult As Boolean = False
         Dim sqlcmd As New SqlCommand
+        Try
         ' dbConn must be an open SqlConnection to the central server. ExecuteNonQuery throws if
         ' the connection is closed, and nothing here opens it.
         sqlcmd.Connection = dbConn
@@ -173,7 +174,9 @@ Partial Module modZendaria
 
         sqlcmd.CommandText = sSQL
         sqlcmd.ExecuteNonQuery()
-        sqlcmd.Dispose()
+        Finally
+            sqlcmd.Dispose()
+        End Try
         sqlcmd = Nothing
         ' This line is reached only after both commands succeed, so the function never returns
         ' False.
@@ -187,6 +190,7 @@ Partial Module modZendaria
     Function CreateStoredProcedure_spSaveStokKartStokFis() As Boolean
         Dim blnResult As Boolean = False
         Dim sqlcmd As New SqlCommand
+        Try
         ' The precondition is the same as for the warehouse installer: dbConn must already be
         ' open.
         sqlcmd.Connection = dbConn
@@ -411,7 +415,9 @@ Partial Module modZendaria
         ' surface when the procedure is executed, not when it is created.
         sqlcmd.CommandText = sSQL
         sqlcmd.ExecuteNonQuery()
-        sqlcmd.Dispose()
+        Finally
+            sqlcmd.Dispose()
+        End Try
         sqlcmd = Nothing
         ' This line is reached only after the drop and the create both succeed.
         blnResult = True

@@ -8,6 +8,7 @@ Partial Module modZendaria
 	Public Function CreateStoredProcedure_spSaveStokMizStokFis() As Boolean
 		Dim bReturn As Boolean = False
         Dim cmd As New SqlClient.SqlCommand
+        Try
         ' dbConn must already be open, because SqlCommand.ExecuteNonQuery throws on a closed
         ' connection.
         cmd.Connection = dbConn
@@ -836,7 +837,9 @@ Partial Module modZendaria
         cmd.CommandText = sSql
         cmd.ExecuteNonQuery()
 
-        cmd.Dispose()
+        Finally
+            cmd.Dispose()
+        End Try
         cmd = Nothing
 		bReturn = True
 		

@@ -21,6 +21,7 @@ Partial Module modZendaria
     Public Function CreateStoredProcedure_spSaveStokMiz_Irsaliye() As Boolean
         Dim iResult As Boolean = False
         Dim cmdCreateSP As New SqlCommand
+        Try
         ' dbConn must already be open, because ExecuteNonQuery throws on a closed connection.
         cmdCreateSP.Connection = dbConn
         ' The procedure is dropped and recreated on every call, so edits to the text below take
@@ -722,7 +723,9 @@ Partial Module modZendaria
         ' A failure of either statement surfaces as an exception from ExecuteNonQuery, not as a
         ' False result.
         cmdCreateSP.ExecuteNonQuery()
-        cmdCreateSP.Dispose()
+        Finally
+            cmdCreateSP.Dispose()
+        End Try
         ' True is reached only after both the DROP and the CREATE have executed.
         iResult = True
 

@@ -11,6 +11,7 @@ Partial Module modZendaria
         Dim deger As Boolean
         deger = False
         Dim cmd As New SqlCommand
+        Try
         cmd.Connection = dbConn
         ' Dropping first lets this run again and again. Between this DROP and the CREATE below the
         ' procedure does not exist, so calls made in that gap fail.
@@ -228,7 +229,9 @@ Partial Module modZendaria
         ' dbConn must already be open.
         cmd.CommandText = strSQL
         cmd.ExecuteNonQuery()
-        cmd.Dispose()
+        Finally
+            cmd.Dispose()
+        End Try
 
         deger = True
         CreateStoredProcedure_spSaveKasaMiz_Fatura = deger
