@@ -26,6 +26,9 @@ Partial Public Class frmAyarlar
 
     'Form, dispose(Dispose()) metoduyla dağıtılıyor(yayınlanıyor, salınıyor).
     Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso InputPanel1 IsNot Nothing Then
+            InputPanel1.Dispose()
+        End If
         MyBase.Dispose(disposing)
     End Sub
 

@@ -8,6 +8,9 @@ Partial Class frmBarkodTanimla
         If disposing AndAlso components IsNot Nothing Then
             components.Dispose()
         End If
+        If disposing AndAlso InputPanel1 IsNot Nothing Then
+            InputPanel1.Dispose()
+        End If
         MyBase.Dispose(disposing)
     End Sub
 

@@ -2,6 +2,9 @@ Partial Class frmCariKartItem
     Inherits System.Windows.Forms.Form
 
     Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso InputPanel1 IsNot Nothing Then
+            InputPanel1.Dispose()
+        End If
         MyBase.Dispose(disposing)
     End Sub
 

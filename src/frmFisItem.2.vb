@@ -154,6 +154,9 @@ Partial Public Class frmFisItem
     End Sub
 
 	Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso InputPanel1 IsNot Nothing Then
+            InputPanel1.Dispose()
+        End If
         MyBase.Dispose(disposing)
 	End Sub
 

@@ -10,6 +10,9 @@ Partial Class frmFiyatSelect
                 components.Dispose()
             End If
         End If
+        If disposing AndAlso InputPanel1 IsNot Nothing Then
+            InputPanel1.Dispose()
+        End If
         MyBase.Dispose(disposing)
     End Sub
 
