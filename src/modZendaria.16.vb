@@ -39,6 +39,7 @@ Partial Module modZendaria
         Dim strSQL As String
         Dim sSQLSentence As String
         Dim StokFIsSql As String
+        Dim bSvrBatch As Boolean = False
         irsalye = New clsIRSFIS(True)
 
         dbCommCE = New SqlCeCommand
@@ -114,7 +115,7 @@ Partial Module modZendaria
 
             strSQL = strSQL & "SELECT     TOP 1 @IRSFTNO=IRSFISTIP.IRSFTNO, @EVRONTAKI=EVRAKNO.EVRONTAKI, @EVRNO=EVRAKNO.EVRNO, @EVRHANEBOY=EVRAKNO.EVRHANEBOY,@EVRSIRANO=EVRAKNO.EVRSIRANO " & vbCrLf
             strSQL = strSQL & "FROM         IRSFISTIP INNER JOIN " & _
-                              " EVRAKNO ON IRSFISTIP.IRSFTEVRAKNO = EVRAKNO.EVRSIRANO " & vbCrLf
+                              " EVRAKNO WITH (UPDLOCK, HOLDLOCK) ON IRSFISTIP.IRSFTEVRAKNO = EVRAKNO.EVRSIRANO " & vbCrLf
             strSQL = strSQL & "WHERE     (EVRAKNO.EVRNOMODUL = 6) AND IRSFISTIP.IRSFTNO=@IRSFTNO " & vbCrLf
             strSQL = strSQL & "ORDER BY IRSFISTIP.IRSFTNO" & vbCrLf
 
@@ -128,10 +129,10 @@ Partial Module modZendaria
                 If glb_bIrsaliyeEvrakno1ElleVerilebilsin = 0 Then
                     ' Example: EVRONTAKI 'IRS', EVRHANEBOY 6 and EVRNO 42 give 'IRS' + 4 spaces +
                     ' '42', and the spaces become zeros, giving 'IRS000042'. Spaces inside the
-                    ' prefix also become zeros. If the width does not exceed the digit count,
+                    ' prefix also become zeros. If the width is below the digit count,
                     ' 'XXX-000001' stays, but the counter is still incremented.
                     strSQL = strSQL & "If @EVRNO > 0 BEGIN" & vbCrLf
-                    strSQL = strSQL & "IF @EVRHANEBOY>LEN(@EVRNO) BEGIN" & vbCrLf
+                    strSQL = strSQL & "IF @EVRHANEBOY>=LEN(@EVRNO) BEGIN" & vbCrLf
                     strSQL = strSQL & vbTab & "SET @IRSFISEVRAKNO1=RTRIM(@EVRONTAKI) + SPACE(@EVRHANEBOY-LEN(@EVRNO)) + CAST(@EVRNO as VARCHAR(10))" & vbCrLf
                     strSQL = strSQL & vbTab & "SET @IRSFISEVRAKNO1=REPLACE(@IRSFISEVRAKNO1,' ','0')" & vbCrLf
                     strSQL = strSQL & "END " & vbCrLf
@@ -154,7 +155,7 @@ Partial Module modZendaria
             ' The server note number is the current maximum plus one, computed inside the
             ' transaction. An empty IRSFIS table gives 1. The SET to 1 above is always
             ' overwritten.
-            strSQL = strSQL & "SELECT @MAX_IRSFISREFNO=ISNULL(MAX(IRSFISREFNO), 0)  FROM IRSFIS" & vbCrLf
+            strSQL = strSQL & "SELECT @MAX_IRSFISREFNO=ISNULL(MAX(IRSFISREFNO), 0)  FROM IRSFIS WITH (UPDLOCK, HOLDLOCK)" & vbCrLf
 
             strSQL = strSQL & "SET @MAX_IRSFISREFNO = @MAX_IRSFISREFNO + 1" & vbCrLf
             StokSlaveFisNolar = 0
@@ -306,7 +307,9 @@ Partial Module modZendaria
         ' The result is the new server IRSFISREFNO. It is 0 if the batch selected NULL, for
         ' example when no local note matched MID, and -1 after a rollback. Both values leave the
         ' note unmarked so it can be sent again.
+        bSvrBatch = True
         MAX_IRSFISREFNO = IfDBNull(svrComm.ExecuteScalar, 0)
+        bSvrBatch = False
         INSERT_IRSFIS = MAX_IRSFISREFNO
         If INSERT_IRSFIS = 0 Or INSERT_IRSFIS = -1 Then Exit Function
 
@@ -335,6 +338,7 @@ ErrHandler:
             dbRdr3.Dispose()
         End If
         INSERT_IRSFIS = 0
+        If bSvrBatch Then RESET_SVR_SESSION()
         MsgBox("Hata(INSERT_IRSFIS):" & CStr(Err.Number) & "-" & Err.Description)
     End Function
 
