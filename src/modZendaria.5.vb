@@ -59,7 +59,7 @@ Partial Module modZendaria
             EVRANOHANEBOY = 6
 
             cmdSQL_EVRAKNO.CommandText = "SELECT     CARFISTIP.CARFTNO, CARFISTIP.CARFTEVRAKNO, EVRAKNO.EVRONTAKI,EVRAKNO.EVRSIRANO, EVRAKNO.EVRNO, EVRAKNO.EVRHANEBOY " & _
-                                     "FROM         CARFISTIP INNER JOIN  EVRAKNO ON CARFISTIP.CARFTEVRAKNO = EVRAKNO.EVRSIRANO " & _
+                                     "FROM         CARFISTIP INNER JOIN  EVRAKNO WITH (UPDLOCK, HOLDLOCK) ON CARFISTIP.CARFTEVRAKNO = EVRAKNO.EVRSIRANO " & _
                                      "WHERE     (EVRAKNO.EVRNOMODUL = 2) AND CARFISTIP.CARFTNO=" & iCARFIS.CARFISTIPI & " " & _
                                      "ORDER BY CARFISTIP.CARFTNO"
 
@@ -90,7 +90,7 @@ Partial Module modZendaria
             ' When CARFIS is empty, MAX returns NULL, so this stays 1 and the first new reference
             ' becomes 2.
             MAX_CARFISREFNO = 1
-            cmdSQL_EVRAKNO.CommandText = "SELECT MAX(CARFISREFNO) AS MAX_CARFISREFNO FROM CARFIS"
+            cmdSQL_EVRAKNO.CommandText = "SELECT MAX(CARFISREFNO) AS MAX_CARFISREFNO FROM CARFIS WITH (UPDLOCK, HOLDLOCK)"
 
             drSQL_EVRAKNO = cmdSQL_EVRAKNO.ExecuteReader
 
