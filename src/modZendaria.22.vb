@@ -10,6 +10,7 @@ Partial Module modZendaria
         CreateStoredProcedure_spSaveStokKartIrsaliye = False
 
         command = New SqlCommand
+        Try
         ' dbConn must already be open, because ExecuteNonQuery throws on a closed connection.
         command.Connection = dbConn
         Dim _sql As String
@@ -149,7 +150,9 @@ Partial Module modZendaria
         ' Syntax errors in the procedure text surface here as a SqlException, not when the
         ' procedure is first called.
         command.ExecuteNonQuery()
-        command.Dispose()
+        Finally
+            command.Dispose()
+        End Try
 
         CreateStoredProcedure_spSaveStokKartIrsaliye = True
 
@@ -164,6 +167,7 @@ Partial Module modZendaria
         CreateStoredProcedure_spSaveCariKartFatura = False
 
         command = New SqlCommand
+        Try
         command.Connection = dbConn
         Dim _sql As String
 
@@ -227,7 +231,9 @@ Partial Module modZendaria
 
         command.CommandText = _sql
         command.ExecuteNonQuery()
-        command.Dispose()
+        Finally
+            command.Dispose()
+        End Try
 
         CreateStoredProcedure_spSaveCariKartFatura = True
 
@@ -242,6 +248,7 @@ Partial Module modZendaria
         CreateStoredProcedure_spSaveKasaKart_Fatura = False
 
         command = New SqlCommand
+        Try
         command.Connection = dbConn
         Dim _sql As String
 
@@ -301,7 +308,9 @@ Partial Module modZendaria
 
         command.CommandText = _sql
         command.ExecuteNonQuery()
-        command.Dispose()
+        Finally
+            command.Dispose()
+        End Try
 
         CreateStoredProcedure_spSaveKasaKart_Fatura = True
 
@@ -316,6 +325,7 @@ Partial Module modZendaria
         CreateStoredProcedure_spSaveDepoStokKart_Fatura = False
 
         command = New SqlCommand
+        Try
         command.Connection = dbConn
         Dim _sql As String
 
@@ -426,7 +436,9 @@ Partial Module modZendaria
 
         command.CommandText = _sql
         command.ExecuteNonQuery()
-        command.Dispose()
+        Finally
+            command.Dispose()
+        End Try
 
         CreateStoredProcedure_spSaveDepoStokKart_Fatura = True
 

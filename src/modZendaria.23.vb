@@ -10,6 +10,7 @@ Partial Module modZendaria
     Public Function CreateStoredProcedure_spSaveCariMiz_Fatura() As Boolean
         Dim bResult As Boolean = False
         Dim Command As New SqlClient.SqlCommand
+        Try
         Command.Connection = dbConn
         Dim sContent As String
         ' The DROP runs as its own command because CREATE PROCEDURE must be the first statement in
@@ -220,7 +221,9 @@ Partial Module modZendaria
         sContent = sContent & "End" & vbNewLine
         Command.CommandText = sContent
         Command.ExecuteNonQuery()
-        Command.Dispose()
+        Finally
+            Command.Dispose()
+        End Try
         bResult = True
         CreateStoredProcedure_spSaveCariMiz_Fatura = bResult
     End Function
@@ -381,6 +384,7 @@ Partial Module modZendaria
         Return True
 HATA:
         MsgBox("HATA(CreateStoredProcedure_spSaveStokKartFatura): " & Err.Number & " " & Err.Description)
+        Command.Dispose()
     End Function
 
     ''' <summary>
@@ -465,6 +469,7 @@ HATA:
         Return True
 HATA:
         MsgBox("HATA(CreateStoredProcedure_spSaveStokKartSiparis): " & Err.Number & " " & Err.Description)
+        Command.Dispose()
     End Function
 
 End Module
