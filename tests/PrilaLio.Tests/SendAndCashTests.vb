@@ -288,6 +288,27 @@ Public Class SendAndCashTests
                End Sub, 90)
     End Sub
 
+    ''' <summary>Job 15: the same for a dispatch note.</summary>
+    <Fact>
+    Public Sub DispatchNoteWithAFullWidthCounterIsSentWithItsNumber()
+        Ui.Run(Sub()
+                   DocumentTests.StartWithData() : glb_Versiyon_Server = "1.0"
+                   Using srv As New ServerStandIn()
+                       srv.PointProgramAtIt()
+                       srv.Exec("INSERT INTO IRSFISTIP (IRSFTNO, IRSFTEVRAKNO) VALUES (2, 4);" &
+                                "INSERT INTO EVRAKNO (EVRNOMODUL, EVRSIRANO, EVRONTAKI, EVRHANEBOY, EVRNO) VALUES (6, 4, 'IR', 6, 123456)")
+                       With New clsIRSFIS(True) : .IRSFISREFNO = 1 : .IRSFISTAR = Today : .IRSFISTIPI = 2 : .IRSFISKAYNAK = 6 : .IRSFISCARKOD = "C001" : .Insert_Local() : End With
+                       With New clsIRSHAR(True) : .IRSHARREFNO = 1 : .IRSHARSIRANO = 1 : .IRSHARTAR = Today : .IRSHARSTKKOD = "S001" : .IRSHARMIKTAR = 2 : .Insert_Local() : End With
+                       Assert.True(StartDBConn())
+                       versiyon_kontrol_server()
+                       Assert.True(Send_tbIRSFIS())
+                       Assert.Equal("", String.Join(" | ", Messages) & srv.Errors)
+                       Assert.Equal("IR123456", CStr(srv.Exec("SELECT IRSFISEVRAKNO1 FROM IRSFIS")))
+                       Assert.Equal(123457, CInt(srv.Exec("SELECT EVRNO FROM EVRAKNO WHERE EVRSIRANO = 4")))
+                   End Using
+               End Sub, 90)
+    End Sub
+
     ''' <summary>Job 20: an order closing slip takes the account's open orders (or the one picked in frmSiparisSelect)
     ''' downloaded from the server stand-in, places their lines, is filled by scanning, saved and sent; the server's
     ''' order line is then delivered.</summary>
