@@ -51,7 +51,7 @@ Partial Module modZendaria
             ' If no numbering row matches, this SELECT assigns nothing, so @STKEVRNO stays 0 and
             ' the numbering block is skipped.
             sql = sql & "SELECT     @STKFTNO=STKFISTIP.STKFTNO, @STKEVRONTAKI=EVRAKNO.EVRONTAKI, @STKEVRNO=EVRAKNO.EVRNO, @STKEVRHANEBOY=EVRAKNO.EVRHANEBOY,@STKEVRSIRANO=EVRAKNO.EVRSIRANO " & vbNewLine
-            sql = sql & "FROM         STKFISTIP INNER JOIN  EVRAKNO ON STKFISTIP.STKFTEVRAKNO = EVRAKNO.EVRSIRANO " & vbNewLine
+            sql = sql & "FROM         STKFISTIP INNER JOIN  EVRAKNO WITH (UPDLOCK, HOLDLOCK) ON STKFISTIP.STKFTEVRAKNO = EVRAKNO.EVRSIRANO " & vbNewLine
             sql = sql & "WHERE     (EVRAKNO.EVRNOMODUL = 1) AND STKFISTIP.STKFTNO=@STKFTNO" & vbNewLine
             sql = sql & "ORDER BY STKFISTIP.STKFTNO" & vbNewLine
             ' Default used when @STKEVRNO is 0, or when the counter has more than EVRHANEBOY
@@ -77,7 +77,7 @@ Partial Module modZendaria
             ' ISNULL(MAX) always yields a row, so an empty STKFIS gives 0, and the new ref number
             ' is 1.
             sql = sql & "SET @MAX_STKFISREFNO = 1" & vbNewLine
-            sql = sql & "SELECT @MAX_STKFISREFNO=ISNULL(MAX(STKFISREFNO), 0) FROM STKFIS" & vbNewLine
+            sql = sql & "SELECT @MAX_STKFISREFNO=ISNULL(MAX(STKFISREFNO), 0) FROM STKFIS WITH (UPDLOCK, HOLDLOCK)" & vbNewLine
             sql = sql & "SET @MAX_STKFISREFNO = @MAX_STKFISREFNO + 1" & vbNewLine
             ' These exact values are written only so the Replace calls can find them in
             ' InsertQuery's text. The ref number appears unquoted and the document numbers appear
