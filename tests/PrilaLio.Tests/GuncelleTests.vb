@@ -276,7 +276,7 @@ Public Class GuncelleTests
                End Sub, 300)
     End Sub
 
-    ''' <summary>Issue 22: after the trigger set-up of a download, one statement that changes several stock cards or
+    ''' <summary>Job 7: after the trigger set-up of a download, one statement that changes several stock cards or
     ''' account cards on the server logs each changed card, not only one.</summary>
     <Fact>
     Public Sub ChangeOfSeveralCardsInOneStatementLogsEveryCard()

@@ -116,7 +116,7 @@ Public Class LocalDatabaseTests
                End Sub, 300)
     End Sub
 
-    ''' <summary>Issue 22: after the same upgrade the stock-row list layout (V1_19, V1_32, V1_35) holds each of its
+    ''' <summary>Job 1: after the same upgrade the stock-row list layout (V1_19, V1_32, V1_35) holds each of its
     ''' ten columns once.</summary>
     <Fact>
     Public Sub SchemaUpgradeLeavesTheStockRowListWithEachColumnOnce()
