@@ -412,11 +412,6 @@ hata:
         MsgBox("Hata(INSERT_SIPFIS):" & Err.Number & "-" & Err.Description, MsgBoxStyle.OkOnly)
         ' Any transaction left open by an aborted batch is rolled back and the session settings
         ' are restored for later commands on the same connection.
-        On Error GoTo -1
-        On Error Resume Next
-        If dbConn.State = System.Data.ConnectionState.Open Then
-            cmdSQL.CommandText = "IF @@TRANCOUNT > 0 ROLLBACK TRAN" & vbNewLine & "SET TRANSACTION ISOLATION LEVEL READ COMMITTED" & vbNewLine & "set implicit_transactions off"
-            cmdSQL.ExecuteNonQuery()
-        End If
+        RESET_SVR_SESSION()
     End Function
 End Module
