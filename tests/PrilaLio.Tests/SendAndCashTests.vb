@@ -268,45 +268,34 @@ Public Class SendAndCashTests
                End Sub, 120)
     End Sub
 
-    ''' <summary>Job 15: an order whose type's counter already has the full width of digits is sent with the prefix
-    ''' and the counter as its number, not the placeholder.</summary>
+    ''' <summary>Job 15: an order and a dispatch note whose type's counter already has the full width of digits are sent
+    ''' with the prefix and the counter as their number, not the placeholder.</summary>
     <Fact>
-    Public Sub OrderWithAFullWidthCounterIsSentWithItsNumber()
+    Public Sub DocumentsWithAFullWidthCounterAreSentWithTheirNumber()
         Ui.Run(Sub()
                    DocumentTests.StartWithData()
                    Using srv As New ServerStandIn()
                        srv.PointProgramAtIt()
                        srv.Exec("INSERT INTO SIPFISTIP (SIPFTNO, SIPFTEVRAKNO) VALUES (1, 4);" &
-                                "INSERT INTO EVRAKNO (EVRNOMODUL, EVRSIRANO, EVRONTAKI, EVRHANEBOY, EVRNO) VALUES (17, 4, 'SP', 6, 123456)")
+                                "INSERT INTO IRSFISTIP (IRSFTNO, IRSFTEVRAKNO) VALUES (2, 5);" &
+                                "INSERT INTO EVRAKNO (EVRNOMODUL, EVRSIRANO, EVRONTAKI, EVRHANEBOY, EVRNO) VALUES (17, 4, 'SP', 6, 123456);" &
+                                "INSERT INTO EVRAKNO (EVRNOMODUL, EVRSIRANO, EVRONTAKI, EVRHANEBOY, EVRNO) VALUES (6, 5, 'IR', 6, 123456)")
                        With New clsSIPFIS(True) : .SIPFISREFNO = 1 : .SIPFISTAR = Today : .SIPFISTIPI = 1 : .SIPFISKAYNAK = 17 : .SIPFISCARKOD = "C001" : .Insert_Local() : End With
                        With New clsSIPHAR(True) : .SIPHARREFNO = 1 : .SIPHARSIRANO = 1 : .SIPHARTAR = Today : .SIPHARSTKKOD = "S001" : .SIPHARMIKTAR = 2 : .Insert_Local() : End With
-                       Assert.True(Send_tbSIPFIS())
-                       Assert.Equal("", String.Join(" | ", Messages) & srv.Errors)
-                       Assert.Equal("SP123456", CStr(srv.Exec("SELECT SIPFISEVRAKNO1 FROM SIPFIS")))
-                       Assert.Equal(123457, CInt(srv.Exec("SELECT EVRNO FROM EVRAKNO WHERE EVRSIRANO = 4")))
-                   End Using
-               End Sub, 90)
-    End Sub
-
-    ''' <summary>Job 15: the same for a dispatch note.</summary>
-    <Fact>
-    Public Sub DispatchNoteWithAFullWidthCounterIsSentWithItsNumber()
-        Ui.Run(Sub()
-                   DocumentTests.StartWithData() : glb_Versiyon_Server = "1.0"
-                   Using srv As New ServerStandIn()
-                       srv.PointProgramAtIt()
-                       srv.Exec("INSERT INTO IRSFISTIP (IRSFTNO, IRSFTEVRAKNO) VALUES (2, 4);" &
-                                "INSERT INTO EVRAKNO (EVRNOMODUL, EVRSIRANO, EVRONTAKI, EVRHANEBOY, EVRNO) VALUES (6, 4, 'IR', 6, 123456)")
                        With New clsIRSFIS(True) : .IRSFISREFNO = 1 : .IRSFISTAR = Today : .IRSFISTIPI = 2 : .IRSFISKAYNAK = 6 : .IRSFISCARKOD = "C001" : .Insert_Local() : End With
                        With New clsIRSHAR(True) : .IRSHARREFNO = 1 : .IRSHARSIRANO = 1 : .IRSHARTAR = Today : .IRSHARSTKKOD = "S001" : .IRSHARMIKTAR = 2 : .Insert_Local() : End With
+                       Assert.True(Send_tbSIPFIS())
+                       glb_Versiyon_Server = "1.0"
                        Assert.True(StartDBConn())
                        versiyon_kontrol_server()
                        Assert.True(Send_tbIRSFIS())
                        Assert.Equal("", String.Join(" | ", Messages) & srv.Errors)
-                       Assert.Equal("IR123456", CStr(srv.Exec("SELECT IRSFISEVRAKNO1 FROM IRSFIS")))
+                       Assert.Equal("SP123456", CStr(srv.Exec("SELECT SIPFISEVRAKNO1 FROM SIPFIS")))
                        Assert.Equal(123457, CInt(srv.Exec("SELECT EVRNO FROM EVRAKNO WHERE EVRSIRANO = 4")))
+                       Assert.Equal("IR123456", CStr(srv.Exec("SELECT IRSFISEVRAKNO1 FROM IRSFIS")))
+                       Assert.Equal(123457, CInt(srv.Exec("SELECT EVRNO FROM EVRAKNO WHERE EVRSIRANO = 5")))
                    End Using
-               End Sub, 90)
+               End Sub, 120)
     End Sub
 
     ''' <summary>Job 20: an order closing slip takes the account's open orders (or the one picked in frmSiparisSelect)
