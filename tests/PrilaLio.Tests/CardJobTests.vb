@@ -1,7 +1,7 @@
 Imports System.Data.SqlServerCe
 Imports System.Reflection
 
-''' <summary>Issue 10, jobs 23–30: account and stock cards, labels, day-end reports and visit tracking, driven through the
+''' <summary>Jobs 23–30: account and stock cards, labels, day-end reports and visit tracking, driven through the
 ''' program's forms as the menus open them, on a local database filled as a download fills it.</summary>
 Public Class CardJobTests
     ''' <summary>The printer: COM mode on a port whose bytes the CommDev stand-in writes to a file; returns that file.</summary>

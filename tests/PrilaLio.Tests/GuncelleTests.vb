@@ -253,7 +253,7 @@ Public Class GuncelleTests
                End Sub, 300)
     End Sub
 
-    ''' <summary>Issue 7: after the trigger set-up of a download, a stock card changed on the server (and one added)
+    ''' <summary>Job 7: after the trigger set-up of a download, a stock card changed on the server (and one added)
     ''' comes down with Değişenleri İndir.</summary>
     <Fact>
     Public Sub ChangedOnlyDownloadBringsTheStockCardChangedOnTheServer()

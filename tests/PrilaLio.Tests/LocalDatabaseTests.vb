@@ -1,4 +1,4 @@
-''' <summary>Issue 3: the local database db.sdf through the program's own code, on the SQL CE stand-in (stubs/SqlServerCe).</summary>
+''' <summary>The local database db.sdf through the program's own code, on the SQL CE stand-in (stubs/SqlServerCe).</summary>
 Public Class LocalDatabaseTests
     Private Shared Sub NewDatabase()
         NewProgramFolder()

@@ -1,6 +1,6 @@
 Imports System.Data.SqlServerCe
 
-''' <summary>Issue 4: the handheld's printers. A document printed through the print engine reaches the device.</summary>
+''' <summary>The handheld's printers: a document printed through the print engine reaches the device.</summary>
 Public Class PrintDeviceTests
     ''' <summary>Printer: in COM mode (the default) a document's lines reach the serial port, which the CommDev
     ''' stand-in writes to PRILA_DEVICE_OUT/&lt;port&gt;.txt.</summary>

@@ -1,5 +1,5 @@
-''' <summary>Issue 6: the program against the SQL Server stand-in (stubs/SqlServer) through its own code: the connection
-''' test, one download step, one online lookup, one upload.</summary>
+''' <summary>The program against the SQL Server stand-in (stubs/SqlServer) through its own code: the connection
+''' test, a download step, online lookups, uploads and the send procedures.</summary>
 Public Class ServerTests
     Private Shared Function LocalScalar(sql As String) As Object
         Using c As New SqlServerCe.SqlCeCommand With {.Connection = dbConnCE, .CommandText = sql}
@@ -203,7 +203,7 @@ Public Class ServerTests
                End Sub)
     End Sub
 
-    ''' <summary>Issue 7: a stock-out slip made on the handheld is sent (Send_tbSTKFIS, after the server procedures are
+    ''' <summary>Job 15: a stock-out slip made on the handheld is sent (Send_tbSTKFIS, after the server procedures are
     ''' set up as Sis. Gönder does): header and line are on the server under the next HARREFNO reference and the number
     ''' EVRAKNO gives, the procedures take the quantity off the stock card and the depot stock, the slip is marked sent.</summary>
     <Fact>
