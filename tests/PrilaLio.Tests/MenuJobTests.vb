@@ -122,7 +122,7 @@ Public Class MenuJobTests
                End Sub)
     End Sub
 
-    ''' <summary>Job 4 (and issue 5): behind its password Ayarlar saves the server connection; after a restart (the local
+    ''' <summary>Job 4: behind its password Ayarlar saves the server connection; after a restart (the local
     ''' database opened again and the settings loaded as Main loads them) Ayarlar holds what was saved and the menu shows
     ''' the stored DB version. PRN TEST prints the test page to the COM port typed there (COM1), not the saved one (COM4).</summary>
     <Fact>
