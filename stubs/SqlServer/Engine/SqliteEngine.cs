@@ -637,7 +637,6 @@ namespace SqlServerStandIn
                 n = Cmd(q, f).ExecuteNonQuery();
                 AfterDml(q, n);
                 Exec("CREATE TEMP TABLE inserted AS SELECT * FROM " + q.Table + (q.DmlOp == "INSERT" ? " WHERE rowid > " + Convert.ToInt64(maxRow) : q.DmlOp == "UPDATE" ? " WHERE rowid IN (" + rowids + ")" : " WHERE 0"));
-                if (q.DmlOp == "DELETE") { }
                 int saveCount = rowCount; trigDepth++;
                 try
                 {
