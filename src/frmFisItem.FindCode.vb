@@ -252,7 +252,7 @@ Partial Public Class frmFisItem
                             txtDOVIZLIFIYAT.Text = cFIYAT.STKFIYTUTAR / ((dbKDVOran / 100) + 1)
                             lblDOVIZKODU.Text = cFIYAT.STKFIYDOVKOD
                             lblDOVIZTURU.Text = cFIYAT.STKFIYDOVTUR
-                            txtFIYAT.Text = CDbl(cFIYAT.STKFIYTUTAR) / ((dbKDVOran / 100) + 1) * GetDovizKuru(cFIYAT.STKFIYDOVKOD, cFIYAT.STKFIYDOVTUR)
+                            txtFIYAT.Text = cFIYAT.STKFIYTUTAR / ((dbKDVOran / 100) + 1) * GetDovizKuru(cFIYAT.STKFIYDOVKOD, cFIYAT.STKFIYDOVTUR)
                         Else
                             txtFIYAT.Text = cFIYAT.STKFIYTUTAR / ((dbKDVOran / 100) + 1)
                             txtDOVIZLIFIYAT.Text = ""
@@ -267,7 +267,7 @@ Partial Public Class frmFisItem
                             ' A currency price is shown as is in the currency box and converted
                             ' with the rate for its code and type. For example, 10 at a rate of 30
                             ' gives 300.
-                            txtFIYAT.Text = CDbl(cFIYAT.STKFIYTUTAR) * GetDovizKuru(cFIYAT.STKFIYDOVKOD, cFIYAT.STKFIYDOVTUR)
+                            txtFIYAT.Text = cFIYAT.STKFIYTUTAR * GetDovizKuru(cFIYAT.STKFIYDOVKOD, cFIYAT.STKFIYDOVTUR)
                         Else
                             txtFIYAT.Text = cFIYAT.STKFIYTUTAR
                             txtDOVIZLIFIYAT.Text = ""
@@ -285,7 +285,7 @@ Partial Public Class frmFisItem
                         txtDOVIZLIFIYAT.Text = cFIYAT.STKFIYTUTAR / ((dbKDVOran / 100) + 1)
                         lblDOVIZKODU.Text = cFIYAT.STKFIYDOVKOD
                         lblDOVIZTURU.Text = cFIYAT.STKFIYDOVTUR
-                        txtFIYAT.Text = CDbl(cFIYAT.STKFIYTUTAR) / ((dbKDVOran / 100) + 1) * GetDovizKuru(cFIYAT.STKFIYDOVKOD, cFIYAT.STKFIYDOVTUR)
+                        txtFIYAT.Text = cFIYAT.STKFIYTUTAR / ((dbKDVOran / 100) + 1) * GetDovizKuru(cFIYAT.STKFIYDOVKOD, cFIYAT.STKFIYDOVTUR)
                     Else
                         txtFIYAT.Text = cFIYAT.STKFIYTUTAR / ((dbKDVOran / 100) + 1)
                         txtDOVIZLIFIYAT.Text = ""
@@ -297,7 +297,7 @@ Partial Public Class frmFisItem
                         txtDOVIZLIFIYAT.Text = cFIYAT.STKFIYTUTAR
                         lblDOVIZKODU.Text = cFIYAT.STKFIYDOVKOD
                         lblDOVIZTURU.Text = cFIYAT.STKFIYDOVTUR
-                        txtFIYAT.Text = CDbl(cFIYAT.STKFIYTUTAR) * GetDovizKuru(cFIYAT.STKFIYDOVKOD, cFIYAT.STKFIYDOVTUR)
+                        txtFIYAT.Text = cFIYAT.STKFIYTUTAR * GetDovizKuru(cFIYAT.STKFIYDOVKOD, cFIYAT.STKFIYDOVTUR)
                     Else
                         txtFIYAT.Text = cFIYAT.STKFIYTUTAR
                         txtDOVIZLIFIYAT.Text = ""
@@ -314,7 +314,7 @@ Partial Public Class frmFisItem
                         txtDOVIZLIFIYAT.Text = cFIYAT.STKFIYTUTAR / ((dbKDVOran / 100) + 1)
                         lblDOVIZKODU.Text = cFIYAT.STKFIYDOVKOD
                         lblDOVIZTURU.Text = cFIYAT.STKFIYDOVTUR
-                        txtFIYAT.Text = CDbl(cFIYAT.STKFIYTUTAR) / ((dbKDVOran / 100) + 1) * GetDovizKuru(cFIYAT.STKFIYDOVKOD, cFIYAT.STKFIYDOVTUR)
+                        txtFIYAT.Text = cFIYAT.STKFIYTUTAR / ((dbKDVOran / 100) + 1) * GetDovizKuru(cFIYAT.STKFIYDOVKOD, cFIYAT.STKFIYDOVTUR)
                     Else
                         txtFIYAT.Text = cFIYAT.STKFIYTUTAR / ((dbKDVOran / 100) + 1)
                         txtDOVIZLIFIYAT.Text = ""
@@ -326,7 +326,7 @@ Partial Public Class frmFisItem
                         txtDOVIZLIFIYAT.Text = cFIYAT.STKFIYTUTAR
                         lblDOVIZKODU.Text = cFIYAT.STKFIYDOVKOD
                         lblDOVIZTURU.Text = cFIYAT.STKFIYDOVTUR
-                        txtFIYAT.Text = CDbl(cFIYAT.STKFIYTUTAR) * GetDovizKuru(cFIYAT.STKFIYDOVKOD, cFIYAT.STKFIYDOVTUR)
+                        txtFIYAT.Text = cFIYAT.STKFIYTUTAR * GetDovizKuru(cFIYAT.STKFIYDOVKOD, cFIYAT.STKFIYDOVTUR)
                     Else
                         txtFIYAT.Text = cFIYAT.STKFIYTUTAR
                         txtDOVIZLIFIYAT.Text = ""
@@ -344,7 +344,7 @@ Partial Public Class frmFisItem
                         txtDOVIZLIFIYAT.Text = cFIYAT.STKFIYTUTAR / ((dbKDVOran / 100) + 1)
                         lblDOVIZKODU.Text = cFIYAT.STKFIYDOVKOD
                         lblDOVIZTURU.Text = cFIYAT.STKFIYDOVTUR
-                        txtFIYAT.Text = CDbl(cFIYAT.STKFIYTUTAR) / ((dbKDVOran / 100) + 1) * GetDovizKuru(cFIYAT.STKFIYDOVKOD, cFIYAT.STKFIYDOVTUR)
+                        txtFIYAT.Text = cFIYAT.STKFIYTUTAR / ((dbKDVOran / 100) + 1) * GetDovizKuru(cFIYAT.STKFIYDOVKOD, cFIYAT.STKFIYDOVTUR)
                     Else
                         txtFIYAT.Text = cFIYAT.STKFIYTUTAR / ((dbKDVOran / 100) + 1)
                         txtDOVIZLIFIYAT.Text = ""
@@ -356,7 +356,7 @@ Partial Public Class frmFisItem
                         txtDOVIZLIFIYAT.Text = cFIYAT.STKFIYTUTAR
                         lblDOVIZKODU.Text = cFIYAT.STKFIYDOVKOD
                         lblDOVIZTURU.Text = cFIYAT.STKFIYDOVTUR
-                        txtFIYAT.Text = CDbl(cFIYAT.STKFIYTUTAR) * GetDovizKuru(cFIYAT.STKFIYDOVKOD, cFIYAT.STKFIYDOVTUR)
+                        txtFIYAT.Text = cFIYAT.STKFIYTUTAR * GetDovizKuru(cFIYAT.STKFIYDOVKOD, cFIYAT.STKFIYDOVTUR)
                     Else
                         txtFIYAT.Text = cFIYAT.STKFIYTUTAR
                         txtDOVIZLIFIYAT.Text = ""
@@ -374,7 +374,7 @@ Partial Public Class frmFisItem
                         txtDOVIZLIFIYAT.Text = cFIYAT.STKFIYTUTAR / ((dbKDVOran / 100) + 1)
                         lblDOVIZKODU.Text = cFIYAT.STKFIYDOVKOD
                         lblDOVIZTURU.Text = cFIYAT.STKFIYDOVTUR
-                        txtFIYAT.Text = CDbl(cFIYAT.STKFIYTUTAR) / ((dbKDVOran / 100) + 1) * GetDovizKuru(cFIYAT.STKFIYDOVKOD, cFIYAT.STKFIYDOVTUR)
+                        txtFIYAT.Text = cFIYAT.STKFIYTUTAR / ((dbKDVOran / 100) + 1) * GetDovizKuru(cFIYAT.STKFIYDOVKOD, cFIYAT.STKFIYDOVTUR)
                     Else
                         txtFIYAT.Text = cFIYAT.STKFIYTUTAR / ((dbKDVOran / 100) + 1)
                         txtDOVIZLIFIYAT.Text = ""
@@ -386,7 +386,7 @@ Partial Public Class frmFisItem
                         txtDOVIZLIFIYAT.Text = cFIYAT.STKFIYTUTAR
                         lblDOVIZKODU.Text = cFIYAT.STKFIYDOVKOD
                         lblDOVIZTURU.Text = cFIYAT.STKFIYDOVTUR
-                        txtFIYAT.Text = CDbl(cFIYAT.STKFIYTUTAR) * GetDovizKuru(cFIYAT.STKFIYDOVKOD, cFIYAT.STKFIYDOVTUR)
+                        txtFIYAT.Text = cFIYAT.STKFIYTUTAR * GetDovizKuru(cFIYAT.STKFIYDOVKOD, cFIYAT.STKFIYDOVTUR)
                     Else
                         txtFIYAT.Text = cFIYAT.STKFIYTUTAR
                         txtDOVIZLIFIYAT.Text = ""
@@ -403,7 +403,7 @@ Partial Public Class frmFisItem
                         txtDOVIZLIFIYAT.Text = cFIYAT.STKFIYTUTAR / ((dbKDVOran / 100) + 1)
                         lblDOVIZKODU.Text = cFIYAT.STKFIYDOVKOD
                         lblDOVIZTURU.Text = cFIYAT.STKFIYDOVTUR
-                        txtFIYAT.Text = CDbl(cFIYAT.STKFIYTUTAR) / ((dbKDVOran / 100) + 1) * GetDovizKuru(cFIYAT.STKFIYDOVKOD, cFIYAT.STKFIYDOVTUR)
+                        txtFIYAT.Text = cFIYAT.STKFIYTUTAR / ((dbKDVOran / 100) + 1) * GetDovizKuru(cFIYAT.STKFIYDOVKOD, cFIYAT.STKFIYDOVTUR)
                     Else
                         txtFIYAT.Text = cFIYAT.STKFIYTUTAR / ((dbKDVOran / 100) + 1)
                         txtDOVIZLIFIYAT.Text = ""
@@ -415,7 +415,7 @@ Partial Public Class frmFisItem
                         txtDOVIZLIFIYAT.Text = cFIYAT.STKFIYTUTAR
                         lblDOVIZKODU.Text = cFIYAT.STKFIYDOVKOD
                         lblDOVIZTURU.Text = cFIYAT.STKFIYDOVTUR
-                        txtFIYAT.Text = CDbl(cFIYAT.STKFIYTUTAR) * GetDovizKuru(cFIYAT.STKFIYDOVKOD, cFIYAT.STKFIYDOVTUR)
+                        txtFIYAT.Text = cFIYAT.STKFIYTUTAR * GetDovizKuru(cFIYAT.STKFIYDOVKOD, cFIYAT.STKFIYDOVTUR)
                     Else
                         txtFIYAT.Text = cFIYAT.STKFIYTUTAR
                         txtDOVIZLIFIYAT.Text = ""

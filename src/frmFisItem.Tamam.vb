@@ -155,7 +155,7 @@ Partial Public Class frmFisItem
                 .MIKTAR = CDbl(txtMIKTAR.Text)
                 ' MIKTAR3 is the quantity scaled by STKBRM3BOL. For example, 2 with STKBRM3BOL 12
                 ' gives 24. A non-numeric quantity leaves it 0.
-                .MIKTAR3 = CDbl(txtMIKTAR.Text) * (CDbl(cSTKKART.STKBRM3BOL))
+                .MIKTAR3 = CDbl(txtMIKTAR.Text) * (cSTKKART.STKBRM3BOL)
 
 
             End If
