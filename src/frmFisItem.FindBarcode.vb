@@ -167,11 +167,7 @@ Partial Public Class frmFisItem
                         StkOzkod1Str = StkOzkod1Str & " AND tbSTKKART.STKOZKOD1 = @STKOZKOD1"
                     End If
 
-                    Dim strsqlQuery As String
-
-                    strsqlQuery = "SELECT COUNT(*) as TK FROM tbSTKKART WHERE STKKOD = @STKKOD" & (StkOzkod1Str)
-
-                    cmd.CommandText = strsqlQuery
+                    cmd.CommandText = "SELECT COUNT(*) as TK FROM tbSTKKART WHERE STKKOD = @STKKOD" & (StkOzkod1Str)
                     ' The command still holds @STKBARKOD from the barcode query, so it is cleared
                     ' before the count query's parameters are added.
                     cmd.Parameters.Clear()

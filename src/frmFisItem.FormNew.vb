@@ -143,7 +143,6 @@ errHandler:
     End Function
     Private Function GetSiparisBakiye() As Double
         Dim i As Integer
-        Dim sonuc As Double
         Dim SipBakiyeMiktar As Double
 
         On Error GoTo err_
@@ -158,8 +157,7 @@ errHandler:
                 End If
             Next
         End If
-        sonuc = SipBakiyeMiktar
-        Return sonuc
+        Return SipBakiyeMiktar
 ' Reached only through an error. After the message the function returns 0.
 err_:   MsgBox("HATA: GetSiparisBakiye" & Err.Number & " - " & Err.Description)
 
