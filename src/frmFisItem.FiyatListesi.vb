@@ -55,9 +55,9 @@ Hata_Renamed:
     End Sub
     Private Sub btnFiyatListesi_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFiyatListesi.Click
         ' Fiyat Listeleri
-        Dim STKFIYDEGER As Double
+        Dim dKDVOran As Double
         On Error GoTo Hata
-        If IsNumeric(txtKDVORAN.Text) Then STKFIYDEGER = txtKDVORAN.Text
+        If IsNumeric(txtKDVORAN.Text) Then dKDVOran = txtKDVORAN.Text
         Dim cSTKFIYAT As New clsSTKFIYAT(True)
 
         Dim frm As New frmFiyatSelect
@@ -70,15 +70,15 @@ Hata_Renamed:
                     ' stripped here: 118 at rate 18 gives 118 / 1.18 = 100. A non-numeric rate
                     ' leaves the divisor at 1.
                     bListeDovizFiyatAtaniyor = True
-                    txtDOVIZLIFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / (STKFIYDEGER / 100 + 1)
+                    txtDOVIZLIFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / (dKDVOran / 100 + 1)
                     bListeDovizFiyatAtaniyor = False
                     lblDOVIZKODU.Text = cSTKFIYAT.STKFIYDOVKOD
                     lblDOVIZTURU.Text = cSTKFIYAT.STKFIYDOVTUR
                     ' txtDOVIZLIFIYAT_TextChanged is skipped for this assignment, so the local
                     ' price is computed here with the price list's currency.
-                    txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / (STKFIYDEGER / 100 + 1) * GetDovizKuru(cSTKFIYAT.STKFIYDOVKOD, cSTKFIYAT.STKFIYDOVTUR)
+                    txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / (dKDVOran / 100 + 1) * GetDovizKuru(cSTKFIYAT.STKFIYDOVKOD, cSTKFIYAT.STKFIYDOVTUR)
                 Else
-                    txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / (STKFIYDEGER / 100 + 1)
+                    txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / (dKDVOran / 100 + 1)
                     txtDOVIZLIFIYAT.Text = ""
                     lblDOVIZKODU.Text = ""
                     lblDOVIZTURU.Text = ""
@@ -147,11 +147,11 @@ Hata:
 
     Private Sub txtDOVIZLIFIYAT_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtDOVIZLIFIYAT.TextChanged
         On Error GoTo Hata
-        Dim STKFIYDEGER As Double
+        Dim dKDVOran As Double
 
         If bListeDovizFiyatAtaniyor Then Exit Sub
         If Not IsNumeric(txtDOVIZLIFIYAT.Text) Then Exit Sub
-        If IsNumeric(txtKDVORAN.Text) Then STKFIYDEGER = txtKDVORAN.Text
+        If IsNumeric(txtKDVORAN.Text) Then dKDVOran = txtKDVORAN.Text
         If Trim(cCARKART.CARDOVKOD1) <> "" Then
             lblDOVIZKODU.Text = cCARKART.CARDOVKOD1
             lblDOVIZTURU.Text = cCARKART.CARDOVTUR1
