@@ -13,7 +13,7 @@ Partial Public Class frmFisItem
         ' Any runtime error jumps to the message box, so the steps after the failing one are
         ' skipped.
         On Error GoTo Hata_Renamed
-        Dim d As Double
+        Dim dKDVOran As Double
         ' Stays True while the fields are filled in code and is cleared before the totals are
         ' recalculated.
         bNoAction = True
@@ -81,7 +81,7 @@ Partial Public Class frmFisItem
                 GoTo 1580
 1570:           txtKDVORAN.Text = GetStokKDVOran(cSTKKART.STKGENKDVNO)
 1580:           If IsNumeric(txtKDVORAN.Text) Then GoTo 1590 Else GoTo 1850
-1590:           d = CDbl(txtKDVORAN.Text)
+1590:           dKDVOran = CDbl(txtKDVORAN.Text)
 
 1850:
                 ' And binds tighter than Or, so this reads (exit with a customer price list
@@ -100,18 +100,18 @@ CariFiyatGiris: If cCARFIYAT.CARFIYTUTAR <> 0 Then GoTo 1855 Else GoTo 1858
                 GoTo 2160
 1858:           cSTKFIYAT = GetStokFiyat(cSTKKART.STKKOD, GCFLAG, "", cCARFIYAT.CARFIYNO)
                 ' When the flag is 1 the stored amount is divided by 1 + rate/100. For example,
-                ' 118 at 18 percent gives 100. If the rate was not numeric, d stays 0 and the
+                ' 118 at 18 percent gives 100. If the rate was not numeric, dKDVOran stays 0 and the
                 ' amount is unchanged.
                 If cSTKFIYAT.STKFIYKDVFLAG = 1 Then GoTo 1860 Else GoTo 1870
 1860:           If Trim(cSTKFIYAT.STKFIYDOVKOD) <> "" Then GoTo 1862 Else GoTo 1864
-1862:           txtDOVIZLIFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((d / 100) + 1)
+1862:           txtDOVIZLIFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((dKDVOran / 100) + 1)
                 lblDOVIZKODU.Text = cSTKFIYAT.STKFIYDOVKOD
                 lblDOVIZTURU.Text = cSTKFIYAT.STKFIYDOVTUR
                 ' The local price is the amount without VAT times the rate for its currency code and
                 ' type. For example, 10 at a rate of 30 gives 300.
-                txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((d / 100) + 1) * GetDovizKuru(cSTKFIYAT.STKFIYDOVKOD, cSTKFIYAT.STKFIYDOVTUR)
+                txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((dKDVOran / 100) + 1) * GetDovizKuru(cSTKFIYAT.STKFIYDOVKOD, cSTKFIYAT.STKFIYDOVTUR)
                 GoTo 1880
-1864:           txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((d / 100) + 1)
+1864:           txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((dKDVOran / 100) + 1)
                 txtDOVIZLIFIYAT.Text = ""
                 lblDOVIZKODU.Text = ""
                 ' Clears the currency fields so values from a previously picked item do not stay
@@ -141,12 +141,12 @@ OnlineFiyatGenel1:
                 cSTKFIYAT = GetStokFiyat(cSTKKART.STKKOD, GCFLAG, "", cCARKART.CARSTKSATISFIYNO)
                 If cSTKFIYAT.STKFIYKDVFLAG = 1 Then GoTo 1910 Else GoTo 1920
 1910:           If Trim(cSTKFIYAT.STKFIYDOVKOD) <> "" Then GoTo 1912 Else GoTo 1914
-1912:           txtDOVIZLIFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((d / 100) + 1)
+1912:           txtDOVIZLIFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((dKDVOran / 100) + 1)
                 lblDOVIZKODU.Text = cSTKFIYAT.STKFIYDOVKOD
                 lblDOVIZTURU.Text = cSTKFIYAT.STKFIYDOVTUR
-                txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((d / 100) + 1) * GetDovizKuru(cSTKFIYAT.STKFIYDOVKOD, cSTKFIYAT.STKFIYDOVTUR)
+                txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((dKDVOran / 100) + 1) * GetDovizKuru(cSTKFIYAT.STKFIYDOVKOD, cSTKFIYAT.STKFIYDOVTUR)
                 GoTo 1930
-1914:           txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((d / 100) + 1)
+1914:           txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((dKDVOran / 100) + 1)
                 txtDOVIZLIFIYAT.Text = ""
                 lblDOVIZKODU.Text = ""
                 lblDOVIZTURU.Text = ""
@@ -178,12 +178,12 @@ OnlineFiyatGenel2:
                 cSTKFIYAT = GetStokFiyat(cSTKKART.STKKOD, GCFLAG, "", cCARKART.CARSTKALISFIYNO)
                 If cSTKFIYAT.STKFIYKDVFLAG = 1 Then GoTo 1960 Else GoTo 1970
 1960:           If Trim(cSTKFIYAT.STKFIYDOVKOD) <> "" Then GoTo 1962 Else GoTo 1964
-1962:           txtDOVIZLIFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((d / 100) + 1)
+1962:           txtDOVIZLIFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((dKDVOran / 100) + 1)
                 lblDOVIZKODU.Text = cSTKFIYAT.STKFIYDOVKOD
                 lblDOVIZTURU.Text = cSTKFIYAT.STKFIYDOVTUR
-                txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((d / 100) + 1) * GetDovizKuru(cSTKFIYAT.STKFIYDOVKOD, cSTKFIYAT.STKFIYDOVTUR)
+                txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((dKDVOran / 100) + 1) * GetDovizKuru(cSTKFIYAT.STKFIYDOVKOD, cSTKFIYAT.STKFIYDOVTUR)
                 GoTo 1980
-1964:           txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((d / 100) + 1)
+1964:           txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((dKDVOran / 100) + 1)
                 txtDOVIZLIFIYAT.Text = ""
                 lblDOVIZKODU.Text = ""
                 lblDOVIZTURU.Text = ""
@@ -214,12 +214,12 @@ OnlineFiyatGenel3:
                 cSTKFIYAT = GetStokFiyat(cSTKKART.STKKOD, GCFLAG, "", cCARKART.CARSTKSATISFIYNO)
                 If cSTKFIYAT.STKFIYKDVFLAG = 1 Then GoTo 2010 Else GoTo 2020
 2010:           If Trim(cSTKFIYAT.STKFIYDOVKOD) <> "" Then GoTo 2012 Else GoTo 2014
-2012:           txtDOVIZLIFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((d / 100) + 1)
+2012:           txtDOVIZLIFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((dKDVOran / 100) + 1)
                 lblDOVIZKODU.Text = cSTKFIYAT.STKFIYDOVKOD
                 lblDOVIZTURU.Text = cSTKFIYAT.STKFIYDOVTUR
-                txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((d / 100) + 1) * GetDovizKuru(cSTKFIYAT.STKFIYDOVKOD, cSTKFIYAT.STKFIYDOVTUR)
+                txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((dKDVOran / 100) + 1) * GetDovizKuru(cSTKFIYAT.STKFIYDOVKOD, cSTKFIYAT.STKFIYDOVTUR)
                 GoTo 2030
-2014:           txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((d / 100) + 1)
+2014:           txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((dKDVOran / 100) + 1)
                 txtDOVIZLIFIYAT.Text = ""
                 lblDOVIZKODU.Text = ""
                 lblDOVIZTURU.Text = ""
@@ -249,12 +249,12 @@ OnlineFiyatGenel4:
                 cSTKFIYAT = GetStokFiyat(cSTKKART.STKKOD, GCFLAG, "", cCARKART.CARSTKALISFIYNO)
                 If cSTKFIYAT.STKFIYKDVFLAG = 1 Then GoTo 2060 Else GoTo 2070
 2060:           If Trim(cSTKFIYAT.STKFIYDOVKOD) <> "" Then GoTo 2062 Else GoTo 2064
-2062:           txtDOVIZLIFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((d / 100) + 1)
+2062:           txtDOVIZLIFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((dKDVOran / 100) + 1)
                 lblDOVIZKODU.Text = cSTKFIYAT.STKFIYDOVKOD
                 lblDOVIZTURU.Text = cSTKFIYAT.STKFIYDOVTUR
-                txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((d / 100) + 1) * GetDovizKuru(cSTKFIYAT.STKFIYDOVKOD, cSTKFIYAT.STKFIYDOVTUR)
+                txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((dKDVOran / 100) + 1) * GetDovizKuru(cSTKFIYAT.STKFIYDOVKOD, cSTKFIYAT.STKFIYDOVTUR)
                 GoTo 2080
-2064:           txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((d / 100) + 1)
+2064:           txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((dKDVOran / 100) + 1)
                 txtDOVIZLIFIYAT.Text = ""
                 lblDOVIZKODU.Text = ""
                 lblDOVIZTURU.Text = ""
@@ -282,12 +282,12 @@ OnlineFiyatGenel4:
 
                 If cSTKFIYAT.STKFIYKDVFLAG = 1 Then GoTo 2110 Else GoTo 2120
 2110:           If Trim(cSTKFIYAT.STKFIYDOVKOD) <> "" Then GoTo 2112 Else GoTo 2114
-2112:           txtDOVIZLIFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((d / 100) + 1)
+2112:           txtDOVIZLIFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((dKDVOran / 100) + 1)
                 lblDOVIZKODU.Text = cSTKFIYAT.STKFIYDOVKOD
                 lblDOVIZTURU.Text = cSTKFIYAT.STKFIYDOVTUR
-                txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((d / 100) + 1) * GetDovizKuru(cSTKFIYAT.STKFIYDOVKOD, cSTKFIYAT.STKFIYDOVTUR)
+                txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((dKDVOran / 100) + 1) * GetDovizKuru(cSTKFIYAT.STKFIYDOVKOD, cSTKFIYAT.STKFIYDOVTUR)
                 GoTo 2130
-2114:           txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((d / 100) + 1)
+2114:           txtFIYAT.Text = cSTKFIYAT.STKFIYTUTAR / ((dKDVOran / 100) + 1)
                 txtDOVIZLIFIYAT.Text = ""
                 lblDOVIZKODU.Text = ""
                 lblDOVIZTURU.Text = ""
