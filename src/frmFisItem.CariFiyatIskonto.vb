@@ -24,8 +24,8 @@ Partial Public Class frmFisItem
         Dim bFiyatBulundu As Boolean
         ' Set only after StartDBConn succeeds. Both exit paths use it so StopDBConn runs only for
         ' a connection this function opened.
-        Dim Local_CeCmd_bUzakBaglantiAcik As Boolean
-        Local_CeCmd_bUzakBaglantiAcik = False
+        Dim bUzakBaglantiAcik As Boolean
+        bUzakBaglantiAcik = False
 
         Dim oCarFiyat As clsCARFIYAT
 
@@ -173,7 +173,7 @@ Partial Public Class frmFisItem
                 MsgBox("Uzak sunucu bağlantısı kurulamadı!", MsgBoxStyle.Information)
                 Exit Function
             Else
-                Local_CeCmd_bUzakBaglantiAcik = True
+                bUzakBaglantiAcik = True
                 SqlCmd.Connection = dbConn
             End If
 
@@ -286,7 +286,7 @@ Partial Public Class frmFisItem
             End If
             SqlCmd.Dispose()
             ' Closed only if this call opened it.
-            If (Local_CeCmd_bUzakBaglantiAcik = True) Then
+            If (bUzakBaglantiAcik = True) Then
                 StopDBConn()
             End If
         End If
@@ -316,7 +316,7 @@ HrErrH:
         If Not SRV_SqlRds Is Nothing Then
             SRV_SqlRds.Close()
         End If
-        If (Local_CeCmd_bUzakBaglantiAcik = True) Then
+        If (bUzakBaglantiAcik = True) Then
             StopDBConn()
         End If
 
