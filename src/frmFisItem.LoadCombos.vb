@@ -2,7 +2,7 @@ Partial Public Class frmFisItem
     Inherits System.Windows.Forms.Form
 
     Private Function LoadComboBirim() As Boolean
-        Dim bOrac As Boolean
+        Dim bUzakBaglantiAcik As Boolean
         ' From here on, any runtime error jumps to hata. The method then returns False after
         ' showing the error number and description, so callers only ever see True or False.
         On Error GoTo hata
@@ -55,7 +55,7 @@ Partial Public Class frmFisItem
                 'çıkış yap
                 Return bsonuc
             End If
-            bOrac = True
+            bUzakBaglantiAcik = True
             With oCommand
                 .Connection = dbConn
                 'sql komutu içine kayıtlı bir sorguyu yaz
@@ -67,7 +67,7 @@ Partial Public Class frmFisItem
                 cboSTKBIRIM.Items.Add(CStr(ocmdOutput("STKBIRIMKOD")))
             End While
             ocmdOutput.Close()
-            If bOrac = True Then StopDBConn()
+            If bUzakBaglantiAcik = True Then StopDBConn()
         End If
         Return True
 ' TypeOf x Is Object is False for Nothing. This way only readers that were actually created get
@@ -76,7 +76,7 @@ hata:
         'hata olursa kapat
         If TypeOf cmdOutput Is Object Then cmdOutput.Close()
         If TypeOf ocmdOutput Is Object Then ocmdOutput.Close()
-        If bOrac = True Then StopDBConn()
+        If bUzakBaglantiAcik = True Then StopDBConn()
         'hata mesajı ver
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
         Return bsonuc
@@ -88,7 +88,7 @@ hata:
     ''' </summary>
     Private Function LoadComboRenk() As Boolean
         On Error GoTo hata
-        Dim bOrac, bLine As Boolean
+        Dim bUzakBaglantiAcik, bLine As Boolean
         Dim Command As SqlServerCe.SqlCeCommand
         Dim oCommand As SqlClient.SqlCommand
         Dim cRENKBEDEN As clsRENKBEDEN
@@ -157,9 +157,9 @@ hata:
             'sunucudan yapilacak islemler
             'sunucu tablosundan işlem yapılacak
             oCommand = New SqlClient.SqlCommand
-            ' bOrac tells the error handler whether StartDBConn succeeded. StopDBConn is only
+            ' bUzakBaglantiAcik tells the error handler whether StartDBConn succeeded. StopDBConn is only
             ' called for a connection that was actually opened here.
-            bOrac = False
+            bUzakBaglantiAcik = False
             If StartDBConn() = False Then
                 ' bir hata varsa mesaj ver
                 MsgBox("Uzak sunucu bağlantısı yapılamadı!", MsgBoxStyle.Information)
@@ -168,7 +168,7 @@ hata:
             End If
             ' Set only after the connection opened. A failure from this point on makes the handler
             ' call StopDBConn.
-            bOrac = True
+            bUzakBaglantiAcik = True
             With oCommand
                 .Connection = dbConn
                 ' Stok Kodu İçin Bir Renk Grubu Varsa Getir Yoksa Tüm Renkleri Getir
@@ -199,14 +199,14 @@ hata:
                 End While
                 ocmdOutput.Close()
             End If
-            If bOrac = True Then StopDBConn()
+            If bUzakBaglantiAcik = True Then StopDBConn()
         End If
         Return True
 hata:
         'hata olursa kapat
         If TypeOf cmdOutput Is Object Then cmdOutput.Close()
         If TypeOf ocmdOutput Is Object Then ocmdOutput.Close()
-        If bOrac = True Then StopDBConn()
+        If bUzakBaglantiAcik = True Then StopDBConn()
         'hata mesajı ver
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
         Return bsonuc
@@ -217,7 +217,7 @@ hata:
     ''' </summary>
     Private Function LoadComboBeden() As Boolean
         On Error GoTo hata
-        Dim bOrac, bLine As Boolean
+        Dim bUzakBaglantiAcik, bLine As Boolean
         Dim Command As SqlServerCe.SqlCeCommand
         Dim oCommand As SqlClient.SqlCommand
         Dim cRENKBEDEN As clsRENKBEDEN
@@ -278,14 +278,14 @@ hata:
             'sunucudan yapilacak islemler
             'sunucu tablosundan işlem yapılacak
             oCommand = New SqlClient.SqlCommand
-            bOrac = False
+            bUzakBaglantiAcik = False
             If StartDBConn() = False Then
                 ' bir hata varsa mesaj ver
                 MsgBox("Uzak sunucu bağlantısı yapılamadı!", MsgBoxStyle.Information)
                 'çıkış yap
                 Return bsonuc
             End If
-            bOrac = True
+            bUzakBaglantiAcik = True
             With oCommand
                 .Connection = dbConn
                 ' Stok Kodu İçin Bir Renk Grubu Varsa Getir Yoksa Tüm Renkleri Getir
@@ -314,14 +314,14 @@ hata:
                 End While
                 ocmdOutput.Close()
             End If
-            If bOrac = True Then StopDBConn()
+            If bUzakBaglantiAcik = True Then StopDBConn()
         End If
         Return True
 hata:
         'hata olursa kapat
         If TypeOf cmdOutput Is Object Then cmdOutput.Close()
         If TypeOf ocmdOutput Is Object Then ocmdOutput.Close()
-        If bOrac = True Then StopDBConn()
+        If bUzakBaglantiAcik = True Then StopDBConn()
         'hata mesajı ver
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
         Return bsonuc
@@ -332,7 +332,7 @@ hata:
     ''' </summary>
     Private Function LoadComboRenkAll() As Boolean
         On Error GoTo hata
-        Dim bOrac As Boolean
+        Dim bUzakBaglantiAcik As Boolean
         Dim Command As SqlServerCe.SqlCeCommand
         Dim oCommand As SqlClient.SqlCommand
         Dim cRENKBEDEN As clsRENKBEDEN
@@ -369,14 +369,14 @@ hata:
             'sunucudan yapilacak islemler
             'sunucu tablosundan işlem yapılacak
             oCommand = New SqlClient.SqlCommand
-            bOrac = False
+            bUzakBaglantiAcik = False
             If StartDBConn() = False Then
                 ' bir hata varsa mesaj ver
                 MsgBox("Uzak sunucu bağlantısı yapılamadı!", MsgBoxStyle.Information)
                 'çıkış yap
                 Return bsonuc
             End If
-            bOrac = True
+            bUzakBaglantiAcik = True
             With oCommand
                 .Connection = dbConn
                 .CommandText = "SELECT     RENKBEDEN.RBNO, RENKBEDEN.RBKOD, RENKBEDEN.RBACIKLAMA FROM         RENKBEDEN WHERE     (RENKBEDEN.RBBOYUT = 1) ORDER BY RENKBEDEN.RBKOD"
@@ -386,14 +386,14 @@ hata:
                 cboRENK.Items.Add(CStr(ocmdOutput("RBNO")) & "-" & CStr(ocmdOutput("RBKOD")) & " " & CStr(ocmdOutput("RBACIKLAMA")))
             End While
             ocmdOutput.Close()
-            If bOrac = True Then StopDBConn()
+            If bUzakBaglantiAcik = True Then StopDBConn()
         End If
         Return True
 hata:
         'hata olursa kapat
         If TypeOf cmdOutput Is Object Then cmdOutput.Close()
         If TypeOf ocmdOutput Is Object Then ocmdOutput.Close()
-        If bOrac = True Then StopDBConn()
+        If bUzakBaglantiAcik = True Then StopDBConn()
         'hata mesajı ver
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
         Return bsonuc
@@ -405,7 +405,7 @@ hata:
     ''' </summary>
     Private Function LoadComboBedenAll() As Boolean
         On Error GoTo hata
-        Dim bOrac As Boolean
+        Dim bUzakBaglantiAcik As Boolean
         Dim Command As SqlServerCe.SqlCeCommand
         Dim oCommand As SqlClient.SqlCommand
         Dim cRENKBEDEN As clsRENKBEDEN
@@ -442,14 +442,14 @@ hata:
             'sunucudan yapilacak islemler
             'sunucu tablosundan işlem yapılacak
             oCommand = New SqlClient.SqlCommand
-            bOrac = False
+            bUzakBaglantiAcik = False
             If StartDBConn() = False Then
                 ' bir hata varsa mesaj ver
                 MsgBox("Uzak sunucu bağlantısı yapılamadı!", MsgBoxStyle.Information)
                 'çıkış yap
                 Return bsonuc
             End If
-            bOrac = True
+            bUzakBaglantiAcik = True
             With oCommand
                 .Connection = dbConn
                 .CommandText = "SELECT     RENKBEDEN.RBNO, RENKBEDEN.RBKOD, RENKBEDEN.RBACIKLAMA FROM         RENKBEDEN WHERE     (RENKBEDEN.RBBOYUT = 2) ORDER BY RENKBEDEN.RBKOD"
@@ -459,14 +459,14 @@ hata:
                 cboBEDEN.Items.Add(CStr(ocmdOutput("RBNO")) & "-" & CStr(ocmdOutput("RBKOD")) & " " & CStr(ocmdOutput("RBACIKLAMA")))
             End While
             ocmdOutput.Close()
-            If bOrac = True Then StopDBConn()
+            If bUzakBaglantiAcik = True Then StopDBConn()
         End If
         Return True
 hata:
         'hata olursa kapat
         If TypeOf cmdOutput Is Object Then cmdOutput.Close()
         If TypeOf ocmdOutput Is Object Then ocmdOutput.Close()
-        If bOrac = True Then StopDBConn()
+        If bUzakBaglantiAcik = True Then StopDBConn()
         'hata mesajı ver
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
         Return bsonuc
