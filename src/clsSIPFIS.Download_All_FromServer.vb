@@ -12,7 +12,7 @@ Partial Public Class clsSIPFIS
     ''' </summary>
     Public Function Download_All_FromServer(Optional ByVal bOnlyModified As Boolean = False) As Boolean
 
-        Dim dbConnSRV As New SqlCommand
+        Dim dbCmdSRV As New SqlCommand
 
         Dim dbCmdCE As SqlCeCommand
         Dim dbReaderCE As SqlCeDataReader
@@ -52,11 +52,11 @@ Partial Public Class clsSIPFIS
             dbCmdCE.Dispose()
         End If
 
-        dbConnSRV.Connection = dbConn
+        dbCmdSRV.Connection = dbConn
         ' The always-true "1=1" lets sWhere be appended with its leading AND whether it holds a
         ' date filter or is empty for a full reload.
-        dbConnSRV.CommandText = "SELECT COUNT(*) ToplamKayit FROM SIPFIS WHERE 1=1 " & sWhere & ""
-        dbReaderSRV = dbConnSRV.ExecuteReader()
+        dbCmdSRV.CommandText = "SELECT COUNT(*) ToplamKayit FROM SIPFIS WHERE 1=1 " & sWhere & ""
+        dbReaderSRV = dbCmdSRV.ExecuteReader()
 
         ' The progress total comes from a separate count query run before the data query, with the
         ' same filter, so it is the expected number of rows for the loop below.
@@ -69,7 +69,7 @@ Partial Public Class clsSIPFIS
         ' reader, since a SqlConnection allows one open reader at a time here.
         dbReaderSRV.Close()
 
-        dbConnSRV.CommandText = "SELECT " & _
+        dbCmdSRV.CommandText = "SELECT " & _
 "SIPFISREFNO, " & _
 "SIPFISTAR," & _
 "SIPFISTIPI," & _
@@ -163,7 +163,7 @@ Partial Public Class clsSIPFIS
 "dteEditDate" & _
         " FROM SIPFIS WHERE 1=1 " & sWhere & " "
 
-        dbReaderSRV = dbConnSRV.ExecuteReader()
+        dbReaderSRV = dbCmdSRV.ExecuteReader()
         Do While dbReaderSRV.Read()
             ' Counts rows as they are processed so the progress display can compare it with
             ' glb_ProsesMaxRecord.
