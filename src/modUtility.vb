@@ -1053,8 +1053,8 @@ Hata:
                     ' final, so the result is built and returned early. 5000 reads "BESBIN TL"
                     ' without visiting the zeros.
                     If Lastx Mod 3 = 0 And Val(Right(CStr(IntPrt), Lastx)) = 0 Then
-                        If Str1 <> "" And Str2 = "" Then YaziTura = "" + CStr(Str1) & " TL"
-                        If Str1 = "" And Str2 <> "" Then YaziTura = "" + CStr(Str2) & " KR"
+                        If Str1 <> "" And Str2 = "" Then YaziTura = "" + Str1 & " TL"
+                        If Str1 = "" And Str2 <> "" Then YaziTura = "" + Str2 & " KR"
                         If Str1 = "" And Str2 = "" Then YaziTura = "SIFIR" & " YTL"
                         If Str1 <> "" And Str2 <> "" Then YaziTura = "" + Str1 & " TL , " & Str2 & " KR"
                         Exit Function
@@ -1070,8 +1070,8 @@ Hata:
                     End Select
                 Next IStr
         End Select
-        If Str1 <> "" And Str2 = "" Then YaziTura = "" + CStr(Str1) & " TL"
-        If Str1 = "" And Str2 <> "" Then YaziTura = "" + CStr(Str2) & " KR"
+        If Str1 <> "" And Str2 = "" Then YaziTura = "" + Str1 & " TL"
+        If Str1 = "" And Str2 <> "" Then YaziTura = "" + Str2 & " KR"
         If Str1 = "" And Str2 = "" Then YaziTura = "SIFIR" & " TL"
         If Str1 <> "" And Str2 <> "" Then YaziTura = "" + Str1 & " TL , " & Str2 & " KR"
 
