@@ -37,10 +37,9 @@ Module modDBCHANGE
 
         If bExists = True Then
             myCommand.CommandText = "SELECT COUNT(*) as TK FROM tbProBAR_Variants"
-            Dim iTemp As Integer = CInt(myCommand.ExecuteScalar)
             ' An empty settings table holds no markers, so it is dropped and recreated with the
             ' current column layout. A table that has rows is kept as it is.
-            If iTemp <= 0 Then
+            If CInt(myCommand.ExecuteScalar) <= 0 Then
                 'tabloyu sil ve oluştur
                 myCommand.CommandText = "DROP TABLE tbProBAR_Variants"
                 myCommand.ExecuteNonQuery()
