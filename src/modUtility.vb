@@ -382,8 +382,7 @@ Hata:
         ' Infers the separator by formatting 1.1 with the current culture, while
         ' WhatToUseDecimalPointer reads it from NumberFormatInfo directly. Returns "" if the text
         ' holds neither mark.
-        Dim tmp As Double = 1.1
-        Dim tmps As String = CStr(tmp)
+        Dim tmps As String = CStr(1.1)
         DecimalPointer = ""
         If InStr(tmps, ",") > 0 Then DecimalPointer = ","
         If InStr(tmps, ".") > 0 Then DecimalPointer = "."
