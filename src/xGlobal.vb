@@ -9,10 +9,9 @@ Public Class xGlobal
     End Sub
 
     Public Shared Function LoadImage(ByVal imageName As String) As Bitmap
-        Dim asm As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly()
         ' Manifest resource names carry the "PocketSignature." prefix. An unknown name yields no
         ' stream, and the Bitmap constructor then throws.
-        Return New Bitmap(asm.GetManifestResourceStream("PocketSignature." & imageName))
+        Return New Bitmap(Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream("PocketSignature." & imageName))
     End Function
 
     Public Class ConstValues
