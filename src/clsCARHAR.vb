@@ -572,7 +572,8 @@ vaERR:
     Function InsertQuery() As String
         On Error GoTo vaERR
         InsertQuery = ""
-        Dim strSQL As String = "INSERT INTO CARHAR (" & _
+        ' Returning before vaERR keeps a built statement from being followed by the error message.
+        Return "INSERT INTO CARHAR (" & _
     "CARHARREFNO, CARHARTAR,CARHARTIPI,CARHARKAYONC,CARHAROZELFIS,CARHARKAYNAK,CARHARKARREFNO,CARHARMUHREFNO, " & _
     "CARHARCARKOD,CARHARCARUNVAN,CARHARCARKARSIKOD,CARHARCARKARSIUNVAN,CARHARSIRANO,CARHARISTIPNO,CARHARISTIPKOD, " & _
     "CARHAREVRAKNO,CARHARACIKLAMA,CARHARGCFLAG,CARHARTUTAR,CARHARDOVKOD,CARHARDOVTUR,CARHARDOVTUTAR, " & _
@@ -589,8 +590,6 @@ vaERR:
               "'" & SqlText(CARHARACIKLAMA3) & "','" & SqlText(CARHARMUHKOD) & "','" & SqlText(CARHARMASMER) & "'," & CARHARIADEFLAG & "," & SQLDateTime(CARHARKDVVADESI) & "," & CommaToPoint(CARHARKDVTUTAR) & "," & CARHARTOPREFNO & ", " & _
               "'" & SqlText(CARHAREKCHAR1) & "','" & SqlText(CARHAREKCHAR2) & "'," & CARHAREKINT1 & "," & CARHAREKINT2 & "," & SQLDateTime(CARHAREKDATE1) & "," & SQLDateTime(CARHAREKDATE2) & "," & CommaToPoint(CARHAREKTUT1) & ", " & _
                CommaToPoint(CARHAREKTUT2) & "," & CommaToPoint(CARHAREKMIK1) & "," & CommaToPoint(CARHAREKMIK2) & "," & CommaToPoint(CARHAREKDOVTUT1) & "," & CommaToPoint(CARHAREKDOVTUT2) & "," & CommaToPoint(CARHAREKORAN1) & "," & CommaToPoint(CARHAREKORAN2) & "  )"
-        ' Returning before vaERR keeps a built statement from being followed by the error message.
-        Return strSQL
 
 vaERR:
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
