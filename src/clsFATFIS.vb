@@ -591,8 +591,7 @@ ErrorHandler:
         On Error GoTo ErrorHandler
 
         InsertQuery = ""
-        Dim strQuery As String
-        strQuery = "INSERT INTO FATFIS (" & _
+        InsertQuery = "INSERT INTO FATFIS (" & _
          "FATFISREFNO, " & _
          "FATFISTAR,FATFISTIPI,FATFISGCFLAG,FATFISKAYONC,FATFISIPTALFLAG,FATFISKAYNAK,FATFISSTKREFNO, " & _
          "FATFISCARREFNO,FATFISMUHREFNO,FATFISKASREFNO,FATFISBANREFNO,FATFISKAPFLAG,FATFISBASFLAG,FATFISOZELFIS, " & _
@@ -623,8 +622,6 @@ ErrorHandler:
          CommaToPoint(FATFISKALINDYTOP) & "," & CommaToPoint(FATFISKALINDTTOP) & ", " & _
          CommaToPoint(FATFISSATINDTOP) & "," & CommaToPoint(FATFISSATMASTOP) & "," & CommaToPoint(FATFISKDVALTIINDTOP) & "," & CommaToPoint(FATFISKDVALTIEKTOP) & "," & CommaToPoint(FATFISTEVTUTAR) & "," & CommaToPoint(FATFISGENDOVTOP) & ",'" & SqlText(FATFISISYKOD) & "', " & _
          CommaToPoint(FATFISTOPOTV) & " ,'" & SqlText(FATFISOZKOD1) & "','" & SqlText(FATFISOZKOD2) & "','" & SqlText(FATFISOZKOD3) & "','" & SqlText(FATFISACIKLAMA2) & "','" & SqlText(FATFISACIKLAMA3) & "','" & SqlText(FATFISSATKOD) & "')"
-
-        InsertQuery = strQuery
 
         Exit Function
 ErrorHandler:
