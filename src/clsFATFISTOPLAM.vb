@@ -401,9 +401,10 @@ SndErr:
     Public Function InsertQuery() As String
         On Error GoTo SndErr
 
-        Dim sQuery As String
         InsertQuery = ""
-        sQuery = "INSERT INTO FATFISTOPLAM (" & _
+        ' Returns before the handler below is reached. After an error the handler shows a message
+        ' and the function returns "".
+        Return "INSERT INTO FATFISTOPLAM (" & _
             "FFTREFNO, FFTTAR,FFTTIPI,FFTGCFLAG,FFTKAYONC,FFTIPTALFLAG,FFTKAYNAK,FFTIADEFLAG, " & _
             "FFTKDVDAHILFLAG,FFTCARKOD,FFTEVRAKNO1,FFTEVRAKNO2,FFTEVRAKNO3,FFTKONU,FFTBASLIK, " & _
             "FFTTUTAR,FFTMATRAH,FFTORAN,FFTKDVORAN,FFTDOVKOD,FFTDOVTUR,FFTDOVTUTAR, " & _
@@ -434,10 +435,6 @@ SndErr:
                     SQLDateTime(FFTVADETAR) & ",'" & _
                     Replace(FFTFORMUL, "'", "''") & "','" & _
                     Replace(FFTKOSUL, "'", "''") & "')"
-
-        ' Returns before the handler below is reached. After an error the handler shows a message
-        ' and the function returns "".
-        Return sQuery
 
 SndErr:
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
