@@ -396,9 +396,8 @@ MyErrorHandler:
     Function InsertQuery() As String
         On Error GoTo MyErrorHandler
         InsertQuery = ""
-        Dim strSQL As String
 
-        strSQL = "INSERT INTO IRSFISTOPLAM" & _
+        Return "INSERT INTO IRSFISTOPLAM" & _
             " (IFTREFNO, IFTTAR,IFTTIPI,IFTGCFLAG,IFTKAYONC,IFTIPTALFLAG,IFTKAYNAK,IFTIADEFLAG," & _
             " IFTKDVDAHILFLAG,IFTCARKOD,IFTEVRAKNO1,IFTEVRAKNO2,IFTEVRAKNO3,IFTKONU,IFTBASLIK," & _
             " IFTTUTAR,IFTMATRAH,IFTORAN,IFTKDVORAN,IFTDOVKOD,IFTDOVTUR,IFTDOVTUTAR," & _
@@ -429,8 +428,6 @@ MyErrorHandler:
              SQLDateTime(IFTVADETAR) & ",'" & _
             SQLText(IFTFORMUL) & "','" & _
             SQLText(IFTKOSUL) & "')"
-
-        Return strSQL
 MyErrorHandler:
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
     End Function
