@@ -947,9 +947,7 @@ hh:
 
         On Error GoTo hh
 
-        Dim strInsertQuery As String
-
-        strInsertQuery = _
+        Return _
             "INSERT INTO KASAHAR (" _
             & "KASHARTAR, KASHARREFNO,KASHARTIPI,KASHARKAYONC,KASHAROZELFIS,KASHARKAYNAK," _
             & "KASHARGCFLAG,KASHARKARREFNO, KASHARMUHREFNO,KASHARKASKOD,KASHARKASADI," _
@@ -1028,8 +1026,6 @@ hh:
             & modUtility.CommaToPoint(KASHARDOVKUR) & "," _
             & modUtility.CommaToPoint(KASHARDOVKUR2) & "," _
             & modUtility.SQLDateTime(KASHARVADETAR) & " )"
-
-        Return strInsertQuery
 
 hh:
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
