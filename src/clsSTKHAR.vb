@@ -843,9 +843,7 @@ ErrorHandler:
     Public Function InsertQuery() As String
         On Error GoTo ErrorHandler
         '--- Insert
-        Dim strRet As String = ""
-
-        strRet = "INSERT INTO STKHAR (STKHARREFNO, STKHARTAR," _
+        Return "INSERT INTO STKHAR (STKHARREFNO, STKHARTAR," _
                        & "STKHARTIPI,STKHARGCFLAG,STKHARKAYONC,STKHARDEPO,STKHAROZELFIS,STKHARIADE, " _
                        & "STKHARKAYNAK,STKHARCARKOD,STKHARREFNO2,STKHARANADEPO,STKHARKARDEPO,STKHARSTKKOD,STKHARSTKCINS, " _
                        & "STKHARSTKBRM,STKHARBARKOD,STKHAROZDESKOD,STKHARBENZERKOD,STKHARMIKTAR,STKHARFIYAT,STKHARTUTAR, " _
@@ -870,8 +868,6 @@ ErrorHandler:
                        & "" & CommaToPoint(STKHARMIKTAR4) & "," & CommaToPoint(STKHARMIKTAR5) & "," & CommaToPoint(STKHARISKYUZ3) & "," & CommaToPoint(STKHARISKYUZ4) & "," & CommaToPoint(STKHARISKYUZ5) & "," & CommaToPoint(STKHARISKYTUT3) & "," & CommaToPoint(STKHARISKYTUT4) & ", " _
                        & "" & CommaToPoint(STKHARISKYTUT5) & "," & CommaToPoint(STKHARISKGTUT1) & "," & CommaToPoint(STKHARISKGTUT2) & "," & CommaToPoint(STKHARISKGTUT3) & "," & CommaToPoint(STKHARISKGTUT4) & "," & CommaToPoint(STKHARISKGTUT5) & "," & CommaToPoint(STKHARDIGERIND) & ", " _
                        & "'" & Trim(STKHARACIKLAMA1).Replace("'", "''") & "','" & Trim(STKHARACIKLAMA2).Replace("'", "''") & "','" & Trim(STKHARACIKLAMA3).Replace("'", "''") & "','" & Trim(STKHAROZKOD).Replace("'", "''") & "' )"
-
-        Return strRet
 ErrorHandler:
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
     End Function
