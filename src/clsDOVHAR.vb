@@ -18,8 +18,8 @@ Public Class clsDOVHAR
     ''' checks first, and the full download drops the table first.
     ''' </summary>
     Function CreateTable_Local()
-        Dim M As New SqlServerCe.SqlCeCommand
-        With M
+        Dim cmd As New SqlServerCe.SqlCeCommand
+        With cmd
             .Connection = dbConnCE
 
             .CommandText = "CREATE TABLE tbDOVHAR" & _
@@ -41,10 +41,10 @@ Public Class clsDOVHAR
     ''' they stay inside the SQL literals.
     ''' </summary>
     Function Insert_Local()
-        Dim M As New SqlServerCe.SqlCeCommand
+        Dim cmd As New SqlServerCe.SqlCeCommand
 
 
-        With M
+        With cmd
             .Connection = dbConnCE
 
 
@@ -72,8 +72,8 @@ Public Class clsDOVHAR
     ''' the rate and bTransfer of the matching rows. To change a key, delete and insert.
     ''' </summary>
     Function Update_Local()
-        Dim M As New SqlServerCe.SqlCeCommand
-        With M
+        Dim cmd As New SqlServerCe.SqlCeCommand
+        With cmd
             .Connection = dbConnCE
             .CommandText = "UPDATE tbDOVHAR SET " & _
             "DOVHARTAR = " & SQLDateTime(DOVHARTAR) & _
@@ -96,8 +96,8 @@ Public Class clsDOVHAR
     ''' </summary>
     Sub Delete_Local(ByVal DOVHARTAR As Date, ByVal DOVHARKOD As String, ByVal DOVHARTUR As String)
 
-        Dim M As New SqlServerCe.SqlCeCommand
-        With M
+        Dim cmd As New SqlServerCe.SqlCeCommand
+        With cmd
             .Connection = dbConnCE
             .CommandText = "DELETE FROM tbDOVHAR WHERE DOVHARTAR = " & SQLDateTime(DOVHARTAR) & " AND DOVHARKOD = '" & Replace(DOVHARKOD, "'", "''") & "' AND DOVHARTUR = '" & Replace(DOVHARTUR, "'", "''") & "'"
             .ExecuteNonQuery()
@@ -111,17 +111,17 @@ Public Class clsDOVHAR
     ''' with no match the fields keep their previous values.
     ''' </summary>
     Function Select_Local(ByVal DOVHARTAR As Date, ByVal DOVHARKOD As String, ByVal DOVHARTUR As String) As Boolean
-        Dim M As New SqlServerCe.SqlCeCommand
+        Dim cmd As New SqlServerCe.SqlCeCommand
         Select_Local = False
         If dbConnCE.State <> ConnectionState.Open Then
             Exit Function
         End If
-        With M
+        With cmd
             .Connection = dbConnCE
             ' Get the current record.
             .CommandText = "SELECT * FROM tbDOVHAR WHERE DOVHARTAR = " & SQLDateTime(DOVHARTAR) & " AND DOVHARKOD = '" & Replace(DOVHARKOD, "'", "''") & "' AND DOVHARTUR = '" & Replace(DOVHARTUR, "'", "''") & "'"
             Dim myReader As SqlServerCe.SqlCeDataReader
-            myReader = M.ExecuteReader()
+            myReader = cmd.ExecuteReader()
             If myReader.Read() Then
                 ' Me. is required because the parameters hide the fields of the same name.
                 Me.DOVHARTAR = myReader.Item("DOVHARTAR")
@@ -141,7 +141,7 @@ Public Class clsDOVHAR
     ''' and keeps its value.
     ''' </summary>
     Function Select_Online(ByVal DOVHARTAR As Date, ByVal DOVHARKOD As String, ByVal DOVHARTUR As String) As Boolean
-        Dim M As New SqlClient.SqlCommand
+        Dim cmd As New SqlClient.SqlCommand
         Dim bConnFlag As Boolean
         Select_Online = False
         ' bConnFlag records whether the connection was already open, so StopDBConn runs only for a
@@ -156,7 +156,7 @@ Public Class clsDOVHAR
             bConnFlag = True
         End If
 
-        With M
+        With cmd
             .Connection = dbConn
             ' Get the current record.
             .CommandText = "SELECT DOVHARTAR, " & _
@@ -164,7 +164,7 @@ Public Class clsDOVHAR
             " FROM  " & sZENDARIA_MASTER & "..DOVHAR WHERE DOVHARTAR = " & SQLDateTime(DOVHARTAR) & " AND DOVHARKOD = '" & Replace(DOVHARKOD, "'", "''") & "' AND DOVHARTUR = '" & Replace(DOVHARTUR, "'", "''") & "'"
 
             Dim myReader As SqlClient.SqlDataReader
-            myReader = M.ExecuteReader()
+            myReader = cmd.ExecuteReader()
             If myReader.Read() Then
                 Me.DOVHARTAR = myReader.Item("DOVHARTAR")
                 Me.DOVHARKOD = myReader.Item("DOVHARKOD")
@@ -182,8 +182,8 @@ Public Class clsDOVHAR
     ''' dated on or after the newest local date are fetched and merged.
     ''' </summary>
     Function Download_All_FromServer(Optional ByVal bOnlyModified As Boolean = False) As Boolean
-        Dim Mr As New SqlClient.SqlCommand
-        Dim M As New SqlServerCe.SqlCeCommand
+        Dim cmdOnline As New SqlClient.SqlCommand
+        Dim cmd As New SqlServerCe.SqlCeCommand
 
         Download_All_FromServer = False
 
@@ -193,7 +193,7 @@ Public Class clsDOVHAR
             MsgBox("Uzak sunucu bağlantısı yapılamadı!")
             Exit Function
         End If
-        M.Connection = dbConnCE
+        cmd.Connection = dbConnCE
 
 
         Dim sSQL As String
@@ -208,11 +208,11 @@ Public Class clsDOVHAR
             CreateTable_Local()
         Else
             'Sadece en son gönderme tarihinden sonra kısmını seçsin .
-            M = New SqlServerCe.SqlCeCommand
-            M.Connection = dbConnCE
-            M.CommandText = "SELECT MAX(DOVHARTAR) as DOVHARTAR FROM tbDOVHAR"
+            cmd = New SqlServerCe.SqlCeCommand
+            cmd.Connection = dbConnCE
+            cmd.CommandText = "SELECT MAX(DOVHARTAR) as DOVHARTAR FROM tbDOVHAR"
             Dim myReader1 As SqlServerCe.SqlCeDataReader
-            myReader1 = M.ExecuteReader
+            myReader1 = cmd.ExecuteReader
             If myReader1.Read Then
                 ' >= rather than > refetches the newest local date, so rows added later on that
                 ' same day are not missed. Rows already present are updated, not duplicated, by
@@ -222,27 +222,27 @@ Public Class clsDOVHAR
             End If
             myReader1.Close()
             myReader1.Dispose()
-            M.Dispose()
+            cmd.Dispose()
         End If
 
-        Mr.CommandText = "SELECT COUNT(*) ToplamKayit " & _
+        cmdOnline.CommandText = "SELECT COUNT(*) ToplamKayit " & _
         " FROM  " & sZENDARIA_MASTER & "..DOVHAR WHERE 1 = 1 " & sSQL
-        Mr.Connection = dbConn
+        cmdOnline.Connection = dbConn
         ' Total for the progress display. glb_ProsesActiveRecord counts up to it as rows are
         ' processed.
-        glb_ProsesMaxRecord = IfDBNull(Mr.ExecuteScalar, 0)
+        glb_ProsesMaxRecord = IfDBNull(cmdOnline.ExecuteScalar, 0)
 
         glb_ProsesActiveRecord = 0
 
-        M = New SqlServerCe.SqlCeCommand
-        M.Connection = dbConnCE
+        cmd = New SqlServerCe.SqlCeCommand
+        cmd.Connection = dbConnCE
 
-        Mr.CommandText = "SELECT DOVHARTAR," & _
+        cmdOnline.CommandText = "SELECT DOVHARTAR," & _
         " DOVHARKOD,DOVHARTUR,DOVHARTUT" & _
         " FROM  " & sZENDARIA_MASTER & "..DOVHAR WHERE 1 = 1 " & sSQL
 
         Dim myReader As SqlClient.SqlDataReader
-        myReader = Mr.ExecuteReader()
+        myReader = cmdOnline.ExecuteReader()
 
         While myReader.Read()
             glb_ProsesActiveRecord = glb_ProsesActiveRecord + 1
@@ -256,10 +256,10 @@ Public Class clsDOVHAR
             DOVHARTUT = myReader.Item("DOVHARTUT")
 
 
-            M.CommandText = "SELECT COUNT(*) as X FROM tbDOVHAR WHERE DOVHARTAR=" & SQLDateTime(DOVHARTAR) & " AND DOVHARKOD='" & Replace(DOVHARKOD, "'", "''") & "' AND DOVHARTUR ='" & Replace(DOVHARTUR, "'", "''") & "'"
+            cmd.CommandText = "SELECT COUNT(*) as X FROM tbDOVHAR WHERE DOVHARTAR=" & SQLDateTime(DOVHARTAR) & " AND DOVHARKOD='" & Replace(DOVHARKOD, "'", "''") & "' AND DOVHARTUR ='" & Replace(DOVHARTUR, "'", "''") & "'"
             ' No matching local row means insert. Otherwise every local row with this key is
             ' updated.
-            If IfDBNull(M.ExecuteScalar, 0) = 0 Then
+            If IfDBNull(cmd.ExecuteScalar, 0) = 0 Then
                 Insert_Local()
             Else
                 Update_Local()
@@ -282,14 +282,14 @@ Public Class clsDOVHAR
 
             If dbConnCE.State <> ConnectionState.Open Then Exit Sub
 
-            Dim M As New SqlServerCe.SqlCeCommand
+            Dim cmd As New SqlServerCe.SqlCeCommand
             Dim bExist As Boolean = False
-            With M
+            With cmd
                 .Connection = dbConnCE
                 .CommandText = "SELECT * FROM INFORMATION_SCHEMA.TABLES " & _
                 "WHERE TABLE_NAME ='tbDOVHAR'"
                 Dim myReader As SqlServerCe.SqlCeDataReader
-                myReader = M.ExecuteReader()
+                myReader = cmd.ExecuteReader()
                 If myReader.Read() Then
                     bExist = True
                 End If
@@ -305,14 +305,14 @@ Public Class clsDOVHAR
         ' The existence check comes first because DROP TABLE fails on a missing table. With a
         ' closed connection nothing is done.
         If dbConnCE.State <> ConnectionState.Open Then Exit Sub
-        Dim M As New SqlServerCe.SqlCeCommand
+        Dim cmd As New SqlServerCe.SqlCeCommand
         Dim bExist As Boolean = False
-        With M
+        With cmd
             .Connection = dbConnCE
             .CommandText = "SELECT * FROM INFORMATION_SCHEMA.TABLES " & _
             "WHERE TABLE_NAME ='tbDOVHAR'"
             Dim myReader As SqlServerCe.SqlCeDataReader
-            myReader = M.ExecuteReader()
+            myReader = cmd.ExecuteReader()
             If myReader.Read() Then
                 bExist = True
             End If
@@ -322,11 +322,11 @@ Public Class clsDOVHAR
         End With
         If bExist = True Then
 
-            M = New SqlServerCe.SqlCeCommand
-            M.Connection = dbConnCE
-            M.CommandText = "DROP TABLE tbDOVHAR"
-            M.ExecuteNonQuery()
-            M.Dispose()
+            cmd = New SqlServerCe.SqlCeCommand
+            cmd.Connection = dbConnCE
+            cmd.CommandText = "DROP TABLE tbDOVHAR"
+            cmd.ExecuteNonQuery()
+            cmd.Dispose()
 
         End If
 
