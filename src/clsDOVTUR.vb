@@ -14,8 +14,8 @@ Public Class clsDOVTUR
     ''' Throws if tbDOVTUR already exists. The constructor calls it only when the table is missing.
     ''' </summary>
     Function CreateTable_Local()
-        Dim M As New SqlServerCe.SqlCeCommand
-        With M
+        Dim cmd As New SqlServerCe.SqlCeCommand
+        With cmd
             .Connection = dbConnCE
 
             .CommandText = "CREATE TABLE tbDOVTUR" & _
@@ -33,8 +33,8 @@ Public Class clsDOVTUR
 
 
     Function Insert_Local()
-        Dim M As New SqlServerCe.SqlCeCommand
-        With M
+        Dim cmd As New SqlServerCe.SqlCeCommand
+        With cmd
             .Connection = dbConnCE
             ' Insert new record.
             .CommandText = "INSERT INTO tbDOVTUR (" & _
@@ -60,8 +60,8 @@ Public Class clsDOVTUR
     ''' number is overwritten.
     ''' </summary>
     Function Update_Local()
-        Dim M As New SqlServerCe.SqlCeCommand
-        With M
+        Dim cmd As New SqlServerCe.SqlCeCommand
+        With cmd
             .Connection = dbConnCE
             .CommandText = "UPDATE tbDOVTUR SET " & _
             "DOVTURSNO = " & DOVTURSNO & _
@@ -80,8 +80,8 @@ Public Class clsDOVTUR
     ''' </summary>
     Sub Delete_Local()
 
-        Dim M As New SqlServerCe.SqlCeCommand
-        With M
+        Dim cmd As New SqlServerCe.SqlCeCommand
+        With cmd
             .Connection = dbConnCE
             .CommandText = "DELETE FROM tbDOVTUR WHERE DOVTURSNO = " & DOVTURSNO
             .ExecuteNonQuery()
@@ -95,18 +95,18 @@ Public Class clsDOVTUR
     ''' closed. With no match the fields keep their previous values and the result is still True.
     ''' </summary>
     Function Select_Local() As Boolean
-        Dim M As New SqlServerCe.SqlCeCommand
+        Dim cmd As New SqlServerCe.SqlCeCommand
         Select_Local = False
         If dbConnCE.State <> ConnectionState.Open Then
             Exit Function
         End If
-        With M
+        With cmd
             .Connection = dbConnCE
             ' Get the current record.
             .CommandText = "SELECT * FROM tbDOVTUR WHERE DOVTURSNO = " & DOVTURSNO
 
             Dim myReader As SqlServerCe.SqlCeDataReader
-            myReader = M.ExecuteReader()
+            myReader = cmd.ExecuteReader()
             If myReader.Read() Then
                 DOVTURSNO = myReader.Item("DOVTURSNO")
                 DOVTURKOD = myReader.Item("DOVTURKOD")
@@ -125,7 +125,7 @@ Public Class clsDOVTUR
     ''' end only if it was opened here.
     ''' </summary>
     Function Select_Online() As Boolean
-        Dim M As New SqlClient.SqlCommand
+        Dim cmd As New SqlClient.SqlCommand
         Dim bConnFlag As Boolean
         Select_Online = False
         If dbConn.State <> ConnectionState.Open Then
@@ -138,7 +138,7 @@ Public Class clsDOVTUR
             bConnFlag = True
         End If
 
-        With M
+        With cmd
             .Connection = dbConn
             ' Get the current record.
             .CommandText = "SELECT DOVTURSNO," & _
@@ -146,7 +146,7 @@ Public Class clsDOVTUR
             " FROM  " & sZENDARIA_MASTER & "..DOVTUR WHERE DOVTURSNO = " & DOVTURSNO
 
             Dim myReader As SqlClient.SqlDataReader
-            myReader = M.ExecuteReader()
+            myReader = cmd.ExecuteReader()
             If myReader.Read() Then
                 DOVTURSNO = myReader.Item("DOVTURSNO")
                 DOVTURKOD = myReader.Item("DOVTURKOD")
@@ -160,8 +160,8 @@ Public Class clsDOVTUR
         If bConnFlag = False Then StopDBConn()
     End Function
     Function Download_All_FromServer() As Boolean
-        Dim Mr As New SqlClient.SqlCommand
-        Dim M As New SqlServerCe.SqlCeCommand
+        Dim cmdOnline As New SqlClient.SqlCommand
+        Dim cmd As New SqlServerCe.SqlCeCommand
 
         Download_All_FromServer = False
 
@@ -171,20 +171,20 @@ Public Class clsDOVTUR
             MsgBox("Uzak sunucu bağlantısı yapılamadı!")
             Exit Function
         End If
-        M.Connection = dbConnCE
+        cmd.Connection = dbConnCE
         ' All local rows are removed before the server is read, so a failure after this point
         ' leaves the table empty or partly filled. The table itself is kept.
-        M.CommandText = "DELETE FROM tbDOVTUR"
-        M.ExecuteNonQuery()
-        M.Dispose()
+        cmd.CommandText = "DELETE FROM tbDOVTUR"
+        cmd.ExecuteNonQuery()
+        cmd.Dispose()
 
-        Mr.Connection = dbConn
+        cmdOnline.Connection = dbConn
 
-        Mr.Connection = dbConn
-        Mr.CommandText = "SELECT COUNT(*) ToplamKayit" & _
+        cmdOnline.Connection = dbConn
+        cmdOnline.CommandText = "SELECT COUNT(*) ToplamKayit" & _
         " FROM   " & sZENDARIA_MASTER & "..DOVTUR"
         Dim myReader1 As SqlClient.SqlDataReader
-        myReader1 = Mr.ExecuteReader()
+        myReader1 = cmdOnline.ExecuteReader()
         glb_ProsesMaxRecord = 0
         glb_ProsesActiveRecord = 0
 
@@ -193,11 +193,11 @@ Public Class clsDOVTUR
             glb_ProsesMaxRecord = IfDBNull(myReader1.Item("ToplamKayit"), 0)
         End If
         myReader1.Close()
-        Mr.CommandText = "SELECT DOVTURSNO," & _
+        cmdOnline.CommandText = "SELECT DOVTURSNO," & _
         " DOVTURKOD,DOVTURADI,DOVTURESLKOD" & _
         " FROM  " & sZENDARIA_MASTER & "..DOVTUR"
         Dim myReader As SqlClient.SqlDataReader
-        myReader = Mr.ExecuteReader()
+        myReader = cmdOnline.ExecuteReader()
 
         ' Every server row is inserted without an existence check, which relies on the table
         ' having been emptied above. There is no date or change filter, so each call copies the
@@ -228,14 +228,14 @@ Public Class clsDOVTUR
     Sub New(Optional ByVal bNoControl As Boolean = False)
         If bNoControl = False Then
             If dbConnCE.State <> ConnectionState.Open Then Exit Sub
-            Dim M As New SqlServerCe.SqlCeCommand
+            Dim cmd As New SqlServerCe.SqlCeCommand
             Dim bExist As Boolean = False
-            With M
+            With cmd
                 .Connection = dbConnCE
                 .CommandText = "SELECT * FROM INFORMATION_SCHEMA.TABLES " & _
                 "WHERE TABLE_NAME ='tbDOVTUR'"
                 Dim myReader As SqlServerCe.SqlCeDataReader
-                myReader = M.ExecuteReader()
+                myReader = cmd.ExecuteReader()
                 If myReader.Read() Then
                     bExist = True
                 End If
