@@ -27,7 +27,7 @@ Partial Module modDatabase
         ' The setting stores a coded number: its hundreds block selects the module and the
         ' remainder is the document type. For example, 312 gives Faturalar with FTNO 12, and 3805
         ' gives KasaFisi with FTNO 5.
-        sbuf = GetSetting("ShortcutButton" & CLng(lngNo), "")
+        sbuf = GetSetting("ShortcutButton" & lngNo, "")
         If Not IsNumeric(sbuf) Then
             Exit Function
         End If

@@ -530,7 +530,7 @@ L0:
         'Read DataSet
 
         For i = 0 To ds.Tables("Design").Columns.Count - 1
-            If ds.Tables("Design").Columns(CInt(i)).ToString = "PageHeader" Then
+            If ds.Tables("Design").Columns(i).ToString = "PageHeader" Then
                 bVersion21 = True
                 Exit For
             End If
@@ -1656,7 +1656,7 @@ L0:
             ' sp is configured only while closed. This branch closes it at the end, so the next
             ' call picks up the current port and baud rate.
             If sp.IsOpen = False Then
-                sp.BaudRate = CLng(nHandle)
+                sp.BaudRate = nHandle
                 sp.PortName = sCOM_Port
 
                 sp.Open()
@@ -1735,7 +1735,7 @@ L0:
             ' sp is not closed in this branch, so a later call finds it open and reuses it without
             ' applying BaudRate or PortName again.
             If sp.IsOpen = False Then
-                sp.BaudRate = CLng(nHandle)
+                sp.BaudRate = nHandle
                 sp.PortName = sCOM_Port
 
                 sp.Open()
