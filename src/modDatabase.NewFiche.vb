@@ -147,18 +147,18 @@ Partial Module modDatabase
             ' In the 900 block, 1 sends everything, 2 clears everything and 3 opens the stock
             ' query. Other numbers do nothing.
             Select Case lSonNo
-                Case 1
+                Case DigerFTNO.SendToserverAll
                     frmDigerIslemler = New frmKisayollar
                     frmDigerIslemler.SendToServerAll()
                     frmDigerIslemler.Dispose()
-                Case 2
+                Case DigerFTNO.ClearAll
 
                     frmDigerIslemler = New frmKisayollar
                     frmDigerIslemler.ClearAll()
                     frmDigerIslemler.Dispose()
 
 
-                Case 3
+                Case DigerFTNO.StokSorgu
                     Dim frmStokSorgu As New frmStokSorgu
 
                     frmStokSorgu.FormShow()

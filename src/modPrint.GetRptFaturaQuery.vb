@@ -336,13 +336,13 @@ Partial Module modPrint
         If bFATFISKAPFLAG = 1 Then
             OncekiBakiye = SonBakiye
         Else
-            If (bFATFISGCFLAG = 2 And bFATFISIADEFLAG = 0) Then
+            If (bFATFISGCFLAG = typGirisCikisFlag.Cikis And bFATFISIADEFLAG = typNormalIade.Normal) Then
                 OncekiBakiye = SonBakiye - dFATFISGENTOPLAM
-            ElseIf (bFATFISGCFLAG = 2 And bFATFISIADEFLAG = 1) Then
+            ElseIf (bFATFISGCFLAG = typGirisCikisFlag.Cikis And bFATFISIADEFLAG = typNormalIade.Iade) Then
                 OncekiBakiye = SonBakiye - dFATFISGENTOPLAM
-            ElseIf (bFATFISGCFLAG = 1 And bFATFISIADEFLAG = 0) Then
+            ElseIf (bFATFISGCFLAG = typGirisCikisFlag.Giris And bFATFISIADEFLAG = typNormalIade.Normal) Then
                 OncekiBakiye = SonBakiye + dFATFISGENTOPLAM
-            ElseIf (bFATFISGCFLAG = 1 And bFATFISIADEFLAG = 1) Then
+            ElseIf (bFATFISGCFLAG = typGirisCikisFlag.Giris And bFATFISIADEFLAG = typNormalIade.Iade) Then
                 OncekiBakiye = SonBakiye + dFATFISGENTOPLAM
             End If
         End If
