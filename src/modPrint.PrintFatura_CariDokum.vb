@@ -27,8 +27,7 @@ Partial Module modPrint
         ' The picker opens only when the flag is 1. On cancel, the template chosen earlier is
         ' kept. A chosen template is stored globally and stays in use for later prints.
         If glb_bRptFaturaSorulsun = 1 Then
-            Dim frm3 As New frmPrintDesigners
-            With frm3
+            With New frmPrintDesigners
                 .FormShow(FisTipi.Fatura)
                 If .Result = MsgBoxResult.Ok Then
                     glb_RptFatura = .ReportName
@@ -78,8 +77,7 @@ ErrHandler:
         ' As with invoices, a template picked here is kept globally, and cancelling keeps the
         ' current one.
         If glb_bRptCariDokumSorulsun = 1 Then
-            Dim frm3 As New frmPrintDesigners
-            With frm3
+            With New frmPrintDesigners
                 .FormShow(typYazdirmaSablonu.CariDokum)
                 If .Result = MsgBoxResult.Ok Then
                     glb_RptCariDokum = .ReportName

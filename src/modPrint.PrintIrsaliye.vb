@@ -20,8 +20,7 @@ Partial Module modPrint
             Exit Sub
         End If
         If glb_bRptIrsaliyeSorulsun = 1 Then
-            Dim PrintDesigner As New frmPrintDesigners
-            With PrintDesigner
+            With New frmPrintDesigners
                 .FormShow(FisTipi.Irsaliye)
                 If .Result = MsgBoxResult.Ok Then
                     ' On cancel the previous layout stays in use; a chosen one persists for later

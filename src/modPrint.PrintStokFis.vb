@@ -18,13 +18,11 @@ Partial Module modPrint
         End If
         Dim OBJPPW As frmPrintPreview
         Dim SSCEDataReader As SqlCeDataReader
-        Dim SSCEPrinting As frmPrintDesigners
 
         ' Ask for a layout only when the flag is 1. An OK choice is stored in glb_RptAmbarFisi, so
         ' later slips reuse it; cancelling keeps the previous layout.
         If glb_bRptAmbarFisiSorulsun = 1 Then
-            SSCEPrinting = New frmPrintDesigners
-            With SSCEPrinting
+            With New frmPrintDesigners
                 .FormShow(FisTipi.AmbarFis)
                 If .Result = MsgBoxResult.Ok Then
                     glb_RptAmbarFisi = .ReportName

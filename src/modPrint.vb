@@ -20,8 +20,7 @@ Partial Module modPrint
         ' The template dialog appears only when this setting is 1. If the user cancels it, the
         ' previously stored template name is used.
         If glb_bRptKasaFisiSorulsun = 1 Then
-            Dim PrintDesigners As New frmPrintDesigners
-            With PrintDesigners
+            With New frmPrintDesigners
                 .FormShow(typYazdirmaSablonu.KasaFisi)
                 If .Result = MsgBoxResult.Ok Then
                     glb_RptKasaTahsilatFisi = .ReportName
@@ -169,8 +168,7 @@ Err_Renamed:
         cmd.Connection = dbConnCE
         cmd.CommandText = GetRptSiparisQuery(SIPFISREFNO)
         If glb_bRptSiparisSorulsun = 1 Then
-            Dim PrintDesigners As New frmPrintDesigners
-            With PrintDesigners
+            With New frmPrintDesigners
                 .FormShow(FisTipi.Siparis)
                 If .Result = MsgBoxResult.Ok Then
                     glb_RptSiparis = .ReportName
