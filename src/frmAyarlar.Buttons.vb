@@ -92,8 +92,7 @@ Err:
     ''' live ListView.
     ''' </summary>
     Private Sub cmdStok_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdStok.Click
-        Dim frm As New frmListeTasarimYeniStil
-        With frm
+        With New frmListeTasarimYeniStil
             .FormShow(ListDesignFisDetay, DataGridColumnList)
             .Dispose()
         End With

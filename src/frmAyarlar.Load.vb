@@ -35,11 +35,10 @@ Partial Public Class frmAyarlar
         ' server boxes.
         txtServer.Text = GetSetting("DBServerName", "")
         txtServer2.Text = GetSetting("DBServerName2", "")
-        Dim xBDisIP As String = GetSetting("bDisIP", "")
         ' Only the exact stored string "1" selects the outer address. An empty or missing value,
         ' "0" or anything else falls through to the inner one, so one of the two buttons is always
         ' checked.
-        If xBDisIP = "1" Then
+        If GetSetting("bDisIP", "") = "1" Then
             rbDisIp.Checked = True
         Else
             rbIcIp.Checked = True

@@ -540,8 +540,7 @@ Partial Module modPrint
 
         ' The temp table is left in place after returning so the report can query it. It is only
         ' dropped at the start of the next call.
-        Dim SQLSTR As String = "SELECT * FROM " & sTempTableName & " ORDER BY MID"
-        Return SQLSTR
+        Return "SELECT * FROM " & sTempTableName & " ORDER BY MID"
 ' Errors from any step land here. Return is skipped, so the function yields Nothing. Rows inserted
 ' before the error remain in the table.
 L0:

@@ -13,7 +13,6 @@ Partial Module modPrint
     Function GetRptSiparisQuery(ByVal SIPFISREFNO As Long) As String
         ' Any failure below jumps to hata. Rows already inserted stay in the print table.
         On Error GoTo hata
-        Dim tmpSqlQuery As String
         Dim TMPSIPFISDEPKOD As String, TMPSIPFISBARDEPKOD As String
         Dim TMPSIPFISNO As String
         Dim TMPSIPFISACIKLAMA1 As String, TMPSIPFISACIKLAMA2 As String, TMPSIPFISACIKLAMA3 As String
@@ -346,8 +345,7 @@ Partial Module modPrint
         Komutum.Dispose()
 
         ' Only the query text is returned. The caller runs it against tmpSiparisPrint.
-        tmpSqlQuery = "SELECT * FROM " & tmpSiparisPrint & " ORDER BY MID"
-        Return tmpSqlQuery
+        Return "SELECT * FROM " & tmpSiparisPrint & " ORDER BY MID"
 
 ' This is reached only through On Error. The reader is closed if one was opened, and the function
 ' then ends without a Return, so the caller receives Nothing.

@@ -1816,10 +1816,7 @@ L0:
 
     End Sub
     Function StringAsUnicodeBytes(ByVal strData As String) As Byte()
-        Dim encoding1 As System.Text.Encoding = System.Text.Encoding.Unicode
-
-
-        Return encoding1.GetBytes(strData)
+        Return System.Text.Encoding.Unicode.GetBytes(strData)
     End Function
 
     ''' <summary>
