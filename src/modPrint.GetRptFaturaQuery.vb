@@ -164,7 +164,7 @@ Partial Module modPrint
         Dim sFATHARRENKKOD2 As String = ""
 
 
-        Dim TotalThicknessToReach As Double = 0
+        Dim METREKUPTOPLAMI As Double = 0
 
 
         While drCE.Read()
@@ -180,7 +180,7 @@ Partial Module modPrint
             bFATFISIADEFLAG = IfDBNull(drCE("FATFISIADEFLAG"), 0)
             dFATFISGENTOPLAM = IfDBNull(drCE("FATFISGENTOPLAM"), 0)
             If IsNumeric(sFATHARACIKLAMA_str) Then
-                TotalThicknessToReach = TotalThicknessToReach + (CDbl(sFATHARACIKLAMA_str) * IfDBNull(drCE("FATHARMIKTAR"), 0))
+                METREKUPTOPLAMI = METREKUPTOPLAMI + (CDbl(sFATHARACIKLAMA_str) * IfDBNull(drCE("FATHARMIKTAR"), 0))
             End If
 
             ' When bOnlineStokKart is 1, colour and size names come from the remote RENKBEDEN
@@ -288,7 +288,7 @@ Partial Module modPrint
                                 Replace(IfDBNull(drCE("FATHARBARKOD"), ""), "'", "''") & "'," & CommaToPoint(IfDBNull(drCE("FATHARMIKTAR"), 0)) & "," & CommaToPoint(IfDBNull(drCE("FATHARFIYAT"), 0)) & "," & CommaToPoint(IfDBNull(drCE("FATHARTUTAR"), 0)) & ",'" & Replace(IfDBNull(drCE("FATHARACIKLAMA"), ""), "'", "''") & "'," & _
                                 CommaToPoint(IfDBNull(drCE("FATHARKDVYUZ"), 0)) & "," & CommaToPoint(IfDBNull(drCE("FATHARISKYUZ1"), 0)) & "," & CommaToPoint(IfDBNull(drCE("FATHARISKYTUT1"), 0)) & "," & _
                                 CommaToPoint(IfDBNull(drCE("FATHARTOPLAMIND"), 0)) & "," & CommaToPoint(IfDBNull(drCE("FATHARKDVMATRAH"), 0)) & "," & CommaToPoint(IfDBNull(drCE("FATHARKDVTUTAR"), 0)) & "," & CommaToPoint(IfDBNull(drCE("FATHARTOPLAMTUT"), 0)) & "," & CommaToPoint(IfDBNull(drCE("FATHARMALIYET"), 0)) & "," & CommaToPoint(IfDBNull(drCE("FATHARNETFIYAT"), 0)) & "," & CommaToPoint(IfDBNull(drCE("FATHARNETTUTAR"), 0)) & ",'" & _
-                                Replace(IfDBNull(drCE("FATFISACIKLAMA1"), ""), "'", "''") & "','" & Replace(IfDBNull(drCE("FATFISACIKLAMA2"), ""), "'", "''") & "','" & Replace(IfDBNull(drCE("FATFISACIKLAMA3"), ""), "'", "''") & "','" & Replace(IfDBNull(drCE("FATFISEVRAKNO2"), ""), "'", "''") & "','" & Replace(IfDBNull(drCE("FATFISEVRAKNO3"), ""), "'", "''") & "','" & Replace(IfDBNull(drCE("FATFISCARKOD"), ""), "'", "''") & "','" & Replace(IfDBNull(drCE("FATFISCARUNVAN"), ""), "'", "''") & "'," & CommaToPoint(TotalThicknessToReach) & "," & CommaToPoint(IfDBNull(drCE("FATHARMIKTAR2"), 0)) & ",0,0," & CommaToPoint(IfDBNull(drCE("FATHARMIKTAR3"), 0)) & "," & CommaToPoint(IfDBNull(drCE("FATHARMIKTAR4"), 0)) & "," & CommaToPoint(IfDBNull(drCE("FATHARMIKTAR5"), 0)) & ",'" & _
+                                Replace(IfDBNull(drCE("FATFISACIKLAMA1"), ""), "'", "''") & "','" & Replace(IfDBNull(drCE("FATFISACIKLAMA2"), ""), "'", "''") & "','" & Replace(IfDBNull(drCE("FATFISACIKLAMA3"), ""), "'", "''") & "','" & Replace(IfDBNull(drCE("FATFISEVRAKNO2"), ""), "'", "''") & "','" & Replace(IfDBNull(drCE("FATFISEVRAKNO3"), ""), "'", "''") & "','" & Replace(IfDBNull(drCE("FATFISCARKOD"), ""), "'", "''") & "','" & Replace(IfDBNull(drCE("FATFISCARUNVAN"), ""), "'", "''") & "'," & CommaToPoint(METREKUPTOPLAMI) & "," & CommaToPoint(IfDBNull(drCE("FATHARMIKTAR2"), 0)) & ",0,0," & CommaToPoint(IfDBNull(drCE("FATHARMIKTAR3"), 0)) & "," & CommaToPoint(IfDBNull(drCE("FATHARMIKTAR4"), 0)) & "," & CommaToPoint(IfDBNull(drCE("FATHARMIKTAR5"), 0)) & ",'" & _
                                 Replace(IfDBNull(drCE("FATHARACIKLAMA1"), ""), "'", "''") & "','" & Replace(IfDBNull(drCE("FATHARACIKLAMA2"), ""), "'", "''") & "'," & _
                                 "'" & Replace(IfDBNull(drCE("FATHARACIKLAMA3"), ""), "'", "''") & "','" & _
                                 Replace(sFATHARRENKKOD1, "'", "''") & "','" & Replace(sFATHARRENKBASLIK1, "'", "''") & "','" & Replace(sFATHARRENKKOD2, "'", "''") & "','" & Replace(sFATHARRENKBASLIK2, "'", "''") & "', " & _
