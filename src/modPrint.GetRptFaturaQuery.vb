@@ -28,15 +28,15 @@ Partial Module modPrint
         Dim FFTORAN2 As Double = 0
         Dim FFTORAN3 As Double = 0
 
-        Dim OzellikFaturaKDVHaricToplam5 As Double = 0
-        Dim OzellikFaturaToplamKDV5 As Double = 0
-        Dim OzellikFaturaBaslik5 As String
-        Dim OzellikFaturaKDVDahilToplam10 As Double = 0
-        Dim OzellikFaturaToplamKDV10 As Double = 0
-        Dim OzellikFaturaBaslik10 As String
-        Dim OzellikFaturaKDVDahilToplam20 As Double = 0
-        Dim OzellikFaturaToplamKDV20 As Double = 0
-        Dim OzellikFaturaBaslik20 As String
+        Dim FFTKDVORAN0 As Double = 0
+        Dim FFTTUTAR0 As Double = 0
+        Dim FFTBASLIK0 As String
+        Dim FFTKDVORAN8 As Double = 0
+        Dim FFTTUTAR8 As Double = 0
+        Dim FFTBASLIK8 As String
+        Dim FFTKDVORAN18 As Double = 0
+        Dim FFTTUTAR18 As Double = 0
+        Dim FFTBASLIK18 As String
 
         Dim FATHARMIKTARTOPLAMI As Double = 0
         Dim FATHARMIKTAR2TOPLAMI As Double = 0
@@ -292,7 +292,7 @@ Partial Module modPrint
                                 Replace(IfDBNull(drCE("FATHARACIKLAMA1"), ""), "'", "''") & "','" & Replace(IfDBNull(drCE("FATHARACIKLAMA2"), ""), "'", "''") & "'," & _
                                 "'" & Replace(IfDBNull(drCE("FATHARACIKLAMA3"), ""), "'", "''") & "','" & _
                                 Replace(sFATHARRENKKOD1, "'", "''") & "','" & Replace(sFATHARRENKBASLIK1, "'", "''") & "','" & Replace(sFATHARRENKKOD2, "'", "''") & "','" & Replace(sFATHARRENKBASLIK2, "'", "''") & "', " & _
-                                CommaToPoint(IfDBNull(drCE("FATHARISKYUZ2"), 0)) & "," & CommaToPoint(IfDBNull(drCE("FATHARISKYTUT2"), 0)) & ", " & CommaToPoint(IfDBNull(drCE("FATHARISKYUZ3"), 0)) & "," & CommaToPoint(IfDBNull(drCE("FATHARISKYTUT3"), 0)) & "," & CommaToPoint(OzellikFaturaKDVHaricToplam5) & "," & CommaToPoint(OzellikFaturaToplamKDV5) & ",'" & Replace(OzellikFaturaBaslik5, "'", " ") & "'," & CommaToPoint(OzellikFaturaKDVDahilToplam10) & ", " & CommaToPoint(OzellikFaturaToplamKDV10) & ",'" & Replace(OzellikFaturaBaslik10, "'", " ") & "'," & CommaToPoint(OzellikFaturaKDVDahilToplam20) & ", " & CommaToPoint(OzellikFaturaToplamKDV20) & ",'" & Replace(OzellikFaturaBaslik20, "'", " ") & "'," & CommaToPoint(OncekiBakiye) & "," & CommaToPoint(SonBakiye) & ",'" & Replace(IfDBNull(drCE("FATFISHAZKOD"), ""), "'", "''") & "') "
+                                CommaToPoint(IfDBNull(drCE("FATHARISKYUZ2"), 0)) & "," & CommaToPoint(IfDBNull(drCE("FATHARISKYTUT2"), 0)) & ", " & CommaToPoint(IfDBNull(drCE("FATHARISKYUZ3"), 0)) & "," & CommaToPoint(IfDBNull(drCE("FATHARISKYTUT3"), 0)) & "," & CommaToPoint(FFTKDVORAN0) & "," & CommaToPoint(FFTTUTAR0) & ",'" & Replace(FFTBASLIK0, "'", " ") & "'," & CommaToPoint(FFTKDVORAN8) & ", " & CommaToPoint(FFTTUTAR8) & ",'" & Replace(FFTBASLIK8, "'", " ") & "'," & CommaToPoint(FFTKDVORAN18) & ", " & CommaToPoint(FFTTUTAR18) & ",'" & Replace(FFTBASLIK18, "'", " ") & "'," & CommaToPoint(OncekiBakiye) & "," & CommaToPoint(SonBakiye) & ",'" & Replace(IfDBNull(drCE("FATFISHAZKOD"), ""), "'", "''") & "') "
             scmdCE2.ExecuteNonQuery()
 
 
@@ -368,17 +368,17 @@ Partial Module modPrint
                 FFTTUTAR3 = IfDBNull(drCE("FFTTUTAR"), 0)
             ElseIf mMevcutToplamSiraNo = 101 OrElse mMevcutToplamSiraNo = 102 OrElse mMevcutToplamSiraNo = 103 Then
                 If IfDBNull(drCE("FFTKDVORAN"), 0) = 0 Then
-                    OzellikFaturaKDVHaricToplam5 = IfDBNull(drCE("FFTKDVORAN"), 0)
-                    OzellikFaturaToplamKDV5 = IfDBNull(drCE("FFTTUTAR"), 0)
-                    OzellikFaturaBaslik5 = IfDBNull(drCE("FFTBASLIK"), "")
+                    FFTKDVORAN0 = IfDBNull(drCE("FFTKDVORAN"), 0)
+                    FFTTUTAR0 = IfDBNull(drCE("FFTTUTAR"), 0)
+                    FFTBASLIK0 = IfDBNull(drCE("FFTBASLIK"), "")
                 ElseIf IfDBNull(drCE("FFTKDVORAN"), 0) = 8 Then
-                    OzellikFaturaKDVDahilToplam10 = IfDBNull(drCE("FFTKDVORAN"), 0)
-                    OzellikFaturaToplamKDV10 = IfDBNull(drCE("FFTTUTAR"), 0)
-                    OzellikFaturaBaslik10 = IfDBNull(drCE("FFTBASLIK"), "")
+                    FFTKDVORAN8 = IfDBNull(drCE("FFTKDVORAN"), 0)
+                    FFTTUTAR8 = IfDBNull(drCE("FFTTUTAR"), 0)
+                    FFTBASLIK8 = IfDBNull(drCE("FFTBASLIK"), "")
                 ElseIf IfDBNull(drCE("FFTKDVORAN"), 0) = 18 Then
-                    OzellikFaturaKDVDahilToplam20 = IfDBNull(drCE("FFTKDVORAN"), 0)
-                    OzellikFaturaToplamKDV20 = IfDBNull(drCE("FFTTUTAR"), 0)
-                    OzellikFaturaBaslik20 = IfDBNull(drCE("FFTBASLIK"), "")
+                    FFTKDVORAN18 = IfDBNull(drCE("FFTKDVORAN"), 0)
+                    FFTTUTAR18 = IfDBNull(drCE("FFTTUTAR"), 0)
+                    FFTBASLIK18 = IfDBNull(drCE("FFTBASLIK"), "")
                 End If
             End If
         End While
@@ -396,9 +396,9 @@ Partial Module modPrint
         scmdCE2.CommandText = "UPDATE " & tmpFaturaPrint & " SET FFTTUTAR1 = " & CommaToPoint(FFTTUTAR1) & _
                                               ",FFTTUTAR2 = " & CommaToPoint(FFTTUTAR2) & _
                                               ",FFTTUTAR3 =" & CommaToPoint(FFTTUTAR3) & _
-                                              " ,FFTKDVORAN0=" & CommaToPoint(OzellikFaturaKDVHaricToplam5) & ",FFTTUTAR0=" & CommaToPoint(OzellikFaturaToplamKDV5) & ",FFTBASLIK0='" & Replace(OzellikFaturaBaslik5, "'", " ") & "'" & _
-                                              ",FFTKDVORAN8=" & CommaToPoint(OzellikFaturaKDVDahilToplam10) & ",FFTTUTAR8=" & CommaToPoint(OzellikFaturaToplamKDV10) & ",FFTBASLIK8='" & Replace(OzellikFaturaBaslik10, "'", " ") & "'" & _
-                                              ",FFTKDVORAN18=" & CommaToPoint(OzellikFaturaKDVDahilToplam20) & ",FFTTUTAR18=" & CommaToPoint(OzellikFaturaToplamKDV20) & ",FFTBASLIK18='" & Replace(OzellikFaturaBaslik20, "'", " ") & "'" & _
+                                              " ,FFTKDVORAN0=" & CommaToPoint(FFTKDVORAN0) & ",FFTTUTAR0=" & CommaToPoint(FFTTUTAR0) & ",FFTBASLIK0='" & Replace(FFTBASLIK0, "'", " ") & "'" & _
+                                              ",FFTKDVORAN8=" & CommaToPoint(FFTKDVORAN8) & ",FFTTUTAR8=" & CommaToPoint(FFTTUTAR8) & ",FFTBASLIK8='" & Replace(FFTBASLIK8, "'", " ") & "'" & _
+                                              ",FFTKDVORAN18=" & CommaToPoint(FFTKDVORAN18) & ",FFTTUTAR18=" & CommaToPoint(FFTTUTAR18) & ",FFTBASLIK18='" & Replace(FFTBASLIK18, "'", " ") & "'" & _
                                               ", FFTORAN1 = " & CommaToPoint(FFTORAN1) & _
                                               ",FFTORAN2 = " & CommaToPoint(FFTORAN2) & _
                                               ",FFTORAN3 = " & CommaToPoint(FFTORAN3) & _
