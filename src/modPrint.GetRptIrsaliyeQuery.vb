@@ -16,7 +16,7 @@ Partial Module modPrint
         Dim sCmdOnline As New SqlClient.SqlCommand
         Dim scmdx As New SqlClient.SqlCommand
         Dim bCETempTableExists As Boolean = False
-        Dim bTempTableCreated As Boolean = False
+        Dim bStartDBConn As Boolean = False
 
         Dim I As Double = 0
 
@@ -200,7 +200,7 @@ Partial Module modPrint
                 MsgBox("Uzak sunucu bağlantısı kurulamadı!", MsgBoxStyle.Information)
                 Exit Function
             End If
-            bTempTableCreated = True
+            bStartDBConn = True
 
             sCmdOnline.Connection = dbConn
             sCmdOnline.CommandText = "SELECT ADRITEMNO,ADRPOSTAKOD,ADRULKE, ADRIL , ADRILCE , ADRTEL1 , ADRTEL2 , " & _
@@ -287,7 +287,7 @@ Partial Module modPrint
                     cmdTmp.Dispose()
                     Exit Function
                 End If
-                bTempTableCreated = True
+                bStartDBConn = True
 
                 'ReNK BEDEN KODLARINI BUL
                 If modUtility.IfDBNull(sdr("IRSHARRB1"), 0) > 0 Then
