@@ -23,7 +23,7 @@ Partial Module modPrint
         Dim fTOPLAMMIKTAR1, fTOPLAMMIKTAR2, fTOPLAMMIKTAR3, fTOPLAMMIKTAR4, fTOPLAMMIKTAR5 As Double
 
         Dim bTableExists As Boolean = False
-        Dim bWebTableExists As Boolean = False
+        Dim bStartDBConn As Boolean = False
 
         Dim t As New SqlCeCommand
         t.Connection = dbConnCE
@@ -169,7 +169,7 @@ Partial Module modPrint
                     ceDR.Close() : ceDR.Dispose() : cmd3.Dispose() : cTable.Dispose()
                     Exit Function
                 End If
-                bWebTableExists = True
+                bStartDBConn = True
                 ' A code of 0 or NULL skips the lookup. RBBOYUT 1 is matched with STKHARRB1 and
                 ' RBBOYUT 2 with STKHARRB2. RB3 to RB5 are copied into the table but never looked
                 ' up.
