@@ -74,7 +74,7 @@ Partial Module modDatabase
                     'Son Fişi Hemen Yolla aktifse
                     If Not glb_bSonFisiHemenGonder = 1 Then
                     Else
-                        Dim bSILs As Boolean = False
+                        Dim bStartDBConn As Boolean = False
 
                         ' If the server connection fails, the form is disposed and nothing is
                         ' sent.
@@ -83,7 +83,7 @@ Partial Module modDatabase
                             .Dispose()
                             Exit Function
                         Else
-                            bSILs = True
+                            bStartDBConn = True
                         End If
 
                         versiyon_kontrol_server()
