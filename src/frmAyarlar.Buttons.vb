@@ -676,7 +676,7 @@ Err:
         End With
     End Sub
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnParam_DepoBagimsizStokBakiyeGoster.Click
+    Private Sub btnParam_DepoBagimsizStokBakiyeGoster_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnParam_DepoBagimsizStokBakiyeGoster.Click
 
     End Sub
 End Class
