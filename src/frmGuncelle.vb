@@ -1095,7 +1095,7 @@ L43:
         sqlcmd1.Connection = dbConn
 
         ' The depot filter is added only when this setting is on and a depot code is set. The same
-        ' parameter must be added again to the new command at 1257, since parameters belong to the
+        ' parameter must be added again to the new command below, since parameters belong to the
         ' command object.
         If glb_bSadeceSeciliDepoSiparisleriGelsin = 1 And Not glb_DepoKod = "" Then
             sHAVDEPO = "AND SIPFIS.SIPFISANADEPO = @DEPOKOD"
