@@ -242,7 +242,7 @@ L0:
         cKASGENFISTIP.Select_Local()
         ' Save copies ModulNo into KASFISKAYNAK and CARFISKAYNAK, so this method must have run
         ' before cmdKaydet. Both FormNew and FormEdit call it.
-        ModulNo = 38
+        ModulNo = ModuleNumber.KasaFisi
         ' A voucher type with KASGENFTKARSI 0 hides the counter register. Save then stores empty
         ' counter code and name.
         If cKASGENFISTIP.KASGENFTKARSI = 0 Then
