@@ -1294,7 +1294,7 @@ L0:
 
         Dim sqlCmd As SqlClient.SqlCommand = New SqlClient.SqlCommand
         Dim ArrCARKOD As ArrayList = New ArrayList
-        Dim bModified As Boolean = False
+        Dim bConnOpened As Boolean = False
         Dim sCounter As Long
         Dim dtr As SqlClient.SqlDataReader
         Dim sWhere As String = ""
@@ -1306,9 +1306,9 @@ L0:
             MsgBox("Uzak sunucu bağlantısı kurulamadı!", MsgBoxStyle.Information)
             GoTo L0
         End If
-        ' From here on bModified only records that the server connection was opened, so both exits
+        ' bConnOpened records that the server connection was opened, so both exits
         ' know to stop it.
-        bModified = True
+        bConnOpened = True
 
         txtState.Text = "İndirilecek kayıtlar hesaplanıyor..." & vbCrLf & txtState.Text
 
@@ -1395,7 +1395,7 @@ L0:
 L0:
         txtState.Text = "İşlem bitti." & vbCrLf & txtState.Text
         ProgressBar1.Value = 0
-        If bModified = True Then
+        If bConnOpened = True Then
             StopDBConn()
         End If
 
@@ -1405,7 +1405,7 @@ L0:
 L1:
         bStopProses = False
         EnableControls()
-        If bModified = True Then
+        If bConnOpened = True Then
             StopDBConn()
         End If
         MsgBox("(CariHareketIndir) Hata:" & Err.Number & "-" & Err.Description, MsgBoxStyle.OkOnly)
