@@ -1064,7 +1064,7 @@ L43:
         Dim sCounter As Long
         Dim sCounter1 As Long
 
-        Dim bDisableProsess As Boolean = False
+        Dim bConnOpened As Boolean = False
 
         ArrSIPFIS = New ArrayList
         ArrSIPFISTOPLAM = New ArrayList
@@ -1087,7 +1087,7 @@ L43:
             MsgBox("Uzak sunucu bağlantısı kurulamadı!", MsgBoxStyle.Information)
             GoTo L0
         Else
-            bDisableProsess = True
+            bConnOpened = True
         End If
 
         Dim sHAVDEPO As String
@@ -1206,8 +1206,8 @@ L43:
 L0:
         ProgressBar1.Value = 0
         EnableControls()
-        ' The server connection is stopped only if it was opened, which bDisableProsess records.
-        If bDisableProsess = True Then StopDBConn()
+        ' The server connection is stopped only if it was opened, which bConnOpened records.
+        If bConnOpened = True Then StopDBConn()
         Exit Sub
 L1:
 
@@ -1216,7 +1216,7 @@ L1:
         If Not dtr1 Is Nothing Then dtr1.Close()
 
         EnableControls()
-        If bDisableProsess = True Then StopDBConn()
+        If bConnOpened = True Then StopDBConn()
 
         MsgBox("(btnSipSevkIndir) Hata:" & Err.Number & "-" & Err.Description, MsgBoxStyle.OkOnly)
     End Sub
