@@ -1072,10 +1072,10 @@ L43:
 
         sqlcmd.Connection = dbConnCE
         sqlcmd.CommandText = "SELECT COUNT(MID) as ToplamKayit FROM tbSIPFIS  WHERE bTransfer=0 AND SIPFISKAYNAK=17 "
-        Dim SipNumTransfered As Long = CInt(sqlcmd.ExecuteScalar)
+        Dim SipNumNotTransfered As Long = CInt(sqlcmd.ExecuteScalar)
         ' Downloading is refused while there are local source-17 orders with bTransfer 0, because
         ' the delete below could otherwise sit next to orders that have not been sent.
-        If SipNumTransfered > 0 Then
+        If SipNumNotTransfered > 0 Then
             MsgBox("Siparişleri indirebilmeniz için önce gönderilmemiş siparişleri göndermeniz gerekmektedir!", MsgBoxStyle.Information)
             Exit Sub
         End If
