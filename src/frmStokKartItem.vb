@@ -201,7 +201,7 @@ HataLoad:
     Public Function StokKodVarMi(ByVal bLocal As Boolean, ByVal sSTKKOD As String) As Boolean
         Dim cmd As SqlClient.SqlCommand
         Dim cmdCE As SqlServerCe.SqlCeCommand
-        Dim bRecordKontrol As Boolean
+        Dim bConnOpened As Boolean
 
         StokKodVarMi = False
 
@@ -221,16 +221,16 @@ HataLoad:
             If Not StartDBConn() Then
                 MsgBox("Uzak sunucu bağlantısı kurulamadı!", MsgBoxStyle.Information)
             Else
-                ' bRecordKontrol is set only after StartDBConn succeeds, so StopDBConn runs only
+                ' bConnOpened is set only after StartDBConn succeeds, so StopDBConn runs only
                 ' for a connection this call opened.
-                bRecordKontrol = True
+                bConnOpened = True
                 cmd.Connection = dbConn
                 cmd.CommandText = "SELECT COUNT(*) as ToplamKayit FROM STKKART WHERE STKKOD = @STKKOD"
                 cmd.Parameters.Add(New SqlClient.SqlParameter("@STKKOD", Trim(sSTKKOD)))
                 If IfDBNull(cmd.ExecuteScalar, 0) > 0 Then
                     StokKodVarMi = True
                 End If
-                If bRecordKontrol Then StopDBConn()
+                If bConnOpened Then StopDBConn()
             End If
         End If
 
@@ -239,7 +239,7 @@ HataLoad:
     Public Function BarkodVarMi(ByVal bLocal As Boolean, ByVal sSTKBARKOD As String) As Boolean
         Dim cmd As SqlClient.SqlCommand
         Dim cmdCE As SqlServerCe.SqlCeCommand
-        Dim bRecordKontrol As Boolean
+        Dim bConnOpened As Boolean
 
         BarkodVarMi = False
 
@@ -257,14 +257,14 @@ HataLoad:
             If Not StartDBConn() Then
                 MsgBox("Uzak sunucu bağlantısı kurulamadı!", MsgBoxStyle.Information)
             Else
-                bRecordKontrol = True
+                bConnOpened = True
                 cmd.Connection = dbConn
                 cmd.CommandText = "SELECT COUNT(*) as ToplamKayit FROM STKBARKOD WHERE STKBARKOD = @STKBARKOD"
                 cmd.Parameters.Add(New SqlClient.SqlParameter("@STKBARKOD", Trim(sSTKBARKOD)))
                 If IfDBNull(cmd.ExecuteScalar, 0) > 0 Then
                     BarkodVarMi = True
                 End If
-                If bRecordKontrol Then StopDBConn()
+                If bConnOpened Then StopDBConn()
             End If
         End If
 
@@ -273,7 +273,7 @@ HataLoad:
         On Error GoTo HataLoadComboKdvKisimNo
         Dim cmd As SqlClient.SqlCommand
         Dim cmdCE As SqlServerCe.SqlCeCommand
-        Dim bRecordKontrol As Boolean = False
+        Dim bConnOpened As Boolean = False
         Dim drCE As SqlServerCe.SqlCeDataReader
         Dim dr As SqlClient.SqlDataReader
 
@@ -307,12 +307,12 @@ HataLoad:
             cmdCE.Dispose()
         Else
             cmd = New SqlClient.SqlCommand
-            bRecordKontrol = False
+            bConnOpened = False
             If Not StartDBConn() Then
                 MsgBox("Uzak sunucu bağlantısı yapılamadı!", MsgBoxStyle.Information)
                 Return False
             Else
-                bRecordKontrol = True
+                bConnOpened = True
             End If
 
             With cmd
@@ -326,7 +326,7 @@ HataLoad:
                 cboSTKGENKDVNO.Items.Add(CStr(dr("KDVKISNO")) & "-" & CStr(dr("KDVKISNO")) & " " & CStr(dr("KDVKISACIKLAMA")))
             Loop
             dr.Close()
-            If Not bRecordKontrol Then StopDBConn()
+            If Not bConnOpened Then StopDBConn()
         End If
 
         Return True
@@ -335,7 +335,7 @@ HataLoadComboKdvKisimNo:
         If Not dr Is Nothing Then dr.Close()
         ' Closes the readers and the remote connection opened by this call before showing the
         ' error; the function then returns False.
-        If bRecordKontrol Then StopDBConn()
+        If bConnOpened Then StopDBConn()
 
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
     End Function
@@ -344,7 +344,7 @@ HataLoadComboKdvKisimNo:
         On Error GoTo HataLoadComboKdvKisimNo
         Dim cmd As SqlClient.SqlCommand
         Dim cmdCE As SqlServerCe.SqlCeCommand
-        Dim bRecordKontrol As Boolean = False
+        Dim bConnOpened As Boolean = False
         Dim drCE As SqlServerCe.SqlCeDataReader
         Dim dr As SqlClient.SqlDataReader
 
@@ -377,12 +377,12 @@ HataLoadComboKdvKisimNo:
             cmdCE.Dispose()
         Else
             cmd = New SqlClient.SqlCommand
-            bRecordKontrol = False
+            bConnOpened = False
             If Not StartDBConn() Then
                 MsgBox("Uzak sunucu bağlantısı yapılamadı!", MsgBoxStyle.Information)
                 Return False
             Else
-                bRecordKontrol = True
+                bConnOpened = True
             End If
 
             With cmd
@@ -396,14 +396,14 @@ HataLoadComboKdvKisimNo:
                 cboSTKBARFIYTIP.Items.Add(CStr(dr("STKFTFIYNO")) & "-" & CStr(dr("STKFTFIYNO")) & " " & CStr(dr("STKFTFIYADI")))
             Loop
             dr.Close()
-            If Not bRecordKontrol Then StopDBConn()
+            If Not bConnOpened Then StopDBConn()
         End If
 
         Return True
 HataLoadComboKdvKisimNo:
         If Not drCE Is Nothing Then drCE.Close()
         If Not dr Is Nothing Then dr.Close()
-        If bRecordKontrol Then StopDBConn()
+        If bConnOpened Then StopDBConn()
 
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
     End Function
@@ -411,7 +411,7 @@ HataLoadComboKdvKisimNo:
         On Error GoTo HataLoadCombo
         Dim cmd As SqlClient.SqlCommand
         Dim cmdCE As SqlServerCe.SqlCeCommand
-        Dim bRecordKontrol As Boolean = False
+        Dim bConnOpened As Boolean = False
         Dim drCE As SqlServerCe.SqlCeDataReader
         Dim dr As SqlClient.SqlDataReader
         Dim cBirim As New clsSTKBIRIM(True)
@@ -445,12 +445,12 @@ HataLoadComboKdvKisimNo:
             cmdCE.Dispose()
         Else
             cmd = New SqlClient.SqlCommand
-            bRecordKontrol = False
+            bConnOpened = False
             If Not StartDBConn() Then
                 MsgBox("Uzak sunucu bağlantısı yapılamadı!", MsgBoxStyle.Information)
                 Return False
             Else
-                bRecordKontrol = True
+                bConnOpened = True
             End If
 
             With cmd
@@ -464,14 +464,14 @@ HataLoadComboKdvKisimNo:
             Loop
 
             dr.Close()
-            If Not bRecordKontrol Then StopDBConn()
+            If Not bConnOpened Then StopDBConn()
         End If
 
         Return True
 HataLoadCombo:
         If Not drCE Is Nothing Then drCE.Close()
         If Not dr Is Nothing Then dr.Close()
-        If bRecordKontrol Then StopDBConn()
+        If bConnOpened Then StopDBConn()
 
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
     End Function
