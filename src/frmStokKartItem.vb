@@ -30,13 +30,13 @@ Public Class frmStokKartItem
 
 
     Private Sub btnKaydet_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnKaydet.Click
-        On Error GoTo HataBarkodGetir
+        On Error GoTo HataBtnKaydet
         If Kaydet() Then
             Result = MsgBoxResult.Ok
             Me.Close()
         End If
         Exit Sub
-HataBarkodGetir:
+HataBtnKaydet:
         MsgBox("(btnKaydet_Click) Hata:" & Err.Number & "-" & Err.Description)
     End Sub
 
