@@ -341,7 +341,7 @@ HataLoadComboKdvKisimNo:
     End Function
 
     Private Function LoadComboStokFiyatTipi() As Boolean
-        On Error GoTo HataLoadComboKdvKisimNo
+        On Error GoTo HataLoadComboStokFiyatTipi
         Dim cmd As SqlClient.SqlCommand
         Dim cmdCE As SqlServerCe.SqlCeCommand
         Dim bConnOpened As Boolean = False
@@ -400,7 +400,7 @@ HataLoadComboKdvKisimNo:
         End If
 
         Return True
-HataLoadComboKdvKisimNo:
+HataLoadComboStokFiyatTipi:
         If Not drCE Is Nothing Then drCE.Close()
         If Not dr Is Nothing Then dr.Close()
         If bConnOpened Then StopDBConn()
