@@ -481,7 +481,7 @@ ErrHnd:
 
     Private Sub FillList()
         On Error GoTo ErrHnd
-        Dim sSTKKOD As String
+        Dim sWhere As String
         Dim bLocalConnStarted As Boolean = False
 
         bLocalConnStarted = False
@@ -498,11 +498,11 @@ ErrHnd:
             cmd = New SqlServerCe.SqlCeCommand
 
 
-            ' A price type of 0 is the "< TÜMÜ >" entry and adds no filter. sSTKKOD then stays
+            ' A price type of 0 is the "< TÜMÜ >" entry and adds no filter. sWhere then stays
             ' Nothing, which joins into the SQL as an empty string. The number is appended as a
             ' literal, not as a parameter.
             If cSTKFIYTIP.STKFTFIYNO > 0 Then
-                sSTKKOD &= " AND (tbSTKFIYTIP.STKFTFIYNO = " & cSTKFIYTIP.STKFTFIYNO & ") "
+                sWhere &= " AND (tbSTKFIYTIP.STKFTFIYNO = " & cSTKFIYTIP.STKFTFIYNO & ") "
             End If
 
             With cmd
@@ -514,7 +514,7 @@ ErrHnd:
                     "                      tbKDVKISIM ON tbSTKFIYAT.STKFIYKDVNO = tbKDVKISIM.KDVKISNO LEFT OUTER JOIN " & _
                     "                      tbDOVTUR ON tbSTKFIYAT.STKFIYDOVTUR = tbDOVTUR.DOVTURKOD " & _
                     " WHERE     (tbSTKFIYAT.STKFIYSTKKOD = @STKKOD) " & _
-                    sSTKKOD & "  ORDER BY tbSTKFIYTIP.STKFTFIYNO"
+                    sWhere & "  ORDER BY tbSTKFIYTIP.STKFTFIYNO"
                 ' Appending "" turns a Nothing STKKOD into an empty string, so the parameter gets
                 ' a string value.
                 .Parameters.AddWithValue("@STKKOD", cSTKKART.STKKOD & "")
@@ -556,7 +556,7 @@ ErrHnd:
 
             ' Same rule as the local query: only a type number above 0 narrows the list.
             If cSTKFIYTIP.STKFTFIYNO > 0 Then
-                sSTKKOD &= " AND (STKFIYTIP.STKFTFIYNO = " & cSTKFIYTIP.STKFTFIYNO & ") "
+                sWhere &= " AND (STKFIYTIP.STKFTFIYNO = " & cSTKFIYTIP.STKFTFIYNO & ") "
             End If
 
             With cmd_Sql
@@ -574,7 +574,7 @@ ErrHnd:
                     "                      " & sZENDARIA_MASTER & "..KDVKISIM ON STKFIYAT.STKFIYKDVNO = " & sZENDARIA_MASTER & "..KDVKISIM.KDVKISNO LEFT OUTER JOIN " & _
                     " " & sZENDARIA_MASTER & "..DOVTUR ON STKFIYAT.STKFIYDOVTUR = " & sZENDARIA_MASTER & "..DOVTUR.DOVTURKOD " & _
                     " WHERE     (STKFIYAT.STKFIYSTKKOD = @STKKOD) " & _
-                    sSTKKOD & "  ORDER BY STKFIYTIP.STKFTFIYNO"
+                    sWhere & "  ORDER BY STKFIYTIP.STKFTFIYNO"
                 .Parameters.AddWithValue("@STKKOD", cSTKKART.STKKOD & "")
 
 
@@ -615,7 +615,7 @@ perraSek:
                     "                      " & sZENDARIA_MASTER & "..KDVKISIM ON STKFIYAT.STKFIYKDVNO = " & sZENDARIA_MASTER & "..KDVKISIM.KDVKISNO LEFT OUTER JOIN " & _
                     " " & sZENDARIA_MASTER & "..DOVTUR ON STKFIYAT.STKFIYDOVTUR collate Turkish_BIN = " & sZENDARIA_MASTER & "..DOVTUR.DOVTURKOD collate Turkish_BIN " & _
                     " WHERE     (STKFIYAT.STKFIYSTKKOD = @STKKOD) " & _
-                    sSTKKOD & "  ORDER BY STKFIYTIP.STKFTFIYNO"
+                    sWhere & "  ORDER BY STKFIYTIP.STKFTFIYNO"
                 ' The command still holds @STKKOD from the first attempt. It is cleared so the
                 ' name is not added twice.
                 .Parameters.Clear()
