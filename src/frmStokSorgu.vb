@@ -561,10 +561,10 @@ ErrHnd:
 
             With cmd_Sql
                 .Connection = dbConn
-                ' Any error from the first remote price query jumps to perraSek. That block reruns
+                ' Any error from the first remote price query jumps to RetryCollate. That block reruns
                 ' the same query, with the currency-code join compared under the Turkish_BIN
                 ' collation on both sides.
-                On Error GoTo perraSek
+                On Error GoTo RetryCollate
                 ' KDVKISIM and DOVTUR are read through a three-part name from the database named
                 ' in sZENDARIA_MASTER. STKFIYAT and STKFIYTIP come from the connection's own database.
                 .CommandText = "SELECT     " & sZENDARIA_MASTER & "..KDVKISIM.KDVKISORAN,STKFIYAT.STKFIYTUTAR, STKFIYTIP.STKFTFIYADI, " & _
@@ -597,9 +597,9 @@ ErrHnd:
             ' On success the rerun is skipped and the code goes straight to the connection check.
             GoTo neref
 
-perraSek:
+RetryCollate:
             ' The handler is reset first, so a failure of the rerun goes to ErrHnd and cannot loop
-            ' back into perraSek.
+            ' back into RetryCollate.
             On Error GoTo -1
             On Error GoTo ErrHnd
 
