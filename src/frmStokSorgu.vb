@@ -595,7 +595,7 @@ ErrHnd:
                 .Dispose()
             End With
             ' On success the rerun is skipped and the code goes straight to the connection check.
-            GoTo neref
+            GoTo CloseConn
 
 RetryCollate:
             ' The handler is reset first, so a failure of the rerun goes to ErrHnd and cannot loop
@@ -639,7 +639,7 @@ RetryCollate:
                 .Dispose()
             End With
 
-neref:
+CloseConn:
             If bLocalConnStarted = True Then
                 modUtility.StopDBConn()
             End If
