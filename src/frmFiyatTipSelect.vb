@@ -89,7 +89,7 @@ ehInitialize_DataGrid:
         Dim sWHERE As String
         Dim ix As Integer
         Dim sFIL As String = ""
-        Dim AryHARACtr As ArrayList
+        Dim AryFiyatTipKisit As ArrayList
 
         ' While this is set, the Closing handler refuses to close the form; every exit path below
         ' clears it again.
@@ -100,13 +100,13 @@ ehInitialize_DataGrid:
 
         'SATIR FİLTRESİ
         If Trim(glb_sFisAcilistaFiyatTipiKisitListesi) <> "" Then
-            AryHARACtr = New ArrayList
-            AryHARACtr.AddRange(Split(glb_sFisAcilistaFiyatTipiKisitListesi, ","))
-            For ix = 0 To AryHARACtr.Count - 1
+            AryFiyatTipKisit = New ArrayList
+            AryFiyatTipKisit.AddRange(Split(glb_sFisAcilistaFiyatTipiKisitListesi, ","))
+            For ix = 0 To AryFiyatTipKisit.Count - 1
                 ' Each listed code is quoted with its inner quotes doubled, so "A,B" becomes
                 ' 'A','B'.
-                sWHERE = sWHERE & "'" & Replace(CStr(AryHARACtr(ix)), "'", "''") & "'"
-                If AryHARACtr.Count - 1 <> ix Then
+                sWHERE = sWHERE & "'" & Replace(CStr(AryFiyatTipKisit(ix)), "'", "''") & "'"
+                If AryFiyatTipKisit.Count - 1 <> ix Then
                     sWHERE &= ","
                 End If
             Next
