@@ -22,7 +22,7 @@ Public Class frmKisayollar
     Private Sub LoadShortcutCaptions()
         Dim nShortCnt As Integer
         Dim nShortcutButton As Integer
-        Dim onumModModule As ModuleNumber
+        Dim eMod As ModuleNumber
         Dim sFisAdi As String
         Dim sShortcut As String
 
@@ -42,29 +42,29 @@ Public Class frmKisayollar
                 ' module, and the remainder is the type. For example, 305 becomes Faturalar type
                 ' 5, and 1702 becomes Siparisler type 2.
                 If nShortcutButton >= 300 And nShortcutButton < 400 Then
-                    onumModModule = ModuleNumber.Faturalar
+                    eMod = ModuleNumber.Faturalar
                     nShortcutButton = nShortcutButton - 300
                 ElseIf nShortcutButton >= 100 And nShortcutButton < 200 Then
-                    onumModModule = ModuleNumber.StokFisleri
+                    eMod = ModuleNumber.StokFisleri
                     nShortcutButton = nShortcutButton - 100
                 ElseIf nShortcutButton >= 600 And nShortcutButton < 700 Then
-                    onumModModule = ModuleNumber.Irsaliyeler
+                    eMod = ModuleNumber.Irsaliyeler
                     nShortcutButton = nShortcutButton - 600
                 ElseIf nShortcutButton >= 800 And nShortcutButton < 900 Then
-                    onumModModule = ModuleNumber.OdemeTahsilat
+                    eMod = ModuleNumber.OdemeTahsilat
                     nShortcutButton = nShortcutButton - 800
                 ElseIf nShortcutButton >= 1700 And nShortcutButton < 1800 Then
-                    onumModModule = ModuleNumber.Siparisler
+                    eMod = ModuleNumber.Siparisler
                     nShortcutButton = nShortcutButton - 1700
                 ElseIf nShortcutButton >= 3800 And nShortcutButton < 3900 Then
-                    onumModModule = ModuleNumber.KasaFisi
+                    eMod = ModuleNumber.KasaFisi
                     nShortcutButton = nShortcutButton - 3800
                 ElseIf nShortcutButton >= 900 And nShortcutButton < 1000 Then
-                    onumModModule = ModuleNumber.DigerIslemler
+                    eMod = ModuleNumber.DigerIslemler
                     nShortcutButton = nShortcutButton - 900
                 End If
 
-                sFisAdi = GetFisTipKisaAciklama(onumModModule, nShortcutButton)
+                sFisAdi = GetFisTipKisaAciklama(eMod, nShortcutButton)
 
                 If nShortCnt = 1 Then
                     btnShortcut1.Caption = sFisAdi
