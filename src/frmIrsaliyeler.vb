@@ -302,21 +302,21 @@ HataYakala:
         If lwList.FocusedItem Is Nothing Then Exit Sub
         If Not IsNumeric(lwList.FocusedItem.Text) Then Exit Sub
 
-        Dim lngFIRSATNO As Long
+        Dim lngIRSFISREFNO As Long
         Dim rCmd As SqlCeCommand
         Dim Donecek As MsgBoxResult
         Donecek = MsgBox("Gönderildi işaretini kaldırmak istediğinizden eminmisiniz?", MsgBoxStyle.YesNo)
         If Donecek = MsgBoxResult.No Then Exit Sub
         ' Option Strict Off converts the text to Long implicitly. IsNumeric has already been
         ' checked above.
-        lngFIRSATNO = lwList.FocusedItem.Text
+        lngIRSFISREFNO = lwList.FocusedItem.Text
 
         rCmd = New SqlCeCommand
         With rCmd
             .Connection = dbConnCE
             ' Setting bTransfer to 0 means Temizle no longer removes this note.
             .CommandText = "UPDATE tbIRSFIS SET bTransfer =0 WHERE IRSFISREFNO = @IRSFISREFNO"
-            .Parameters.AddWithValue("@IRSFISREFNO", lngFIRSATNO)
+            .Parameters.AddWithValue("@IRSFISREFNO", lngIRSFISREFNO)
             .ExecuteNonQuery()
             .Dispose()
         End With
