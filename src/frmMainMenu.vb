@@ -393,7 +393,7 @@ errHand:    MsgBox("Hata:" & Err.Number & "-" & Err.Description)
     ''' </summary>
     Public Function InternetAc(ByVal Url As String) As Boolean
 
-        Dim x As Boolean = False
+        Dim bConnected As Boolean = False
         ' Checks for Connection
 
         Try
@@ -405,13 +405,13 @@ errHand:    MsgBox("Hata:" & Err.Number & "-" & Err.Description)
             ' Only reaching the server matters. The body is never read, and closing the
             ' response frees its connection.
             httpres.Close()
-            x = True
+            bConnected = True
 
         Catch
-            x = False
+            bConnected = False
         End Try
 
-        Return x
+        Return bConnected
 
     End Function
 
