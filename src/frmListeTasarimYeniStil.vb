@@ -119,13 +119,13 @@ L1:
         Dim StrColMap As String = lw1.Items(lw1.SelectedIndices(0)).SubItems(2).Text
         Dim StrColType As String = lw1.Items(lw1.SelectedIndices(0)).SubItems(3).Text
         ' True is held as -1 here and converts back to True below.
-        Dim StrChecked As Integer = lw1.Items(lw1.SelectedIndices(0)).Checked
+        Dim nChecked As Integer = lw1.Items(lw1.SelectedIndices(0)).Checked
         Dim lwItem As New System.Windows.Forms.ListViewItem
         lwItem.Text = StrColText
         lwItem.SubItems.Add(StrColWidth)
         lwItem.SubItems.Add(StrColMap)
         lwItem.SubItems.Add(StrColType)
-        lwItem.Checked = StrChecked
+        lwItem.Checked = nChecked
         ' The index is read before the removal. For example, with A,B,C and C (index 2) selected,
         ' removing gives A,B and inserting at 1 gives A,C,B.
         Dim i As Long = lw1.SelectedIndices(0)
