@@ -288,7 +288,6 @@ L0:
 
     Private Sub cmdKaydet_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdKaydet.Click
         On Error GoTo L0
-        Dim REFNO As Long
         Dim X As Long
 
         Dim KASFISREFNO As Long = 0
@@ -413,8 +412,7 @@ L0:
 
                 ' Kaydet_CARI returns 0 when no account voucher was written, such as a closed
                 ' connection, a type with no CARFTNO, or an error. That 0 is stored as the link.
-                REFNO = Kaydet_CARI(Liste(X))
-                .KASHARTOPCARREFNO = REFNO
+                .KASHARTOPCARREFNO = Kaydet_CARI(Liste(X))
 
 
                 .Insert_Local()
