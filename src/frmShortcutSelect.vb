@@ -28,11 +28,9 @@ Public Class frmShortcutSelect
     End Sub
     Private Sub cmdFatura_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdFatura.Click
         Dim obj As New frmFisTipSelect
-        Dim Response As MsgBoxResult
         With obj
             .FormSelectShortcut(ModuleNumber.Faturalar)
-            Response = .Result
-            If Response = MsgBoxResult.Ok Then
+            If .Result = MsgBoxResult.Ok Then
                 Result = MsgBoxResult.Ok
                 ' The saved code is FTNO plus this module's offset, e.g. FTNO 5 saves 305. The
                 ' setting and ShortcutButton must get the same value.
@@ -48,11 +46,9 @@ Public Class frmShortcutSelect
     End Sub
     Private Sub cmdSiparis_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSiparis.Click
         Dim obj As New frmFisTipSelect
-        Dim Response As MsgBoxResult
         With obj
             .FormSelectShortcut(ModuleNumber.Siparisler)
-            Response = .Result
-            If Response = MsgBoxResult.Ok Then
+            If .Result = MsgBoxResult.Ok Then
                 Result = MsgBoxResult.Ok
                 SaveSetting("ShortcutButton" & nShortcutButtonNo, .FTNO + 1700)
                 ShortcutButton(nShortcutButtonNo) = .FTNO + 1700
@@ -63,11 +59,9 @@ Public Class frmShortcutSelect
     End Sub
     Private Sub cmdKasaFis_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdKasaFis.Click
         Dim obj As New frmFisTipSelect
-        Dim Response As MsgBoxResult
         With obj
             .FormSelectShortcut(ModuleNumber.KasaFisi)
-            Response = .Result
-            If Response = MsgBoxResult.Ok Then
+            If .Result = MsgBoxResult.Ok Then
                 Result = MsgBoxResult.Ok
                 SaveSetting("ShortcutButton" & nShortcutButtonNo, .FTNO + 3800)
                 ShortcutButton(nShortcutButtonNo) = .FTNO + 3800
@@ -78,11 +72,9 @@ Public Class frmShortcutSelect
     End Sub
     Private Sub cmdIrsaliye_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdIrsaliye.Click
         Dim obj As New frmFisTipSelect
-        Dim Response As MsgBoxResult
         With obj
             .FormSelectShortcut(ModuleNumber.Irsaliyeler)
-            Response = .Result
-            If Response = MsgBoxResult.Ok Then
+            If .Result = MsgBoxResult.Ok Then
                 Result = MsgBoxResult.Ok
                 SaveSetting("ShortcutButton" & nShortcutButtonNo, .FTNO + 600)
                 ShortcutButton(nShortcutButtonNo) = .FTNO + 600
@@ -93,11 +85,9 @@ Public Class frmShortcutSelect
     End Sub
     Private Sub cmdStokFis_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdStokFis.Click
         Dim obj As New frmFisTipSelect
-        Dim Response As MsgBoxResult
         With obj
             .FormSelectShortcut(ModuleNumber.StokFisleri)
-            Response = .Result
-            If Response = MsgBoxResult.Ok Then
+            If .Result = MsgBoxResult.Ok Then
                 Result = MsgBoxResult.Ok
                 SaveSetting("ShortcutButton" & nShortcutButtonNo, .FTNO + 100)
                 ShortcutButton(nShortcutButtonNo) = .FTNO + 100
@@ -116,11 +106,9 @@ Public Class frmShortcutSelect
 
     Private Sub btnDiger_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDiger.Click
         Dim obj As New frmFisTipSelect
-        Dim Response As MsgBoxResult
         With obj
             .FormSelectShortcut(ModuleNumber.DigerIslemler)
-            Response = .Result
-            If Response = MsgBoxResult.Ok Then
+            If .Result = MsgBoxResult.Ok Then
                 Result = MsgBoxResult.Ok
                 SaveSetting("ShortcutButton" & nShortcutButtonNo, .FTNO + 900)
                 ShortcutButton(nShortcutButtonNo) = .FTNO + 900
