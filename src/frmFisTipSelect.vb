@@ -146,19 +146,19 @@ Partial Public Class frmFisTipSelect
                 ' Fixed tasks instead of database rows. Their numbers become FTNO for the form
                 ' opened in Sec.
                 objLI = New ListViewItem
-                objLI.Text = 1
+                objLI.Text = DigerFTNO.SendToserverAll
                 objLI.SubItems.Add("Tüm fişteri gönder")
                 objLI.SubItems.Add(1)
                 Me.lwList.Items.Add(objLI)
 
                 objLI = New ListViewItem
-                objLI.Text = 2
+                objLI.Text = DigerFTNO.ClearAll
                 objLI.SubItems.Add("Tüm fişleri temizle")
                 objLI.SubItems.Add(2)
                 lwList.Items.Add(objLI)
 
                 objLI = New ListViewItem
-                objLI.Text = 3
+                objLI.Text = DigerFTNO.StokSorgu
                 objLI.SubItems.Add("Stok Sorgu")
                 objLI.SubItems.Add(2)
                 lwList.Items.Add(objLI)
