@@ -136,9 +136,9 @@ Partial Module modZendaria
             dbCmd.ExecuteNonQuery()
             dbCmdCE_CARHAR = New SqlCeCommand
             dbCmdCE_CARHAR.Connection = dbConnCE
-            ' Looks up the lines by CARFISREFNO, which was saved before step 92 overwrote the
-            ' voucher's number with the server one. Using stCARFIS.CARFISREFNO here would find no
-            ' local lines.
+            ' Looks up the lines by CARFISREFNO, which was saved before the MAX_CARFISREFNO
+            ' assignment above overwrote the voucher's number with the server one. Using
+            ' stCARFIS.CARFISREFNO here would find no local lines.
             dbCmdCE_CARHAR.CommandText = "SELECT * FROM tbCARHAR " & " WHERE bTransfer=0 AND CARHARREFNO=" & CARFISREFNO
             dbReadCE_CARHAR = dbCmdCE_CARHAR.ExecuteReader
             ' Only lines not yet transferred are sent. Already flagged lines of the same voucher
@@ -287,7 +287,7 @@ Partial Module modZendaria
             ' ISNULL turns an empty CARFIS table into 0, so the first voucher gets 1.
             SQL_STR = SQL_STR & "SELECT @MAX_CARFISREFNO=ISNULL(MAX(CARFISREFNO), 0) FROM CARFIS" & vbNewLine
             SQL_STR = SQL_STR & "SET @MAX_CARFISREFNO = @MAX_CARFISREFNO + 1" & vbNewLine
-            ' InsertQuery writes this number into its SQL text. The Replace at step 243 then swaps
+            ' InsertQuery writes this number into its SQL text. The Replace below then swaps
             ' that exact text for @MAX_CARFISREFNO, so the two values must stay identical.
             stCARFIS.CARFISREFNO = 1111999119
 
