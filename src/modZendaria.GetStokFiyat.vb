@@ -107,7 +107,7 @@ Partial Module modZendaria
                 ' Guard for an incoming quantity that exactly cancels a negative balance. For
                 ' example, a balance of -5 plus 5 would divide by zero, so the old average is
                 ' kept.
-                If mMiktar + CDbl(mEskiBAkiyeNEw) <> 0 Then
+                If mMiktar + mEskiBAkiyeNEw <> 0 Then
                     ' Weighted average cost. For example, 10 units at 5.00 plus 5 units at 8.00
                     ' gives (50 + 40) / 15 = 6.0.
                     mYOAFIYAT = ((mEskiBAkiyeNEw * mYOAFIYAT) + (mMiktar * mFiyat)) / (mMiktar + (mEskiBAkiyeNEw))
@@ -148,7 +148,7 @@ Partial Module modZendaria
                 Else
                     mAFiyat = mEPSFIYAT
                 End If
-                If mMiktar + CDbl(mEskiBAkiyeNEw) <> 0 Then
+                If mMiktar + mEskiBAkiyeNEw <> 0 Then
                     mYOAFIYAT = ((mEskiBAkiyeNEw * mYOAFIYAT) + (mMiktar * mFiyat)) / (mMiktar + (mEskiBAkiyeNEw))
                 End If
                 If mFiyat < mEUAFIYAT Or mEUAFIYAT = 0 Then
@@ -231,11 +231,11 @@ Err:
 
         If rsSeLocal.Read Then
             If FTNO = 3 Then
-                mKasBORCTOP = rsSeLocal("KASBORCTOP") + CDbl(mCarHarTutar)
+                mKasBORCTOP = rsSeLocal("KASBORCTOP") + mCarHarTutar
                 mKasALACAKTOP = rsSeLocal("KASALACAKTOP")
             ElseIf FTNO = 4 Then
                 mKasBORCTOP = rsSeLocal("KASBORCTOP")
-                mKasALACAKTOP = rsSeLocal("KASALACAKTOP") + CDbl(mCarHarTutar)
+                mKasALACAKTOP = rsSeLocal("KASALACAKTOP") + mCarHarTutar
             End If
 
             ' Balance is debit minus credit. For example, debit 500 and credit 200 give 300.
@@ -309,9 +309,9 @@ Err:
             ' When CiF is not set, the amount is added to the debit total. When it is set, the
             ' amount goes to the credit total. The balance is always debit minus credit.
             If CiF = False And CariHar = True Then
-                mCARBORCTOP = mCARBORCTOP + CDbl(mCarHarTutar)
+                mCARBORCTOP = mCARBORCTOP + mCarHarTutar
             ElseIf CiF = True And CariHar = True Then
-                mCARALACAKTOP = mCARALACAKTOP + CDbl(mCarHarTutar)
+                mCARALACAKTOP = mCARALACAKTOP + mCarHarTutar
             End If
             mCARBAKIYE = mCARBORCTOP - mCARALACAKTOP
             ' The reader is closed before the update runs on the same connection.

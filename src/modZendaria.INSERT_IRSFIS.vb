@@ -143,7 +143,7 @@ Partial Module modZendaria
                     ' Manual numbering takes the number typed on the handheld, with single quotes
                     ' doubled for the SQL literal. Return notes (IRSFISIADEFLAG <> 0) keep
                     ' 'XXX-000001'.
-                    strSQL = strSQL & "SET @IRSFISEVRAKNO1 = '" & Replace(CStr(irsalye.IRSFISEVRAKNO1), "'", "''") & "'" & vbCrLf
+                    strSQL = strSQL & "SET @IRSFISEVRAKNO1 = '" & Replace(irsalye.IRSFISEVRAKNO1, "'", "''") & "'" & vbCrLf
                 End If
             End If
             strSQL = strSQL & "-- EVRAKNO" & vbCrLf
@@ -219,8 +219,8 @@ Partial Module modZendaria
                 ' Each line's values go into batch variables shared by the three stored procedures
                 ' below. Text has quotes doubled, and numbers must use a point as decimal
                 ' separator.
-                strSQL = strSQL & "SET @sDepoKod = '" & Replace(CStr(irssatir.IRSHARDEPOKOD), "'", "''") & "'" & vbCrLf
-                strSQL = strSQL & "SET @sStkKod = '" & Replace(CStr(irssatir.IRSHARSTKKOD), "'", "''") & "'" & vbCrLf
+                strSQL = strSQL & "SET @sDepoKod = '" & Replace(irssatir.IRSHARDEPOKOD, "'", "''") & "'" & vbCrLf
+                strSQL = strSQL & "SET @sStkKod = '" & Replace(irssatir.IRSHARSTKKOD, "'", "''") & "'" & vbCrLf
                 strSQL = strSQL & "SET @mStkMiktar1 = " & CommaToPoint(irssatir.IRSHARMIKTAR) & vbCrLf
                 strSQL = strSQL & "SET @mStkMiktar2 = " & CommaToPoint(irssatir.IRSHARMIKTAR2) & vbCrLf
                 strSQL = strSQL & "SET @mStkMiktar3 = " & CommaToPoint(irssatir.IRSHARMIKTAR3) & vbCrLf
