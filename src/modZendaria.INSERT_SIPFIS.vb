@@ -27,7 +27,6 @@ Partial Module modZendaria
         Dim SQL_Insert_Command As String = ""
         Dim strOrderBy As String
         Dim SIPFISREFNO As Long
-        Dim RETURN_VALUE As Long
         Dim dr3 As SqlCeDataReader
         Dim dr2 As SqlCeDataReader
         Dim dr As SqlCeDataReader
@@ -376,8 +375,7 @@ Partial Module modZendaria
         cmdSQL.CommandText = SQL_Text
         ' The whole slip runs as one batch, so the timeout is 900 seconds (15 minutes).
         cmdSQL.CommandTimeout = 900
-        RETURN_VALUE = IfDBNull(cmdSQL.ExecuteScalar, 0)
-        INSERT_SIPFIS = RETURN_VALUE
+        INSERT_SIPFIS = IfDBNull(cmdSQL.ExecuteScalar, 0)
         ' 0 (no result) or -1 (rollback) leaves the local slip untouched so it can be sent again.
         If INSERT_SIPFIS = 0 Or INSERT_SIPFIS = -1 Then
         Else
