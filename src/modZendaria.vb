@@ -226,7 +226,7 @@ ERR_:
         End With
         With ceCmd
             .Connection = dbConnCE
-            .CommandText = "SELECT MID FROM tbIRSFIS " & " WHERE bTransfer=" & 0 & " AND IRSFISKAYNAK=" & 6 & " "
+            .CommandText = "SELECT MID FROM tbIRSFIS " & " WHERE bTransfer=" & 0 & " AND IRSFISKAYNAK=" & ModuleNumber.Irsaliyeler & " "
             CEdr = .ExecuteReader
             While CEdr.Read
                 ' From here on, an error in any row jumps to ONCEKI_. That stops the loop, so the
@@ -283,7 +283,7 @@ ERR_:
         End With
         With ceCmd
             .Connection = dbConnCE
-            .CommandText = "SELECT MID FROM tbFATFIS " & " WHERE bTransfer=" & 0 & " AND FATFISKAYNAK=" & 3 & ""
+            .CommandText = "SELECT MID FROM tbFATFIS " & " WHERE bTransfer=" & 0 & " AND FATFISKAYNAK=" & ModuleNumber.Faturalar & ""
             CEdr = .ExecuteReader
             While CEdr.Read
                 ' After this point, any error ends the whole send at ONCEKI_.
