@@ -207,11 +207,11 @@ Partial Module modZendaria
             Case ModuleNumber.DigerIslemler
                 ' These titles are fixed in code rather than read from a table. Any FTNO other
                 ' than 1, 2 or 3 returns Nothing.
-                If FTNO = 1 Then '1=Fişleri gönder
+                If FTNO = DigerFTNO.SendToserverAll Then '1=Fişleri gönder
                     Return "Tüm fişleri gönder"
-                ElseIf FTNO = 2 Then '2=Fişleri temizle
+                ElseIf FTNO = DigerFTNO.ClearAll Then '2=Fişleri temizle
                     Return "Tüm fişleri temizle"
-                ElseIf FTNO = 3 Then '3=Stok sorgu
+                ElseIf FTNO = DigerFTNO.StokSorgu Then '3=Stok sorgu
                     Return "Stok Sorgu"
                 End If
             ' No lookup exists for this module, so its result stays unset.
