@@ -207,9 +207,9 @@ Partial Module modZendaria
                 SQL_Text += "SET @SIPHAREVRSIRANO = 0 " & vbNewLine
                 ' The counter row for tracking numbers depends on SIPFISGCFLAG. With no matching
                 ' row, the defaults above (number 0, width 6, empty prefix) are kept.
-                If clsSF.SIPFISGCFLAG = 1 Then
+                If clsSF.SIPFISGCFLAG = typGirisCikisFlag.Giris Then
                     SQL_Text += "SET @SIPHAREVRSIRANO = 5  " & vbNewLine
-                ElseIf clsSF.SIPFISGCFLAG = 2 Then
+                ElseIf clsSF.SIPFISGCFLAG = typGirisCikisFlag.Cikis Then
                     SQL_Text += "SET @SIPHAREVRSIRANO = 6  " & vbNewLine
                 End If
                 SQL_Text += "SELECT @SIPHAREVRAKNO=EVRNO,@SIPHAREVRHANEBOY=EVRHANEBOY,@SIPHAREVRONTAKI=EVRONTAKI FROM EVRAKNO WITH (NOLOCK) " & vbNewLine

@@ -170,10 +170,10 @@ Partial Module modZendaria
                 strFisDeposu = STKFIS.STKFISANADEPO
                 STKFIS.STKFISANADEPO = STKFIS.STKFISKARDEPO
                 STKFIS.STKFISKARDEPO = strFisDeposu
-                If STKFIS.STKFISGCFLAG = 1 Then
-                    STKFIS.STKFISGCFLAG = 2
-                ElseIf STKFIS.STKFISGCFLAG = 2 Then
-                    STKFIS.STKFISGCFLAG = 1
+                If STKFIS.STKFISGCFLAG = typGirisCikisFlag.Giris Then
+                    STKFIS.STKFISGCFLAG = typGirisCikisFlag.Cikis
+                ElseIf STKFIS.STKFISGCFLAG = typGirisCikisFlag.Cikis Then
+                    STKFIS.STKFISGCFLAG = typGirisCikisFlag.Giris
                 End If
 
                 STKFIS.STKFISREFNO = 1111999129

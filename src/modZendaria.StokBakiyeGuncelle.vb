@@ -269,14 +269,14 @@ Partial Module modZendaria
             End If
             cmd.Dispose()
         End Try
-        If GCFLAG = 1 Then
+        If GCFLAG = typGirisCikisFlag.Giris Then
             If bInsert Then
                 mDEPSTKBAKIYE = mDEPSTKBAKIYE + DEPSTKBAKIYE
             Else
                 mDEPSTKBAKIYE = mDEPSTKBAKIYE - DEPSTKBAKIYE
             End If
 
-        ElseIf GCFLAG = 2 Then
+        ElseIf GCFLAG = typGirisCikisFlag.Cikis Then
             If bInsert Then
                 mDEPSTKBAKIYE = mDEPSTKBAKIYE - DEPSTKBAKIYE
             Else
@@ -359,10 +359,10 @@ Partial Module modZendaria
                 ' units with GCFLAG 2 moved from A to B makes A rise by 5 and B fall by 5.
                 If (Not (DEPOSTOKMIKTAR.DEPOKODKAYNAK = DEPOSTOKMIKTAR.DEPOKODHEDEF)) And (Not (DEPOSTOKMIKTAR.DEPOKODHEDEF = "")) Then
                     StokBakiyeGuncelle(DEPOSTOKMIKTAR.DEPOKODKAYNAK, DEPOSTOKMIKTAR.STOKKOD, DEPOSTOKMIKTAR.GCFLAG, DEPOSTOKMIKTAR.STOKMIKTAR, False)
-                    If DEPOSTOKMIKTAR.GCFLAG = 1 Then
-                        GCFLAG_s = 2
-                    ElseIf DEPOSTOKMIKTAR.GCFLAG = 2 Then
-                        GCFLAG_s = 1
+                    If DEPOSTOKMIKTAR.GCFLAG = typGirisCikisFlag.Giris Then
+                        GCFLAG_s = typGirisCikisFlag.Cikis
+                    ElseIf DEPOSTOKMIKTAR.GCFLAG = typGirisCikisFlag.Cikis Then
+                        GCFLAG_s = typGirisCikisFlag.Giris
                     End If
                     StokBakiyeGuncelle(DEPOSTOKMIKTAR.DEPOKODHEDEF, DEPOSTOKMIKTAR.STOKKOD, GCFLAG_s, DEPOSTOKMIKTAR.STOKMIKTAR, False)
                 Else
