@@ -230,10 +230,10 @@ Err:
         rsSeLocal = cmdSeLocal.ExecuteReader
 
         If rsSeLocal.Read Then
-            If FTNO = 3 Then
+            If FTNO = FaturaFTNO.YurtIciSatisFaturasi Then
                 mKasBORCTOP = rsSeLocal("KASBORCTOP") + mCarHarTutar
                 mKasALACAKTOP = rsSeLocal("KASALACAKTOP")
-            ElseIf FTNO = 4 Then
+            ElseIf FTNO = FaturaFTNO.YurtIciSatisIadeFaturasi Then
                 mKasBORCTOP = rsSeLocal("KASBORCTOP")
                 mKasALACAKTOP = rsSeLocal("KASALACAKTOP") + mCarHarTutar
             End If
