@@ -10,16 +10,16 @@ Partial Module modZendaria
 
 
     Dim sqlComm_titem As New SqlServerCe.SqlCeCommand
-    Dim sqlComm_STK As New SqlClient.SqlCommand
+    Dim sqlComm_SVR As New SqlClient.SqlCommand
     Dim sqlComm_STK_Det As New SqlServerCe.SqlCeCommand
     Dim sqlComm_CF As New SqlServerCe.SqlCeCommand
 
     Dim oRecord As clsFATFIS = New clsFATFIS(True)
     Dim oRecord_Detay As clsFATHAR = New clsFATHAR(True)
 
-    Dim YeniID As Long
+    Dim EskiFATFISREFNO As Long
     Dim CarYeniID As Long
-    Dim STKYeniID As Long
+    Dim YeniFATFISREFNO As Long
     Dim CARID As Long
     Dim CARKOD As String
     Dim STKID As Long
@@ -47,7 +47,7 @@ Partial Module modZendaria
 
     INSERT_FATFIS = 0
 
-    sqlComm_STK.Connection = dbConn
+    sqlComm_SVR.Connection = dbConn
     sqlComm.Connection = dbConnCE
     sqlComm_titem.Connection = dbConnCE
 
@@ -56,7 +56,7 @@ Partial Module modZendaria
                           " MID=" & MID
 
     Dim RD As SqlServerCe.SqlCeDataReader = sqlComm.ExecuteReader
-    Dim RD_STK As SqlClient.SqlDataReader = Nothing
+    Dim RD_SVR As SqlClient.SqlDataReader = Nothing
     Dim RD_STK_DET As SqlServerCe.SqlCeDataReader = Nothing
     Dim RD_Detay As SqlServerCe.SqlCeDataReader = Nothing
 
@@ -79,26 +79,26 @@ Partial Module modZendaria
 
       ' Keeps the local reference, because FATFISREFNO is later overwritten with the server number
       ' and the lines are still looked up locally by the old value.
-      YeniID = oRecord.FATFISREFNO
+      EskiFATFISREFNO = oRecord.FATFISREFNO
 
       EVRNO = 0
       ' If no numbering row exists for this invoice type, EVRNO stays 0 and the document number is
       ' left unchanged.
       EVRHANEBOY = 6
 
-      sqlComm_STK.CommandText = "SELECT     FATFISTIP.FATFTNO, FATFISTIP.FATFTEVRAKNO, EVRAKNO.EVRONTAKI, EVRAKNO.EVRNO, EVRAKNO.EVRHANEBOY,EVRAKNO.EVRSIRANO" & _
+      sqlComm_SVR.CommandText = "SELECT     FATFISTIP.FATFTNO, FATFISTIP.FATFTEVRAKNO, EVRAKNO.EVRONTAKI, EVRAKNO.EVRNO, EVRAKNO.EVRHANEBOY,EVRAKNO.EVRSIRANO" & _
                           " FROM         FATFISTIP INNER JOIN " & _
                           " EVRAKNO ON FATFISTIP.FATFTEVRAKNO = EVRAKNO.EVRSIRANO WHERE     (EVRAKNO.EVRNOMODUL = 3) AND FATFISTIP.FATFTNO=" & oRecord.FATFISTIPI & _
                           " ORDER BY FATFISTIP.FATFTNO"
-      RD_STK = sqlComm_STK.ExecuteReader
+      RD_SVR = sqlComm_SVR.ExecuteReader
 
-      If RD_STK.Read Then
-        EVRNO = RD_STK("EVRNO")
-        EVRHANEBOY = RD_STK("EVRHANEBOY")
-        EVRONTAKI = RD_STK("EVRONTAKI")
-        EVRSIRANO = RD_STK("EVRSIRANO")
+      If RD_SVR.Read Then
+        EVRNO = RD_SVR("EVRNO")
+        EVRHANEBOY = RD_SVR("EVRHANEBOY")
+        EVRONTAKI = RD_SVR("EVRONTAKI")
+        EVRSIRANO = RD_SVR("EVRSIRANO")
       End If
-      RD_STK.Close()
+      RD_SVR.Close()
 
       ' Only non-return invoices with an active counter receive a generated number.
       If EVRNO > 0 And oRecord.FATFISIADEFLAG = 0 Then
@@ -110,26 +110,26 @@ Partial Module modZendaria
         oRecord.FATFISEVRAKNO1 = Trim(EVRONTAKI) & Format(EVRNO, sEvrakFormat)
       End If
 
-      STKYeniID = 1
+      YeniFATFISREFNO = 1
 
       ' Advances the module 3 counter so the next invoice of this type gets the following number.
       If EVRNO > 0 And oRecord.FATFISIADEFLAG = 0 Then
-        sqlComm_STK.CommandText = "update EVRAKNO set EVRNO=" & EVRNO + 1 & " where EVRNOMODUL=3 and EVRSIRANO=" & EVRSIRANO & ""
-        sqlComm_STK.ExecuteNonQuery()
+        sqlComm_SVR.CommandText = "update EVRAKNO set EVRNO=" & EVRNO + 1 & " where EVRNOMODUL=3 and EVRSIRANO=" & EVRSIRANO & ""
+        sqlComm_SVR.ExecuteNonQuery()
       End If
 
       ' The server header reference is MAX+1, e.g. 57 gives 58; an empty table gives 2.
-      sqlComm_STK.CommandText = "SELECT MAX(FATFISREFNO) AS MAX_FATFISREFNO FROM FATFIS"
-      RD_STK = sqlComm_STK.ExecuteReader
+      sqlComm_SVR.CommandText = "SELECT MAX(FATFISREFNO) AS MAX_FATFISREFNO FROM FATFIS"
+      RD_SVR = sqlComm_SVR.ExecuteReader
 
-      If RD_STK.Read Then
-        If Not IsDBNull(RD_STK("MAX_FATFISREFNO")) Then
-          STKYeniID = RD_STK("MAX_FATFISREFNO")
+      If RD_SVR.Read Then
+        If Not IsDBNull(RD_SVR("MAX_FATFISREFNO")) Then
+          YeniFATFISREFNO = RD_SVR("MAX_FATFISREFNO")
         End If
       End If
-      RD_STK.Close()
+      RD_SVR.Close()
 
-      STKYeniID = STKYeniID + 1
+      YeniFATFISREFNO = YeniFATFISREFNO + 1
 
       iTempSTKREF = 0
       STKID = 0
@@ -186,7 +186,7 @@ Partial Module modZendaria
         .FATFISCARREFNO = CFRefNo
         ' Must be set before the upload and before the lines, which copy this value as their
         ' parent reference.
-        .FATFISREFNO = STKYeniID
+        .FATFISREFNO = YeniFATFISREFNO
 
         .UploadToServer()
 
@@ -196,30 +196,30 @@ Partial Module modZendaria
 
       ' The module 3, topic 1 counter is kept as a single row. It is read, incremented, deleted
       ' and reinserted, and a missing row makes it start at 1.
-      sqlComm_STK.CommandText = "SELECT HARREFDEGER FROM HARREFNO WHERE HARREFKONU=1 AND HARREFMODUL=3 "
-      RD_STK = sqlComm_STK.ExecuteReader
+      sqlComm_SVR.CommandText = "SELECT HARREFDEGER FROM HARREFNO WHERE HARREFKONU=1 AND HARREFMODUL=3 "
+      RD_SVR = sqlComm_SVR.ExecuteReader
 
 
-      If RD_STK.Read Then
-        iHarRefNo = RD_STK("HARREFDEGER")
+      If RD_SVR.Read Then
+        iHarRefNo = RD_SVR("HARREFDEGER")
       End If
-      RD_STK.Close()
+      RD_SVR.Close()
 
       iHarRefNo = iHarRefNo + 1
 
-      sqlComm_STK.CommandText = "DELETE FROM HARREFNO WHERE HARREFKONU=1 AND HARREFMODUL=3 "
-      sqlComm_STK.ExecuteNonQuery()
+      sqlComm_SVR.CommandText = "DELETE FROM HARREFNO WHERE HARREFKONU=1 AND HARREFMODUL=3 "
+      sqlComm_SVR.ExecuteNonQuery()
 
-      sqlComm_STK.CommandText = "INSERT INTO HARREFNO (HARREFMODUL,HARREFKONU,HARREFDEGER) " & _
+      sqlComm_SVR.CommandText = "INSERT INTO HARREFNO (HARREFMODUL,HARREFKONU,HARREFDEGER) " & _
                                 "VALUES(3,1," & iHarRefNo & ")"
-      sqlComm_STK.ExecuteNonQuery()
+      sqlComm_SVR.ExecuteNonQuery()
 
       sqlComm_Detay = New SqlServerCe.SqlCeCommand
 
       sqlComm_Detay.Connection = dbConnCE
       ' Only lines not yet transferred are selected, matched by the local header reference.
       sqlComm_Detay.CommandText = "SELECT * FROM tbFATHAR " & _
-                                  " WHERE bTransfer=0 AND FATHARREFNO=" & YeniID
+                                  " WHERE bTransfer=0 AND FATHARREFNO=" & EskiFATFISREFNO
 
       RD_Detay = sqlComm_Detay.ExecuteReader
       Dim STKKOD As String
@@ -331,14 +331,14 @@ Partial Module modZendaria
     Finally
       If RD_Detay IsNot Nothing AndAlso Not RD_Detay.IsClosed Then RD_Detay.Close()
       If RD_STK_DET IsNot Nothing AndAlso Not RD_STK_DET.IsClosed Then RD_STK_DET.Close()
-      If RD_STK IsNot Nothing AndAlso Not RD_STK.IsClosed Then RD_STK.Close()
+      If RD_SVR IsNot Nothing AndAlso Not RD_SVR.IsClosed Then RD_SVR.Close()
       RD.Close()
       RD.Dispose()
 
-      sqlComm_STK.Dispose()
+      sqlComm_SVR.Dispose()
       sqlComm.Dispose()
     End Try
-    INSERT_FATFIS = STKYeniID
+    INSERT_FATFIS = YeniFATFISREFNO
   End Function
 
 End Module
