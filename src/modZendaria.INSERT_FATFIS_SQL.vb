@@ -14,16 +14,16 @@ Partial Module modZendaria
         ' Any runtime error, including a failed server batch, lands at Hata.
         On Error GoTo Hata
         Dim dt As Date
-        Dim bAktar As Boolean = True
+        Dim bFatura As Boolean = True
         Dim bBatchRun As Boolean = False
-        Dim GUIDKULLANICI As String = ""
+        Dim sEvrakNo As String = ""
 
         Dim cmdTMP As New SqlCeCommand
         Dim cmdTMPHAR As New SqlCeCommand
         Dim cmdHAR As New SqlCeCommand
-        Dim cmdHARTMP As New SqlClient.SqlCommand
+        Dim cmdSVR As New SqlClient.SqlCommand
         Dim cmdTMPCAR As New SqlCeCommand
-        Dim cmdCAR As New SqlCeCommand
+        Dim cmdFATFIS As New SqlCeCommand
         Dim cmdCARTMP As New SqlClient.SqlCommand
         Dim objFATFIS As New clsFATFIS(True)
         Dim objFATHAR As New clsFATHAR(True)
@@ -39,7 +39,7 @@ Partial Module modZendaria
         Dim STR As String = ""
         Dim iFatFTNO As Long
 
-        cmdHARTMP.Connection = dbConn
+        cmdSVR.Connection = dbConn
         cmdTMP.Connection = dbConnCE
         cmdTMPHAR.Connection = dbConnCE
         cmdHAR.Connection = dbConnCE
@@ -211,7 +211,7 @@ Partial Module modZendaria
                 SQLBATCH = SQLBATCH & "SET @STKFISEVRAKNO2 = @FATFISEVRAKNO1 " & vbCrLf
 
                 Dim sqlSTK As String
-                sqlSTK = INSERT_STKFIS_ALT(iStkMid, bAktar, GUIDKULLANICI)
+                sqlSTK = INSERT_STKFIS_ALT(iStkMid, bFatura, sEvrakNo)
                 ' An empty string means building the stock text failed, and the whole send stops
                 ' here. Nothing reaches the server, because the batch runs only at the end.
                 If sqlSTK = "" Then
@@ -237,7 +237,7 @@ Partial Module modZendaria
             If iCarMid > 0 Then
 
                 Dim SqlC As String
-                SqlC = INSERT_CARFIS_SQL(iCarMid, GUIDKULLANICI)
+                SqlC = INSERT_CARFIS_SQL(iCarMid, sEvrakNo)
                 If SqlC = "" Then
                     GoTo Hata
                 End If
@@ -546,35 +546,35 @@ Partial Module modZendaria
 
         SQLBATCH = SQLBATCH & "set implicit_transactions off" & vbCrLf
 
-        cmdHARTMP.CommandText = SQLBATCH
+        cmdSVR.CommandText = SQLBATCH
         ' Allows 900 seconds (15 minutes) for the whole batch.
-        cmdHARTMP.CommandTimeout = 900
+        cmdSVR.CommandTimeout = 900
 
         ' ExecuteScalar reads the first column of the first result set. No statement or procedure
         ' in the batch may return rows before the closing SELECT. SELECTs that only assign
         ' variables return none.
         bBatchRun = True
-        Dim i As Integer = IfDBNull(cmdHARTMP.ExecuteScalar, 0)
+        Dim nSonuc As Integer = IfDBNull(cmdSVR.ExecuteScalar, 0)
         ' Only a positive ref marks the local invoice as sent. A result of -1 or 0 leaves
         ' bTransfer at 0, so the invoice can be sent again.
-        If i > 0 Then
+        If nSonuc > 0 Then
 
-            cmdCAR = New SqlCeCommand
-            cmdCAR.Connection = dbConnCE
+            cmdFATFIS = New SqlCeCommand
+            cmdFATFIS.Connection = dbConnCE
             ' Only the header row is flagged here; tbFATHAR rows keep their own bTransfer value.
-            cmdCAR.CommandText = "UPDATE tbFATFIS" & _
+            cmdFATFIS.CommandText = "UPDATE tbFATFIS" & _
                                 " SET bTransfer =1" & _
                                 " WHERE MID=" & MID
 
-            cmdCAR.ExecuteNonQuery()
-            cmdCAR.Dispose()
-        ElseIf i < 0 Then
-            cmdHARTMP.Dispose()
-            MsgBox("Hata(INSERT_FATFIS_SQL):" & i)
+            cmdFATFIS.ExecuteNonQuery()
+            cmdFATFIS.Dispose()
+        ElseIf nSonuc < 0 Then
+            cmdSVR.Dispose()
+            MsgBox("Hata(INSERT_FATFIS_SQL):" & nSonuc)
             Return ""
         End If
 
-        cmdHARTMP.Dispose()
+        cmdSVR.Dispose()
 
         Return STR
 ' Closes whichever local readers are still open. A reader that was never opened is Nothing and is
