@@ -30,9 +30,9 @@ Partial Module modZendaria
         Dim CARFISREFNO, MAX_CARFISREFNO As Long
         Dim EVRSIRANO, EVRNO, EVRHANEBOY, EVRSIRA As Long
         Dim EVRONTAKI As String
-        Dim dbReadCE_CAREVR As SqlDataReader = Nothing
-        Dim dbReadCE_CAR_MAX_HAREFNO As SqlDataReader = Nothing
-        Dim dbReadCE_HAREFNO As SqlDataReader = Nothing
+        Dim dbRead_CAREVR As SqlDataReader = Nothing
+        Dim dbRead_MAX_CARFISREFNO As SqlDataReader = Nothing
+        Dim dbRead_HAREFNO As SqlDataReader = Nothing
         Dim dbReadCE_CARHAR As SqlCeDataReader = Nothing
         MAX_CARFISREFNO = 0
         dbCmdCE.Connection = dbConnCE
@@ -57,16 +57,16 @@ Partial Module modZendaria
             " WHERE     (EVRAKNO.EVRNOMODUL = 2)" & _
             " AND CARFISTIP.CARFTNO=" & stCARFIS.CARFISTIPI & "" & _
             " ORDER BY CARFISTIP.CARFTNO"
-            dbReadCE_CAREVR = dbCmd.ExecuteReader
-            If dbReadCE_CAREVR.Read() Then
-                EVRNO = dbReadCE_CAREVR("EVRNO")
-                EVRHANEBOY = dbReadCE_CAREVR("EVRHANEBOY")
-                EVRONTAKI = dbReadCE_CAREVR("EVRONTAKI")
-                EVRSIRANO = dbReadCE_CAREVR("EVRSIRANO")
+            dbRead_CAREVR = dbCmd.ExecuteReader
+            If dbRead_CAREVR.Read() Then
+                EVRNO = dbRead_CAREVR("EVRNO")
+                EVRHANEBOY = dbRead_CAREVR("EVRHANEBOY")
+                EVRONTAKI = dbRead_CAREVR("EVRONTAKI")
+                EVRSIRANO = dbRead_CAREVR("EVRSIRANO")
             End If
             ' An SqlConnection allows one open reader at a time, so each reader on dbCmd is closed
             ' before the same command runs its next statement.
-            dbReadCE_CAREVR.Close()
+            dbRead_CAREVR.Close()
             ' Vouchers with CARFISKAYNAK 2 keep the document number they already carry. Others get
             ' the prefix plus the zero-padded counter.
             If EVRNO > 0 And stCARFIS.CARFISKAYNAK <> 2 Then
@@ -93,13 +93,13 @@ Partial Module modZendaria
             '' HARREFERANS NO 
             MAX_CARFISREFNO = 1
             dbCmd.CommandText = "SELECT MAX(CARFISREFNO) AS MAX_CARFISREFNO FROM CARFIS"
-            dbReadCE_CAR_MAX_HAREFNO = dbCmd.ExecuteReader
-            If dbReadCE_CAR_MAX_HAREFNO.Read() Then
-                If Not IsDBNull(dbReadCE_CAR_MAX_HAREFNO("MAX_CARFISREFNO")) Then
-                    MAX_CARFISREFNO = dbReadCE_CAR_MAX_HAREFNO("MAX_CARFISREFNO")
+            dbRead_MAX_CARFISREFNO = dbCmd.ExecuteReader
+            If dbRead_MAX_CARFISREFNO.Read() Then
+                If Not IsDBNull(dbRead_MAX_CARFISREFNO("MAX_CARFISREFNO")) Then
+                    MAX_CARFISREFNO = dbRead_MAX_CARFISREFNO("MAX_CARFISREFNO")
                 End If
             End If
-            dbReadCE_CAR_MAX_HAREFNO.Close()
+            dbRead_MAX_CARFISREFNO.Close()
             ' The new reference number is one above the server's current maximum. For example, a
             ' maximum of 150 gives 151.
             MAX_CARFISREFNO = MAX_CARFISREFNO + 1
@@ -121,11 +121,11 @@ Partial Module modZendaria
             Dim HARREFDEGER As Long
             HARREFDEGER = 0
             dbCmd.CommandText = "SELECT HARREFDEGER FROM HARREFNO WHERE HARREFKONU=1 AND HARREFMODUL=2 "
-            dbReadCE_HAREFNO = dbCmd.ExecuteReader
-            If dbReadCE_HAREFNO.Read() Then
-                HARREFDEGER = dbReadCE_HAREFNO("HARREFDEGER")
+            dbRead_HAREFNO = dbCmd.ExecuteReader
+            If dbRead_HAREFNO.Read() Then
+                HARREFDEGER = dbRead_HAREFNO("HARREFDEGER")
             End If
-            dbReadCE_HAREFNO.Close()
+            dbRead_HAREFNO.Close()
             HARREFDEGER = HARREFDEGER + 1
             ' Deleting and then inserting, rather than updating, also creates the row when it did
             ' not exist yet.
@@ -211,9 +211,9 @@ Partial Module modZendaria
             dbCmdCE_CARHAR.Dispose()
         End If
         Finally
-        If dbReadCE_CAREVR IsNot Nothing Then dbReadCE_CAREVR.Close()
-        If dbReadCE_CAR_MAX_HAREFNO IsNot Nothing Then dbReadCE_CAR_MAX_HAREFNO.Close()
-        If dbReadCE_HAREFNO IsNot Nothing Then dbReadCE_HAREFNO.Close()
+        If dbRead_CAREVR IsNot Nothing Then dbRead_CAREVR.Close()
+        If dbRead_MAX_CARFISREFNO IsNot Nothing Then dbRead_MAX_CARFISREFNO.Close()
+        If dbRead_HAREFNO IsNot Nothing Then dbRead_HAREFNO.Close()
         If dbReadCE_CARHAR IsNot Nothing Then dbReadCE_CARHAR.Dispose()
         If dbCmdCE_CARHAR IsNot Nothing Then dbCmdCE_CARHAR.Dispose()
         If dbReadCE2 IsNot Nothing Then
