@@ -27,10 +27,10 @@ Partial Module modZendaria
         Dim drCE_CARHAR As SqlCeDataReader
         Dim drSQL_EVRAKNO As SqlClient.SqlDataReader
 
-        Dim EVRAKNO, EVRONTAKI As String
+        Dim sEvrakFormat, EVRONTAKI As String
         Dim EVRAKNOSIRANO, EVRANOHANEBOY As Int64
         Dim MAX_CARFISREFNO As Int64
-        Dim MAX_STKHARREFNO As Int64
+        Dim HARREFDEGER As Int64
         Dim EVRAKSAYAC As Int64
         Dim DUZ As Int64
 
@@ -74,13 +74,13 @@ Partial Module modZendaria
             ' Vouchers with source 2 keep their local document number. A zero counter also leaves
             ' it unchanged.
             If EVRAKSAYAC > 0 And iCARFIS.CARFISKAYNAK <> 2 Then
-                EVRAKNO = ""
+                sEvrakFormat = ""
                 ' Builds a mask of EVRANOHANEBOY zeros. With a width of 6, prefix "A" and counter
                 ' 42, the result is "A000042".
                 For DUZ = 1 To EVRANOHANEBOY
-                    EVRAKNO = EVRAKNO & "0"
+                    sEvrakFormat = sEvrakFormat & "0"
                 Next DUZ
-                iCARFIS.CARFISEVRAKNO1 = Trim(EVRONTAKI) & Format(EVRAKSAYAC, EVRAKNO)
+                iCARFIS.CARFISEVRAKNO1 = Trim(EVRONTAKI) & Format(EVRAKSAYAC, sEvrakFormat)
             End If
             ' The counter is advanced and written back whether or not a number was assigned above.
             EVRAKSAYAC = EVRAKSAYAC + 1
@@ -117,18 +117,18 @@ Partial Module modZendaria
             CariBakiyeGuncelle(iCARFIS.CARFISCARKOD, iCARFIS.CARFISBORCTOP, iCARFIS.CARFISALACAKTOP)
 
             'REFERANS NOLARI AL
-            MAX_STKHARREFNO = 0
+            HARREFDEGER = 0
 
             cmdSQL_EVRAKNO.CommandText = "SELECT HARREFDEGER FROM HARREFNO WHERE HARREFKONU=1 AND HARREFMODUL=2 "
             drSQL_EVRAKNO = cmdSQL_EVRAKNO.ExecuteReader
-            If drSQL_EVRAKNO.Read = True Then MAX_STKHARREFNO = drSQL_EVRAKNO("HARREFDEGER")
+            If drSQL_EVRAKNO.Read = True Then HARREFDEGER = drSQL_EVRAKNO("HARREFDEGER")
             drSQL_EVRAKNO.Close()
-            MAX_STKHARREFNO = MAX_STKHARREFNO + 1
+            HARREFDEGER = HARREFDEGER + 1
 
             ' Delete followed by insert keeps a single module-2 row, set to its value plus one.
             cmdSQL_EVRAKNO.CommandText = "DELETE FROM HARREFNO WHERE HARREFKONU=1 AND HARREFMODUL=2 "
             cmdSQL_EVRAKNO.ExecuteNonQuery()
-            cmdSQL_EVRAKNO.CommandText = "INSERT INTO HARREFNO (HARREFMODUL,HARREFKONU,HARREFDEGER) VALUES(2,1," & MAX_STKHARREFNO & ")"
+            cmdSQL_EVRAKNO.CommandText = "INSERT INTO HARREFNO (HARREFMODUL,HARREFKONU,HARREFDEGER) VALUES(2,1," & HARREFDEGER & ")"
             cmdSQL_EVRAKNO.ExecuteNonQuery()
             'REFERANS NOLARI AL
 
