@@ -28,7 +28,7 @@ Partial Module modZendaria
         Dim EVRSIRANO As Integer
         Dim EVRHANEBOY As Long
         Dim FIS_TIPI As Long
-        Dim nEVRNO As String
+        Dim sEvrakFormat As String
         Dim i As Long
         Dim STKFISREFNO As Long = 0
         oCmd_SQLCE3.Connection = dbConnCE
@@ -63,13 +63,13 @@ Partial Module modZendaria
             ' With no numbering row, or a stored counter of 0, STKFISEVRAKNO1 keeps whatever
             ' Select_Local loaded.
             If EVRNO > 0 Then
-                nEVRNO = ""
+                sEvrakFormat = ""
                 ' Build a zero mask as wide as EVRHANEBOY. With prefix "A", EVRNO 42 and width 6,
                 ' the document number is "A000042".
                 For i = 1 To EVRHANEBOY
-                    nEVRNO = nEVRNO & "0"
+                    sEvrakFormat = sEvrakFormat & "0"
                 Next
-                oSTKFIS.STKFISEVRAKNO1 = Trim(EVRONTAKI) & Format(EVRNO, nEVRNO)
+                oSTKFIS.STKFISEVRAKNO1 = Trim(EVRONTAKI) & Format(EVRNO, sEvrakFormat)
             End If
             oSTKFIS.STKFISEVRAKNO2 = FATFISEVRAKNO1
             ' This is the starting value if MAX returns NULL. With an empty STKFIS the new
@@ -90,21 +90,21 @@ Partial Module modZendaria
             STKFISREFNO = STKFISREFNO + 1
             oSTKFIS.STKFISREFNO = STKFISREFNO
             oSTKFIS.UploadToServer()
-            Dim TFNO As Long
-            TFNO = 0
+            Dim HARREFDEGER As Long
+            HARREFDEGER = 0
             ' Take the next line reference from HARREFNO. If no row exists the value starts at 1.
             ' The row is deleted and inserted again instead of updated, so it exists afterwards in
             ' either case.
             oCmd_SQL.CommandText = "SELECT HARREFDEGER FROM HARREFNO WHERE HARREFKONU=1 AND HARREFMODUL=1 "
             oREader_SQL = oCmd_SQL.ExecuteReader
             If oREader_SQL.Read Then
-                TFNO = CLng(oREader_SQL("HARREFDEGER"))
+                HARREFDEGER = CLng(oREader_SQL("HARREFDEGER"))
             End If
             oREader_SQL.Close()
-            TFNO = TFNO + 1
+            HARREFDEGER = HARREFDEGER + 1
             oCmd_SQL.CommandText = "DELETE FROM HARREFNO WHERE HARREFKONU=1 AND HARREFMODUL=1 "
             oCmd_SQL.ExecuteNonQuery()
-            oCmd_SQL.CommandText = "INSERT INTO HARREFNO (HARREFMODUL,HARREFKONU,HARREFDEGER) VALUES(1,1," & TFNO & ")"
+            oCmd_SQL.CommandText = "INSERT INTO HARREFNO (HARREFMODUL,HARREFKONU,HARREFDEGER) VALUES(1,1," & HARREFDEGER & ")"
             oCmd_SQL.ExecuteNonQuery()
             oCmd_SQLCE2 = New SqlCeCommand
             oCmd_SQLCE2.Connection = dbConnCE
