@@ -249,20 +249,20 @@ Partial Module modZendaria
         Dim s_mYAOF As Double
 
         Dim bKayit As Boolean
-        Dim Uret_Ithal, Musteri_Satis, giris_cikis, Stok_Mst As Boolean
+        Dim Iade, Musteri_Satis, giris_cikis, Stok_Mst As Boolean
         Dim kolondeger As String
         Dim oCmd_SQL As New SqlClient.SqlCommand
 
         Stok_Mst = False
         Musteri_Satis = False
         giris_cikis = False
-        Uret_Ithal = False
+        Iade = False
 
         Dim oIRSGENFISTIP As New clsIRSGENFISTIP(True)
         With oIRSGENFISTIP
             .IRSGENFTNO = FTNO
             .Select_Local()
-            If .IRSGENFTIADE = 1 Then Uret_Ithal = True
+            If .IRSGENFTIADE = 1 Then Iade = True
             If .IRSGENFTTIP = 1 Then giris_cikis = True 'Giris
             If .IRSGENFTSTK = 1 Then Stok_Mst = True
 
@@ -308,7 +308,7 @@ Partial Module modZendaria
                     mKalan5 = s_Kalan5 + mMiktar5
                 End If
             End If
-            If Uret_Ithal = False And giris_cikis = False And Stok_Mst = True Then
+            If Iade = False And giris_cikis = False And Stok_Mst = True Then
                 ' A stored lowest price of 0 counts as unset. With 0 stored and a price of 12.5 it
                 ' becomes 12.5; with 10 stored it stays 10.
                 If mFiyat < s_mESatisO Or s_mESatisO = 0 Then mESatisO = mFiyat Else mESatisO = s_mESatisO
@@ -317,7 +317,7 @@ Partial Module modZendaria
                 mEAlisSon = s_mEAlisSon
                 mYAOF = s_mYAOF
             Else
-                If Uret_Ithal = False And giris_cikis = True And Stok_Mst = True Then
+                If Iade = False And giris_cikis = True And Stok_Mst = True Then
                     If (mMiktar1 + s_Kalan1) = 0 Then
                         mYAOF = s_mYAOF
                     Else
@@ -335,7 +335,7 @@ Partial Module modZendaria
                 Else
                     ' When IADE is set, every price is carried over unchanged and only the
                     ' balances move.
-                    If Uret_Ithal = True And Stok_Mst = True Then
+                    If Iade = True And Stok_Mst = True Then
                         mYAOF = s_mYAOF
                         mEAlisO = s_mEAlisO
                         mEAlisSon = s_mEAlisSon
@@ -387,7 +387,7 @@ HataVar:
         Dim s_mESatisSon As Double
         Dim s_mYAOF As Double
         Dim bKayit As Boolean
-        Dim Uret_Ithal, Musteri_Satis, giris_cikis, Stok_Mst, Cari_Mst As Boolean
+        Dim Iade, Musteri_Satis, giris_cikis, Stok_Mst, Cari_Mst As Boolean
         Dim kolondeger As String
         Dim oCmd_SQL As New SqlClient.SqlCommand
         Dim oCmd_SQL2 As New SqlClient.SqlCommand
@@ -395,13 +395,13 @@ HataVar:
         Cari_Mst = False
         Musteri_Satis = False
         giris_cikis = False
-        Uret_Ithal = False
+        Iade = False
 
         Dim oFATGENFISTIP As New clsFATGENFISTIP(True)
         With oFATGENFISTIP
             .FATGENFTNO = FTNO
             .Select_Local()
-            If .FATGENFTIADE = 1 Then Uret_Ithal = True
+            If .FATGENFTIADE = 1 Then Iade = True
             If .FATGENFTTIP = 1 Then giris_cikis = True 'Giris
             If .FATGENFTSTK = 1 Then Stok_Mst = True
             If .FATGENFTCAR = 1 Then Cari_Mst = True
@@ -434,14 +434,14 @@ HataVar:
                     mKalan = s_Kalan + mMiktar
                 End If
             End If
-            If Uret_Ithal = False And giris_cikis = False And Stok_Mst = True Then
+            If Iade = False And giris_cikis = False And Stok_Mst = True Then
                 If mFiyat < s_mESatisO Or s_mESatisO = 0 Then mESatisO = mFiyat Else mESatisO = s_mESatisO
                 If mFiyat > s_mESatisSon Then mESatisSon = mFiyat Else mESatisSon = s_mESatisSon
                 mEAlisO = s_mEAlisO
                 mEAlisSon = s_mEAlisSon
                 mYAOF = s_mYAOF
             Else
-                If Uret_Ithal = False And giris_cikis = True And Stok_Mst = True Then
+                If Iade = False And giris_cikis = True And Stok_Mst = True Then
                     If (mMiktar + s_Kalan) = 0 Then
                         mYAOF = s_mYAOF
                     Else
@@ -454,7 +454,7 @@ HataVar:
                     mESatisO = s_mESatisO
                     mESatisSon = s_mESatisSon
                 Else
-                    If Uret_Ithal = True And Stok_Mst = True Then
+                    If Iade = True And Stok_Mst = True Then
                         mYAOF = s_mYAOF
                         mEAlisO = s_mEAlisO
                         mEAlisSon = s_mEAlisSon
