@@ -28,16 +28,16 @@ Partial Module modZendaria
 
         ' nFirstLoop allows at most two passes of the loop below.
         Dim nFirstLoop As Boolean
-        Dim nBorcYap As Boolean
-        Dim nAdetYap As Boolean
-        Dim nMiktarYap As Boolean
+        Dim nIade As Boolean
+        Dim nGiris As Boolean
+        Dim nCari As Boolean
         Dim nStoktanGelen As Boolean
 
         nFirstLoop = False
-        nBorcYap = False
-        nAdetYap = False
+        nIade = False
+        nGiris = False
         nStoktanGelen = False
-        nMiktarYap = False
+        nCari = False
 
         Dim rdrStkMiz As SqlDataReader
         Dim alStkMiz As New ArrayList
@@ -59,16 +59,16 @@ Partial Module modZendaria
         ' Each flag is set only when its field equals exactly 1. Any other value counts as off.
         With objFatGenFtip
             If .FATGENFTIADE = 1 Then
-                nBorcYap = True
+                nIade = True
             End If
             If .FATGENFTTIP = 1 Then
-                nAdetYap = True
+                nGiris = True
             End If
             If .FATGENFTSTK = 1 Then
                 nStoktanGelen = True
             End If
             If .FATGENFTCAR = 1 Then
-                nMiktarYap = True
+                nCari = True
             End If
         End With
 
@@ -101,7 +101,7 @@ Partial Module modZendaria
         cmdStkMizDegerInsertAdet.Parameters.AddWithValue("@STKKOD", If(sStkKod, ""))
         cmdStkMizDegerInsertAdet.Parameters.AddWithValue("@STKDEPO", If(sDepo, ""))
         Do While True
-            If (nBorcYap = False) And (nStoktanGelen = True) Then
+            If (nIade = False) And (nStoktanGelen = True) Then
 
                 ' Year and month come from Now at save time, not from a date on the invoice. Types
                 ' below 10 form one group and types above 10 the other. FATGENFTIADE = 1 chooses
@@ -110,7 +110,7 @@ Partial Module modZendaria
                " AND STKYIL = " & mTarih.Year() & " AND STKAY = " & mTarih.Month() & " AND STKDEPO = @STKDEPO AND STKRAKTIP < 10 "
             Else
 
-                If (nBorcYap = True) And (nStoktanGelen = True) Then
+                If (nIade = True) And (nStoktanGelen = True) Then
 
                     cmdStkMizDegerSelect.CommandText = "SELECT * FROM STKMIZDEGER WHERE STKKOD = @STKKOD" & _
                    " AND STKYIL = " & mTarih.Year() & " AND STKAY = " & mTarih.Month() & " AND STKDEPO = @STKDEPO AND STKRAKTIP > 10 "
@@ -159,7 +159,7 @@ Partial Module modZendaria
                     ' the quantity, and types 8 and 18 count one per call. Example: STKALACAK
                     ' 120.50 plus an amount of 35.256 gives 155.76, and a quantity of 2.5 added to
                     ' 10 gives 12.5.
-                    If (nAdetYap = False) And (nStoktanGelen = True) Then
+                    If (nGiris = False) And (nStoktanGelen = True) Then
                         If raktip = 6 Then
                             alacak = Math.Round(alacak + mToplamTutar, 2)
                         Else
@@ -185,7 +185,7 @@ Partial Module modZendaria
                             End If
                         End If
                     Else
-                        If (nAdetYap = True) And (nStoktanGelen = True) Then
+                        If (nGiris = True) And (nStoktanGelen = True) Then
                             If raktip = 6 Then
                                 borc = Math.Round(borc + mToplamTutar, 2)
                             Else
@@ -273,9 +273,9 @@ Partial Module modZendaria
                 ' When FATGENFTIADE = 1, the first pass handles the STKRAKTIP > 10 rows. This
                 ' jumps to the end of the loop body, so a second pass repeats the same work for
                 ' the STKRAKTIP < 10 rows. nFirstLoop limits the loop to two passes.
-                If (nBorcYap = True) And (nFirstLoop = False) Then
+                If (nIade = True) And (nFirstLoop = False) Then
                     nFirstLoop = True
-                    nBorcYap = False
+                    nIade = False
                     ' The list is emptied so the second pass does not write the first pass's rows
                     ' again.
                     alStkMiz = New ArrayList
@@ -286,7 +286,7 @@ Partial Module modZendaria
             Else
                 ' Inserts run only when the pass found no rows at all for this item, warehouse and
                 ' month. If any row of the group already exists, missing types are not added here.
-                If (nAdetYap = False) And (nBorcYap = False) And (nStoktanGelen = True) Then
+                If (nGiris = False) And (nIade = False) And (nStoktanGelen = True) Then
 
                     ' This is the credit-side insert for the lower group. Type 6 gets the invoice
                     ' amount, type 1 the quantity and type 8 a count of 1, each with STKBORC 0.
@@ -331,7 +331,7 @@ Partial Module modZendaria
                 Else
                     ' This is the debit-side version of the same three rows: the amount, quantity
                     ' and 1 go to STKBORC, with STKALACAK 0.
-                    If (nAdetYap = True) And (nBorcYap = False) And (nStoktanGelen = True) Then
+                    If (nGiris = True) And (nIade = False) And (nStoktanGelen = True) Then
 
                         alacak = 0
                         borc = 0
@@ -371,7 +371,7 @@ Partial Module modZendaria
 
                     Else
                         ' This inserts the upper group on the debit side, as types 16, 11 and 18.
-                        If (nAdetYap = True) And (nBorcYap = True) And (nStoktanGelen = True) Then
+                        If (nGiris = True) And (nIade = True) And (nStoktanGelen = True) Then
                             alacak = 0
                             borc = 0
                             borc = mToplamTutar
@@ -411,7 +411,7 @@ Partial Module modZendaria
                             ' This inserts the upper group on the credit side. borc is not reset,
                             ' but it is still 0, because this branch only runs in the first pass
                             ' and that pass read no rows.
-                            If (nAdetYap = False) And (nBorcYap = True) And (nStoktanGelen = True) Then
+                            If (nGiris = False) And (nIade = True) And (nStoktanGelen = True) Then
                                 alacak = 0
                                 alacak = mToplamTutar
 
@@ -454,10 +454,10 @@ Partial Module modZendaria
 
             ' This is the same two-pass switch, reached through the insert path when the first
             ' pass found no rows.
-            If (nBorcYap = True) And (nFirstLoop = False) Then
+            If (nIade = True) And (nFirstLoop = False) Then
 
                 nFirstLoop = True
-                nBorcYap = False
+                nIade = False
                 alStkMiz = New ArrayList
                 GoTo FirstLoop
 
