@@ -25,13 +25,13 @@ Partial Module modZendaria
 
         Dim RakTip As Integer
         Dim bBorC As Boolean
-        Dim HarDepYap As Boolean
+        Dim bIade As Boolean
         Dim Ay As Integer
         Dim yy As Integer
         Dim B As Integer
         Dim TransMemberArray As ArrayList
         Dim mySTKMIZDEGER As New clsStkMiz
-        Dim SHP As New clsSTKGENFISTIP(True)
+        Dim oSTKGENFISTIP As New clsSTKGENFISTIP(True)
         Dim HarDep1 As Boolean
         Dim HarDep2 As Boolean
 
@@ -42,7 +42,7 @@ Partial Module modZendaria
         Dim borc As Double
         Dim alacak As Double
 
-        HarDepYap = False
+        bIade = False
         bBorC = False
 
         HarDep1 = False
@@ -54,13 +54,13 @@ Partial Module modZendaria
 
         ' The slip header must be loaded by number before the flags below are read. Each flag
         ' counts as set only when its column equals exactly 1; any other value leaves it off.
-        SHP.STKGENFTNO = FTNO
-        SHP.Select_Local()
+        oSTKGENFISTIP.STKGENFTNO = FTNO
+        oSTKGENFISTIP.Select_Local()
 
-        With SHP
+        With oSTKGENFISTIP
 
             If .STKGENFTIADE = 1 Then
-                HarDepYap = True
+                bIade = True
             End If
 
             If .STKGENFTTIP = 1 Then
@@ -91,7 +91,7 @@ SecincBas:
         ' Picks the range of STKRAKTIP rows for this pass. Below 10 is for normal slips, 11 to 19
         ' for returns and 101 to 109 for special slips. A special slip takes the 100 range even
         ' when the return flag is also set.
-        If HarDepYap = False And ozf = False Then
+        If bIade = False And ozf = False Then
 
             ' Year and month are joined into the SQL as integers. Item code and warehouse go in as
             ' parameters, which StkMizParametre sets below.
@@ -99,7 +99,7 @@ SecincBas:
 
         Else
 
-            If HarDepYap = True And ozf = False Then
+            If bIade = True And ozf = False Then
 
                 cmd.CommandText = "SELECT * FROM STKMIZDEGER WHERE STKKOD = @STKKOD AND STKYIL = " & myDate.Year & " AND STKAY = " & myDate.Month & " AND STKDEPO = @STKDEPO AND STKRAKTIP > 10 AND STKRAKTIP < 20"
 
@@ -388,10 +388,10 @@ SecincBas:
                 ' to the normal range (types below 10) of the same warehouse. A return therefore
                 ' lands in both ranges. When a return is also a transfer, the transfer branch
                 ' above takes the single second pass instead.
-                If HarDepYap = True And HarDep2 = False And ozf = False Then
+                If bIade = True And HarDep2 = False And ozf = False Then
 
                     HarDep2 = True
-                    HarDepYap = False
+                    bIade = False
 
                     TransMemberArray = New ArrayList
 
@@ -406,7 +406,7 @@ SecincBas:
             ' Rows are created only when the lookup found none in this pass's range. If just some
             ' of the three counters exist, the missing ones are not added here. Each insert zeroes
             ' both sides, then fills only the side chosen by the flags.
-            If HarDepYap = False And bBorC = False And ozf = False Then
+            If bIade = False And bBorC = False And ozf = False Then
 
                 ' Example: a credit slip of 250.50 for 3 units creates (6, 0, 250.50), (1, 0, 3)
                 ' and (8, 0, 1) as (type, debit, credit).
@@ -440,7 +440,7 @@ SecincBas:
 
                 ' A return with no existing rows creates the return-range counters 16, 11 and 18.
                 ' The second pass below then handles the normal range.
-                If HarDepYap = True And bBorC = False And ozf = False Then
+                If bIade = True And bBorC = False And ozf = False Then
 
                     mTutarAlacak = 0
                     mMiktarBorc = 0
@@ -472,7 +472,7 @@ SecincBas:
 
                     ' Debit side: the same three counters, with the values in STKBORC and 0 in
                     ' STKALACAK.
-                    If HarDepYap = False And bBorC = True And ozf = False Then
+                    If bIade = False And bBorC = True And ozf = False Then
 
                         mTutarAlacak = 0
                         mMiktarBorc = 0
@@ -502,7 +502,7 @@ SecincBas:
 
                     Else
 
-                        If HarDepYap = True And bBorC = True And ozf = False Then
+                        If bIade = True And bBorC = True And ozf = False Then
 
                             mTutarAlacak = 0
                             mMiktarBorc = 0
@@ -654,10 +654,10 @@ SecincBas:
 
         Else
 
-            If HarDepYap = True And HarDep2 = False And ozf = False Then
+            If bIade = True And HarDep2 = False And ozf = False Then
 
                 HarDep2 = True
-                HarDepYap = False
+                bIade = False
 
                 TransMemberArray = New ArrayList
 
