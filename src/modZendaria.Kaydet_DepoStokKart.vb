@@ -28,7 +28,7 @@ Partial Module modZendaria
         Dim mBorc As Double, mAlacak As Double
         Dim mAy As Integer, mYil As Integer, mRakTip As Integer
         Dim mIsltip As Integer
-        Dim yenikayit As Boolean, mIadefis As Boolean, mSatisfis As Boolean, stokFis As Boolean, CariFis As Boolean
+        Dim kayitVar As Boolean, mIadefis As Boolean, mGirisfis As Boolean, stokFis As Boolean, CariFis As Boolean
         Dim fatFta As clsFATGENFISTIP
         Dim TarihMiz As Date
         Dim ix As Integer
@@ -37,7 +37,7 @@ Partial Module modZendaria
         CariMizDegerArray = New ArrayList()
         CariMiz = New clsCarMiz()
         mIadefis = False
-        mSatisfis = False
+        mGirisfis = False
         stokFis = False
         CariFis = False
         fatFta = New clsFATGENFISTIP(True)
@@ -48,7 +48,7 @@ Partial Module modZendaria
                 mIadefis = True
             End If
             If .FATGENFTTIP = 1 Then
-                mSatisfis = True
+                mGirisfis = True
             End If
             If .FATGENFTSTK = 1 Then
                 stokFis = True
@@ -104,10 +104,10 @@ Partial Module modZendaria
                 mBorc = CariMiz.borc
                 mRakTip = CariMiz.raktip
 
-                ' The return flag does not change the side here. A fiche with mSatisfis False goes
-                ' to CARBORC and one with mSatisfis True goes to CARALACAK, which matches what the
+                ' The return flag does not change the side here. A fiche with mGirisfis False goes
+                ' to CARBORC and one with mGirisfis True goes to CARALACAK, which matches what the
                 ' insert branch produces.
-                If mSatisfis = False And CariFis = True Then
+                If mGirisfis = False And CariFis = True Then
 
                     If mRakTip = 1 And mIsltip = 1 Then
                         ' Rounding to 2 decimals keeps binary noise out of the stored total, for
@@ -126,7 +126,7 @@ Partial Module modZendaria
                         mAlacak = mAlacak + 1
                     End If
 
-                ElseIf mSatisfis = True And CariFis = True Then
+                ElseIf mGirisfis = True And CariFis = True Then
 
                     If mRakTip = 1 And mIsltip = 1 Then
                         mAlacak = System.Math.Round(mAlacak + mGenelToplam, 2)
@@ -145,19 +145,19 @@ Partial Module modZendaria
                 uCmd1.Connection = dbConn
 
                 If mRakTip = 1 And mIsltip = 1 Then
-                    yenikayit = True
+                    kayitVar = True
                     uCmd1.CommandText = "UPDATE CARMIZDEGER SET CARBORC = " & CommaToPoint(mBorc) & ", CARALACAK = " & CommaToPoint(mAlacak) & " WHERE CARYIL = " & mYil & " AND CARAY = " & mAy & " AND CARRAKTIP = 1 AND CARISLTIP = 1 AND CARKOD = @CARKOD"
                 ElseIf mRakTip = 3 And mIsltip = 1 Then
                     uCmd1.CommandText = "UPDATE CARMIZDEGER SET CARBORC = " & CommaToPoint(mBorc) & ", CARALACAK = " & CommaToPoint(mAlacak) & " WHERE CARYIL = " & mYil & " AND CARAY = " & mAy & " AND CARRAKTIP = 3 AND CARISLTIP = 1 AND CARKOD = @CARKOD"
-                    yenikayit = True
+                    kayitVar = True
                 End If
 
                 If mRakTip = 1 And mIsltip = 2 Then
-                    yenikayit = True
+                    kayitVar = True
                     uCmd1.CommandText = "UPDATE CARMIZDEGER SET CARBORC = " & CommaToPoint(mBorc) & ", CARALACAK = " & CommaToPoint(mAlacak) & " WHERE CARYIL = " & mYil & " AND CARAY = " & mAy & " AND CARRAKTIP = 1 AND CARISLTIP = 2 AND CARKOD = @CARKOD"
                 ElseIf mRakTip = 3 And mIsltip = 2 Then
                     uCmd1.CommandText = "UPDATE CARMIZDEGER SET CARBORC = " & CommaToPoint(mBorc) & ", CARALACAK = " & CommaToPoint(mAlacak) & " WHERE CARYIL = " & mYil & " AND CARAY = " & mAy & " AND CARRAKTIP = 3 AND CARISLTIP = 2 AND CARKOD = @CARKOD"
-                    yenikayit = True
+                    kayitVar = True
                 End If
                 uCmd1.ExecuteNonQuery()
             Next
@@ -166,16 +166,16 @@ Partial Module modZendaria
             ' update path above.
             mAlacak = 0
             mBorc = 0
-            If mSatisfis = False And mIadefis = False And CariFis = True Then
+            If mGirisfis = False And mIadefis = False And CariFis = True Then
                 mBorc = mGenelToplam
 
-            ElseIf mSatisfis = True And mIadefis = True And CariFis = True Then
+            ElseIf mGirisfis = True And mIadefis = True And CariFis = True Then
                 mAlacak = mGenelToplam
 
-            ElseIf mSatisfis = True And mIadefis = False And CariFis = True Then
+            ElseIf mGirisfis = True And mIadefis = False And CariFis = True Then
                 mAlacak = mGenelToplam
 
-            ElseIf mSatisfis = False And mIadefis = True And CariFis = True Then
+            ElseIf mGirisfis = False And mIadefis = True And CariFis = True Then
                 mBorc = mGenelToplam
 
             End If
@@ -189,13 +189,13 @@ Partial Module modZendaria
             mAlacak = 0
             mBorc = 0
 
-            If mSatisfis = False And mIadefis = False And CariFis = True Then
+            If mGirisfis = False And mIadefis = False And CariFis = True Then
                 mBorc = 1
-            ElseIf mSatisfis = True And mIadefis = True And CariFis = True Then
+            ElseIf mGirisfis = True And mIadefis = True And CariFis = True Then
                 mAlacak = 1
-            ElseIf mSatisfis = True And mIadefis = False And CariFis = True Then
+            ElseIf mGirisfis = True And mIadefis = False And CariFis = True Then
                 mAlacak = 1
-            ElseIf mSatisfis = False And mIadefis = True And CariFis = True Then
+            ElseIf mGirisfis = False And mIadefis = True And CariFis = True Then
                 mBorc = 1
             End If
 
@@ -228,13 +228,13 @@ hata_Renamed:
         Dim i1Cmd2 As New SqlCommand
 
         Dim mDepMiktar As Double, mDepFiyat As Double, mYeniDepMiktar As Double, mYeniDepFiyat As Double
-        Dim yenikayit As Boolean, mIadefis As Boolean, mSatisfis As Boolean, stokFis As Boolean, CariFis As Boolean
+        Dim kayitVar As Boolean, mIadefis As Boolean, mGirisfis As Boolean, stokFis As Boolean, CariFis As Boolean
         Dim fatFta As clsFATGENFISTIP
         Dim dr As SqlClient.SqlDataReader
 
-        yenikayit = False
+        kayitVar = False
         mIadefis = False
-        mSatisfis = False
+        mGirisfis = False
         stokFis = False
         CariFis = False
         fatFta = New clsFATGENFISTIP(True)
@@ -245,7 +245,7 @@ hata_Renamed:
                 mIadefis = True
             End If
             If .FATGENFTTIP = 1 Then
-                mSatisfis = True
+                mGirisfis = True
             End If
             If .FATGENFTSTK = 1 Then
                 stokFis = True
@@ -262,23 +262,23 @@ hata_Renamed:
         i1Cmd1.Parameters.AddWithValue("@STKKOD", If(sStkKod, ""))
         i1Cmd1.Parameters.AddWithValue("@DEPOKOD", If(sDepoKod, ""))
         dr = i1Cmd1.ExecuteReader()
-        ' yenikayit becomes True only when a card for this stock and warehouse already exists. If
+        ' kayitVar becomes True only when a card for this stock and warehouse already exists. If
         ' several rows match, the last one read wins.
         While dr.Read
             mDepFiyat = dr("DEPSTKYAOFIYAT")
             mDepMiktar = dr("DEPSTKBAKIYE")
-            yenikayit = True
+            kayitVar = True
         End While
         dr.Close()
 
-        If yenikayit = True Then
-            ' With mSatisfis False the quantity leaves the warehouse and the average cost stays as
+        If kayitVar = True Then
+            ' With mGirisfis False the quantity leaves the warehouse and the average cost stays as
             ' it was. The balance may go negative.
-            If mSatisfis = False And stokFis = True Then
+            If mGirisfis = False And stokFis = True Then
                 mYeniDepMiktar = mDepMiktar - mStkMiktar
                 mYeniDepFiyat = mDepFiyat
 
-            ElseIf mSatisfis = True And mIadefis = False And stokFis = True Then
+            ElseIf mGirisfis = True And mIadefis = False And stokFis = True Then
                 ' This guard prevents division by zero when the incoming quantity exactly cancels
                 ' a negative balance, for example a balance of -5 plus 5 incoming keeps the old
                 ' cost.
@@ -293,7 +293,7 @@ hata_Renamed:
                 mYeniDepFiyat = System.Math.Round(mYeniDepFiyat, 4)
                 mYeniDepMiktar = mDepMiktar + mStkMiktar
 
-            ElseIf mSatisfis = True And mIadefis = True And stokFis = True Then
+            ElseIf mGirisfis = True And mIadefis = True And stokFis = True Then
                 mYeniDepMiktar = mDepMiktar + mStkMiktar
                 mYeniDepFiyat = mDepFiyat
             End If
@@ -307,16 +307,16 @@ hata_Renamed:
         Else
             ' A new card starts from zero. Outgoing lines create a negative balance, returns get
             ' cost 0, and only non-return incoming lines take the line price as cost.
-            If mSatisfis = False And stokFis = True Then
+            If mGirisfis = False And stokFis = True Then
                 mYeniDepMiktar = -mStkMiktar
                 mYeniDepFiyat = 0
 
-            ElseIf mSatisfis = True And mIadefis = True And stokFis = True Then
+            ElseIf mGirisfis = True And mIadefis = True And stokFis = True Then
                 mYeniDepMiktar = mStkMiktar
                 mYeniDepFiyat = 0
 
 
-            ElseIf mSatisfis = True And mIadefis = False And stokFis = True Then
+            ElseIf mGirisfis = True And mIadefis = False And stokFis = True Then
                 mYeniDepMiktar = mStkMiktar
                 mYeniDepFiyat = mStkFiyat
 
@@ -351,24 +351,24 @@ hata_Renamed:
         Dim mDepMiktar As Double, mDepFiyat As Double, mYeniDepMiktar As Double, mYeniDepFiyat As Double
         Dim mDepMiktar1 As Double, mDepMiktar2 As Double, mDepMiktar3 As Double, mDepMiktar4 As Double
         Dim mYeniDepMiktar1 As Double, mYeniDepMiktar2 As Double, mYeniDepMiktar3 As Double, mYeniDepMiktar4 As Double
-        Dim yenikayit As Boolean, mIadeFlag As Boolean, mSatisFlag As Boolean, stokFlag As Boolean
-        Dim fatFta As clsIRSGENFISTIP
+        Dim kayitVar As Boolean, mIadeFlag As Boolean, mGirisFlag As Boolean, stokFlag As Boolean
+        Dim irsFta As clsIRSGENFISTIP
         Dim dr As SqlClient.SqlDataReader
 
 
-        yenikayit = False
+        kayitVar = False
         mIadeFlag = False
-        mSatisFlag = False
+        mGirisFlag = False
         stokFlag = False
-        fatFta = New clsIRSGENFISTIP(True)
-        fatFta.IRSGENFTNO = FTNO
-        fatFta.Select_Local()
-        With fatFta
+        irsFta = New clsIRSGENFISTIP(True)
+        irsFta.IRSGENFTNO = FTNO
+        irsFta.Select_Local()
+        With irsFta
             If .IRSGENFTIADE = 1 Then
                 mIadeFlag = True
             End If
             If .IRSGENFTTIP = 1 Then
-                mSatisFlag = True
+                mGirisFlag = True
             End If
             If .IRSGENFTSTK = 1 Then
                 stokFlag = True
@@ -396,21 +396,21 @@ hata_Renamed:
             mDepMiktar2 = CDbl(dr("DEPSTKBAKIYE3"))
             mDepMiktar3 = CDbl(dr("DEPSTKBAKIYE4"))
             mDepMiktar4 = CDbl(dr("DEPSTKBAKIYE5"))
-            yenikayit = True
+            kayitVar = True
         End While
 
         dr.Close()
 
-        If yenikayit = True Then
+        If kayitVar = True Then
 
-            If mSatisFlag = False And stokFlag = True Then
+            If mGirisFlag = False And stokFlag = True Then
                 mYeniDepMiktar = mDepMiktar - mStkMiktar1
                 mYeniDepMiktar1 = mDepMiktar1 - mStkMiktar2
                 mYeniDepMiktar2 = mDepMiktar2 - mStkMiktar3
                 mYeniDepMiktar3 = mDepMiktar3 - mStkMiktar4
                 mYeniDepMiktar4 = mDepMiktar4 - mStkMiktar5
                 mYeniDepFiyat = mDepFiyat
-            ElseIf mSatisFlag = True And mIadeFlag = False And stokFlag = True Then
+            ElseIf mGirisFlag = True And mIadeFlag = False And stokFlag = True Then
                 ' The weighted average uses the main balance only. For example, 4 held at 10.00
                 ' plus 6 incoming at 15.00 gives (40 + 90) / 10 = 13.
                 If mStkMiktar1 + mDepMiktar <> 0 Then
@@ -425,7 +425,7 @@ hata_Renamed:
                 mYeniDepMiktar3 = mDepMiktar3 + mStkMiktar4
                 mYeniDepMiktar4 = mDepMiktar4 + mStkMiktar5
 
-            ElseIf mSatisFlag = True And mIadeFlag = True And stokFlag = True Then
+            ElseIf mGirisFlag = True And mIadeFlag = True And stokFlag = True Then
                 mYeniDepMiktar = mDepMiktar + mStkMiktar1
                 mYeniDepMiktar1 = mDepMiktar1 + mStkMiktar2
                 mYeniDepMiktar2 = mDepMiktar2 + mStkMiktar3
@@ -437,21 +437,21 @@ hata_Renamed:
             i1Cmd1.CommandText = "UPDATE DEPSTKKART SET DEPSTKBAKIYE = " & CommaToPoint(mYeniDepMiktar) & ",DEPSTKBAKIYE2 = " & CommaToPoint(mYeniDepMiktar1) & ",DEPSTKBAKIYE3 = " & CommaToPoint(mYeniDepMiktar2) & ",DEPSTKBAKIYE4 = " & CommaToPoint(mYeniDepMiktar3) & ",DEPSTKBAKIYE5 = " & CommaToPoint(mYeniDepMiktar4) & ",DEPSTKYAOFIYAT = " & CommaToPoint(mYeniDepFiyat) & " WHERE DEPSTKSTKKOD = @STKKOD AND DEPSTKDEPOKOD = @DEPOKOD "
             i1Cmd1.ExecuteNonQuery()
         Else
-            If mSatisFlag = False And stokFlag = True Then
+            If mGirisFlag = False And stokFlag = True Then
                 mYeniDepMiktar = -mStkMiktar1
                 mYeniDepMiktar1 = -mStkMiktar2
                 mYeniDepMiktar2 = -mStkMiktar3
                 mYeniDepMiktar3 = -mStkMiktar4
                 mYeniDepMiktar4 = -mStkMiktar5
                 mYeniDepFiyat = 0
-            ElseIf mSatisFlag = True And mIadeFlag = True And stokFlag = True Then
+            ElseIf mGirisFlag = True And mIadeFlag = True And stokFlag = True Then
                 mYeniDepMiktar = mStkMiktar1
                 mYeniDepMiktar1 = mStkMiktar2
                 mYeniDepMiktar2 = mStkMiktar3
                 mYeniDepMiktar3 = mStkMiktar4
                 mYeniDepMiktar4 = mStkMiktar5
                 mYeniDepFiyat = 0
-            ElseIf mSatisFlag = True And mIadeFlag = False And stokFlag = True Then
+            ElseIf mGirisFlag = True And mIadeFlag = False And stokFlag = True Then
                 mYeniDepMiktar = mStkMiktar1
                 mYeniDepMiktar1 = mStkMiktar2
                 mYeniDepMiktar2 = mStkMiktar3
@@ -472,7 +472,7 @@ hata_Renamed:
 
     ''' <summary>
     ''' Applies one stock slip line. For a transfer the body runs twice: first for sDepoKod, then
-    ''' for sDepoKod2 with mSatisFlag inverted, so one warehouse loses the quantity and the other
+    ''' for sDepoKod2 with mGirisFlag inverted, so one warehouse loses the quantity and the other
     ''' gains it.
     ''' </summary>
     Private Function Kaydet_DepoStokKart_Stokfis(ByVal FTNO As Long, ByVal mStkMiktar As Double, ByVal mStkFiyat As Double, ByVal sStkKod As String, ByVal sDepoKod As String, ByVal sDepoKod2 As String) As Object
@@ -483,26 +483,26 @@ hata_Renamed:
         Dim uCmd1 As New SqlCommand
 
         Dim mDepMiktar As Double, mDepFiyat As Double, mYeniDepMiktar As Double, mYeniDepFiyat As Double, mOzelBakiye As Double, mYeniOzelBakiye As Double
-        Dim yenikayit As Boolean, mIadeFlag As Boolean, mSatisFlag As Boolean, firstrun As Boolean, TransferFlag As Boolean, OzelFisFlag As Boolean
-        Dim fatFta As clsSTKGENFISTIP
+        Dim kayitVar As Boolean, mIadeFlag As Boolean, mGirisFlag As Boolean, firstrun As Boolean, TransferFlag As Boolean, OzelFisFlag As Boolean
+        Dim stkFta As clsSTKGENFISTIP
         Dim dr As SqlClient.SqlDataReader
 
         ' firstrun limits a transfer to exactly one extra pass.
         firstrun = True
-        yenikayit = False
+        kayitVar = False
         mIadeFlag = False
-        mSatisFlag = False
+        mGirisFlag = False
         TransferFlag = False
         OzelFisFlag = False
-        fatFta = New clsSTKGENFISTIP(True)
-        fatFta.STKGENFTNO = FTNO
-        fatFta.Select_Local()
-        With fatFta
+        stkFta = New clsSTKGENFISTIP(True)
+        stkFta.STKGENFTNO = FTNO
+        stkFta.Select_Local()
+        With stkFta
             If .STKGENFTIADE = 1 Then
                 mIadeFlag = True
             End If
             If .STKGENFTTIP = 1 Then
-                mSatisFlag = True
+                mGirisFlag = True
             End If
             If .STKGENFTDEPO = 1 Then
                 TransferFlag = True
@@ -513,7 +513,7 @@ hata_Renamed:
         End With
 
 ForEvery_sDepoKod:
-        yenikayit = False
+        kayitVar = False
         mYeniOzelBakiye = 0
         iCmd1.Connection = dbConn
         iCmd1.CommandText = "SELECT DEPSTKBAKIYE,DEPSTKSTKKOD,DEPSTKDEPOKOD,DEPSTKYAOFIYAT,DEPSTKOZELBAKIYE FROM DEPSTKKART WHERE DEPSTKSTKKOD = @STKKOD AND DEPSTKDEPOKOD = @DEPOKOD"
@@ -527,7 +527,7 @@ ForEvery_sDepoKod:
             mDepFiyat = CDbl(dr("DEPSTKYAOFIYAT"))
             mDepMiktar = CDbl(dr("DEPSTKBAKIYE"))
             mOzelBakiye = CDbl(dr("DEPSTKOZELBAKIYE"))
-            yenikayit = True
+            kayitVar = True
         End While
         dr.Close()
 
@@ -535,14 +535,14 @@ ForEvery_sDepoKod:
         uCmd1.Parameters.AddWithValue("@STKKOD", If(sStkKod, ""))
         uCmd1.Parameters.AddWithValue("@DEPOKOD", If(sDepoKod, ""))
 
-        If yenikayit = True Then
+        If kayitVar = True Then
 
             ' The special balance is carried over unchanged unless this is a special slip.
             mYeniOzelBakiye = mOzelBakiye
-            If mSatisFlag = False And OzelFisFlag = False Then
+            If mGirisFlag = False And OzelFisFlag = False Then
                 mYeniDepMiktar = mDepMiktar - mStkMiktar
                 mYeniDepFiyat = mDepFiyat
-            ElseIf mSatisFlag = True And OzelFisFlag = False Then
+            ElseIf mGirisFlag = True And OzelFisFlag = False Then
                 ' Without this guard the average would divide by zero when the incoming quantity
                 ' cancels the balance.
                 If mStkMiktar + mDepMiktar <> 0 Then
@@ -553,7 +553,7 @@ ForEvery_sDepoKod:
                 mYeniDepFiyat = System.Math.Round(mYeniDepFiyat, 4)
                 mYeniDepMiktar = mDepMiktar + mStkMiktar
             ElseIf OzelFisFlag = True Then
-                If mSatisFlag = True Then
+                If mGirisFlag = True Then
 
                     mYeniOzelBakiye = mOzelBakiye + mStkMiktar
                 Else
@@ -569,20 +569,20 @@ ForEvery_sDepoKod:
             uCmd1.ExecuteNonQuery()
 
         Else
-            If mSatisFlag = False And OzelFisFlag = False Then
+            If mGirisFlag = False And OzelFisFlag = False Then
                 mYeniDepMiktar = -mStkMiktar
                 mYeniDepFiyat = 0
 
-            ElseIf mSatisFlag = True And TransferFlag = False And OzelFisFlag = False Then
+            ElseIf mGirisFlag = True And TransferFlag = False And OzelFisFlag = False Then
                 mYeniDepMiktar = mStkMiktar
                 mYeniDepFiyat = mStkFiyat
 
-            ElseIf mSatisFlag = True And TransferFlag = True And OzelFisFlag = False Then
+            ElseIf mGirisFlag = True And TransferFlag = True And OzelFisFlag = False Then
                 mYeniDepMiktar = mStkMiktar
                 mYeniDepFiyat = mStkFiyat
 
             ElseIf OzelFisFlag = True Then
-                If mSatisFlag = True Then
+                If mGirisFlag = True Then
                     mYeniOzelBakiye = mStkMiktar
                 Else
                     mYeniOzelBakiye = -mStkMiktar
@@ -598,7 +598,7 @@ ForEvery_sDepoKod:
         If TransferFlag = True AndAlso firstrun = True Then
             firstrun = False
             sDepoKod = sDepoKod2
-            mSatisFlag = Not mSatisFlag
+            mGirisFlag = Not mGirisFlag
             ' Jumps back to repeat the whole read-and-write sequence for the second warehouse.
             GoTo ForEvery_sDepoKod
         End If
