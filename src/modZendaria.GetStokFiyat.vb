@@ -27,27 +27,27 @@ Partial Module modZendaria
         Dim mYOAFIYAT As Double
         Dim mOBAKIYE As Double
         Dim BulunduMu As Boolean
-        Dim DevirFisiMi As Boolean
-        Dim IcF As Boolean
-        Dim CiF As Boolean
+        Dim IadeFisiMi As Boolean
+        Dim GirisFisiMi As Boolean
+        Dim DepoFisiMi As Boolean
         Dim OzelFisMi As Boolean
         Dim cmdSeLocal As New SqlCommand
         Dim cmdUpdLocal As New SqlCommand
         ' The slip type flags default to False, so a slip type with no row reads as an outgoing,
         ' non-transfer, non-special slip.
         BulunduMu = False
-        DevirFisiMi = False
-        IcF = False
-        CiF = False
+        IadeFisiMi = False
+        GirisFisiMi = False
+        DepoFisiMi = False
         OzelFisMi = False
 
         Dim cSTKGENFISTIP As New clsSTKGENFISTIP(True)
         cSTKGENFISTIP.STKGENFTNO = FTNO
         cSTKGENFISTIP.Select_Local()
         With cSTKGENFISTIP
-            If .STKGENFTIADE = 1 Then DevirFisiMi = True
-            If .STKGENFTTIP = 1 Then IcF = True
-            If .STKGENFTDEPO = 1 Then CiF = True
+            If .STKGENFTIADE = 1 Then IadeFisiMi = True
+            If .STKGENFTTIP = 1 Then GirisFisiMi = True
+            If .STKGENFTDEPO = 1 Then DepoFisiMi = True
             If .STKGENFTOZELFIS = 1 Then OzelFisMi = True
         End With
 
@@ -77,18 +77,18 @@ Partial Module modZendaria
             ' STKOZELBAKIYE is written back unchanged unless the slip is special, because the
             ' update always sets that column.
             mYeniOBAKIYE = mOBAKIYE
-            ' When neither IcF, OzelFisMi nor CiF is set, the quantity is taken out of the
-            ' balance. When only IcF is set, it is added.
-            If IcF = False And OzelFisMi = False And CiF = False Then
+            ' When neither GirisFisiMi, OzelFisMi nor DepoFisiMi is set, the quantity is taken out
+            ' of the balance. When only GirisFisiMi is set, it is added.
+            If GirisFisiMi = False And OzelFisMi = False And DepoFisiMi = False Then
                 mBAKIYE = mEskiBAkiyeNEw - mMiktar
-            ElseIf IcF = True And OzelFisMi = False And CiF = False Then
+            ElseIf GirisFisiMi = True And OzelFisMi = False And DepoFisiMi = False Then
                 mBAKIYE = mEskiBAkiyeNEw + mMiktar
             End If
 
             ' A stored zero counts as "no price yet", so the first slip price replaces it. For
             ' example, stored 10 and 15 with a slip price of 12 keep 10 and 15, while a slip price
             ' of 18 makes the highest 18.
-            If IcF = False And OzelFisMi = False And CiF = False And DevirFisiMi = False Then
+            If GirisFisiMi = False And OzelFisMi = False And DepoFisiMi = False And IadeFisiMi = False Then
                 If mFiyat < mEUSFIYAT Or mEUSFIYAT = 0 Then
                     mSFiyat = mFiyat
                 Else
@@ -103,7 +103,7 @@ Partial Module modZendaria
                 mPAFIYAT = mEPAFIYAT
                 ' The average cost is kept as read, because outgoing slips never change it.
                 mYOAFIYAT = mYOAFIYAT
-            ElseIf IcF = True And OzelFisMi = False And CiF = False Then
+            ElseIf GirisFisiMi = True And OzelFisMi = False And DepoFisiMi = False Then
                 ' Guard for an incoming quantity that exactly cancels a negative balance. For
                 ' example, a balance of -5 plus 5 would divide by zero, so the old average is
                 ' kept.
@@ -117,9 +117,9 @@ Partial Module modZendaria
                 ' Stored with 4 decimals, so a repeating average such as 6.6666… is saved as
                 ' 6.6667.
                 mYOAFIYAT = Math.Round(mYOAFIYAT, 4)
-                ' When DevirFisiMi is set, the lowest and highest purchase prices are left as they
+                ' When IadeFisiMi is set, the lowest and highest purchase prices are left as they
                 ' were. Only the average takes the slip price.
-                If DevirFisiMi = False Then
+                If IadeFisiMi = False Then
                     If mFiyat < mEUAFIYAT Or mEUAFIYAT = 0 Then
                         mUAFIYAT = mFiyat
                     Else
@@ -136,7 +136,7 @@ Partial Module modZendaria
                 End If
                 mSFiyat = mEUSFIYAT
                 mAFiyat = mEPSFIYAT
-            ElseIf OzelFisMi = False And CiF = True Then
+            ElseIf OzelFisMi = False And DepoFisiMi = True Then
                 mBAKIYE = mEskiBAkiyeNEw
                 If (mFiyat < mEUSFIYAT) Or mEUSFIYAT = 0 Then
                     mSFiyat = mFiyat
@@ -162,7 +162,7 @@ Partial Module modZendaria
                     mPAFIYAT = mEPAFIYAT
                 End If
             ElseIf OzelFisMi = True Then
-                If IcF = True Then
+                If GirisFisiMi = True Then
                     mYeniOBAKIYE = mOBAKIYE + mMiktar
                 Else
                     mYeniOBAKIYE = mOBAKIYE - mMiktar
@@ -273,13 +273,13 @@ Err:
 
         Dim cmdSeLocal As New SqlClient.SqlCommand
         Dim cmdUpdLocal As New SqlClient.SqlCommand
-        Dim IcF As Boolean
-        Dim CiF As Boolean
+        Dim Iade As Boolean
+        Dim Giris As Boolean
         Dim StokHar As Boolean
         Dim CariHar As Boolean
 
-        IcF = False
-        CiF = False
+        Iade = False
+        Giris = False
         StokHar = False
         CariHar = False
 
@@ -287,8 +287,8 @@ Err:
         cFATGENFISTIP.FATGENFTNO = FTNO
         cFATGENFISTIP.Select_Local()
         With cFATGENFISTIP
-            If .FATGENFTIADE = 1 Then IcF = True
-            If .FATGENFTTIP = 1 Then CiF = True
+            If .FATGENFTIADE = 1 Then Iade = True
+            If .FATGENFTTIP = 1 Then Giris = True
             If .FATGENFTSTK = 1 Then StokHar = True
             If .FATGENFTCAR = 1 Then CariHar = True
         End With
@@ -306,11 +306,11 @@ Err:
         If rsSeLocal.Read Then
             mCARBORCTOP = rsSeLocal("CARBORCTOP")
             mCARALACAKTOP = rsSeLocal("CARALACAKTOP")
-            ' When CiF is not set, the amount is added to the debit total. When it is set, the
+            ' When Giris is not set, the amount is added to the debit total. When it is set, the
             ' amount goes to the credit total. The balance is always debit minus credit.
-            If CiF = False And CariHar = True Then
+            If Giris = False And CariHar = True Then
                 mCARBORCTOP = mCARBORCTOP + mCarHarTutar
-            ElseIf CiF = True And CariHar = True Then
+            ElseIf Giris = True And CariHar = True Then
                 mCARALACAKTOP = mCARALACAKTOP + mCarHarTutar
             End If
             mCARBAKIYE = mCARBORCTOP - mCARALACAKTOP
