@@ -31,8 +31,8 @@ Partial Module modZendaria
         Dim GirisFisiMi As Boolean
         Dim DepoFisiMi As Boolean
         Dim OzelFisMi As Boolean
-        Dim cmdSeLocal As New SqlCommand
-        Dim cmdUpdLocal As New SqlCommand
+        Dim cmdSelect As New SqlCommand
+        Dim cmdUpdate As New SqlCommand
         ' The slip type flags default to False, so a slip type with no row reads as an outgoing,
         ' non-transfer, non-special slip.
         BulunduMu = False
@@ -51,25 +51,25 @@ Partial Module modZendaria
             If .STKGENFTOZELFIS = 1 Then OzelFisMi = True
         End With
 
-        cmdSeLocal.Connection = dbConn
-        cmdSeLocal.CommandText = "SELECT STKBAKIYE,STKEUAFIYAT,STKEPAFIYAT,STKEUSFIYAT,STKEPSFIYAT,STKYAOFIYAT,STKOZELBAKIYE FROM STKKART " & _
+        cmdSelect.Connection = dbConn
+        cmdSelect.CommandText = "SELECT STKBAKIYE,STKEUAFIYAT,STKEPAFIYAT,STKEUSFIYAT,STKEPSFIYAT,STKYAOFIYAT,STKOZELBAKIYE FROM STKKART " & _
                              "WHERE STKKOD = @STKKOD"
         ' Nothing is sent as an empty string, so the parameter always carries a value.
-        cmdSeLocal.Parameters.Add(New SqlParameter("@STKKOD", If(sStokKod, "")))
-        Dim rsSeLocal As SqlDataReader
-        rsSeLocal = cmdSeLocal.ExecuteReader
+        cmdSelect.Parameters.Add(New SqlParameter("@STKKOD", If(sStokKod, "")))
+        Dim rsSelect As SqlDataReader
+        rsSelect = cmdSelect.ExecuteReader
         ' If several rows share the code, the last row read wins.
-        While rsSeLocal.Read
-            mEskiBAkiyeNEw = rsSeLocal("STKBAKIYE")
-            mEUSFIYAT = rsSeLocal("STKEUSFIYAT")
-            mEPSFIYAT = rsSeLocal("STKEPSFIYAT")
-            mEUAFIYAT = rsSeLocal("STKEUAFIYAT")
-            mEPAFIYAT = rsSeLocal("STKEPAFIYAT")
-            mYOAFIYAT = rsSeLocal("STKYAOFIYAT")
-            mOBAKIYE = rsSeLocal("STKOZELBAKIYE")
+        While rsSelect.Read
+            mEskiBAkiyeNEw = rsSelect("STKBAKIYE")
+            mEUSFIYAT = rsSelect("STKEUSFIYAT")
+            mEPSFIYAT = rsSelect("STKEPSFIYAT")
+            mEUAFIYAT = rsSelect("STKEUAFIYAT")
+            mEPAFIYAT = rsSelect("STKEPAFIYAT")
+            mYOAFIYAT = rsSelect("STKYAOFIYAT")
+            mOBAKIYE = rsSelect("STKOZELBAKIYE")
             BulunduMu = True
         End While
-        rsSeLocal.Close()
+        rsSelect.Close()
 
         If BulunduMu Then
             Dim mYeniOBAKIYE As Double
@@ -181,10 +181,10 @@ Partial Module modZendaria
                 mYOAFIYAT = mYOAFIYAT
             End If
 
-            cmdUpdLocal.Connection = dbConn
+            cmdUpdate.Connection = dbConn
             ' Numeric values go into the SQL as literals through CommaToPoint. Only the item code
             ' is a parameter.
-            cmdUpdLocal.CommandText = "UPDATE STKKART SET " & _
+            cmdUpdate.CommandText = "UPDATE STKKART SET " & _
                        "STKBAKIYE = " & CommaToPoint(mBAKIYE) & _
                        ", " & "STKEUAFIYAT = " & CommaToPoint(mUAFIYAT) & _
                        ", " & "STKEPAFIYAT = " & CommaToPoint(mPAFIYAT) & _
@@ -193,15 +193,15 @@ Partial Module modZendaria
                        ", " & "STKYAOFIYAT=" & CommaToPoint(mYOAFIYAT) & _
                        "," & "STKOZELBAKIYE = " & CommaToPoint(mYeniOBAKIYE) & _
                        " WHERE STKKOD = @STKKOD "
-            cmdUpdLocal.Parameters.Add(New SqlParameter("@STKKOD", If(sStokKod, "")))
-            cmdUpdLocal.ExecuteNonQuery()
+            cmdUpdate.Parameters.Add(New SqlParameter("@STKKOD", If(sStokKod, "")))
+            cmdUpdate.ExecuteNonQuery()
         End If
 
         ' Leaves before the handler, so a successful run shows no message.
         Exit Function
 Err:
         ' Errors are shown to the user and then swallowed, so the caller gets no sign of failure.
-        If Not rsSeLocal Is Nothing Then rsSeLocal.Close()
+        If Not rsSelect Is Nothing Then rsSelect.Close()
         MsgBox("Kaydet_StokKart_Stokfis: Hata:" & Err.Number & "-" & Err.Description)
         Exit Function
     End Function
@@ -218,45 +218,45 @@ Err:
         Dim mKasBORCTOP As Double
         Dim mKasBAKIYE As Double
 
-        Dim cmdSeLocal As New SqlCommand
-        Dim cmdUpdLocal As New SqlCommand
+        Dim cmdSelect As New SqlCommand
+        Dim cmdUpdate As New SqlCommand
 
-        cmdSeLocal.Connection = dbConn
-        Dim rsSeLocal As SqlDataReader
+        cmdSelect.Connection = dbConn
+        Dim rsSelect As SqlDataReader
 
-        cmdSeLocal.CommandText = "SELECT KASBAKIYE,KASALACAKTOP,KASBORCTOP FROM KASAKART " & _
+        cmdSelect.CommandText = "SELECT KASBAKIYE,KASALACAKTOP,KASBORCTOP FROM KASAKART " & _
                              "WHERE KASKOD = @KASKOD"
-        cmdSeLocal.Parameters.Add(New SqlParameter("@KASKOD", If(sKasaKod, "")))
-        rsSeLocal = cmdSeLocal.ExecuteReader
+        cmdSelect.Parameters.Add(New SqlParameter("@KASKOD", If(sKasaKod, "")))
+        rsSelect = cmdSelect.ExecuteReader
 
-        If rsSeLocal.Read Then
+        If rsSelect.Read Then
             If FTNO = FaturaFTNO.YurtIciSatisFaturasi Then
-                mKasBORCTOP = rsSeLocal("KASBORCTOP") + mCarHarTutar
-                mKasALACAKTOP = rsSeLocal("KASALACAKTOP")
+                mKasBORCTOP = rsSelect("KASBORCTOP") + mCarHarTutar
+                mKasALACAKTOP = rsSelect("KASALACAKTOP")
             ElseIf FTNO = FaturaFTNO.YurtIciSatisIadeFaturasi Then
-                mKasBORCTOP = rsSeLocal("KASBORCTOP")
-                mKasALACAKTOP = rsSeLocal("KASALACAKTOP") + mCarHarTutar
+                mKasBORCTOP = rsSelect("KASBORCTOP")
+                mKasALACAKTOP = rsSelect("KASALACAKTOP") + mCarHarTutar
             End If
 
             ' Balance is debit minus credit. For example, debit 500 and credit 200 give 300.
             mKasBAKIYE = mKasBORCTOP - mKasALACAKTOP
-            rsSeLocal.Close()
+            rsSelect.Close()
 
-            cmdUpdLocal.Connection = dbConn
-            cmdUpdLocal.CommandText = "UPDATE KASAKART SET " & _
+            cmdUpdate.Connection = dbConn
+            cmdUpdate.CommandText = "UPDATE KASAKART SET " & _
                        "KASBAKIYE = " & CommaToPoint(mKasBAKIYE) & _
                        ", " & "KASBORCTOP = " & CommaToPoint(mKasBORCTOP) & _
                        ", " & "KASALACAKTOP = " & CommaToPoint(mKasALACAKTOP) & _
                        ", " & "KASSONTAHTAR = GetDate() WHERE KASKOD = @KASKOD "
-            cmdUpdLocal.Parameters.Add(New SqlParameter("@KASKOD", If(sKasaKod, "")))
-            cmdUpdLocal.ExecuteNonQuery()
+            cmdUpdate.Parameters.Add(New SqlParameter("@KASKOD", If(sKasaKod, "")))
+            cmdUpdate.ExecuteNonQuery()
         End If
-        rsSeLocal.Close()
+        rsSelect.Close()
         Exit Function
 Err:
         ' The reader may still be open when the error is raised, so it is closed here before the
         ' message.
-        If Not rsSeLocal Is Nothing Then rsSeLocal.Close()
+        If Not rsSelect Is Nothing Then rsSelect.Close()
         MsgBox("Kaydet_KasaKart_Fatura: Hata:" & Err.Number & "-" & Err.Description)
         Exit Function
     End Function
@@ -271,8 +271,8 @@ Err:
         Dim mCARBORCTOP As Double
         Dim mCARBAKIYE As Double
 
-        Dim cmdSeLocal As New SqlClient.SqlCommand
-        Dim cmdUpdLocal As New SqlClient.SqlCommand
+        Dim cmdSelect As New SqlClient.SqlCommand
+        Dim cmdUpdate As New SqlClient.SqlCommand
         Dim Iade As Boolean
         Dim Giris As Boolean
         Dim StokHar As Boolean
@@ -296,16 +296,16 @@ Err:
         ' Invoice types that do not post to customer accounts leave before any query runs.
         If CariHar = False Then Exit Function
 
-        cmdSeLocal.Connection = dbConn
-        cmdSeLocal.CommandText = "SELECT CARBAKIYE,CARALACAKTOP,CARBORCTOP FROM CARKART " & _
+        cmdSelect.Connection = dbConn
+        cmdSelect.CommandText = "SELECT CARBAKIYE,CARALACAKTOP,CARBORCTOP FROM CARKART " & _
                              "WHERE CARKOD = @CARKOD "
-        cmdSeLocal.Parameters.Add(New SqlParameter("@CARKOD", If(sCarKod, "")))
-        Dim rsSeLocal As SqlDataReader
-        rsSeLocal = cmdSeLocal.ExecuteReader
+        cmdSelect.Parameters.Add(New SqlParameter("@CARKOD", If(sCarKod, "")))
+        Dim rsSelect As SqlDataReader
+        rsSelect = cmdSelect.ExecuteReader
 
-        If rsSeLocal.Read Then
-            mCARBORCTOP = rsSeLocal("CARBORCTOP")
-            mCARALACAKTOP = rsSeLocal("CARALACAKTOP")
+        If rsSelect.Read Then
+            mCARBORCTOP = rsSelect("CARBORCTOP")
+            mCARALACAKTOP = rsSelect("CARALACAKTOP")
             ' When Giris is not set, the amount is added to the debit total. When it is set, the
             ' amount goes to the credit total. The balance is always debit minus credit.
             If Giris = False And CariHar = True Then
@@ -315,22 +315,22 @@ Err:
             End If
             mCARBAKIYE = mCARBORCTOP - mCARALACAKTOP
             ' The reader is closed before the update runs on the same connection.
-            rsSeLocal.Close()
+            rsSelect.Close()
 
-            cmdUpdLocal.Connection = dbConn
-            cmdUpdLocal.CommandText = "UPDATE CARKART SET " & _
+            cmdUpdate.Connection = dbConn
+            cmdUpdate.CommandText = "UPDATE CARKART SET " & _
                    "CARBAKIYE = " & CommaToPoint(mCARBAKIYE) & _
                    ", " & "CARBORCTOP = " & CommaToPoint(mCARBORCTOP) & _
                    ", " & "CARALACAKTOP = " & CommaToPoint(mCARALACAKTOP) & _
                    " WHERE CARKOD = @CARKOD "
-            cmdUpdLocal.Parameters.Add(New SqlParameter("@CARKOD", If(sCarKod, "")))
-            cmdUpdLocal.ExecuteNonQuery()
+            cmdUpdate.Parameters.Add(New SqlParameter("@CARKOD", If(sCarKod, "")))
+            cmdUpdate.ExecuteNonQuery()
         Else
-            rsSeLocal.Close()
+            rsSelect.Close()
         End If
         Exit Function
 Err:
-        If Not rsSeLocal Is Nothing Then rsSeLocal.Close()
+        If Not rsSelect Is Nothing Then rsSelect.Close()
         MsgBox("Kaydet_CariKart_Fatura: Hata:" & Err.Number & "-" & Err.Description)
         Exit Function
     End Function
