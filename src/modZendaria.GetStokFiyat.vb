@@ -17,7 +17,7 @@ Partial Module modZendaria
         Dim mBAKIYE As Double
         Dim mSFiyat As Double
         Dim mAFiyat As Double
-        Dim mEskiBAkiyeNEw As Double
+        Dim mEskiBakiye As Double
         Dim mEUSFIYAT As Double
         Dim mEPSFIYAT As Double
         Dim mEUAFIYAT As Double
@@ -60,7 +60,7 @@ Partial Module modZendaria
         rsSelect = cmdSelect.ExecuteReader
         ' If several rows share the code, the last row read wins.
         While rsSelect.Read
-            mEskiBAkiyeNEw = rsSelect("STKBAKIYE")
+            mEskiBakiye = rsSelect("STKBAKIYE")
             mEUSFIYAT = rsSelect("STKEUSFIYAT")
             mEPSFIYAT = rsSelect("STKEPSFIYAT")
             mEUAFIYAT = rsSelect("STKEUAFIYAT")
@@ -80,9 +80,9 @@ Partial Module modZendaria
             ' When neither GirisFisiMi, OzelFisMi nor DepoFisiMi is set, the quantity is taken out
             ' of the balance. When only GirisFisiMi is set, it is added.
             If GirisFisiMi = False And OzelFisMi = False And DepoFisiMi = False Then
-                mBAKIYE = mEskiBAkiyeNEw - mMiktar
+                mBAKIYE = mEskiBakiye - mMiktar
             ElseIf GirisFisiMi = True And OzelFisMi = False And DepoFisiMi = False Then
-                mBAKIYE = mEskiBAkiyeNEw + mMiktar
+                mBAKIYE = mEskiBakiye + mMiktar
             End If
 
             ' A stored zero counts as "no price yet", so the first slip price replaces it. For
@@ -107,10 +107,10 @@ Partial Module modZendaria
                 ' Guard for an incoming quantity that exactly cancels a negative balance. For
                 ' example, a balance of -5 plus 5 would divide by zero, so the old average is
                 ' kept.
-                If mMiktar + mEskiBAkiyeNEw <> 0 Then
+                If mMiktar + mEskiBakiye <> 0 Then
                     ' Weighted average cost. For example, 10 units at 5.00 plus 5 units at 8.00
                     ' gives (50 + 40) / 15 = 6.0.
-                    mYOAFIYAT = ((mEskiBAkiyeNEw * mYOAFIYAT) + (mMiktar * mFiyat)) / (mMiktar + (mEskiBAkiyeNEw))
+                    mYOAFIYAT = ((mEskiBakiye * mYOAFIYAT) + (mMiktar * mFiyat)) / (mMiktar + (mEskiBakiye))
                 Else
                     mYOAFIYAT = mYOAFIYAT
                 End If
@@ -137,7 +137,7 @@ Partial Module modZendaria
                 mSFiyat = mEUSFIYAT
                 mAFiyat = mEPSFIYAT
             ElseIf OzelFisMi = False And DepoFisiMi = True Then
-                mBAKIYE = mEskiBAkiyeNEw
+                mBAKIYE = mEskiBakiye
                 If (mFiyat < mEUSFIYAT) Or mEUSFIYAT = 0 Then
                     mSFiyat = mFiyat
                 Else
@@ -148,8 +148,8 @@ Partial Module modZendaria
                 Else
                     mAFiyat = mEPSFIYAT
                 End If
-                If mMiktar + mEskiBAkiyeNEw <> 0 Then
-                    mYOAFIYAT = ((mEskiBAkiyeNEw * mYOAFIYAT) + (mMiktar * mFiyat)) / (mMiktar + (mEskiBAkiyeNEw))
+                If mMiktar + mEskiBakiye <> 0 Then
+                    mYOAFIYAT = ((mEskiBakiye * mYOAFIYAT) + (mMiktar * mFiyat)) / (mMiktar + (mEskiBakiye))
                 End If
                 If mFiyat < mEUAFIYAT Or mEUAFIYAT = 0 Then
                     mUAFIYAT = mFiyat
@@ -167,7 +167,7 @@ Partial Module modZendaria
                 Else
                     mYeniOBAKIYE = mOBAKIYE - mMiktar
                 End If
-                mBAKIYE = mEskiBAkiyeNEw
+                mBAKIYE = mEskiBakiye
                 mSFiyat = mEUSFIYAT
                 mAFiyat = mEPSFIYAT
                 mUAFIYAT = mEUAFIYAT
