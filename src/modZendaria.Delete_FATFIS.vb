@@ -509,7 +509,7 @@ Err_:
     Public Function Delete_SIPFIS(ByVal SIPFISREFNO As Long) As Boolean
         On Error GoTo Err_
         Dim lstStokMiktarlar As New ArrayList
-        Dim HareketeENXStk As STOKMIKTAR
+        Dim SipHarStk As STOKMIKTAR
         Dim CMD As New SqlCeCommand
         Delete_SIPFIS = False
         CMD.Connection = dbConnCE
@@ -529,20 +529,20 @@ Err_:
             ' All lines are buffered first and the reader is closed before any update runs, so no
             ' reader stays open on dbConnCE while SiparisHareketGuncelle works.
             While rdr.Read
-                HareketeENXStk = New STOKMIKTAR
+                SipHarStk = New STOKMIKTAR
                 ' b carries the line quantity. It is 0 when the column is null, and the same 0 is
                 ' passed to SiparisHareketGuncelle.
-                HareketeENXStk.b = modUtility.IfDBNull(rdr("SIPHARMIKTAR"), 0)
-                HareketeENXStk.STOKKOD = modUtility.IfDBNull(rdr("SIPHARSTKKOD"), "")
-                HareketeENXStk.DEPOKODKAYNAK = modUtility.IfDBNull(rdr("SIPHARDEPOKOD"), "")
-                HareketeENXStk.SIPHARTAKIPNO = modUtility.IfDBNull(rdr("SIPHARTAKIPNO"), "")
-                lstStokMiktarlar.Add(HareketeENXStk)
+                SipHarStk.b = modUtility.IfDBNull(rdr("SIPHARMIKTAR"), 0)
+                SipHarStk.STOKKOD = modUtility.IfDBNull(rdr("SIPHARSTKKOD"), "")
+                SipHarStk.DEPOKODKAYNAK = modUtility.IfDBNull(rdr("SIPHARDEPOKOD"), "")
+                SipHarStk.SIPHARTAKIPNO = modUtility.IfDBNull(rdr("SIPHARTAKIPNO"), "")
+                lstStokMiktarlar.Add(SipHarStk)
             End While
             rdr.Close()
             rdr.Dispose()
             For i = 0 To lstStokMiktarlar.Count - 1
-                HareketeENXStk = lstStokMiktarlar(i)
-                SiparisHareketGuncelle(HareketeENXStk.SIPHARTAKIPNO, HareketeENXStk.b, _SIPFIS.SIPFISCARKOD, False)
+                SipHarStk = lstStokMiktarlar(i)
+                SiparisHareketGuncelle(SipHarStk.SIPHARTAKIPNO, SipHarStk.b, _SIPFIS.SIPFISCARKOD, False)
             Next
         End If
 
