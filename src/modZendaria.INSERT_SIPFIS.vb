@@ -21,9 +21,9 @@ Partial Module modZendaria
         Dim clsSF As New clsSIPFIS(True)
         Dim clsSH As New clsSIPHAR(True)
         Dim clsSHT As New clsSIPFISTOPLAM(True)
-        Dim MAX_SIPFISREFNO As Long = 0
+        Dim nSiraNo As Long = 0
         Dim SQL_Text As String = ""
-        Dim DongeKonu As Integer = 0
+        Dim nSifirMiktarliSatir As Integer = 0
         Dim SQL_Insert_Command As String = ""
         Dim strOrderBy As String
         Dim SIPFISREFNO As Long
@@ -177,7 +177,7 @@ Partial Module modZendaria
             ' after the loop.
             cmd2.CommandText = "SELECT COUNT(*) as ToplamIslenmeyenKayit FROM tbSIPHAR  WHERE bTransfer=0 AND SIPHARMIKTAR = 0 AND SIPHARREFNO=" & SIPFISREFNO
             dr2 = cmd2.ExecuteReader()
-            If dr2.Read Then DongeKonu = IfDBNull(dr2("ToplamIslenmeyenKayit"), 0)
+            If dr2.Read Then nSifirMiktarliSatir = IfDBNull(dr2("ToplamIslenmeyenKayit"), 0)
             dr2.Close()
             dr2.Dispose()
 
@@ -195,10 +195,10 @@ Partial Module modZendaria
                 End With
 
                 'SIPHARSIRANO-------------------BASLANGIC
-                MAX_SIPFISREFNO += 1
+                nSiraNo += 1
                 ' Line sequence numbers restart at 1 for each slip and follow the read order,
                 ' which is by stock code when that setting is on.
-                clsSH.SIPHARSIRANO = MAX_SIPFISREFNO
+                clsSH.SIPHARSIRANO = nSiraNo
                 'SIPHARSIRANO----------------SON-------------------
                 'TAKIP NO BELIRLENIYOR-----------------------------------------------------
                 SQL_Text += "SET @SIPHAREVRAKNO = 0 " & vbNewLine
@@ -316,7 +316,7 @@ Partial Module modZendaria
 
         'Insert işlemine girecek baş eleman bitiş---------------------------------------------------
 
-        If DongeKonu > 0 Then
+        If nSifirMiktarliSatir > 0 Then
             SQL_Text += "SET @SIPFISTESLIMFLAG = 0" & vbNewLine
         End If
 
