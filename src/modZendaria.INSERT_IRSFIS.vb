@@ -32,9 +32,9 @@ Partial Module modZendaria
         Dim IRSFISGENTOPLAM As Double
         Dim MAX_IRSFISREFNO As Int64
         Dim IRSFISTIPI As Int64
-        Dim bContinue1 As Boolean
-        bContinue1 = True
-        Dim StokMasterFisNolar As Int64
+        Dim bFatura As Boolean
+        bFatura = True
+        Dim StokFisMID As Int64
         Dim StokSlaveFisNolar As Int64
         Dim strSQL As String
         Dim sSQLSentence As String
@@ -159,18 +159,18 @@ Partial Module modZendaria
 
             strSQL = strSQL & "SET @MAX_IRSFISREFNO = @MAX_IRSFISREFNO + 1" & vbCrLf
             StokSlaveFisNolar = 0
-            StokMasterFisNolar = 0
+            StokFisMID = 0
             cmd3 = New SqlCeCommand()
             cmd3.Connection = dbConnCE
             cmd3.CommandText = "SELECT MID FROM tbSTKFIS WHERE STKFISREFNO=" & irsalye.IRSFISSTKREFNO & " AND STKFISKAYNAK=6 "
-            StokMasterFisNolar = IfDBNull(cmd3.ExecuteScalar, 0)
+            StokFisMID = IfDBNull(cmd3.ExecuteScalar, 0)
             cmd3.Dispose()
 
             ' The stock slip SQL must be appended before the note insert. @MAX_STKFISREFNO is
             ' never assigned in this function's own text, so without a linked slip it stays NULL
             ' in the insert. An empty return is treated as failure.
-            If StokMasterFisNolar > 0 Then
-                StokFIsSql = INSERT_STKFIS_ALT(StokMasterFisNolar, bContinue1, "")
+            If StokFisMID > 0 Then
+                StokFIsSql = INSERT_STKFIS_ALT(StokFisMID, bFatura, "")
 
                 If StokFIsSql = "" Then GoTo ErrHandler
                 strSQL = strSQL & StokFIsSql
