@@ -11,24 +11,24 @@ Partial Module modZendaria
 
         Dim kasafis1 As New clsKASAFIS(True)
         Dim kasahar1 As New clsKASAHAR(True)
-        Dim ds2_cmd, czcmd As SqlCeCommand
+        Dim ds2_cmd, cmdKasaHar As SqlCeCommand
         Dim sm_cmd As New SqlCommand
-        Dim csZcmd As New SqlCeCommand
+        Dim cmdCariFis As New SqlCeCommand
         cOwnConn = False
 
 
-        Dim lEvrakNo, lEvrakHaneBoy, lKasaFisRefNo__ As Long
+        Dim lEvrakNo, lEvrakHaneBoy, lKasaFisRefNo As Long
         Dim i As Integer
-        Dim lCariKartMID As Long
-        Dim lCarHarTopFisNo, lStokFisMID, lCariFisMID As Long
+        Dim lYerelKasaFisRefNo As Long
+        Dim lCarHarTopFisNo, lHarRefDeger, lCariFisMID As Long
         Dim ds_rdr As SqlCeDataReader
         Dim rdr As SqlDataReader
-        Dim cCariFisRefNo As Boolean
+        Dim bIlkKayit As Boolean
         Dim lCarHarRefNo As Long
 
-        lKasaFisRefNo__ = 0
-        lCariKartMID = 0
-        lStokFisMID = 0
+        lKasaFisRefNo = 0
+        lYerelKasaFisRefNo = 0
+        lHarRefDeger = 0
 
         SendKasaFisToServer = False
 
@@ -47,17 +47,17 @@ Partial Module modZendaria
 
         kasafis1.KASFISREFNO = RefNo
         If kasafis1.Select_Local() Then
-            lCariKartMID = kasafis1.KASFISREFNO
-            lKasaFisRefNo__ = 0
+            lYerelKasaFisRefNo = kasafis1.KASFISREFNO
+            lKasaFisRefNo = 0
             ' The new server reference is MAX + 1, so an empty KASAFIS table gives 1.
             sm_cmd.CommandText = "SELECT MAX(KASFISREFNO) MAX_KASFISREFNO FROM KASAFIS WITH (UPDLOCK, HOLDLOCK)"
             rdr = sm_cmd.ExecuteReader()
             If rdr.Read Then
-                lKasaFisRefNo__ = IfDBNull(rdr.Item("MAX_KASFISREFNO"), 0)
+                lKasaFisRefNo = IfDBNull(rdr.Item("MAX_KASFISREFNO"), 0)
             End If
             rdr.Close()
-            lKasaFisRefNo__ = lKasaFisRefNo__ + 1
-            kasafis1.KASFISREFNO = lKasaFisRefNo__
+            lKasaFisRefNo = lKasaFisRefNo + 1
+            kasafis1.KASFISREFNO = lKasaFisRefNo
             lEvrakNo = 0
             lEvrakHaneBoy = 6
 
@@ -97,41 +97,41 @@ Partial Module modZendaria
             KasaKartBakiyeGuncelleServer(kasafis1.KASFISKASKOD, kasafis1.KASFISBORCTOP, kasafis1.KASFISALACAKTOP, IslemTipi.Insert)
 
 
-            czcmd = New SqlCeCommand
-            czcmd.Connection = dbConnCE
-            czcmd.CommandText = "SELECT MID FROM tbKASAHAR WHERE KASHARREFNO = " & RefNo
-            ds_rdr = czcmd.ExecuteReader()
+            cmdKasaHar = New SqlCeCommand
+            cmdKasaHar.Connection = dbConnCE
+            cmdKasaHar.CommandText = "SELECT MID FROM tbKASAHAR WHERE KASHARREFNO = " & RefNo
+            ds_rdr = cmdKasaHar.ExecuteReader()
             ' Only the first linked account slip's returned reference becomes the top reference.
             ' Later INSERT_CARFIS calls receive it through lCarHarTopFisNo.
-            cCariFisRefNo = True
+            bIlkKayit = True
             While ds_rdr.Read
                 kasahar1 = Load_KASAHAR(ds_rdr.Item("MID"))
                 lCarHarRefNo = 0
                 lCariFisMID = 0
 
-                csZcmd = New SqlCeCommand
-                csZcmd.Connection = dbConnCE
-                csZcmd.CommandText = "SELECT MID FROM tbCARFIS WHERE CARFISREFNO=" & kasahar1.KASHARTOPCARREFNO & " AND CARFISKAYNAK=38"
+                cmdCariFis = New SqlCeCommand
+                cmdCariFis.Connection = dbConnCE
+                cmdCariFis.CommandText = "SELECT MID FROM tbCARFIS WHERE CARFISREFNO=" & kasahar1.KASHARTOPCARREFNO & " AND CARFISKAYNAK=38"
                 ' With no matching local slip the result is 0, and the line is uploaded with
                 ' whatever top reference is already set (0 before any slip).
-                lCariFisMID = IfDBNull(csZcmd.ExecuteScalar(), 0)
+                lCariFisMID = IfDBNull(cmdCariFis.ExecuteScalar(), 0)
 
-                csZcmd.Dispose()
+                cmdCariFis.Dispose()
 
                 If lCariFisMID > 0 Then
-                    lCarHarRefNo = INSERT_CARFIS(lCariFisMID, cCariFisRefNo, lCarHarTopFisNo, kasafis1.KASFISEVRAKNO1)
+                    lCarHarRefNo = INSERT_CARFIS(lCariFisMID, bIlkKayit, lCarHarTopFisNo, kasafis1.KASFISEVRAKNO1)
                     ' A non-positive reference aborts the whole upload and rolls back the
                     ' transaction.
                     If lCarHarRefNo <= 0 Then GoTo Hata
-                    If cCariFisRefNo = True Then
+                    If bIlkKayit = True Then
                         lCarHarTopFisNo = lCarHarRefNo
-                        cCariFisRefNo = False
+                        bIlkKayit = False
                     End If
                 End If
 
                 kasahar1.KASHARTOPCARREFNO = lCarHarTopFisNo
                 ' Each line is re-keyed to the new server reference, not the local RefNo.
-                kasahar1.KASHARREFNO = lKasaFisRefNo__
+                kasahar1.KASHARREFNO = lKasaFisRefNo
 
                 If kasahar1.UploadToServer = False Then
                     GoTo Hata
@@ -140,7 +140,7 @@ Partial Module modZendaria
             ds_rdr.Close()
             ds_rdr.Dispose()
 
-            czcmd.Dispose()
+            cmdKasaHar.Dispose()
 
             ' The header gets its top account reference only after all lines are sent. It stays 0
             ' if no line had a linked slip.
@@ -159,14 +159,14 @@ Partial Module modZendaria
             sm_cmd.Parameters.Clear()
 
 
-            lStokFisMID = lKasaFisRefNo__
+            lHarRefDeger = lKasaFisRefNo
 
             ' The module 38 reference marker is replaced rather than added, so only one row with
             ' the last used number remains.
             sm_cmd.CommandText = "DELETE FROM HARREFNO WHERE HARREFKONU=1 AND HARREFMODUL=38 "
             sm_cmd.ExecuteNonQuery()
 
-            sm_cmd.CommandText = "INSERT INTO HARREFNO (HARREFMODUL,HARREFKONU,HARREFDEGER) VALUES(38,1," & lStokFisMID & ")"
+            sm_cmd.CommandText = "INSERT INTO HARREFNO (HARREFMODUL,HARREFKONU,HARREFDEGER) VALUES(38,1," & lHarRefDeger & ")"
             sm_cmd.ExecuteNonQuery()
 
 
@@ -179,7 +179,7 @@ Partial Module modZendaria
 
                 ds2_cmd = New SqlCeCommand
                 ds2_cmd.Connection = dbConnCE
-                ds2_cmd.CommandText = "UPDATE tbKASAFIS SET bTransfer= 1 WHERE KASFISREFNO = " & lCariKartMID
+                ds2_cmd.CommandText = "UPDATE tbKASAFIS SET bTransfer= 1 WHERE KASFISREFNO = " & lYerelKasaFisRefNo
                 ds2_cmd.ExecuteNonQuery()
 
                 ds2_cmd.Dispose()
@@ -195,7 +195,7 @@ Partial Module modZendaria
 Hata:
 
         If ds_rdr IsNot Nothing Then ds_rdr.Close()
-        If czcmd IsNot Nothing Then czcmd.Dispose()
+        If cmdKasaHar IsNot Nothing Then cmdKasaHar.Dispose()
         ' A rollback is sent only while the connection is still open and a transaction is pending.
         If dbConn.State = ConnectionState.Open Then
             sm_cmd.CommandText = "IF @@TRANCOUNT > 0 ROLLBACK TRANSACTION"
