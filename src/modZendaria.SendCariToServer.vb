@@ -597,7 +597,7 @@ Err_Renamed:
     ''' otherwise it checks PARTI on the server. It returns False when there is no match, when the
     ''' server cannot be reached and when an error is caught.
     ''' </summary>
-    Public Function PartiKodVarMi(ByVal bLocal As Boolean, ByVal sCariKod As String) As Boolean
+    Public Function PartiKodVarMi(ByVal bLocal As Boolean, ByVal sPartiKod As String) As Boolean
         On Error GoTo Err_Renamed
         Dim cmdCE As New SqlCeCommand
         Dim cmd As New SqlCommand
@@ -607,7 +607,7 @@ Err_Renamed:
             cmdCE.CommandText = "SELECT COUNT(*) as ToplamKayit FROM tbPARTI WHERE PARTIKOD = @PARTIKOD"
             ' The code is trimmed before the match, so trailing or leading spaces do not create a
             ' separate code.
-            cmdCE.Parameters.AddWithValue("@PARTIKOD", Trim(sCariKod))
+            cmdCE.Parameters.AddWithValue("@PARTIKOD", Trim(sPartiKod))
             If IfDBNull(cmdCE.ExecuteScalar, 0) > 0 Then
                 PartiKodVarMi = True
             End If
@@ -622,7 +622,7 @@ Err_Renamed:
             Dim bCreateConnection As Boolean = True
             cmd.Connection = dbConn
             cmd.CommandText = "SELECT COUNT(*) as ToplamKayit FROM PARTI WHERE PARTIKOD = @PARTIKOD"
-            cmd.Parameters.AddWithValue("@PARTIKOD", Trim(sCariKod))
+            cmd.Parameters.AddWithValue("@PARTIKOD", Trim(sPartiKod))
             If IfDBNull(cmd.ExecuteScalar, 0) > 0 Then
                 PartiKodVarMi = True
             End If
