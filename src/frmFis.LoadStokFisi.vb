@@ -72,7 +72,7 @@ Partial Public Class frmFis
         txtCARDOVKOD1.Text = cCARKART.CARDOVKOD1
 
         ' Rebuilding the date from year, month and day drops any time of day stored on the slip.
-        dtTarih.Value = DateSerial(CType(cSTKFIS.STKFISTAR.Year, Integer), CType(cSTKFIS.STKFISTAR.Month, Integer), CType(cSTKFIS.STKFISTAR.Day, Integer))
+        dtTarih.Value = DateSerial(cSTKFIS.STKFISTAR.Year, cSTKFIS.STKFISTAR.Month, cSTKFIS.STKFISTAR.Day)
         cboDepo.Text = cSTKFIS.STKFISANADEPO
         cboKarsiDepo.Text = cSTKFIS.STKFISKARDEPO
 
