@@ -260,9 +260,7 @@ L0:
                         ' If the forced picker is cancelled, no line is entered.
                         If cCARKART.CARKOD = "" Then Exit Sub
                     Else
-                        Dim iResult As MsgBoxResult
-                        iResult = MsgBox("Cari Kart seçili değil! Önce cari kart seçmek ister misiniz!", MsgBoxStyle.YesNo)
-                        If iResult = MsgBoxResult.Yes Then
+                        If MsgBox("Cari Kart seçili değil! Önce cari kart seçmek ister misiniz!", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                             ' After choosing Yes, the item dialog is not opened. The button must
                             ' be pressed again. Choosing No continues without a customer.
                             CariSelect(True)

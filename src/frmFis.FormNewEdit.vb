@@ -128,8 +128,7 @@ Partial Public Class frmFis
                 ' The 4 is MsgBoxStyle.YesNo. Any answer but Yes sets the global zero-rate flag to
                 ' 1. That flag outlives this form, so the answer carries over to later slips until
                 ' the question is asked again.
-                Dim VergiCevap As MsgBoxResult = MsgBox("Fişe vergi uygulansın mı?", 4)
-                If VergiCevap = MsgBoxResult.Yes Then
+                If MsgBox("Fişe vergi uygulansın mı?", 4) = MsgBoxResult.Yes Then
                     glb_bFisKesetkenHerzamanKdvOraniSifirGelsin = 0
                 Else
                     glb_bFisKesetkenHerzamanKdvOraniSifirGelsin = 1
@@ -338,8 +337,7 @@ hata2:
         ' the entry point.
         If ModulNo = ModuleNumber.Faturalar Or ModulNo = ModuleNumber.Irsaliyeler Or ModulNo = ModuleNumber.Siparisler Then
             If glb_bVergiUygulamaDurumuSorulsun = 1 Then
-                Dim VergiCevap As MsgBoxResult = MsgBox("Fişe vergi uygulansın mı?", 4)
-                If VergiCevap = MsgBoxResult.Yes Then
+                If MsgBox("Fişe vergi uygulansın mı?", 4) = MsgBoxResult.Yes Then
                     glb_bFisKesetkenHerzamanKdvOraniSifirGelsin = 0
                 Else
                     glb_bFisKesetkenHerzamanKdvOraniSifirGelsin = 1
@@ -375,8 +373,7 @@ hata2:
         If LoadMainFiyTip(ModulNo) = False Then GoTo hata
         If ModulNo = ModuleNumber.Faturalar Or ModulNo = ModuleNumber.Irsaliyeler Or ModulNo = ModuleNumber.Siparisler Then
             If glb_bVergiUygulamaDurumuSorulsun = 1 Then
-                Dim VergiCevap As MsgBoxResult = MsgBox("Fişe vergi uygulansın mı?", 4)
-                If VergiCevap = MsgBoxResult.Yes Then
+                If MsgBox("Fişe vergi uygulansın mı?", 4) = MsgBoxResult.Yes Then
                     glb_bFisKesetkenHerzamanKdvOraniSifirGelsin = 0
                 Else
                     glb_bFisKesetkenHerzamanKdvOraniSifirGelsin = 1
@@ -410,8 +407,7 @@ hata2:
         If LoadMainFiyTip(ModulNo) = False Then GoTo hata
         If ModulNo = ModuleNumber.Faturalar Or ModulNo = ModuleNumber.Irsaliyeler Or ModulNo = ModuleNumber.Siparisler Then
             If glb_bVergiUygulamaDurumuSorulsun = 1 Then
-                Dim VergiCevap As MsgBoxResult = MsgBox("Fişe vergi uygulansın mı?", 4)
-                If VergiCevap = MsgBoxResult.Yes Then
+                If MsgBox("Fişe vergi uygulansın mı?", 4) = MsgBoxResult.Yes Then
                     glb_bFisKesetkenHerzamanKdvOraniSifirGelsin = 0
                 Else
                     glb_bFisKesetkenHerzamanKdvOraniSifirGelsin = 1

@@ -127,9 +127,6 @@ HataYakala:
         On Error GoTo HataYakala
         Dim nSatirID As Long
         Dim nNo As Integer
-        ' This local Result hides the form's public Result field, so answering this prompt never
-        ' changes what frmFis_Closing sees.
-        Dim Result As MsgBoxResult
         If Not IsNumeric(dgDetay.Item(dgDetay.CurrentRowIndex, 0)) Then
             MsgBox("Lütfen bir satır seçiniz!", MsgBoxStyle.Information)
             Exit Sub
@@ -142,8 +139,7 @@ HataYakala:
         If UBound(Satir) < nSatirID Then Exit Sub
 
         nNo = dgDetay.Item(dgDetay.CurrentRowIndex, 1)
-        Result = MsgBox(nNo & " numaralı satırı silmek istediğinizden emin misiniz?", MsgBoxStyle.YesNo + MsgBoxStyle.Question, "Satır Sil?")
-        If Result <> MsgBoxResult.Yes Then Exit Sub
+        If MsgBox(nNo & " numaralı satırı silmek istediğinizden emin misiniz?", MsgBoxStyle.YesNo + MsgBoxStyle.Question, "Satır Sil?") <> MsgBoxResult.Yes Then Exit Sub
 
         ' The line is only flagged, not removed, so every Satir index keeps matching the nID
         ' values already shown in the grid.

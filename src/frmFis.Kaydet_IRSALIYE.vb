@@ -90,12 +90,8 @@ Partial Public Class frmFis
         ' When no numeric address item is entered and the setting asks for a warning, the user may
         ' cancel the save.
         If Not IsNumeric(txtADRITEMNO.Text) And glb_bSevkAdresiSecilmedenKayitEdilirseUyar = 1 Then
-            Dim _MsgBoxResult As MsgBoxResult
-
-            _MsgBoxResult = MsgBox("Cari adres seçilmemiş,devam edilsinm mi?", _
-            MsgBoxStyle.YesNo Or MsgBoxStyle.Question)
-
-            If _MsgBoxResult = MsgBoxResult.No Then Exit Function
+            If MsgBox("Cari adres seçilmemiş,devam edilsinm mi?", _
+            MsgBoxStyle.YesNo Or MsgBoxStyle.Question) = MsgBoxResult.No Then Exit Function
         End If
 
         'Satır Toplamları

@@ -38,7 +38,6 @@ Partial Public Class frmFis
         Dim KDVTutar() As Double 'Toplam KDV tutarı
         Dim kdvOran() As Double 'KDV ORANI
         Dim myTutarIskonto As Double
-        Dim result As MsgBoxResult
 
         Dim DEF_SipTarih As DateTime = DateSerial(1900, 1, 1)
         SIPHAR = New clsSIPHAR(True)
@@ -75,8 +74,7 @@ Partial Public Class frmFis
 
         ' The missing-address prompt appears only when that setting is 1. Answering No returns 0.
         If Not IsNumeric(txtADRITEMNO.Text) And glb_bSevkAdresiSecilmedenKayitEdilirseUyar = 1 Then
-            result = MsgBox("Cari adres seçilmemiş,devam edilsinm mi?", MsgBoxStyle.Question + MsgBoxStyle.YesNo)
-            If result = MsgBoxResult.No Then
+            If MsgBox("Cari adres seçilmemiş,devam edilsinm mi?", MsgBoxStyle.Question + MsgBoxStyle.YesNo) = MsgBoxResult.No Then
                 Exit Function
             End If
         End If

@@ -518,8 +518,7 @@ localHandler:
         If glb_bKoliEtiketiKullan = 1 Then
             ' The box number goes up only when box labels are enabled and the user confirms. The
             ' label is refreshed in every case.
-            Dim msg As MsgBoxResult = MsgBox("Koli numarası " & glb_nKoliNo & ",Koli numarası arttırılsınmı?", MsgBoxStyle.YesNo)
-            If msg = MsgBoxResult.Yes Then
+            If MsgBox("Koli numarası " & glb_nKoliNo & ",Koli numarası arttırılsınmı?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                 glb_nKoliNo = glb_nKoliNo + 1
             End If
         End If

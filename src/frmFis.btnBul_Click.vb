@@ -20,7 +20,6 @@ Partial Public Class frmFis
         Dim bBarkodBirimliBulundu As Boolean
         Dim bGrupla As Boolean
         Dim bIlkOkumada As Boolean
-        Dim msgResult As MsgBoxResult
 
         ' The manual scan-count prompts below only run when this is False.
         bIlkOkumada = True
@@ -39,8 +38,7 @@ Partial Public Class frmFis
                     Else
                         ' Style 4 shows Yes/No buttons and 6 is Yes. Yes opens the selection and
                         ' drops this scan. No carries on without a card.
-                        msgResult = MsgBox("Cari Kart seçili değil! Önce cari kart seçmek ister misiniz!", 4)
-                        If msgResult = 6 Then
+                        If MsgBox("Cari Kart seçili değil! Önce cari kart seçmek ister misiniz!", 4) = 6 Then
                             CariSelect(True)
                             Exit Sub
                         End If
