@@ -57,9 +57,7 @@ Partial Public Class frmFis
         ' MAX returns NULL on an empty table, so IfDBNull maps it to 0 and the first header gets
         ' reference number 1.
         komut.CommandText = "SELECT MAX(CARFISREFNO) as MAXFISNO FROM tbCARFIS"
-        Dim obj As Object
-        obj = IfDBNull(komut.ExecuteScalar(), 0)
-        nextSiradakiNumara = obj
+        nextSiradakiNumara = IfDBNull(komut.ExecuteScalar(), 0)
 
         komut.Dispose()
 

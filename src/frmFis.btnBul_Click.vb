@@ -53,9 +53,8 @@ Partial Public Class frmFis
 
         glb_timer = "-Bul Click-"
 
-        Dim time As Date = Now
         ' Appends the time of day and a CR LF pair to glb_timer.
-        glb_timer &= time.TimeOfDay.ToString & Chr(&HD) & Chr(&HA)
+        glb_timer &= Now.TimeOfDay.ToString & Chr(&HD) & Chr(&HA)
 
         Dim sBarkod As String
 
