@@ -81,7 +81,7 @@ Son:
                 ' Only these slip types are checked. Rows start at index 1, so slot 0 is never
                 ' compared.
                 If glb_bSiparistenSevkTamDegilIseUyar = 1 Then
-                    If Me.FTNO = 6 Or Me.FTNO = 4 Or Me.FTNO = 2 Or Me.FTNO = 14 Or Me.FTNO = 12 Then
+                    If Me.FTNO = SiparisFTNO.YurtDisiSatisSiparisKapamaFisi Or Me.FTNO = SiparisFTNO.YurtIciSatisSiparisKapamaFisi Or Me.FTNO = SiparisFTNO.AlisSiparisKapamaFisi Or Me.FTNO = SiparisFTNO.UretimdenCikisSiparisKapamaFisi Or Me.FTNO = SiparisFTNO.UretimeGirisSiparisKapamaFisi Then
                         For i As Integer = 1 To UBound(Satir)
                             With Satir(i)
                                 ' One prompt covers all short rows, because the loop stops at the
@@ -102,7 +102,7 @@ Son:
                 ' A short row also differs, so with both settings on the user can be asked twice
                 ' for the same row.
                 If glb_bSiparistenSevkEksikVeyaFazlaIseUyar = 1 Then
-                    If Me.FTNO = 6 Or Me.FTNO = 4 Or Me.FTNO = 2 Or Me.FTNO = 14 Or Me.FTNO = 12 Then
+                    If Me.FTNO = SiparisFTNO.YurtDisiSatisSiparisKapamaFisi Or Me.FTNO = SiparisFTNO.YurtIciSatisSiparisKapamaFisi Or Me.FTNO = SiparisFTNO.AlisSiparisKapamaFisi Or Me.FTNO = SiparisFTNO.UretimdenCikisSiparisKapamaFisi Or Me.FTNO = SiparisFTNO.UretimeGirisSiparisKapamaFisi Then
                         For i As Integer = 1 To UBound(Satir)
                             With Satir(i)
                                 If .MIKTAR <> .SipMiktar Then

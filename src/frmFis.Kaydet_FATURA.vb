@@ -809,7 +809,7 @@ Partial Public Class frmFis
             iUzunluk = IfDBNull(cmdGENELKOMUT.ExecuteScalar, 0) + 1
 
             With cKASAFIS
-                .KASFISKAYNAK = 3
+                .KASFISKAYNAK = ModuleNumber.Faturalar
                 .KASFISGCFLAG = cKASGENFISTIP.KASGENFTTIP
                 .KASFISTIPI = cKASFISTIP.KASFTNO                         'Parametre Fatura Tipini Belirliyor
                 .KASFISKAYONC = cKASGENFISTIP.KASGENFTKAYONC

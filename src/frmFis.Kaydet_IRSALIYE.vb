@@ -62,7 +62,7 @@ Partial Public Class frmFis
         End If
 
         ' Must run before the checks below, which read cIRSGENFISTIP and cIRSFISTIP.
-        LoadIRSFISTIPI(6, _FTNO)
+        LoadIRSFISTIPI(ModuleNumber.Irsaliyeler, _FTNO)
 
         ' When this type also posts a stock slip, a main warehouse is required and must differ
         ' from the counter warehouse. The counter warehouse is required only when the stock slip
