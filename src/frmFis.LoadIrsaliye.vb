@@ -14,7 +14,7 @@ Partial Public Class frmFis
     ''' </summary>
     Private Function LoadIrsaliye(ByVal REFNO As Long) As Boolean
         On Error GoTo Hata
-        Dim i As clsFisSatir
+        Dim cFisSatir As clsFisSatir
         Dim mycmd As SqlCeCommand
         Dim mydr As SqlCeDataReader
         Dim STOKKART As clsSTKKART
@@ -32,7 +32,7 @@ Partial Public Class frmFis
             MsgBox("Fiş sisteme gönderilmiş! Fişin üzerinde değişiklik yapamazsınız!", MsgBoxStyle.Information)
         End If
         mycmd = New SqlCeCommand
-        i = New clsFisSatir
+        cFisSatir = New clsFisSatir
         STOKKART = New clsSTKKART(True)
 
         cCARKART.CARKOD = cIRSFIS.IRSFISCARKOD
@@ -117,9 +117,9 @@ Partial Public Class frmFis
         mycmd.CommandText = "SELECT * FROM tbIRSHAR WHERE IRSHARREFNO=" & REFNO & " ORDER BY IRSHARSIRANO"
         mydr = mycmd.ExecuteReader
         Do While mydr.Read
-            i = New clsFisSatir
+            cFisSatir = New clsFisSatir
 
-            With i
+            With cFisSatir
                 .INDIRIMTUTAR1 = IfDBNull(mydr.Item("IRSHARISKGTUT1"), 0)
                 .INDIRIMYUZ1 = IfDBNull(mydr.Item("IRSHARISKYUZ1"), 0)
                 .INDIRIMTUTAR2 = IfDBNull(mydr.Item("IRSHARISKGTUT2"), 0)
@@ -204,7 +204,7 @@ Partial Public Class frmFis
                 End If
             End With
             'Listeye ekle
-            InsertItemList(i, True, False, False, "")
+            InsertItemList(cFisSatir, True, False, False, "")
         Loop
         mydr.Close()
         mydr.Dispose()
