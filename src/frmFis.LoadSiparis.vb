@@ -13,12 +13,12 @@ Partial Public Class frmFis
         On Error GoTo L0
 
         Dim clsFS As clsFisSatir
-        Dim dt As SqlCeCommand
+        Dim sqlCmd As SqlCeCommand
         Dim STK As clsSTKKART
         Dim dr As SqlCeDataReader
 
         clsFS = New clsFisSatir() 'YÖNTEM
-        dt = New SqlCeCommand()
+        sqlCmd = New SqlCeCommand()
         STK = New clsSTKKART() 'YÖNTEM
 
         cboFISOZELKOD1 = LoadComboOZELKOD(cboFISOZELKOD1, 17, 1)
@@ -103,10 +103,10 @@ Partial Public Class frmFis
             If cSIPGENFISTIP.SIPGENFTACKAPA = 2 Then bSipSevk = True : Initialize_DataGrid()
 
             'ürünleri yükleyelim
-            dt.Connection = dbConnCE
+            sqlCmd.Connection = dbConnCE
             ' Ordering by SIPHARSIRANO keeps the lines in their saved sequence in the item list.
-            dt.CommandText = "SELECT * FROM tbSIPHAR WHERE SIPHARREFNO=" & REFNO & " ORDER BY SIPHARSIRANO"
-            dr = dt.ExecuteReader()
+            sqlCmd.CommandText = "SELECT * FROM tbSIPHAR WHERE SIPHARREFNO=" & REFNO & " ORDER BY SIPHARSIRANO"
+            dr = sqlCmd.ExecuteReader()
 
             While dr.Read()
                 ' A new line object is created for each row because each one is handed to
@@ -178,7 +178,7 @@ Partial Public Class frmFis
                         If STK.Select_Local = False Then
                             dr.Close()
                             dr.Dispose()
-                            dt.Dispose()
+                            sqlCmd.Dispose()
                             Exit Function
                         End If
                         .StokMiktar = STK.STKBAKIYE
@@ -204,15 +204,15 @@ Partial Public Class frmFis
             End While
             dr.Close()
             dr.Dispose()
-            dt.Dispose()
+            sqlCmd.Dispose()
 
             ' iskontoları yükleyelim
-            dt = New SqlCeCommand()
-            dt.Connection = dbConnCE
+            sqlCmd = New SqlCeCommand()
+            sqlCmd.Connection = dbConnCE
             ' Rows come ordered by SPTKONU. Only codes 31, 32 and 33 fill the three discount rate
             ' boxes; the other selected codes are read but not shown.
-            dt.CommandText = "SELECT SPTKONU,SPTORAN FROM tbSIPFISTOPLAM WHERE SPTREFNO = " & cSIPFIS.SIPFISREFNO & " AND (SPTKONU=31 or SPTKONU=32 or SPTKONU=33 or SPTKONU=34 or SPTKONU=35) ORDER BY SPTKONU "
-            dr = dt.ExecuteReader()
+            sqlCmd.CommandText = "SELECT SPTKONU,SPTORAN FROM tbSIPFISTOPLAM WHERE SPTREFNO = " & cSIPFIS.SIPFISREFNO & " AND (SPTKONU=31 or SPTKONU=32 or SPTKONU=33 or SPTKONU=34 or SPTKONU=35) ORDER BY SPTKONU "
+            dr = sqlCmd.ExecuteReader()
             While dr.Read()
                 Select Case IfDBNull(dr("SPTKONU"), 0)
                     Case 31
@@ -225,7 +225,7 @@ Partial Public Class frmFis
             End While
             dr.Close()
             dr.Dispose()
-            dt.Dispose()
+            sqlCmd.Dispose()
 
             ' The True result is set before RefreshItemList. If the refresh raises an error, the
             ' handler still runs but the function returns True.
@@ -242,7 +242,7 @@ L0:
         If Not dr Is Nothing Then
             dr.Close()
         End If
-        If Not dt Is Nothing Then dt.Dispose()
+        If Not sqlCmd Is Nothing Then sqlCmd.Dispose()
         MsgBox("(LoadSiparis) Hata:" & Err.Number & "-" & Err.Description)
     End Function
 
