@@ -12,7 +12,7 @@ Partial Public Class frmFis
         On Error GoTo Hata_Kaydet_IRSALIYE
         Dim KDV_ As Integer
         Dim SK_SON As Integer
-        Dim IS_NUMERIC As Boolean
+        Dim bKDVVar As Boolean
 
         Dim cIRSFISTOPLAM As clsIRSFISTOPLAM
         Dim cIRSHAR As clsIRSHAR
@@ -28,7 +28,7 @@ Partial Public Class frmFis
         Dim dblGenelToplamKalemIndirimOran(6) As Double
         Dim dblGenelToplamIndirim() As Double
         Dim dblGenelToplamMatrah() As Double
-        IS_NUMERIC = False
+        bKDVVar = False
 
         'Genel toplam kalem indirimini hesapla
         For iSayac = 1 To 6
@@ -135,21 +135,21 @@ Partial Public Class frmFis
                     dblGenelToplamKalemIndirimOran(4) = dblGenelToplamKalemIndirimOran(4) + Satir(iSayac).INDIRIMTUTAR4
                     dblGenelToplamKalemIndirimOran(5) = dblGenelToplamKalemIndirimOran(5) + Satir(iSayac).INDIRIMTUTAR5
 
-                    IS_NUMERIC = False
+                    bKDVVar = False
 
                     ' dblGenelToplamIndirim holds one entry per distinct VAT rate KDVYUZ.
                     ' dblGenelToplamMatrah and dblKalemIndirim use the same indexes, so all three
-                    ' grow together. IS_NUMERIC serves as the found flag, and on a match Exit For
+                    ' grow together. bKDVVar serves as the found flag, and on a match Exit For
                     ' leaves SK_SON at that slot. Example: lines at 18, 8, 18 fill slot 1 with 18
                     ' and slot 2 with 8.
                     For SK_SON = 1 To UBound(dblGenelToplamIndirim)
                         If dblGenelToplamIndirim(SK_SON) = Satir(iSayac).KDVYUZ Then
-                            IS_NUMERIC = True
+                            bKDVVar = True
                             Exit For
                         End If
                     Next SK_SON
 
-                    If Not IS_NUMERIC Then
+                    If Not bKDVVar Then
                         ReDim Preserve dblGenelToplamIndirim(UBound(dblGenelToplamIndirim) + 1)
                         ReDim Preserve dblGenelToplamMatrah(UBound(dblGenelToplamMatrah) + 1)
                         ReDim Preserve dblKalemIndirim(UBound(dblKalemIndirim) + 1)
