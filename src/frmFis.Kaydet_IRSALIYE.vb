@@ -26,7 +26,7 @@ Partial Public Class frmFis
         Dim dblSatirTutar As Double
         Dim dblGenelToplamKalemIndirimTutar(6) As Double
         Dim dblGenelToplamKalemIndirimOran(6) As Double
-        Dim dblGenelToplamIndirim() As Double
+        Dim dblKDVYUZDE() As Double
         Dim dblGenelToplamMatrah() As Double
         bKDVVar = False
 
@@ -38,7 +38,7 @@ Partial Public Class frmFis
 
         ' Each array starts with only slot 0, which is never filled. UBound is then the count of
         ' distinct VAT rates, and the first line skips the search loop because UBound is 0.
-        ReDim dblGenelToplamIndirim(0)
+        ReDim dblKDVYUZDE(0)
         ReDim dblGenelToplamMatrah(0)
         ReDim dblKalemIndirim(0)
 
@@ -137,28 +137,28 @@ Partial Public Class frmFis
 
                     bKDVVar = False
 
-                    ' dblGenelToplamIndirim holds one entry per distinct VAT rate KDVYUZ.
+                    ' dblKDVYUZDE holds one entry per distinct VAT rate KDVYUZ.
                     ' dblGenelToplamMatrah and dblKalemIndirim use the same indexes, so all three
                     ' grow together. bKDVVar serves as the found flag, and on a match Exit For
                     ' leaves SK_SON at that slot. Example: lines at 18, 8, 18 fill slot 1 with 18
                     ' and slot 2 with 8.
-                    For SK_SON = 1 To UBound(dblGenelToplamIndirim)
-                        If dblGenelToplamIndirim(SK_SON) = Satir(iSayac).KDVYUZ Then
+                    For SK_SON = 1 To UBound(dblKDVYUZDE)
+                        If dblKDVYUZDE(SK_SON) = Satir(iSayac).KDVYUZ Then
                             bKDVVar = True
                             Exit For
                         End If
                     Next SK_SON
 
                     If Not bKDVVar Then
-                        ReDim Preserve dblGenelToplamIndirim(UBound(dblGenelToplamIndirim) + 1)
+                        ReDim Preserve dblKDVYUZDE(UBound(dblKDVYUZDE) + 1)
                         ReDim Preserve dblGenelToplamMatrah(UBound(dblGenelToplamMatrah) + 1)
                         ReDim Preserve dblKalemIndirim(UBound(dblKalemIndirim) + 1)
                         ' A full loop without a match leaves SK_SON one past the end, so it is
                         ' pointed at the new last slot before the sums below.
-                        SK_SON = UBound(dblGenelToplamIndirim)
+                        SK_SON = UBound(dblKDVYUZDE)
                     End If
 
-                    dblGenelToplamIndirim(SK_SON) = Satir(iSayac).KDVYUZ
+                    dblKDVYUZDE(SK_SON) = Satir(iSayac).KDVYUZ
                     dblGenelToplamMatrah(SK_SON) = dblGenelToplamMatrah(SK_SON) + Satir(iSayac).KDVTUTAR
                     dblKalemIndirim(SK_SON) = dblKalemIndirim(SK_SON) + Satir(iSayac).KDVMATRAH
                 End If
@@ -685,14 +685,14 @@ Partial Public Class frmFis
 
         ' Writes one row per distinct VAT rate, with IFTKONU 101, 102 and so on in the order the
         ' rates first appeared. VAT is base times rate over 100: base 500 at 18 gives 90.
-        For SK_SON = 1 To UBound(dblGenelToplamIndirim)
+        For SK_SON = 1 To UBound(dblKDVYUZDE)
             With cIRSFISTOPLAM
                 .IFTORAN = 0.0
                 .IFTKONU = 100 + SK_SON 'Konu
-                .IFTBASLIK = "KDV(%" & dblGenelToplamIndirim(SK_SON) & ")"
-                .IFTTUTAR = (dblKalemIndirim(SK_SON) * dblGenelToplamIndirim(SK_SON)) / 100
+                .IFTBASLIK = "KDV(%" & dblKDVYUZDE(SK_SON) & ")"
+                .IFTTUTAR = (dblKalemIndirim(SK_SON) * dblKDVYUZDE(SK_SON)) / 100
                 .IFTMATRAH = dblKalemIndirim(SK_SON)
-                .IFTKDVORAN = dblGenelToplamIndirim(SK_SON)
+                .IFTKDVORAN = dblKDVYUZDE(SK_SON)
                 .Insert_Local()
             End With
         Next SK_SON
