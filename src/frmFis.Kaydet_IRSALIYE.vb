@@ -27,7 +27,7 @@ Partial Public Class frmFis
         Dim dblGenelToplamKalemIndirimTutar(6) As Double
         Dim dblGenelToplamKalemIndirimOran(6) As Double
         Dim dblKDVYUZDE() As Double
-        Dim dblGenelToplamMatrah() As Double
+        Dim dblKDVTUTAR() As Double
         bKDVVar = False
 
         'Genel toplam kalem indirimini hesapla
@@ -39,7 +39,7 @@ Partial Public Class frmFis
         ' Each array starts with only slot 0, which is never filled. UBound is then the count of
         ' distinct VAT rates, and the first line skips the search loop because UBound is 0.
         ReDim dblKDVYUZDE(0)
-        ReDim dblGenelToplamMatrah(0)
+        ReDim dblKDVTUTAR(0)
         ReDim dblKalemIndirim(0)
 
         Dim FISREFNO As Int64
@@ -138,7 +138,7 @@ Partial Public Class frmFis
                     bKDVVar = False
 
                     ' dblKDVYUZDE holds one entry per distinct VAT rate KDVYUZ.
-                    ' dblGenelToplamMatrah and dblKalemIndirim use the same indexes, so all three
+                    ' dblKDVTUTAR and dblKalemIndirim use the same indexes, so all three
                     ' grow together. bKDVVar serves as the found flag, and on a match Exit For
                     ' leaves SK_SON at that slot. Example: lines at 18, 8, 18 fill slot 1 with 18
                     ' and slot 2 with 8.
@@ -151,7 +151,7 @@ Partial Public Class frmFis
 
                     If Not bKDVVar Then
                         ReDim Preserve dblKDVYUZDE(UBound(dblKDVYUZDE) + 1)
-                        ReDim Preserve dblGenelToplamMatrah(UBound(dblGenelToplamMatrah) + 1)
+                        ReDim Preserve dblKDVTUTAR(UBound(dblKDVTUTAR) + 1)
                         ReDim Preserve dblKalemIndirim(UBound(dblKalemIndirim) + 1)
                         ' A full loop without a match leaves SK_SON one past the end, so it is
                         ' pointed at the new last slot before the sums below.
@@ -159,7 +159,7 @@ Partial Public Class frmFis
                     End If
 
                     dblKDVYUZDE(SK_SON) = Satir(iSayac).KDVYUZ
-                    dblGenelToplamMatrah(SK_SON) = dblGenelToplamMatrah(SK_SON) + Satir(iSayac).KDVTUTAR
+                    dblKDVTUTAR(SK_SON) = dblKDVTUTAR(SK_SON) + Satir(iSayac).KDVTUTAR
                     dblKalemIndirim(SK_SON) = dblKalemIndirim(SK_SON) + Satir(iSayac).KDVMATRAH
                 End If
             End With
