@@ -22,7 +22,7 @@ Partial Public Class frmFis
         cIRSHAR = New clsIRSHAR(True)
         Dim dblIndirimTutar(6) As Double
         Dim iSayac As Int64
-        Dim dblKalemIndirim() As Double
+        Dim dblKDVMATRAH() As Double
         Dim dblSatirTutar As Double
         Dim dblGenelToplamKalemIndirimTutar(6) As Double
         Dim dblGenelToplamKalemIndirimOran(6) As Double
@@ -40,7 +40,7 @@ Partial Public Class frmFis
         ' distinct VAT rates, and the first line skips the search loop because UBound is 0.
         ReDim dblKDVYUZDE(0)
         ReDim dblKDVTUTAR(0)
-        ReDim dblKalemIndirim(0)
+        ReDim dblKDVMATRAH(0)
 
         Dim FISREFNO As Int64
         FISREFNO = 0
@@ -138,7 +138,7 @@ Partial Public Class frmFis
                     bKDVVar = False
 
                     ' dblKDVYUZDE holds one entry per distinct VAT rate KDVYUZ.
-                    ' dblKDVTUTAR and dblKalemIndirim use the same indexes, so all three
+                    ' dblKDVTUTAR and dblKDVMATRAH use the same indexes, so all three
                     ' grow together. bKDVVar serves as the found flag, and on a match Exit For
                     ' leaves SK_SON at that slot. Example: lines at 18, 8, 18 fill slot 1 with 18
                     ' and slot 2 with 8.
@@ -152,7 +152,7 @@ Partial Public Class frmFis
                     If Not bKDVVar Then
                         ReDim Preserve dblKDVYUZDE(UBound(dblKDVYUZDE) + 1)
                         ReDim Preserve dblKDVTUTAR(UBound(dblKDVTUTAR) + 1)
-                        ReDim Preserve dblKalemIndirim(UBound(dblKalemIndirim) + 1)
+                        ReDim Preserve dblKDVMATRAH(UBound(dblKDVMATRAH) + 1)
                         ' A full loop without a match leaves SK_SON one past the end, so it is
                         ' pointed at the new last slot before the sums below.
                         SK_SON = UBound(dblKDVYUZDE)
@@ -160,7 +160,7 @@ Partial Public Class frmFis
 
                     dblKDVYUZDE(SK_SON) = Satir(iSayac).KDVYUZ
                     dblKDVTUTAR(SK_SON) = dblKDVTUTAR(SK_SON) + Satir(iSayac).KDVTUTAR
-                    dblKalemIndirim(SK_SON) = dblKalemIndirim(SK_SON) + Satir(iSayac).KDVMATRAH
+                    dblKDVMATRAH(SK_SON) = dblKDVMATRAH(SK_SON) + Satir(iSayac).KDVMATRAH
                 End If
             End With
         Next iSayac
@@ -690,8 +690,8 @@ Partial Public Class frmFis
                 .IFTORAN = 0.0
                 .IFTKONU = 100 + SK_SON 'Konu
                 .IFTBASLIK = "KDV(%" & dblKDVYUZDE(SK_SON) & ")"
-                .IFTTUTAR = (dblKalemIndirim(SK_SON) * dblKDVYUZDE(SK_SON)) / 100
-                .IFTMATRAH = dblKalemIndirim(SK_SON)
+                .IFTTUTAR = (dblKDVMATRAH(SK_SON) * dblKDVYUZDE(SK_SON)) / 100
+                .IFTMATRAH = dblKDVMATRAH(SK_SON)
                 .IFTKDVORAN = dblKDVYUZDE(SK_SON)
                 .Insert_Local()
             End With
