@@ -25,7 +25,7 @@ Partial Public Class frmFis
         Dim dblKDVMATRAH() As Double
         Dim dblSatirTutar As Double
         Dim dblGenelToplamKalemIndirimTutar(6) As Double
-        Dim dblGenelToplamKalemIndirimOran(6) As Double
+        Dim dblGenelToplamKalemIndirimGTutar(6) As Double
         Dim dblKDVYUZDE() As Double
         Dim dblKDVTUTAR() As Double
         bKDVVar = False
@@ -33,7 +33,7 @@ Partial Public Class frmFis
         'Genel toplam kalem indirimini hesapla
         For iSayac = 1 To 6
             dblGenelToplamKalemIndirimTutar(iSayac) = 0
-            dblGenelToplamKalemIndirimOran(iSayac) = 0
+            dblGenelToplamKalemIndirimGTutar(iSayac) = 0
         Next
 
         ' Each array starts with only slot 0, which is never filled. UBound is then the count of
@@ -129,11 +129,11 @@ Partial Public Class frmFis
 
                     ' Sums the fixed amounts INDIRIMTUTAR1 to 5, which become the "(tutar)" rows 6
                     ' to 10. The percentage amounts above become rows 1 to 5.
-                    dblGenelToplamKalemIndirimOran(1) = dblGenelToplamKalemIndirimOran(1) + Satir(iSayac).INDIRIMTUTAR1
-                    dblGenelToplamKalemIndirimOran(2) = dblGenelToplamKalemIndirimOran(2) + Satir(iSayac).INDIRIMTUTAR2
-                    dblGenelToplamKalemIndirimOran(3) = dblGenelToplamKalemIndirimOran(3) + Satir(iSayac).INDIRIMTUTAR3
-                    dblGenelToplamKalemIndirimOran(4) = dblGenelToplamKalemIndirimOran(4) + Satir(iSayac).INDIRIMTUTAR4
-                    dblGenelToplamKalemIndirimOran(5) = dblGenelToplamKalemIndirimOran(5) + Satir(iSayac).INDIRIMTUTAR5
+                    dblGenelToplamKalemIndirimGTutar(1) = dblGenelToplamKalemIndirimGTutar(1) + Satir(iSayac).INDIRIMTUTAR1
+                    dblGenelToplamKalemIndirimGTutar(2) = dblGenelToplamKalemIndirimGTutar(2) + Satir(iSayac).INDIRIMTUTAR2
+                    dblGenelToplamKalemIndirimGTutar(3) = dblGenelToplamKalemIndirimGTutar(3) + Satir(iSayac).INDIRIMTUTAR3
+                    dblGenelToplamKalemIndirimGTutar(4) = dblGenelToplamKalemIndirimGTutar(4) + Satir(iSayac).INDIRIMTUTAR4
+                    dblGenelToplamKalemIndirimGTutar(5) = dblGenelToplamKalemIndirimGTutar(5) + Satir(iSayac).INDIRIMTUTAR5
 
                     bKDVVar = False
 
@@ -207,7 +207,7 @@ Partial Public Class frmFis
 
             .IRSFISMALTOP = mG_AraToplam
             .IRSFISKALINDYTOP = dblGenelToplamKalemIndirimTutar(1) + dblGenelToplamKalemIndirimTutar(2) + dblGenelToplamKalemIndirimTutar(3) + dblGenelToplamKalemIndirimTutar(4) + dblGenelToplamKalemIndirimTutar(5)
-            .IRSFISKALINDTTOP = dblGenelToplamKalemIndirimOran(1) + dblGenelToplamKalemIndirimOran(2) + dblGenelToplamKalemIndirimOran(3) + dblGenelToplamKalemIndirimOran(4) + dblGenelToplamKalemIndirimOran(5)
+            .IRSFISKALINDTTOP = dblGenelToplamKalemIndirimGTutar(1) + dblGenelToplamKalemIndirimGTutar(2) + dblGenelToplamKalemIndirimGTutar(3) + dblGenelToplamKalemIndirimGTutar(4) + dblGenelToplamKalemIndirimGTutar(5)
             .IRSFISGENINDTOP = mG_ToplamGenelIndirim
             .IRSFISGENMASTOP = 0
             ' Gross is subtotal minus discounts plus expenses. With VAT included the base is gross
@@ -553,52 +553,52 @@ Partial Public Class frmFis
             End With
         End If
 
-        If dblGenelToplamKalemIndirimOran(1) > 0 Then
+        If dblGenelToplamKalemIndirimGTutar(1) > 0 Then
             With cIRSFISTOPLAM
                 .IFTKONU = 6
                 .IFTBASLIK = "Kal.İnd.1 (tutar)"
-                .IFTTUTAR = dblGenelToplamKalemIndirimOran(1)
-                .IFTMATRAH = dblGenelToplamKalemIndirimOran(1)
+                .IFTTUTAR = dblGenelToplamKalemIndirimGTutar(1)
+                .IFTMATRAH = dblGenelToplamKalemIndirimGTutar(1)
                 .Insert_Local()
             End With
         End If
 
-        If dblGenelToplamKalemIndirimOran(2) > 0 Then
+        If dblGenelToplamKalemIndirimGTutar(2) > 0 Then
             With cIRSFISTOPLAM
                 .IFTKONU = 7
                 .IFTBASLIK = "Kal.İnd.2 (tutar)"
-                .IFTTUTAR = dblGenelToplamKalemIndirimOran(2)
-                .IFTMATRAH = dblGenelToplamKalemIndirimOran(2)
+                .IFTTUTAR = dblGenelToplamKalemIndirimGTutar(2)
+                .IFTMATRAH = dblGenelToplamKalemIndirimGTutar(2)
                 .Insert_Local()
             End With
         End If
 
-        If dblGenelToplamKalemIndirimOran(3) > 0 Then
+        If dblGenelToplamKalemIndirimGTutar(3) > 0 Then
             With cIRSFISTOPLAM
                 .IFTKONU = 8
                 .IFTBASLIK = "Kal.İnd.3 (tutar)"
-                .IFTTUTAR = dblGenelToplamKalemIndirimOran(3)
-                .IFTMATRAH = dblGenelToplamKalemIndirimOran(3)
+                .IFTTUTAR = dblGenelToplamKalemIndirimGTutar(3)
+                .IFTMATRAH = dblGenelToplamKalemIndirimGTutar(3)
                 .Insert_Local()
             End With
         End If
 
-        If dblGenelToplamKalemIndirimOran(4) > 0 Then
+        If dblGenelToplamKalemIndirimGTutar(4) > 0 Then
             With cIRSFISTOPLAM
                 .IFTKONU = 9
                 .IFTBASLIK = "Kal.İnd.4 (tutar)"
-                .IFTTUTAR = dblGenelToplamKalemIndirimOran(4)
-                .IFTMATRAH = dblGenelToplamKalemIndirimOran(4)
+                .IFTTUTAR = dblGenelToplamKalemIndirimGTutar(4)
+                .IFTMATRAH = dblGenelToplamKalemIndirimGTutar(4)
                 .Insert_Local()
             End With
         End If
 
-        If dblGenelToplamKalemIndirimOran(5) > 0 Then
+        If dblGenelToplamKalemIndirimGTutar(5) > 0 Then
             With cIRSFISTOPLAM
                 .IFTKONU = 10
                 .IFTBASLIK = "Kal.İnd.5 (tutar)"
-                .IFTTUTAR = dblGenelToplamKalemIndirimOran(5)
-                .IFTMATRAH = dblGenelToplamKalemIndirimOran(5)
+                .IFTTUTAR = dblGenelToplamKalemIndirimGTutar(5)
+                .IFTMATRAH = dblGenelToplamKalemIndirimGTutar(5)
                 .Insert_Local()
             End With
         End If
