@@ -10,7 +10,7 @@ Partial Public Class frmFis
     ''' </summary>
     Private Function Kaydet_IRSALIYE(ByVal _FTNO As Int64) As Int64
         On Error GoTo Hata_Kaydet_IRSALIYE
-        Dim KDV_ As Integer
+        Dim nSayi As Integer
         Dim SK_SON As Integer
         Dim bKDVVar As Boolean
 
@@ -255,16 +255,16 @@ Partial Public Class frmFis
 
             'Sevk Adresi Bilgisini Bul
             If IsNumeric(txtADRITEMNO.Text) Then
-                KDV_ = Trim(txtADRITEMNO.Text)
+                nSayi = Trim(txtADRITEMNO.Text)
             Else
-                KDV_ = 1
+                nSayi = 1
             End If
 
             cADRESLER = New clsADRESLER(True)
 
             With cADRESLER
                 .ADRKOD1 = cCARKART.CARKOD
-                .ADRITEMNO = KDV_
+                .ADRITEMNO = nSayi
 
                 If bOnlineCariKart = 1 Then
                     StopDBConn()
@@ -367,15 +367,15 @@ Partial Public Class frmFis
                     ' the next statement. The normal handler is restored afterwards.
                     On Error Resume Next
 
-                    KDV_ = .ACIKLAMA2.Length
+                    nSayi = .ACIKLAMA2.Length
 
                     ' Up to 80 characters stay in ACIKLAMA2 and the rest goes in front of
                     ' ACIKLAMA3. Example: 100 characters give 80 and 20, followed by ACIKLAMA3.
-                    If KDV_ > 80 Then
-                        KDV_ = .ACIKLAMA2.Length - 80
+                    If nSayi > 80 Then
+                        nSayi = .ACIKLAMA2.Length - 80
 
                         cIRSHAR.IRSHARACIKLAMA2 = .ACIKLAMA2.Substring(0, 80)
-                        cIRSHAR.IRSHARACIKLAMA3 = .ACIKLAMA2.Substring(80, KDV_) & .ACIKLAMA3
+                        cIRSHAR.IRSHARACIKLAMA3 = .ACIKLAMA2.Substring(80, nSayi) & .ACIKLAMA3
                     Else
                         cIRSHAR.IRSHARACIKLAMA2 = .ACIKLAMA2
                         cIRSHAR.IRSHARACIKLAMA3 = .ACIKLAMA3
