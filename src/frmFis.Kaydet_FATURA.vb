@@ -28,7 +28,7 @@ Partial Public Class frmFis
         Dim dKDVTutarlari() As Double
         Dim dKDVMatrahlari() As Double
         Dim dGenelToplam As Double = 0
-        Dim iFaturaProgramTarihFarki As Integer = 0
+        Dim nADRITEMNO As Integer = 0
         bKDVOranVar = False
         Dim iKalemIndirimSirasi As Integer
         iKalemIndirimSirasi = 1
@@ -286,15 +286,15 @@ Partial Public Class frmFis
             If IsNumeric(txtADRITEMNO.Text) Then
                 ' The address item number comes from the text box when it is numeric, otherwise it
                 ' is 1.
-                iFaturaProgramTarihFarki = Trim(txtADRITEMNO.Text)
+                nADRITEMNO = Trim(txtADRITEMNO.Text)
             Else
-                iFaturaProgramTarihFarki = 1
+                nADRITEMNO = 1
             End If
             cADRESLER = New clsADRESLER(True)
 
             With cADRESLER
                 .ADRKOD1 = cCARKART.CARKOD
-                .ADRITEMNO = iFaturaProgramTarihFarki
+                .ADRITEMNO = nADRITEMNO
 
                 If bOnlineCariKart = 1 Then
                     StopDBConn()
