@@ -21,7 +21,7 @@ Partial Public Class frmFis
     Private Function Kaydet_SIPARIS(ByVal _FTNO As Long) As Long
         On Error GoTo hata
         Dim t As Integer
-        Dim BuAy As Integer
+        Dim nADRITEMNO As Integer
         Dim bKDVVar As Boolean
         Dim mySqlCE As System.Data.SqlServerCe.SqlCeCommand = New System.Data.SqlServerCe.SqlCeCommand
         Dim SIPFISTP As clsSIPFISTOPLAM
@@ -217,22 +217,22 @@ Partial Public Class frmFis
             ' An address item number that is not numeric, including an empty box, falls back to
             ' item 1.
             If IsNumeric(txtADRITEMNO.Text) Then
-                BuAy = CInt(Trim(txtADRITEMNO.Text))
+                nADRITEMNO = CInt(Trim(txtADRITEMNO.Text))
             Else
-                BuAy = 1
+                nADRITEMNO = 1
             End If
 
             cADRESLER = New clsADRESLER(True)
 
             With cADRESLER
                 .ADRKOD1 = cCARKART.CARKOD
-                .ADRITEMNO = BuAy
+                .ADRITEMNO = nADRITEMNO
 
                 ' With either address setting on, the address fields on the screen are saved as
                 ' typed. Only the first setting also takes the tax office and account number from
                 ' the screen. Otherwise the address is read by customer code and item number.
                 If glb_bSiparisKapatmaFisindeSevkAdresiniAcmaFisindenGetir = 1 Then
-                    cSIPFIS.SIPFISADRESNO = BuAy
+                    cSIPFIS.SIPFISADRESNO = nADRITEMNO
                     cSIPFIS.SIPFISADRES1 = txtADRADRES1.Text
                     cSIPFIS.SIPFISADRES2 = txtADRADRES2.Text
                     cSIPFIS.SIPFISADRES3 = txtADRADRES3.Text
@@ -245,7 +245,7 @@ Partial Public Class frmFis
                 Else
 
                     If glb_bSiparisKapatmaFisindeSevkAdresiSecilsin = 1 Then
-                        cSIPFIS.SIPFISADRESNO = BuAy
+                        cSIPFIS.SIPFISADRESNO = nADRITEMNO
                         cSIPFIS.SIPFISADRES1 = txtADRADRES1.Text
                         cSIPFIS.SIPFISADRES2 = txtADRADRES2.Text
                         cSIPFIS.SIPFISADRES3 = txtADRADRES3.Text
