@@ -273,9 +273,9 @@ L0:
 
         Dim iGrupla As Boolean = False
 
-        Dim cFISSATIR As New frmFisItem()
+        Dim frmItem As New frmFisItem()
 
-        With cFISSATIR
+        With frmItem
 
             .cCARKART = Me.cCARKART
             ' The item dialog receives the lines already entered.
