@@ -15,7 +15,7 @@ Partial Public Class frmFis
         Dim nItem As Integer
         Dim sBarcodeBirim As String
         Dim dKatSayi As Double
-        Dim cmdItem As frmFisItem
+        Dim frmItem As frmFisItem
         Dim bKontrolYapilsin As Boolean = True
         Dim bBarkodBirimliBulundu As Boolean
         Dim bGrupla As Boolean
@@ -466,8 +466,8 @@ Partial Public Class frmFis
 
         End If
 
-        cmdItem = New frmFisItem
-        With cmdItem
+        frmItem = New frmFisItem
+        With frmItem
             .clFisSatir.AddRange(Satir)
             .GCFLAG = GCFLAG
             .DEPKOD = cboDepo.Text
@@ -508,14 +508,14 @@ Partial Public Class frmFis
                     If j >= 5 Then
                         MsgBox("Program DEMO olduğudan daha fazla ürün ekleyemezsiniz!", 64)
                         ' Disposed here because Exit Sub bypasses the Dispose below.
-                        cmdItem.Dispose()
+                        frmItem.Dispose()
                         Exit Sub
                     End If
                 End If
 
                 If j >= glb_MaxSatirGiris Then
                     MsgBox("Okutulan satır sayısı " & glb_MaxSatirGiris & " den fazla olamaz!", 64)
-                    cmdItem.Dispose()
+                    frmItem.Dispose()
                     Exit Sub
                 End If
 
@@ -539,7 +539,7 @@ Devam:
 
 ErrHnd:
         MsgBox("HATA(cmdBul_Click): " & Err.Number & " " & Err.Description)
-        If cmdItem IsNot Nothing Then cmdItem.Dispose()
+        If frmItem IsNot Nothing Then frmItem.Dispose()
     End Sub
 
 End Class
