@@ -336,8 +336,8 @@ Partial Public Class frmFis
                             End If
                             If glb_bSatirAciklamayaOkutmaSayisiElleGirilsin = 1 And bIlkOkumada = False Then
                                 Dim nMiktar As Integer
-                                Dim cmd1 As frmInputPanel = New frmInputPanel
-                                With cmd1
+                                Dim frmINPUT As frmInputPanel = New frmInputPanel
+                                With frmINPUT
                                     ' The prompt defaults to 1. Cancel leaves nMiktar at 0, so the
                                     ' count does not change.
                                     .Value = 1
@@ -362,8 +362,8 @@ Partial Public Class frmFis
                             End If
                             If glb_bSatirAciklamayaOkutmaSayisiElleGirilsin = 1 And bIlkOkumada = False Then
                                 Dim nMiktar As Integer
-                                Dim cmd1 As frmInputPanel = New frmInputPanel
-                                With cmd1
+                                Dim frmINPUT As frmInputPanel = New frmInputPanel
+                                With frmINPUT
                                     .Value = 1
                                     .FormInput()
                                     Select Case .Result
@@ -386,8 +386,8 @@ Partial Public Class frmFis
                             End If
                             If glb_bSatirAciklamayaOkutmaSayisiElleGirilsin = 1 And bIlkOkumada = False Then
                                 Dim nMiktar As Integer
-                                Dim cmd1 As frmInputPanel = New frmInputPanel
-                                With cmd1
+                                Dim frmINPUT As frmInputPanel = New frmInputPanel
+                                With frmINPUT
                                     .Value = 1
                                     .FormInput()
                                     Select Case .Result
