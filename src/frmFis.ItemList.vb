@@ -50,7 +50,7 @@ Partial Public Class frmFis
         Dim FisMik As Double
         Dim ToplamSipMiktar As Double
         Dim SatirIndex As Integer
-        Dim BandBilgisi As Boolean
+        Dim bStokKoduBulundu As Boolean
         Dim bUrunGrupladiMi As Boolean = False
         Dim arrMiktars As New ArrayList
         Dim cTt As clsFisSatirTemp
@@ -58,7 +58,7 @@ Partial Public Class frmFis
         Dim i As Long
 
         If bSipSevkControl = True And bSipSevk = True Then
-            BandBilgisi = False
+            bStokKoduBulundu = False
 
             ' Satir is used from index 1; index 0 is never read by these loops.
             For i = 1 To UBound(Satir)
@@ -74,11 +74,11 @@ Partial Public Class frmFis
 
                     arrMiktars.Add(cTt)
 
-                    BandBilgisi = True
+                    bStokKoduBulundu = True
                 End If
             Next
 
-            If BandBilgisi Then
+            If bStokKoduBulundu Then
                 ' The check is against the sum over all matching lines, not a single line.
                 ' Example: orders of 10 and 5 with 12 already entered; scanning 4 gives 16 > 15
                 ' and the scan is refused. When both limit settings are on, the order message is
