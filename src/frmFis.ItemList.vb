@@ -53,7 +53,7 @@ Partial Public Class frmFis
         Dim bStokKoduBulundu As Boolean
         Dim bUrunGrupladiMi As Boolean = False
         Dim arrMiktars As New ArrayList
-        Dim cTt As clsFisSatirTemp
+        Dim cSatirTemp As clsFisSatirTemp
         Dim SipFisTx As clsSIPFIS
         Dim i As Long
 
@@ -63,16 +63,16 @@ Partial Public Class frmFis
             ' Satir is used from index 1; index 0 is never read by these loops.
             For i = 1 To UBound(Satir)
                 If Satir(i).STKKOD = cFisSatir.STKKOD And Satir(i).bDeleted = 0 Then
-                    cTt = New clsFisSatirTemp
+                    cSatirTemp = New clsFisSatirTemp
 
                     FisMik += Satir(i).MIKTAR
                     ToplamSipMiktar += Satir(i).SipMiktar
 
-                    cTt.nIndex = i
-                    cTt.mMiktar = Satir(i).MIKTAR
-                    cTt.mSiparisMiktar = Satir(i).SipMiktar
+                    cSatirTemp.nIndex = i
+                    cSatirTemp.mMiktar = Satir(i).MIKTAR
+                    cSatirTemp.mSiparisMiktar = Satir(i).SipMiktar
 
-                    arrMiktars.Add(cTt)
+                    arrMiktars.Add(cSatirTemp)
 
                     bStokKoduBulundu = True
                 End If
@@ -96,14 +96,14 @@ Partial Public Class frmFis
                     Dim FisMiktar As Double = cFisSatir.MIKTAR
 
                     For i = 0 To arrMiktars.Count - 1
-                        cTt = arrMiktars(i)
-                        SatirIndex = cTt.nIndex
+                        cSatirTemp = arrMiktars(i)
+                        SatirIndex = cSatirTemp.nIndex
 
                         ' Only lines still below their order quantity take a share, and lines are
                         ' filled in the order they sit in Satir.
-                        If Satir(SatirIndex).MIKTAR < cTt.mSiparisMiktar And cFisSatir.MIKTAR > 0 Then
+                        If Satir(SatirIndex).MIKTAR < cSatirTemp.mSiparisMiktar And cFisSatir.MIKTAR > 0 Then
 
-                            If Satir(SatirIndex).MIKTAR + cFisSatir.MIKTAR <= cTt.mSiparisMiktar Then
+                            If Satir(SatirIndex).MIKTAR + cFisSatir.MIKTAR <= cSatirTemp.mSiparisMiktar Then
                                 Satir(SatirIndex).MIKTAR += cFisSatir.MIKTAR
                                 Satir(SatirIndex).TUTAR = Satir(SatirIndex).MIKTAR * Satir(SatirIndex).FIYAT
                                 EklenenMiktar = cFisSatir.MIKTAR
@@ -117,10 +117,10 @@ Partial Public Class frmFis
                                 ' The scan overflows this line, so the line is capped at its order
                                 ' quantity and the rest carries to the next line. Example: 7 of 10
                                 ' on the line, 5 scanned, so the line becomes 10 and 2 carry on.
-                                EklenenMiktar = cTt.mSiparisMiktar - Satir(SatirIndex).MIKTAR
-                                cFisSatir.MIKTAR = Satir(SatirIndex).MIKTAR + cFisSatir.MIKTAR - cTt.mSiparisMiktar
-                                Satir(SatirIndex).MIKTAR = cTt.mSiparisMiktar
-                                Satir(SatirIndex).TUTAR = cTt.mSiparisMiktar * Satir(SatirIndex).FIYAT
+                                EklenenMiktar = cSatirTemp.mSiparisMiktar - Satir(SatirIndex).MIKTAR
+                                cFisSatir.MIKTAR = Satir(SatirIndex).MIKTAR + cFisSatir.MIKTAR - cSatirTemp.mSiparisMiktar
+                                Satir(SatirIndex).MIKTAR = cSatirTemp.mSiparisMiktar
+                                Satir(SatirIndex).TUTAR = cSatirTemp.mSiparisMiktar * Satir(SatirIndex).FIYAT
 
                                 Satir(SatirIndex).ACIKLAMA1 += Replace(cFisSatir.ACIKLAMA1, ":" & FisMiktar, ":" & EklenenMiktar)
                                 Satir(SatirIndex).ACIKLAMA2 += Replace(cFisSatir.ACIKLAMA2, ":" & FisMiktar, ":" & EklenenMiktar)
