@@ -411,11 +411,11 @@ localHandler:
         On Error GoTo localHandler
         Dim i As Integer
         Dim j As Integer
-        Dim bUzak As Boolean
+        Dim bFormShow As Boolean
         Dim bUpdate As Boolean = False
         Dim frmStkFis As frmFisItem
         Dim mytable As New DataTable()
-        bUzak = True
+        bFormShow = True
         pnlWait.Visible = True
         pnlWait.BringToFront()
         System.Windows.Forms.Application.DoEvents()
@@ -448,9 +448,9 @@ localHandler:
                         ' With this setting at 1, the second argument to FormNewBarkod becomes
                         ' False for this row and every row after it.
                         If glb_bStoklariListeyeAktarimdaDetayEkraniGelmesin = 1 Then
-                            bUzak = False
+                            bFormShow = False
                         End If
-                        .FormNewBarkod((mytable.Rows(j).Item(1)).ToString, bUzak, CDbl((mytable.Rows(j).Item(0)).ToString))
+                        .FormNewBarkod((mytable.Rows(j).Item(1)).ToString, bFormShow, CDbl((mytable.Rows(j).Item(0)).ToString))
                         ' The quantity cell is cleared once the row is handled, whether or not it
                         ' was accepted, so the same quantity is not transferred twice.
                         mytable.Rows(j).Item(0) = ""
