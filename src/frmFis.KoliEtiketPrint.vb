@@ -88,7 +88,7 @@ L0:
         Dim sADRADRES1, sADRADRES2, sADRADRES3 As String
         Dim nIslenenTokenSayisi As Integer
         Dim sKOLINO As Integer
-        Dim nKolisayisi As Integer
+        Dim nEtiketKoliNo As Integer
         Dim nToplamMiktar As Double
         Dim sSTKKOD, sSTKCINS As String
         Dim sSTOZKOD1, sSTOZKOD2, sSTOZKOD3, sSTOZKOD4, sSTOZKOD5 As String
@@ -213,14 +213,14 @@ L0:
 
             sSTKKOD = kArray.STKKOD
             sSTKCINS = kArray.STKCINSI
-            nKolisayisi = nKoliNo
+            nEtiketKoliNo = nKoliNo
             cmdKoliEtiketPrint = New SqlCeCommand
             cmdKoliEtiketPrint.Connection = dbConnCE
-            ' KOLINO receives nKolisayisi, which holds the requested parcel number, and KOLISAYISI
+            ' KOLINO receives nEtiketKoliNo, which holds the requested parcel number, and KOLISAYISI
             ' receives sKOLINO, which holds glb_nKoliNo. Single quotes in every text value are
             ' replaced with spaces so no value can end its SQL literal early.
             cmdKoliEtiketPrint.CommandText = "INSERT INTO " & sTmpTableName & " (MIKTAR,KOLINO,KOLISAYISI,STKKOD,STKCINS,STKOZKOD1,STKOZKOD2,STKOZKOD3,STKOZKOD4, STKOZKOD5, CARKOD,CARUNVAN, ADRES1, ADRES2, ADRES3, POSTAKOD, ULKE, IL,ILCE,FISACIKLAMA1,FISACIKLAMA2,FISACIKLAMA3,SATPLSKOD,FISEVRAKNO1,FISEVRAKNO2,FISEVRAKNO3) " & _
-                "VALUES (" & CommaToPoint(nToplamMiktar) & "," & nKolisayisi & "," & sKOLINO & ",'" & Replace(sSTKKOD, "'", " ") & "','" & Replace(sSTKCINS, "'", " ") & "','" & Replace(sSTOZKOD1, "'", " ") & "','" & Replace(sSTOZKOD2, "'", " ") & "','" & Replace(sSTOZKOD3, "'", " ") & "','" & Replace(sSTOZKOD4, "'", " ") & "', '" & Replace(sSTOZKOD5, "'", " ") & "', '" & Replace(sKARKOD, "'", " ") & "','" & Replace(sKARUNVAN, "'", " ") & "', '" & Replace(sADRADRES1, "'", " ") & "', '" & Replace(sADRADRES2, "'", " ") & "', '" & Replace(sADRADRES3, "'", " ") & "', '" & Replace(sPOSTAKOD, "'", " ") & "', '" & Replace(sULKE, "'", " ") & "', '" & Replace(sIL, "'", " ") & "','" & Replace(sILCE, "'", " ") & "','" & Replace(FISACIKLAMA1, "'", " ") & "','" & Replace(FISACIKLAMA2, "'", " ") & "','" & Replace(FISACIKLAMA3, "'", " ") & "','" & Replace(sSATPLSKOD, "'", " ") & "','" & Replace(FISEVRAKNO1, "'", " ") & "','" & Replace(FISEVRAKNO2, "'", " ") & "','" & Replace(FISEVRAKNO3, "'", " ") & "')"
+                "VALUES (" & CommaToPoint(nToplamMiktar) & "," & nEtiketKoliNo & "," & sKOLINO & ",'" & Replace(sSTKKOD, "'", " ") & "','" & Replace(sSTKCINS, "'", " ") & "','" & Replace(sSTOZKOD1, "'", " ") & "','" & Replace(sSTOZKOD2, "'", " ") & "','" & Replace(sSTOZKOD3, "'", " ") & "','" & Replace(sSTOZKOD4, "'", " ") & "', '" & Replace(sSTOZKOD5, "'", " ") & "', '" & Replace(sKARKOD, "'", " ") & "','" & Replace(sKARUNVAN, "'", " ") & "', '" & Replace(sADRADRES1, "'", " ") & "', '" & Replace(sADRADRES2, "'", " ") & "', '" & Replace(sADRADRES3, "'", " ") & "', '" & Replace(sPOSTAKOD, "'", " ") & "', '" & Replace(sULKE, "'", " ") & "', '" & Replace(sIL, "'", " ") & "','" & Replace(sILCE, "'", " ") & "','" & Replace(FISACIKLAMA1, "'", " ") & "','" & Replace(FISACIKLAMA2, "'", " ") & "','" & Replace(FISACIKLAMA3, "'", " ") & "','" & Replace(sSATPLSKOD, "'", " ") & "','" & Replace(FISEVRAKNO1, "'", " ") & "','" & Replace(FISEVRAKNO2, "'", " ") & "','" & Replace(FISEVRAKNO3, "'", " ") & "')"
             cmdKoliEtiketPrint.ExecuteNonQuery()
             cmdKoliEtiketPrint.Dispose()
         Next i
