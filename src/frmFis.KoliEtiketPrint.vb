@@ -87,7 +87,7 @@ L0:
         Dim nADRITEMNO As Integer
         Dim sADRADRES1, sADRADRES2, sADRADRES3 As String
         Dim nIslenenTokenSayisi As Integer
-        Dim sKOLINO As Integer
+        Dim nKoliSayisi As Integer
         Dim nEtiketKoliNo As Integer
         Dim nToplamMiktar As Double
         Dim sSTKKOD, sSTKCINS As String
@@ -150,7 +150,7 @@ L0:
 
         ' This is the current parcel counter, not the parcel passed in. Batch printing therefore
         ' writes the same value on every parcel's rows.
-        sKOLINO = glb_nKoliNo
+        nKoliSayisi = glb_nKoliNo
         sSATPLSKOD = cSATPLSKART.SATPLSKOD
         Dim sKARKOD As String = cCARKART.CARKOD
         Dim sKARUNVAN As String = cCARKART.CARUNVAN
@@ -217,10 +217,10 @@ L0:
             cmdKoliEtiketPrint = New SqlCeCommand
             cmdKoliEtiketPrint.Connection = dbConnCE
             ' KOLINO receives nEtiketKoliNo, which holds the requested parcel number, and KOLISAYISI
-            ' receives sKOLINO, which holds glb_nKoliNo. Single quotes in every text value are
+            ' receives nKoliSayisi, which holds glb_nKoliNo. Single quotes in every text value are
             ' replaced with spaces so no value can end its SQL literal early.
             cmdKoliEtiketPrint.CommandText = "INSERT INTO " & sTmpTableName & " (MIKTAR,KOLINO,KOLISAYISI,STKKOD,STKCINS,STKOZKOD1,STKOZKOD2,STKOZKOD3,STKOZKOD4, STKOZKOD5, CARKOD,CARUNVAN, ADRES1, ADRES2, ADRES3, POSTAKOD, ULKE, IL,ILCE,FISACIKLAMA1,FISACIKLAMA2,FISACIKLAMA3,SATPLSKOD,FISEVRAKNO1,FISEVRAKNO2,FISEVRAKNO3) " & _
-                "VALUES (" & CommaToPoint(nToplamMiktar) & "," & nEtiketKoliNo & "," & sKOLINO & ",'" & Replace(sSTKKOD, "'", " ") & "','" & Replace(sSTKCINS, "'", " ") & "','" & Replace(sSTOZKOD1, "'", " ") & "','" & Replace(sSTOZKOD2, "'", " ") & "','" & Replace(sSTOZKOD3, "'", " ") & "','" & Replace(sSTOZKOD4, "'", " ") & "', '" & Replace(sSTOZKOD5, "'", " ") & "', '" & Replace(sKARKOD, "'", " ") & "','" & Replace(sKARUNVAN, "'", " ") & "', '" & Replace(sADRADRES1, "'", " ") & "', '" & Replace(sADRADRES2, "'", " ") & "', '" & Replace(sADRADRES3, "'", " ") & "', '" & Replace(sPOSTAKOD, "'", " ") & "', '" & Replace(sULKE, "'", " ") & "', '" & Replace(sIL, "'", " ") & "','" & Replace(sILCE, "'", " ") & "','" & Replace(FISACIKLAMA1, "'", " ") & "','" & Replace(FISACIKLAMA2, "'", " ") & "','" & Replace(FISACIKLAMA3, "'", " ") & "','" & Replace(sSATPLSKOD, "'", " ") & "','" & Replace(FISEVRAKNO1, "'", " ") & "','" & Replace(FISEVRAKNO2, "'", " ") & "','" & Replace(FISEVRAKNO3, "'", " ") & "')"
+                "VALUES (" & CommaToPoint(nToplamMiktar) & "," & nEtiketKoliNo & "," & nKoliSayisi & ",'" & Replace(sSTKKOD, "'", " ") & "','" & Replace(sSTKCINS, "'", " ") & "','" & Replace(sSTOZKOD1, "'", " ") & "','" & Replace(sSTOZKOD2, "'", " ") & "','" & Replace(sSTOZKOD3, "'", " ") & "','" & Replace(sSTOZKOD4, "'", " ") & "', '" & Replace(sSTOZKOD5, "'", " ") & "', '" & Replace(sKARKOD, "'", " ") & "','" & Replace(sKARUNVAN, "'", " ") & "', '" & Replace(sADRADRES1, "'", " ") & "', '" & Replace(sADRADRES2, "'", " ") & "', '" & Replace(sADRADRES3, "'", " ") & "', '" & Replace(sPOSTAKOD, "'", " ") & "', '" & Replace(sULKE, "'", " ") & "', '" & Replace(sIL, "'", " ") & "','" & Replace(sILCE, "'", " ") & "','" & Replace(FISACIKLAMA1, "'", " ") & "','" & Replace(FISACIKLAMA2, "'", " ") & "','" & Replace(FISACIKLAMA3, "'", " ") & "','" & Replace(sSATPLSKOD, "'", " ") & "','" & Replace(FISEVRAKNO1, "'", " ") & "','" & Replace(FISEVRAKNO2, "'", " ") & "','" & Replace(FISEVRAKNO3, "'", " ") & "')"
             cmdKoliEtiketPrint.ExecuteNonQuery()
             cmdKoliEtiketPrint.Dispose()
         Next i
