@@ -95,7 +95,7 @@ L0:
         Dim sKoliStr As String
         Dim sPOSTAKOD, sULKE, sIL, sILCE As String
         Dim sSATPLSKOD As String
-        Dim kArray As clsFisSatir
+        Dim cFisSatir As clsFisSatir
         'Kontrol Ediliyor Varmi?
         cmdKoliEtiketPrint = New SqlCeCommand
         cmdKoliEtiketPrint.Connection = dbConnCE
@@ -187,19 +187,19 @@ L0:
         sKoliStr = "(" & CStr(nKoliNo) & ":"
 
         For i = 0 To clFisSatir.Count - 1
-            kArray = New clsFisSatir
+            cFisSatir = New clsFisSatir
 
-            kArray = clFisSatir(i)
+            cFisSatir = clFisSatir(i)
 
             nToplamMiktar = 0
             Dim arr As New ArrayList
 
             If modDefinitions.glb_sFisSatirAciklama1 = "KOLI_ETIKET" Then
-                arr.AddRange(kArray.ACIKLAMA1.Split(","))
+                arr.AddRange(cFisSatir.ACIKLAMA1.Split(","))
             ElseIf modDefinitions.glb_sFisSatirAciklama2 = "KOLI_ETIKET" Then
-                arr.AddRange(kArray.ACIKLAMA2.Split(","))
+                arr.AddRange(cFisSatir.ACIKLAMA2.Split(","))
             ElseIf modDefinitions.glb_sFisSatirAciklama3 = "KOLI_ETIKET" Then
-                arr.AddRange(kArray.ACIKLAMA3.Split(","))
+                arr.AddRange(cFisSatir.ACIKLAMA3.Split(","))
             End If
 
             ' Quantities for this parcel are summed over all tokens of one line. For parcel 1,
@@ -211,8 +211,8 @@ L0:
                 End If
             Next
 
-            sSTKKOD = kArray.STKKOD
-            sSTKCINS = kArray.STKCINSI
+            sSTKKOD = cFisSatir.STKKOD
+            sSTKCINS = cFisSatir.STKCINSI
             nEtiketKoliNo = nKoliNo
             cmdKoliEtiketPrint = New SqlCeCommand
             cmdKoliEtiketPrint.Connection = dbConnCE
