@@ -443,11 +443,11 @@ HataYakala:
                 End If
             End If
 
-            Dim sADRITEMNO As Long = 0
+            Dim nADRITEMNO As Long = 0
             ' A blank or non-numeric address item is passed as 0.
-            If IsNumeric(Trim(txtADRITEMNO.Text)) Then sADRITEMNO = CLng(Trim(txtADRITEMNO.Text))
+            If IsNumeric(Trim(txtADRITEMNO.Text)) Then nADRITEMNO = CLng(Trim(txtADRITEMNO.Text))
 
-            CariBaglantiliTumSiparisler(cCARKART.CARKOD, cSIPGENFISTIP.SIPGENFTTIP, cboDepo.Text, sADRITEMNO)
+            CariBaglantiliTumSiparisler(cCARKART.CARKOD, cSIPGENFISTIP.SIPGENFTTIP, cboDepo.Text, nADRITEMNO)
 
             ' Both pick buttons are disabled after a pull, so order or invoice lines cannot be
             ' placed into the same document twice.
