@@ -88,7 +88,7 @@ Partial Public Class frmFis
             ' debit otherwise. For example, subtotal 100 plus VAT 18, minus discount 10, plus
             ' expense 5 gives 113. In a cash sale both sides get 113, so the header nets to zero.
             If bKasaKapali = False Then
-                If cFATGENFISTIP.FATGENFTTIP = 1 Then
+                If cFATGENFISTIP.FATGENFTTIP = typGirisCikisFlag.Giris Then
                     .CARFISALACAKTOP = mG_AraToplam + mG_KDVTutar - mG_ToplamIndirim + mG_ToplamMasraf
                     .CARFISBORCTOP = 0
                 Else
@@ -138,7 +138,7 @@ Partial Public Class frmFis
 
         ' The invoice line's direction flag is the reverse of the cash line's below, so the two
         ' amounts offset each other.
-        If cFATGENFISTIP.FATGENFTTIP = 2 Then
+        If cFATGENFISTIP.FATGENFTTIP = typGirisCikisFlag.Cikis Then
             cCARHAR.CARHARGCFLAG = 1
         Else
             cCARHAR.CARHARGCFLAG = 2
@@ -184,7 +184,7 @@ Partial Public Class frmFis
 
             ' This is the opposite flag to the invoice line, so the receipt cancels the invoice
             ' amount.
-            If cFATGENFISTIP.FATGENFTTIP = 2 Then
+            If cFATGENFISTIP.FATGENFTTIP = typGirisCikisFlag.Cikis Then
                 cCARHAR.CARHARGCFLAG = 2
             Else
                 cCARHAR.CARHARGCFLAG = 1

@@ -824,10 +824,10 @@ Partial Public Class frmFis
                 .KASFISEVRAKNO2 = cFATFIS.FATFISEVRAKNO1
                 ' Flag 1 puts the total on the debit side, flag 2 on the credit side, and any
                 ' other value on both sides.
-                If .KASFISGCFLAG = 1 Then
+                If .KASFISGCFLAG = typGirisCikisFlag.Giris Then
                     .KASFISBORCTOP = cFATFIS.FATFISGENTOPLAM
                     .KASFISALACAKTOP = 0
-                ElseIf .KASFISGCFLAG = 2 Then
+                ElseIf .KASFISGCFLAG = typGirisCikisFlag.Cikis Then
                     .KASFISBORCTOP = 0
                     .KASFISALACAKTOP = cFATFIS.FATFISGENTOPLAM
                 Else
@@ -848,10 +848,10 @@ Partial Public Class frmFis
                 .KASHARKASADI = cKASAFIS.KASFISKASADI
                 ' This uses the same side rule as the slip, so the line amount equals the slip
                 ' total.
-                If cKASAFIS.KASFISGCFLAG = 1 Then
+                If cKASAFIS.KASFISGCFLAG = typGirisCikisFlag.Giris Then
                     .KASHARTUTAR = cKASAFIS.KASFISBORCTOP
                     .KASHARNETTUTAR = cKASAFIS.KASFISBORCTOP
-                ElseIf cKASAFIS.KASFISGCFLAG = 2 Then
+                ElseIf cKASAFIS.KASFISGCFLAG = typGirisCikisFlag.Cikis Then
                     .KASHARTUTAR = cKASAFIS.KASFISALACAKTOP
                     .KASHARNETTUTAR = cKASAFIS.KASFISALACAKTOP
                 Else
