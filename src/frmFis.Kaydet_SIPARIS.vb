@@ -348,7 +348,7 @@ Partial Public Class frmFis
             For FisIQ = 0 To arSTOKMIKTAR.Count - 1
                 STOKMIKTAR1 = arSTOKMIKTAR.Item(FisIQ)
 
-                Call SiparisHareketGuncelle(STOKMIKTAR1.SIPHARTAKIPNO, STOKMIKTAR1.b, cSIPFIS.SIPFISCARKOD, False)
+                Call SiparisHareketGuncelle(STOKMIKTAR1.SIPHARTAKIPNO, STOKMIKTAR1.SIPHARMIKTAR, cSIPFIS.SIPFISCARKOD, False)
             Next
 
         End If

@@ -191,7 +191,7 @@ Partial Public Class frmFis
 
                     ' miktar düşür
                     STOKMIKTAR1 = New STOKMIKTAR()
-                    STOKMIKTAR1.b = CDbl(IfDBNull(dr("SIPHARMIKTAR"), 0))
+                    STOKMIKTAR1.SIPHARMIKTAR = CDbl(IfDBNull(dr("SIPHARMIKTAR"), 0))
                     STOKMIKTAR1.STOKKOD = CStr(IfDBNull(dr("SIPHARSTKKOD"), ""))
                     STOKMIKTAR1.DEPOKODKAYNAK = CStr(IfDBNull(dr("SIPHARDEPOKOD"), ""))
                     STOKMIKTAR1.SIPHARTAKIPNO = CStr(IfDBNull(dr("SIPHARTAKIPNO"), ""))

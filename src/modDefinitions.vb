@@ -408,7 +408,7 @@ Module modDefinitions
     ''' copy leaves the stored item unchanged until it is written back.
     ''' </summary>
     Public Structure STOKMIKTAR
-        Public b As Double
+        Public SIPHARMIKTAR As Double
         Public STOKKOD As String
         Public DEPOKODKAYNAK As String
         Public SIPHARTAKIPNO As String

@@ -530,9 +530,9 @@ Err_:
             ' reader stays open on dbConnCE while SiparisHareketGuncelle works.
             While rdr.Read
                 SipHarStk = New STOKMIKTAR
-                ' b carries the line quantity. It is 0 when the column is null, and the same 0 is
-                ' passed to SiparisHareketGuncelle.
-                SipHarStk.b = modUtility.IfDBNull(rdr("SIPHARMIKTAR"), 0)
+                ' SIPHARMIKTAR carries the line quantity. It is 0 when the column is null, and the same 0
+                ' is passed to SiparisHareketGuncelle.
+                SipHarStk.SIPHARMIKTAR = modUtility.IfDBNull(rdr("SIPHARMIKTAR"), 0)
                 SipHarStk.STOKKOD = modUtility.IfDBNull(rdr("SIPHARSTKKOD"), "")
                 SipHarStk.DEPOKODKAYNAK = modUtility.IfDBNull(rdr("SIPHARDEPOKOD"), "")
                 SipHarStk.SIPHARTAKIPNO = modUtility.IfDBNull(rdr("SIPHARTAKIPNO"), "")
@@ -542,7 +542,7 @@ Err_:
             rdr.Dispose()
             For i = 0 To lstStokMiktarlar.Count - 1
                 SipHarStk = lstStokMiktarlar(i)
-                SiparisHareketGuncelle(SipHarStk.SIPHARTAKIPNO, SipHarStk.b, _SIPFIS.SIPFISCARKOD, False)
+                SiparisHareketGuncelle(SipHarStk.SIPHARTAKIPNO, SipHarStk.SIPHARMIKTAR, _SIPFIS.SIPFISCARKOD, False)
             Next
         End If
 
