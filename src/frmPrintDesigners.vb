@@ -277,7 +277,7 @@ Err_Renamed:
         End If
     End Sub
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdGeri.Click
+    Private Sub cmdGeri_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdGeri.Click
         Call Me.Close()
     End Sub
 
