@@ -57,12 +57,6 @@ Partial Public Class frmFis
         CreateCariHareket(False)
 
 
-        ' When an existing invoice is saved again, the earlier invoice is removed before everything
-        ' is written again; Delete_FATFIS posts its stock and account movements back.
-        If cFATFIS.FATFISREFNO > 0 Then
-            Delete_FATFIS(cFATFIS.FATFISREFNO)
-        End If
-
         LoadFATFISTIPI(ModuleNumber.Faturalar, _FTNO)
 
         'Kasa Kontrol
@@ -131,6 +125,12 @@ Partial Public Class frmFis
             If MsgBoxResult.No = MsgBox("Cari adres seçilmemiş,devam edilsinm mi?", 36) Then
                 Exit Function
             End If
+        End If
+
+        ' When an existing invoice is saved again, the earlier invoice is removed before everything
+        ' is written again; Delete_FATFIS posts its stock and account movements back.
+        If cFATFIS.FATFISREFNO > 0 Then
+            Delete_FATFIS(cFATFIS.FATFISREFNO)
         End If
 
         ' The first pass runs over rows from index 1 and skips deleted ones. It sums line
