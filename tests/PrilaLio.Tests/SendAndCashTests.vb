@@ -298,6 +298,29 @@ Public Class SendAndCashTests
                End Sub, 120)
     End Sub
 
+    ''' <summary>Job 15: a new stock card whose code the server already has is sent under the next free code; the order
+    ''' and dispatch lines and the barcode made with it follow the new code.</summary>
+    <Fact>
+    Public Sub NewStockCardWithACodeTakenOnTheServerIsSentRenamedWithItsLines()
+        Ui.Run(Sub()
+                   DocumentTests.StartWithData()
+                   Using srv As New ServerStandIn()
+                       srv.PointProgramAtIt()
+                       srv.Exec("INSERT INTO STKKART (STKKOD, STKCINSI, STKBIRIM) VALUES ('S900', 'Sunucu Stok', 'AD')")
+                       With New clsSTKKART(True) : .STKKOD = "S900" : .STKCINSI = "Yeni Stok" : .STKBIRIM = "AD" : .bTransfer = 2 : .Insert_Local() : End With
+                       With New clsSTKBARKOD(True) : .STKBARKOD = "8690009" : .STKBARSTKKOD = "S900" : .STKBARKATSAYI = 1 : .STKBARBRMNO = 1 : .bTransfer = 2 : .Insert_Local() : End With
+                       With New clsSIPHAR(True) : .SIPHARREFNO = 1 : .SIPHARSIRANO = 1 : .SIPHARTAR = Today : .SIPHARCARKOD = "C001" : .SIPHARSTKKOD = "S900" : .SIPHARMIKTAR = 2 : .Insert_Local() : End With
+                       With New clsIRSHAR(True) : .IRSHARREFNO = 1 : .IRSHARSIRANO = 1 : .IRSHARTAR = Today : .IRSHARCARKOD = "C001" : .IRSHARSTKKOD = "S900" : .IRSHARMIKTAR = 2 : .Insert_Local() : End With
+                       Assert.True(SendStokToServer())
+                       Assert.Equal("", String.Join(" | ", Messages) & srv.Errors)
+                       Assert.Equal("Yeni Stok", CStr(srv.Exec("SELECT STKCINSI FROM STKKART WHERE STKKOD = 'S901'")))
+                       Assert.Equal("S901", CStr(srv.Exec("SELECT STKBARSTKKOD FROM STKBARKOD WHERE STKBARKOD = '8690009'")))
+                       Assert.Equal(1, CInt(Sql("SELECT COUNT(*) FROM tbSIPHAR WHERE SIPHARSTKKOD = 'S901' AND SIPHARCARKOD = 'C001'")))
+                       Assert.Equal(1, CInt(Sql("SELECT COUNT(*) FROM tbIRSHAR WHERE IRSHARSTKKOD = 'S901' AND IRSHARCARKOD = 'C001'")))
+                   End Using
+               End Sub, 120)
+    End Sub
+
     ''' <summary>Job 20: an order closing slip takes the account's open orders (or the one picked in frmSiparisSelect)
     ''' downloaded from the server stand-in, places their lines, is filled by scanning, saved and sent; the server's
     ''' order line is then delivered.</summary>
