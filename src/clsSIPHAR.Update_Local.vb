@@ -1,11 +1,11 @@
 Imports System.Data.SqlServerCe
 Partial Public Class clsSIPHAR
     ''' <summary>
-    ''' Overwrites all columns of every tbSIPHAR row whose SIPHARTAR equals this object's SIPHARTAR.
-    ''' Rows that share that date all receive the same values. If no row matches, nothing is written
-    ''' and no error is raised, because the affected-row count from ExecuteNonQuery is discarded.
-    ''' SIPHARTAR is both set and matched on the same value, so this method can never move a line to
-    ''' a different date.
+    ''' Overwrites all columns of the tbSIPHAR line whose SIPHARREFNO and SIPHARSIRANO equal this
+    ''' object's. If no row matches, nothing is written and no error is raised, because the
+    ''' affected-row count from ExecuteNonQuery is discarded. SIPHARREFNO and SIPHARSIRANO are both
+    ''' set and matched on the same values, so this method can never move a line to another order
+    ''' or line number.
     ''' </summary>
     Public Function Update_Local()
         Dim myCmd As New SqlCeCommand
@@ -13,7 +13,7 @@ Partial Public Class clsSIPHAR
             ' dbConnCE is shared and is not opened here. It must already be open, or
             ' ExecuteNonQuery throws.
             .Connection = dbConnCE
-            ' Values are spliced straight into the SQL text. Text fields are trimmed and their
+            ' SET values are spliced straight into the SQL text. Text fields are trimmed and their
             ' single quotes doubled, so " it's " is sent as 'it''s' and stored as it's, without
             ' the outer spaces. Trim turns a Nothing field into an empty string. Doubles pass
             ' through modUtility.CommaToPoint because a decimal comma, as in 12,5, would read as
@@ -133,7 +133,9 @@ Partial Public Class clsSIPHAR
             "SIPHAREKORAN1 = " & modUtility.CommaToPoint(Me.SIPHAREKORAN1) & "," & _
             "SIPHAREKORAN2 = " & modUtility.CommaToPoint(Me.SIPHAREKORAN2) & " ," & _
             "bTransfer = " & bTransfer & _
-            " WHERE SIPHARTAR = " & SQLDateTime(Me.SIPHARTAR)
+            " WHERE SIPHARREFNO = @SIPHARREFNO AND SIPHARSIRANO = @SIPHARSIRANO"
+            .Parameters.AddWithValue("@SIPHARREFNO", Me.SIPHARREFNO)
+            .Parameters.AddWithValue("@SIPHARSIRANO", Me.SIPHARSIRANO)
             ' Database errors are not caught here and reach the caller.
             Try
                 .ExecuteNonQuery()
@@ -144,16 +146,18 @@ Partial Public Class clsSIPHAR
     End Function
 
     ''' <summary>
-    ''' Removes every tbSIPHAR row whose SIPHARTAR matches, not just one line. When nothing matches,
+    ''' Removes the tbSIPHAR line whose SIPHARREFNO and SIPHARSIRANO match. When nothing matches,
     ''' the call simply does nothing. Like Update_Local, it needs dbConnCE to be open already.
     ''' </summary>
     Public Sub Delete_Local()
         Dim myCmd As New SqlCeCommand
         With myCmd
             .Connection = dbConnCE
-            ' The date is rendered by SQLDateTime exactly as in the WHERE clause of Update_Local,
-            ' so both methods select the same rows for the same object.
-            .CommandText = "DELETE FROM tbSIPHAR WHERE SIPHARTAR = " & SQLDateTime(Me.SIPHARTAR)
+            ' The key is matched as in the WHERE clause of Update_Local, so both methods select
+            ' the same line for the same object.
+            .CommandText = "DELETE FROM tbSIPHAR WHERE SIPHARREFNO = @SIPHARREFNO AND SIPHARSIRANO = @SIPHARSIRANO"
+            .Parameters.AddWithValue("@SIPHARREFNO", Me.SIPHARREFNO)
+            .Parameters.AddWithValue("@SIPHARSIRANO", Me.SIPHARSIRANO)
             Try
                 .ExecuteNonQuery()
             Finally
