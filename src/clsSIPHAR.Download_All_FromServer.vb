@@ -299,17 +299,17 @@ Partial Public Class clsSIPHAR
             SIPHAREKORAN1 = IfDBNull(aDataReader("SIPHAREKORAN1"), 0)
             SIPHAREKORAN2 = IfDBNull(aDataReader("SIPHAREKORAN2"), 0)
 
-            ' A new command is created per row so that each delete carries only its own parameter.
+            ' A new command is created per row so that each delete carries only its own parameters.
             aCommandCE = New SqlServerCe.SqlCeCommand
             aCommandCE.Connection = dbConnCE
-            ' Every local line with this order date is removed, not only the matching line. When
-            ' several server lines share a date, each later one also removes any rows earlier
-            ' iterations stored under that date.
-            aCommandCE.CommandText = "DELETE FROM tbSIPHAR WHERE SIPHARTAR = @SIPHARTAR"
-            ' The raw reader value is used here rather than the defaulted SIPHARTAR property. A
-            ' NULL server date becomes a NULL parameter, which "=" never matches, while the
-            ' property holds 1900-01-01.
-            aCommandCE.Parameters.AddWithValue("@SIPHARTAR", aDataReader("SIPHARTAR"))
+            ' Only the local copy of this line (same order reference and line number) is removed,
+            ' so other lines of the order or of the same date stay.
+            aCommandCE.CommandText = "DELETE FROM tbSIPHAR WHERE SIPHARREFNO = @SIPHARREFNO AND SIPHARSIRANO = @SIPHARSIRANO"
+            ' The raw reader values are used here rather than the defaulted properties. A NULL
+            ' server value becomes a NULL parameter, which "=" never matches, while the property
+            ' holds 0.
+            aCommandCE.Parameters.AddWithValue("@SIPHARREFNO", aDataReader("SIPHARREFNO"))
+            aCommandCE.Parameters.AddWithValue("@SIPHARSIRANO", aDataReader("SIPHARSIRANO"))
             aCommandCE.ExecuteNonQuery()
             aCommandCE.Dispose()
 
