@@ -167,7 +167,6 @@ Partial Public Class frmFis
             ' DateSerial keeps only the day and drops any time part from the picker.
             .SIPFISTAR = DateSerial(dtTarih.Value.Year, dtTarih.Value.Month, dtTarih.Value.Day)
             .SIPFISVADETAR = DateSerial(Me.dtVadeTarihi.Value.Year, Me.dtVadeTarihi.Value.Month, Me.dtVadeTarihi.Value.Day)
-            .SIPFISVADETAR = .SIPFISTAR.AddDays(cCARKART.CARMUAFGUN)
             .SIPFISKDVORANI = CInt(txtKDVORAN.Text)
 
             ' The header gets its number before Insert_Local, and every line below copies
