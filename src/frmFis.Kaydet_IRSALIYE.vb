@@ -55,12 +55,6 @@ Partial Public Class frmFis
             Exit Function
         End If
 
-        ' When editing a saved note, the old note is deleted (Delete_IRSFIS posts its lines' stock
-        ' back) so it can be written again under the same IRSFISREFNO.
-        If cIRSFIS.IRSFISREFNO > 0 Then
-            Delete_IRSFIS(cIRSFIS.IRSFISREFNO)
-        End If
-
         ' Must run before the checks below, which read cIRSGENFISTIP and cIRSFISTIP.
         LoadIRSFISTIPI(ModuleNumber.Irsaliyeler, _FTNO)
 
@@ -92,6 +86,12 @@ Partial Public Class frmFis
         If Not IsNumeric(txtADRITEMNO.Text) And glb_bSevkAdresiSecilmedenKayitEdilirseUyar = 1 Then
             If MsgBox("Cari adres seçilmemiş,devam edilsinm mi?", _
             MsgBoxStyle.YesNo Or MsgBoxStyle.Question) = MsgBoxResult.No Then Exit Function
+        End If
+
+        ' When editing a saved note, the old note is deleted (Delete_IRSFIS posts its lines' stock
+        ' back) so it can be written again under the same IRSFISREFNO.
+        If cIRSFIS.IRSFISREFNO > 0 Then
+            Delete_IRSFIS(cIRSFIS.IRSFISREFNO)
         End If
 
         'Satır Toplamları

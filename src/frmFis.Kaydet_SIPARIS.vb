@@ -64,10 +64,6 @@ Partial Public Class frmFis
             Exit Function
         End If
 
-        ' An existing slip is deleted here and rewritten later under the same reference number,
-        ' because SIPFISREFNO is only replaced when it is 0.
-        If cSIPFIS.SIPFISREFNO > 0 Then Call Delete_SIPFIS(cSIPFIS.SIPFISREFNO)
-
         Call LoadSIPFISTIPI(ModuleNumber.Siparisler, _FTNO)
 
         If cboDepo.Text = "" Then MsgBox("Lütfen depo seçiniz!", MsgBoxStyle.OkOnly + MsgBoxStyle.Information) : Exit Function
@@ -78,6 +74,10 @@ Partial Public Class frmFis
                 Exit Function
             End If
         End If
+
+        ' An existing slip is deleted here and rewritten later under the same reference number,
+        ' because SIPFISREFNO is only replaced when it is 0.
+        If cSIPFIS.SIPFISREFNO > 0 Then Call Delete_SIPFIS(cSIPFIS.SIPFISREFNO)
 
         For i = 1 To UBound(Satir)
             With Satir(i)
