@@ -4,7 +4,8 @@ Imports System.Data.SqlServerCe
 ''' <summary>
 ''' One invoice or receipt total row. The public fields mirror the columns of the local
 ''' tbFATFISTOPLAM table and the server FATFISTOPLAM table; bTransfer exists only in the local table
-''' and is never sent to or read from the server.
+''' and is never sent to or read from the server. The local table also has dteEditDate, which is
+''' left to its column default.
 ''' </summary>
 Public Class clsFATFISTOPLAM
     Public FFTREFNO As Long         ' REFNO
@@ -65,7 +66,8 @@ Public Class clsFATFISTOPLAM
                            " ,FFTVADETAR DATETIME DEFAULT 0 " & _
                            ",bTransfer INT DEFAULT 0" & _
                            ",FFTFORMUL nVARCHAR(80)  DEFAULT ''" & _
-                           ",FFTKOSUL nVARCHAR(80)  DEFAULT '')"
+                           ",FFTKOSUL nVARCHAR(80)  DEFAULT ''" & _
+                           ",dteEditDate DATETIME DEFAULT 0)"
 
             .ExecuteNonQuery()
             .Dispose()
@@ -468,6 +470,8 @@ SndErr:
             selCE.ExecuteNonQuery()
             selCE.Dispose()
         Else
+            ' The server query reads no edit stamp, so StrModified stays empty and a modified-only
+            ' download reads every server row again, replacing each local copy in the loop below.
             selCE = New SqlCeCommand
             selCE.Connection = dbConnCE
             selCE.CommandText = "SELECT MAX(dteEditDate) as MAX_EDITDATE FROM tbFATFISTOPLAM"

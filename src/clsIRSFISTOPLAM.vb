@@ -41,7 +41,8 @@ Public Class clsIRSFISTOPLAM
 
     ''' <summary>
     ''' Creates the local table. Its columns are the class fields plus MID, a local identity key,
-    ''' and bTransfer. Running it when the table already exists raises an error, so the constructor
+    ''' and dteEditDate, the server's edit stamp that Download_All_FromServer stores on each row it
+    ''' copies. Running it when the table already exists raises an error, so the constructor
     ''' checks first.
     ''' </summary>
     Function CreateTable_Local()
@@ -78,6 +79,7 @@ Public Class clsIRSFISTOPLAM
                 " ,bTransfer INT DEFAULT 0" & _
                 ",IFTFORMUL nVARCHAR(80) " & " DEFAULT ''" & _
                 ",IFTKOSUL nVARCHAR(80) " & " DEFAULT ''" & _
+                ",dteEditDate DATETIME DEFAULT 0" & _
                 ")"
             .ExecuteNonQuery()
             .Dispose()
@@ -434,7 +436,8 @@ MyErrorHandler:
 
     ''' <summary>
     ''' Copies server rows into the local table. By default it replaces the whole table. Passing
-    ''' bOnlyModified takes the other branch, which skips the initial clear.
+    ''' bOnlyModified takes the other branch, which skips the initial clear and fetches only the
+    ''' rows whose server dteEditDate is at or after the newest one stored locally.
     ''' </summary>
     Function Download_All_FromServer(Optional ByVal bOnlyModified As Boolean = False) As Boolean
 
@@ -525,8 +528,14 @@ MyErrorHandler:
 
                 ' Inserts whatever the fields hold now, which are the values just read from this
                 ' server row. When the loop ends, the instance keeps the values of the last row
-                ' downloaded.
+                ' downloaded. The server's edit stamp is then stored on the new row.
                 Insert_Local()
+                cmdLocal = New SqlServerCe.SqlCeCommand()
+                cmdLocal.Connection = dbConnCE
+                cmdLocal.CommandText = "UPDATE tbIRSFISTOPLAM SET dteEditDate = " & SQLDateTime(IfDBNull(drOnline.Item("dteEditDate"), DateSerial(1899, 12, 30))) & _
+                    " WHERE IFTREFNO = " & IFTREFNO & " AND IFTKONU = " & IFTKONU
+                cmdLocal.ExecuteNonQuery()
+                cmdLocal.Dispose()
             End While
             drOnline.Close()
             Download_All_FromServer = True
