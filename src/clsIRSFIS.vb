@@ -109,8 +109,8 @@ Public Class clsIRSFIS
 	Public IRSFISOTVKDVBLOKAJ As Long
 	
 	''' <summary>
-	''' bTransfer and dteEditDate exist only in the local table. No server query reads or writes
-	''' them.
+	''' bTransfer exists only in the local table. dteEditDate is read from the server only by
+	''' Download_All_FromServer, which stores it locally; neither is sent to the server.
 	''' </summary>
 	Public bTransfer As Long
 	Public dteEditDate As Date
@@ -1176,7 +1176,7 @@ Public Class clsIRSFIS
 				"IRSFISTOPOTV,IRSFISODEMEKOD,IRSFISSATKOD,IRSFISPOSTAKOD,IRSFISOZKOD1,IRSFISOZKOD2,IRSFISOZKOD3, " & _
 				"IRSFISACIKLAMA2,IRSFISACIKLAMA3,IRSFISHAZTAR,IRSFISHAZNOT,IRSFISKONTKOD,IRSFISKONTTAR,IRSFISKONTNOT, " & _
 				"IRSFISONAYKOD,IRSFISONAYTAR,IRSFISONAYNOT,IRSFISTEVTUTAR,IRSFISDOVKOD,IRSFISGENDOVTOP,IRSFISTEVNO, " & _
-				"IRSFISTEVORAN,IRSFISISYKOD,IRSFISOTVKDVBLOKAJ FROM IRSFIS WHERE 1=1 " & _
+				"IRSFISTEVORAN,IRSFISISYKOD,IRSFISOTVKDVBLOKAJ,dteEditDate FROM IRSFIS WHERE 1=1 " & _
 				sWHERE & " "
 			rsData = .ExecuteReader
 			' Each server row is loaded into this same object and then written locally. After the
@@ -1274,6 +1274,7 @@ Public Class clsIRSFIS
 				Me.IRSFISTEVORAN = ifDBNull(rsData("IRSFISTEVORAN"), 0)
 				Me.IRSFISISYKOD = Replace(ifDBNull(rsData("IRSFISISYKOD"), ""), "'", " ")
 				Me.IRSFISOTVKDVBLOKAJ = ifDBNull(rsData("IRSFISOTVKDVBLOKAJ"), 0)
+				Me.dteEditDate = ifDBNull(rsData("dteEditDate"), DateSerial(1899, 12, 30))
 				
 				' A new command is made and disposed for each row, while rsData stays open on the
 				' server connection.

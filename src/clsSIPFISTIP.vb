@@ -65,7 +65,7 @@ Public Class clsSIPFISTIP
         With oComm
             .Connection = dbConnCE
             ' Numbers are written into the SQL text, and only the two strings are passed as
-            ' parameters. MID and dteEditDate are left to their column defaults.
+            ' parameters. MID is left to its identity default.
             .CommandText = "INSERT INTO tbSIPFISTIP (" & _
 "SIPFTMODUL, " & _
 "SIPFTNO" & _
@@ -82,7 +82,7 @@ Public Class clsSIPFISTIP
 ",SIPFTREZERVAYIR" & _
 ",SIPFTTESLIMKARSILA" & _
 ",SIPFTKESINSIP" & _
-" ,bTransfer" & _
+" ,bTransfer,dteEditDate" & _
 ") " & _
 "VALUES (" & _
 SIPFTMODUL & _
@@ -100,7 +100,7 @@ SIPFTMODUL & _
 "," & SIPFTREZERVAYIR & _
 "," & SIPFTTESLIMKARSILA & _
 "," & SIPFTKESINSIP & _
-" ," & bTransfer & _
+" ," & bTransfer & "," & SQLDateTime(dteEditDate) & _
 ")"
             ' The strings are trimmed before writing. The columns hold at most 40 and 80
             ' characters.
@@ -478,7 +478,7 @@ hata:
                             ",SIPFTKDVOTVBLOKAJ" & _
                             ",SIPFTREZERVAYIR" & _
                             ",SIPFTTESLIMKARSILA" & _
-                            ",SIPFTKESINSIP " & _
+                            ",SIPFTKESINSIP,dteEditDate " & _
                             " FROM SIPFISTIP WHERE 1=1 " & strSQLDate & " "
             oRs = .ExecuteReader
             Do While oRs.Read
@@ -500,8 +500,9 @@ hata:
                 SIPFTREZERVAYIR = IfDBNull(oRs("SIPFTREZERVAYIR"), 0)
                 SIPFTTESLIMKARSILA = IfDBNull(oRs("SIPFTTESLIMKARSILA"), 0)
                 SIPFTKESINSIP = IfDBNull(oRs("SIPFTKESINSIP"), 0)
+                dteEditDate = IfDBNull(oRs("dteEditDate"), DateSerial(1899, 12, 30))
                 ' Each row goes through the same fields that Insert_Local reads, so it is written
-                ' as a new local row. dteEditDate is not among the columns it inserts.
+                ' as a new local row carrying the server's edit stamp.
                 If bOnlyModified Then Delete_Local()
                 Insert_Local()
                 ' This lets the form repaint progress between rows during a long download.
