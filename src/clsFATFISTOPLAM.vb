@@ -526,10 +526,9 @@ SndErr:
 
                 selCE = New SqlCeCommand
                 selCE.Connection = dbConnCE
-                ' Deletes by FFTREFNO alone, so if several server rows share a REFNO, each one
-                ' removes the row inserted just before it, and only the last one read is kept
-                ' locally.
-                selCE.CommandText = "DELETE FROM tbFATFISTOPLAM WHERE FFTREFNO ='" & selRD("FFTREFNO") & "'"
+                ' Deletes the local row with the same FFTREFNO and FFTKONU, so running the download
+                ' again replaces it instead of adding a second copy.
+                selCE.CommandText = "DELETE FROM tbFATFISTOPLAM WHERE FFTREFNO ='" & selRD("FFTREFNO") & "' AND FFTKONU = " & FFTKONU
                 selCE.ExecuteNonQuery()
                 selCE.Dispose()
                 ' Insert_Local also writes this object's current bTransfer, so every downloaded

@@ -100,7 +100,8 @@ Public Class ServerTests
     End Sub
 
     ''' <summary>The modified-only download of the invoice and dispatch-note totals, the dispatch-note headers and the
-    ''' order types, into new local tables: each runs, and the rows keep the server's edit stamp the next run starts from.</summary>
+    ''' order types, into new local tables: each runs, keeps every total row of an invoice, and the rows keep the server's
+    ''' edit stamp the next run starts from.</summary>
     <Fact>
     Public Sub ModifiedOnlyDocumentDownloadsKeepTheServerEditStamp()
         Ui.Run(Sub()
@@ -108,6 +109,7 @@ Public Class ServerTests
                    Using srv As New ServerStandIn()
                        srv.PointProgramAtIt()
                        srv.Exec("INSERT INTO FATFISTOPLAM (FFTREFNO, FFTKONU, FFTORAN) VALUES (7, 31, 5);" &
+                                "INSERT INTO FATFISTOPLAM (FFTREFNO, FFTKONU, FFTKDVORAN) VALUES (7, 101, 18);" &
                                 "INSERT INTO IRSFISTOPLAM (IFTREFNO, IFTKONU, IFTORAN, dteEditDate) VALUES (8, 31, 4, '2025-01-02');" &
                                 "INSERT INTO IRSFIS (IRSFISREFNO, IRSFISEVRAKNO1, dteEditDate) VALUES (8, 'IR-1', '2025-01-03');" &
                                 "INSERT INTO SIPFISTIP (SIPFTMODUL, SIPFTNO, SIPFTACIKLAMA, dteEditDate) VALUES (1, 1, 'Satış', '2025-01-04')")
@@ -118,6 +120,7 @@ Public Class ServerTests
                        Assert.Empty(Messages)
                        Assert.Equal("", srv.Errors)
                        Assert.Equal(5.0, LocalScalar("SELECT FFTORAN FROM tbFATFISTOPLAM WHERE FFTREFNO = 7 AND FFTKONU = 31"))
+                       Assert.Equal(18.0, LocalScalar("SELECT FFTKDVORAN FROM tbFATFISTOPLAM WHERE FFTREFNO = 7 AND FFTKONU = 101"))
                        Assert.Equal(4.0, LocalScalar("SELECT IFTORAN FROM tbIRSFISTOPLAM WHERE IFTREFNO = 8 AND IFTKONU = 31"))
                        Assert.Equal(#1/2/2025#, LocalScalar("SELECT MAX(dteEditDate) FROM tbIRSFISTOPLAM"))
                        Assert.Equal(#1/3/2025#, LocalScalar("SELECT MAX(dteEditDate) FROM tbIRSFIS"))
