@@ -67,16 +67,17 @@ Public Class clsDEPSTKKART
             " DEPSTKREZGIRSIPMIK,DEPSTKREZGIRSIPTUT,DEPSTKREZCIKSIPMIK,DEPSTKREZCIKSIPTUT,DEPSTKREZGIRURTMIK,DEPSTKREZGIRURTTUT,DEPSTKREZCIKURTMIK," & _
             " DEPSTKREZCIKURTTUT" & _
             ",bTransfer,dteEditDate)" & _
-            " VALUES ('" + Trim(Me.DEPSTKSTKKOD) + "', '" + Trim(Me.DEPSTKDEPOKOD) + "'," & _
-            "'" + Trim(Me.DEPSTKOZKOD1) + "','" + Trim(Me.DEPSTKOZKOD2) + "','" + Trim(Me.DEPSTKOZKOD3) + "','" + Trim(Me.DEPSTKOZKOD4) + "','" + Trim(Me.DEPSTKOZKOD5) + "','" + Trim(Me.DEPSTKACIK1) + "', '" + Trim(Me.DEPSTKACIK2) + "'," & _
-            "'" + Trim(Me.DEPSTKACIK3) + "','" + Trim(Me.DEPSTKACIK4) + "','" + Trim(Me.DEPSTKACIK5) + "'," & _
+            " VALUES (@DEPSTKSTKKOD, @DEPSTKDEPOKOD," & _
+            "@DEPSTKOZKOD1,@DEPSTKOZKOD2,@DEPSTKOZKOD3,@DEPSTKOZKOD4,@DEPSTKOZKOD5,@DEPSTKACIK1, @DEPSTKACIK2," & _
+            "@DEPSTKACIK3,@DEPSTKACIK4,@DEPSTKACIK5," & _
             "" + CommaToPoint(Me.DEPSTKBAKIYE) + "," + CommaToPoint(Me.DEPSTKBAKIYE2) + "," + CommaToPoint(Me.DEPSTKBAKIYE3) + ", " + CommaToPoint(Me.DEPSTKBAKIYE4) + "," + CommaToPoint(Me.DEPSTKBAKIYE5) + "," & _
-            "" + CommaToPoint(Me.DEPSTKYAOFIYAT) + "," + CommaToPoint(Me.DEPSTKKRITIKSEVIYE) + "," + CommaToPoint(Me.DEPSTKOPTIMALSEVIYE) + ",'" + Trim(Me.DEPSTKBOLKODU) + "','" + Trim(Me.DEPSTKREYKODU) + "'," & _
-            " '" + Trim(Me.DEPSTKRAFKODU) + "'," & Me.DEPSTKCALFLAG & "," & _
+            "" + CommaToPoint(Me.DEPSTKYAOFIYAT) + "," + CommaToPoint(Me.DEPSTKKRITIKSEVIYE) + "," + CommaToPoint(Me.DEPSTKOPTIMALSEVIYE) + ",@DEPSTKBOLKODU,@DEPSTKREYKODU," & _
+            " @DEPSTKRAFKODU," & Me.DEPSTKCALFLAG & "," & _
             "" + CommaToPoint(Me.DEPSTKOZELBAKIYE) + "," + CommaToPoint(Me.DEPSTKOZELBAKIYE2) + "," + CommaToPoint(Me.DEPSTKOZELBAKIYE3) + "," + CommaToPoint(Me.DEPSTKOZELBAKIYE4) + "," + CommaToPoint(Me.DEPSTKOZELBAKIYE5) + "," & _
             " " + CommaToPoint(Me.DEPSTKREZGIRSIPMIK) + "," + CommaToPoint(Me.DEPSTKREZGIRSIPTUT) + "," + CommaToPoint(Me.DEPSTKREZCIKSIPMIK) + "," + CommaToPoint(Me.DEPSTKREZCIKSIPTUT) + "," + CommaToPoint(Me.DEPSTKREZGIRURTMIK) + "," + CommaToPoint(Me.DEPSTKREZGIRURTTUT) + "," + CommaToPoint(Me.DEPSTKREZCIKURTMIK) + "," & _
             " " + CommaToPoint(Me.DEPSTKREZCIKURTTUT) + "" & _
             "," & Me.bTransfer & "," & SQLDateTime(Me.dteEditDate) & ")"
+            AddTextParameters(cmd)
             .ExecuteNonQuery()
             .Dispose()
         End With
@@ -87,11 +88,12 @@ Public Class clsDEPSTKKART
         Dim cmd As New SqlServerCe.SqlCeCommand
         With cmd
             .Connection = dbConnCE
-            .CommandText = "UPDATE tbDEPSTKKART SET DEPSTKSTKKOD = '" + Trim(Me.DEPSTKSTKKOD) + "',DEPSTKDEPOKOD = '" + Trim(Me.DEPSTKDEPOKOD) + "',DEPSTKOZKOD1 = '" + Trim(Me.DEPSTKOZKOD1) + "',DEPSTKOZKOD2 = '" + Trim(Me.DEPSTKOZKOD2) + "',DEPSTKOZKOD3 = '" + Trim(Me.DEPSTKOZKOD3) + "',DEPSTKOZKOD4 = '" + Trim(Me.DEPSTKOZKOD4) + "',DEPSTKOZKOD5 = '" + Trim(Me.DEPSTKOZKOD5) + "',DEPSTKACIK1 = '" + Trim(Me.DEPSTKACIK1) + "',DEPSTKACIK2 = '" + Trim(Me.DEPSTKACIK2) + "',DEPSTKACIK3 = '" + Trim(Me.DEPSTKACIK3) + "',DEPSTKACIK4 = '" + Trim(Me.DEPSTKACIK4) + "',DEPSTKACIK5 = '" + Trim(Me.DEPSTKACIK5) + "',DEPSTKBAKIYE = " + CommaToPoint(Me.DEPSTKBAKIYE) + ",DEPSTKBAKIYE2 = " + CommaToPoint(Me.DEPSTKBAKIYE2) + ",DEPSTKBAKIYE3 = " + CommaToPoint(Me.DEPSTKBAKIYE3) + ",DEPSTKBAKIYE4 = " + CommaToPoint(Me.DEPSTKBAKIYE4) + ",DEPSTKBAKIYE5 = " + CommaToPoint(Me.DEPSTKBAKIYE5) + ",DEPSTKYAOFIYAT = " + CommaToPoint(Me.DEPSTKYAOFIYAT) + ",DEPSTKKRITIKSEVIYE = " + CommaToPoint(Me.DEPSTKKRITIKSEVIYE) + ",DEPSTKOPTIMALSEVIYE = " + CommaToPoint(Me.DEPSTKOPTIMALSEVIYE) + ",DEPSTKBOLKODU = '" + Trim(Me.DEPSTKBOLKODU) + "',DEPSTKREYKODU = '" + Trim(Me.DEPSTKREYKODU) + "',DEPSTKRAFKODU = '" + Trim(Me.DEPSTKRAFKODU) + "',DEPSTKCALFLAG = " & Me.DEPSTKCALFLAG & ",DEPSTKOZELBAKIYE = " + CommaToPoint(Me.DEPSTKOZELBAKIYE) + ",DEPSTKOZELBAKIYE2 = " + CommaToPoint(Me.DEPSTKOZELBAKIYE2) + ",DEPSTKOZELBAKIYE3 = " + CommaToPoint(Me.DEPSTKOZELBAKIYE3) + ",DEPSTKOZELBAKIYE4 = " + CommaToPoint(Me.DEPSTKOZELBAKIYE4) + ",DEPSTKOZELBAKIYE5 = " + CommaToPoint(Me.DEPSTKOZELBAKIYE5) + ",DEPSTKREZGIRSIPMIK = " + CommaToPoint(Me.DEPSTKREZGIRSIPMIK) + ",DEPSTKREZGIRSIPTUT = " + CommaToPoint(Me.DEPSTKREZGIRSIPTUT) + ",DEPSTKREZCIKSIPMIK = " + CommaToPoint(Me.DEPSTKREZCIKSIPMIK) + ",DEPSTKREZCIKSIPTUT = " + CommaToPoint(Me.DEPSTKREZCIKSIPTUT) + ",DEPSTKREZGIRURTMIK = " + CommaToPoint(Me.DEPSTKREZGIRURTMIK) + ",DEPSTKREZGIRURTTUT = " + CommaToPoint(Me.DEPSTKREZGIRURTTUT) + ",DEPSTKREZCIKURTMIK = " + CommaToPoint(Me.DEPSTKREZCIKURTMIK) + ",DEPSTKREZCIKURTTUT = " + CommaToPoint(Me.DEPSTKREZCIKURTTUT) & _
+            .CommandText = "UPDATE tbDEPSTKKART SET DEPSTKSTKKOD = @DEPSTKSTKKOD,DEPSTKDEPOKOD = @DEPSTKDEPOKOD,DEPSTKOZKOD1 = @DEPSTKOZKOD1,DEPSTKOZKOD2 = @DEPSTKOZKOD2,DEPSTKOZKOD3 = @DEPSTKOZKOD3,DEPSTKOZKOD4 = @DEPSTKOZKOD4,DEPSTKOZKOD5 = @DEPSTKOZKOD5,DEPSTKACIK1 = @DEPSTKACIK1,DEPSTKACIK2 = @DEPSTKACIK2,DEPSTKACIK3 = @DEPSTKACIK3,DEPSTKACIK4 = @DEPSTKACIK4,DEPSTKACIK5 = @DEPSTKACIK5,DEPSTKBAKIYE = " + CommaToPoint(Me.DEPSTKBAKIYE) + ",DEPSTKBAKIYE2 = " + CommaToPoint(Me.DEPSTKBAKIYE2) + ",DEPSTKBAKIYE3 = " + CommaToPoint(Me.DEPSTKBAKIYE3) + ",DEPSTKBAKIYE4 = " + CommaToPoint(Me.DEPSTKBAKIYE4) + ",DEPSTKBAKIYE5 = " + CommaToPoint(Me.DEPSTKBAKIYE5) + ",DEPSTKYAOFIYAT = " + CommaToPoint(Me.DEPSTKYAOFIYAT) + ",DEPSTKKRITIKSEVIYE = " + CommaToPoint(Me.DEPSTKKRITIKSEVIYE) + ",DEPSTKOPTIMALSEVIYE = " + CommaToPoint(Me.DEPSTKOPTIMALSEVIYE) + ",DEPSTKBOLKODU = @DEPSTKBOLKODU,DEPSTKREYKODU = @DEPSTKREYKODU,DEPSTKRAFKODU = @DEPSTKRAFKODU,DEPSTKCALFLAG = " & Me.DEPSTKCALFLAG & ",DEPSTKOZELBAKIYE = " + CommaToPoint(Me.DEPSTKOZELBAKIYE) + ",DEPSTKOZELBAKIYE2 = " + CommaToPoint(Me.DEPSTKOZELBAKIYE2) + ",DEPSTKOZELBAKIYE3 = " + CommaToPoint(Me.DEPSTKOZELBAKIYE3) + ",DEPSTKOZELBAKIYE4 = " + CommaToPoint(Me.DEPSTKOZELBAKIYE4) + ",DEPSTKOZELBAKIYE5 = " + CommaToPoint(Me.DEPSTKOZELBAKIYE5) + ",DEPSTKREZGIRSIPMIK = " + CommaToPoint(Me.DEPSTKREZGIRSIPMIK) + ",DEPSTKREZGIRSIPTUT = " + CommaToPoint(Me.DEPSTKREZGIRSIPTUT) + ",DEPSTKREZCIKSIPMIK = " + CommaToPoint(Me.DEPSTKREZCIKSIPMIK) + ",DEPSTKREZCIKSIPTUT = " + CommaToPoint(Me.DEPSTKREZCIKSIPTUT) + ",DEPSTKREZGIRURTMIK = " + CommaToPoint(Me.DEPSTKREZGIRURTMIK) + ",DEPSTKREZGIRURTTUT = " + CommaToPoint(Me.DEPSTKREZGIRURTTUT) + ",DEPSTKREZCIKURTMIK = " + CommaToPoint(Me.DEPSTKREZCIKURTMIK) + ",DEPSTKREZCIKURTTUT = " + CommaToPoint(Me.DEPSTKREZCIKURTTUT) & _
             " ,bTransfer = " & Me.bTransfer & _
             " WHERE DEPSTKSTKKOD = @STKKOD AND DEPSTKDEPOKOD = @DEPOKOD "
             .Parameters.AddWithValue("@STKKOD", If(DEPSTKSTKKOD, ""))
             .Parameters.AddWithValue("@DEPOKOD", If(DEPSTKDEPOKOD, ""))
+            AddTextParameters(cmd)
             .ExecuteNonQuery()
             .Dispose()
         End With
@@ -284,6 +286,7 @@ Public Class clsDEPSTKKART
                 bNew = False
             End If
             dataReader.Close()
+            AddTextParameters(cmd)
             If bNew = True Then
                 With cmd
                     .CommandText = "INSERT INTO DEPSTKKART (DEPSTKSTKKOD, DEPSTKDEPOKOD," & _
@@ -295,12 +298,12 @@ Public Class clsDEPSTKKART
                     "DEPSTKOZELBAKIYE,DEPSTKOZELBAKIYE2,DEPSTKOZELBAKIYE3,DEPSTKOZELBAKIYE4,DEPSTKOZELBAKIYE5," & _
                     " DEPSTKREZGIRSIPMIK,DEPSTKREZGIRSIPTUT,DEPSTKREZCIKSIPMIK,DEPSTKREZCIKSIPTUT,DEPSTKREZGIRURTMIK,DEPSTKREZGIRURTTUT,DEPSTKREZCIKURTMIK," & _
                     " DEPSTKREZCIKURTTUT" & _
-                    ") VALUES ('" + Trim(Me.DEPSTKSTKKOD) + "', '" + Trim(Me.DEPSTKDEPOKOD) + "'," & _
-                    "'" + Trim(Me.DEPSTKOZKOD1) + "','" + Trim(Me.DEPSTKOZKOD2) + "','" + Trim(Me.DEPSTKOZKOD3) + "','" + Trim(Me.DEPSTKOZKOD4) + "','" + Trim(Me.DEPSTKOZKOD5) + "','" + Trim(Me.DEPSTKACIK1) + "', '" + Trim(Me.DEPSTKACIK2) + "'," & _
-                    "'" + Trim(Me.DEPSTKACIK3) + "','" + Trim(Me.DEPSTKACIK4) + "','" + Trim(Me.DEPSTKACIK5) + "'," & _
+                    ") VALUES (@DEPSTKSTKKOD, @DEPSTKDEPOKOD," & _
+                    "@DEPSTKOZKOD1,@DEPSTKOZKOD2,@DEPSTKOZKOD3,@DEPSTKOZKOD4,@DEPSTKOZKOD5,@DEPSTKACIK1, @DEPSTKACIK2," & _
+                    "@DEPSTKACIK3,@DEPSTKACIK4,@DEPSTKACIK5," & _
                     "" + CommaToPoint(Me.DEPSTKBAKIYE) + "," + CommaToPoint(Me.DEPSTKBAKIYE2) + "," + CommaToPoint(Me.DEPSTKBAKIYE3) + ", " + CommaToPoint(Me.DEPSTKBAKIYE4) + "," + CommaToPoint(Me.DEPSTKBAKIYE5) + "," & _
-                    "" + CommaToPoint(Me.DEPSTKYAOFIYAT) + "," + CommaToPoint(Me.DEPSTKKRITIKSEVIYE) + "," + CommaToPoint(Me.DEPSTKOPTIMALSEVIYE) + ",'" + Trim(Me.DEPSTKBOLKODU) + "','" + Trim(Me.DEPSTKREYKODU) + "'," & _
-                    " '" + Trim(Me.DEPSTKRAFKODU) + "'," & Me.DEPSTKCALFLAG & "," & _
+                    "" + CommaToPoint(Me.DEPSTKYAOFIYAT) + "," + CommaToPoint(Me.DEPSTKKRITIKSEVIYE) + "," + CommaToPoint(Me.DEPSTKOPTIMALSEVIYE) + ",@DEPSTKBOLKODU,@DEPSTKREYKODU," & _
+                    " @DEPSTKRAFKODU," & Me.DEPSTKCALFLAG & "," & _
                     "" + CommaToPoint(Me.DEPSTKOZELBAKIYE) + "," + CommaToPoint(Me.DEPSTKOZELBAKIYE2) + "," + CommaToPoint(Me.DEPSTKOZELBAKIYE3) + "," + CommaToPoint(Me.DEPSTKOZELBAKIYE4) + "," + CommaToPoint(Me.DEPSTKOZELBAKIYE5) + "," & _
                     " " + CommaToPoint(Me.DEPSTKREZGIRSIPMIK) + "," + CommaToPoint(Me.DEPSTKREZGIRSIPTUT) + "," + CommaToPoint(Me.DEPSTKREZCIKSIPMIK) + "," + CommaToPoint(Me.DEPSTKREZCIKSIPTUT) + "," + CommaToPoint(Me.DEPSTKREZGIRURTMIK) + "," + CommaToPoint(Me.DEPSTKREZGIRURTTUT) + "," + CommaToPoint(Me.DEPSTKREZCIKURTMIK) + "," & _
                     " " + CommaToPoint(Me.DEPSTKREZCIKURTTUT) + " )"
@@ -308,7 +311,7 @@ Public Class clsDEPSTKKART
                 End With
             Else
                 With cmd
-                    .CommandText = "UPDATE DEPSTKKART SET DEPSTKSTKKOD = '" + Trim(Me.DEPSTKSTKKOD) + "',DEPSTKDEPOKOD = '" + Trim(Me.DEPSTKDEPOKOD) + "',DEPSTKOZKOD1 = '" + Trim(Me.DEPSTKOZKOD1) + "',DEPSTKOZKOD2 = '" + Trim(Me.DEPSTKOZKOD2) + "',DEPSTKOZKOD3 = '" + Trim(Me.DEPSTKOZKOD3) + "',DEPSTKOZKOD4 = '" + Trim(Me.DEPSTKOZKOD4) + "',DEPSTKOZKOD5 = '" + Trim(Me.DEPSTKOZKOD5) + "',DEPSTKACIK1 = '" + Trim(Me.DEPSTKACIK1) + "',DEPSTKACIK2 = '" + Trim(Me.DEPSTKACIK2) + "',DEPSTKACIK3 = '" + Trim(Me.DEPSTKACIK3) + "',DEPSTKACIK4 = '" + Trim(Me.DEPSTKACIK4) + "',DEPSTKACIK5 = '" + Trim(Me.DEPSTKACIK5) + "',DEPSTKBAKIYE = " + CommaToPoint(Me.DEPSTKBAKIYE) + ",DEPSTKBAKIYE2 = " + CommaToPoint(Me.DEPSTKBAKIYE2) + ",DEPSTKBAKIYE3 = " + CommaToPoint(Me.DEPSTKBAKIYE3) + ",DEPSTKBAKIYE4 = " + CommaToPoint(Me.DEPSTKBAKIYE4) + ",DEPSTKBAKIYE5 = " + CommaToPoint(Me.DEPSTKBAKIYE5) + ",DEPSTKYAOFIYAT = " + CommaToPoint(Me.DEPSTKYAOFIYAT) + ",DEPSTKKRITIKSEVIYE = " + CommaToPoint(Me.DEPSTKKRITIKSEVIYE) + ",DEPSTKOPTIMALSEVIYE = " + CommaToPoint(Me.DEPSTKOPTIMALSEVIYE) + ",DEPSTKBOLKODU = '" + Trim(Me.DEPSTKBOLKODU) + "',DEPSTKREYKODU = '" + Trim(Me.DEPSTKREYKODU) + "',DEPSTKRAFKODU = '" + Trim(Me.DEPSTKRAFKODU) + "',DEPSTKCALFLAG = " & Me.DEPSTKCALFLAG & ",DEPSTKOZELBAKIYE = " + CommaToPoint(Me.DEPSTKOZELBAKIYE) + ",DEPSTKOZELBAKIYE2 = " + CommaToPoint(Me.DEPSTKOZELBAKIYE2) + ",DEPSTKOZELBAKIYE3 = " + CommaToPoint(Me.DEPSTKOZELBAKIYE3) + ",DEPSTKOZELBAKIYE4 = " + CommaToPoint(Me.DEPSTKOZELBAKIYE4) + ",DEPSTKOZELBAKIYE5 = " + CommaToPoint(Me.DEPSTKOZELBAKIYE5) + ",DEPSTKREZGIRSIPMIK = " + CommaToPoint(Me.DEPSTKREZGIRSIPMIK) + ",DEPSTKREZGIRSIPTUT = " + CommaToPoint(Me.DEPSTKREZGIRSIPTUT) + ",DEPSTKREZCIKSIPMIK = " + CommaToPoint(Me.DEPSTKREZCIKSIPMIK) + ",DEPSTKREZCIKSIPTUT = " + CommaToPoint(Me.DEPSTKREZCIKSIPTUT) + ",DEPSTKREZGIRURTMIK = " + CommaToPoint(Me.DEPSTKREZGIRURTMIK) + ",DEPSTKREZGIRURTTUT = " + CommaToPoint(Me.DEPSTKREZGIRURTTUT) + ",DEPSTKREZCIKURTMIK = " + CommaToPoint(Me.DEPSTKREZCIKURTMIK) + ",DEPSTKREZCIKURTTUT = " + CommaToPoint(Me.DEPSTKREZCIKURTTUT) + " WHERE DEPSTKSTKKOD = @STKKOD  AND DEPSTKDEPOKOD = @DEPOKOD"
+                    .CommandText = "UPDATE DEPSTKKART SET DEPSTKSTKKOD = @DEPSTKSTKKOD,DEPSTKDEPOKOD = @DEPSTKDEPOKOD,DEPSTKOZKOD1 = @DEPSTKOZKOD1,DEPSTKOZKOD2 = @DEPSTKOZKOD2,DEPSTKOZKOD3 = @DEPSTKOZKOD3,DEPSTKOZKOD4 = @DEPSTKOZKOD4,DEPSTKOZKOD5 = @DEPSTKOZKOD5,DEPSTKACIK1 = @DEPSTKACIK1,DEPSTKACIK2 = @DEPSTKACIK2,DEPSTKACIK3 = @DEPSTKACIK3,DEPSTKACIK4 = @DEPSTKACIK4,DEPSTKACIK5 = @DEPSTKACIK5,DEPSTKBAKIYE = " + CommaToPoint(Me.DEPSTKBAKIYE) + ",DEPSTKBAKIYE2 = " + CommaToPoint(Me.DEPSTKBAKIYE2) + ",DEPSTKBAKIYE3 = " + CommaToPoint(Me.DEPSTKBAKIYE3) + ",DEPSTKBAKIYE4 = " + CommaToPoint(Me.DEPSTKBAKIYE4) + ",DEPSTKBAKIYE5 = " + CommaToPoint(Me.DEPSTKBAKIYE5) + ",DEPSTKYAOFIYAT = " + CommaToPoint(Me.DEPSTKYAOFIYAT) + ",DEPSTKKRITIKSEVIYE = " + CommaToPoint(Me.DEPSTKKRITIKSEVIYE) + ",DEPSTKOPTIMALSEVIYE = " + CommaToPoint(Me.DEPSTKOPTIMALSEVIYE) + ",DEPSTKBOLKODU = @DEPSTKBOLKODU,DEPSTKREYKODU = @DEPSTKREYKODU,DEPSTKRAFKODU = @DEPSTKRAFKODU,DEPSTKCALFLAG = " & Me.DEPSTKCALFLAG & ",DEPSTKOZELBAKIYE = " + CommaToPoint(Me.DEPSTKOZELBAKIYE) + ",DEPSTKOZELBAKIYE2 = " + CommaToPoint(Me.DEPSTKOZELBAKIYE2) + ",DEPSTKOZELBAKIYE3 = " + CommaToPoint(Me.DEPSTKOZELBAKIYE3) + ",DEPSTKOZELBAKIYE4 = " + CommaToPoint(Me.DEPSTKOZELBAKIYE4) + ",DEPSTKOZELBAKIYE5 = " + CommaToPoint(Me.DEPSTKOZELBAKIYE5) + ",DEPSTKREZGIRSIPMIK = " + CommaToPoint(Me.DEPSTKREZGIRSIPMIK) + ",DEPSTKREZGIRSIPTUT = " + CommaToPoint(Me.DEPSTKREZGIRSIPTUT) + ",DEPSTKREZCIKSIPMIK = " + CommaToPoint(Me.DEPSTKREZCIKSIPMIK) + ",DEPSTKREZCIKSIPTUT = " + CommaToPoint(Me.DEPSTKREZCIKSIPTUT) + ",DEPSTKREZGIRURTMIK = " + CommaToPoint(Me.DEPSTKREZGIRURTMIK) + ",DEPSTKREZGIRURTTUT = " + CommaToPoint(Me.DEPSTKREZGIRURTTUT) + ",DEPSTKREZCIKURTMIK = " + CommaToPoint(Me.DEPSTKREZCIKURTMIK) + ",DEPSTKREZCIKURTTUT = " + CommaToPoint(Me.DEPSTKREZCIKURTTUT) + " WHERE DEPSTKSTKKOD = @STKKOD  AND DEPSTKDEPOKOD = @DEPOKOD"
                     .ExecuteNonQuery()
                 End With
             End If
@@ -519,5 +522,34 @@ Err_Renamed:
             CreateTable_Local()
         End If
         Me.dteEditDate = DateSerial(1900, 1, 1)
+    End Sub
+
+    ''' <summary>
+    ''' The text fields as the parameters of the insert and update statements, trimmed. The
+    ''' IDbCommand signature lets the same code fill both SqlCeCommand and SqlCommand.
+    ''' </summary>
+    Private Sub AddTextParameters(ByVal dbComm As IDbCommand)
+        AddParameter(dbComm, "@DEPSTKSTKKOD", Trim(Me.DEPSTKSTKKOD))
+        AddParameter(dbComm, "@DEPSTKDEPOKOD", Trim(Me.DEPSTKDEPOKOD))
+        AddParameter(dbComm, "@DEPSTKOZKOD1", Trim(Me.DEPSTKOZKOD1))
+        AddParameter(dbComm, "@DEPSTKOZKOD2", Trim(Me.DEPSTKOZKOD2))
+        AddParameter(dbComm, "@DEPSTKOZKOD3", Trim(Me.DEPSTKOZKOD3))
+        AddParameter(dbComm, "@DEPSTKOZKOD4", Trim(Me.DEPSTKOZKOD4))
+        AddParameter(dbComm, "@DEPSTKOZKOD5", Trim(Me.DEPSTKOZKOD5))
+        AddParameter(dbComm, "@DEPSTKACIK1", Trim(Me.DEPSTKACIK1))
+        AddParameter(dbComm, "@DEPSTKACIK2", Trim(Me.DEPSTKACIK2))
+        AddParameter(dbComm, "@DEPSTKACIK3", Trim(Me.DEPSTKACIK3))
+        AddParameter(dbComm, "@DEPSTKACIK4", Trim(Me.DEPSTKACIK4))
+        AddParameter(dbComm, "@DEPSTKACIK5", Trim(Me.DEPSTKACIK5))
+        AddParameter(dbComm, "@DEPSTKBOLKODU", Trim(Me.DEPSTKBOLKODU))
+        AddParameter(dbComm, "@DEPSTKREYKODU", Trim(Me.DEPSTKREYKODU))
+        AddParameter(dbComm, "@DEPSTKRAFKODU", Trim(Me.DEPSTKRAFKODU))
+    End Sub
+
+    Private Sub AddParameter(ByVal dbComm As IDbCommand, ByVal sName As String, ByVal oValue As Object)
+        Dim dbParam As IDbDataParameter = dbComm.CreateParameter()
+        dbParam.ParameterName = sName
+        dbParam.Value = oValue
+        dbComm.Parameters.Add(dbParam)
     End Sub
 End Class

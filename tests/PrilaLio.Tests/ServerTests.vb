@@ -233,6 +233,39 @@ Public Class ServerTests
                End Sub)
     End Sub
 
+    ''' <summary>A depot stock card whose texts hold an apostrophe is saved locally, changed there and uploaded twice:
+    ''' added to DEPSTKKART, then updated, with the texts as typed.</summary>
+    <Fact>
+    Public Sub DepotStockCardWithAnApostropheIsSavedAndUploaded()
+        Ui.Run(Sub()
+                   StartProgram()
+                   Using srv As New ServerStandIn()
+                       srv.PointProgramAtIt()
+                       Dim card As New clsDEPSTKKART(False)
+                       card.DEPSTKSTKKOD = "S1" : card.DEPSTKDEPOKOD = "01" : card.DEPSTKACIK1 = "O'Brien rafı" : card.DEPSTKBAKIYE = 5
+                       card.Insert_Local()
+                       card.DEPSTKRAFKODU = "R'1"
+                       card.Update_Local()
+                       Dim back As New clsDEPSTKKART(True)
+                       back.DEPSTKSTKKOD = "S1" : back.DEPSTKDEPOKOD = "01"
+                       Assert.True(back.Select_Local())
+                       Assert.Equal("O'Brien rafı", back.DEPSTKACIK1)
+                       Assert.Equal("R'1", back.DEPSTKRAFKODU)
+                       Assert.True(back.UploadToServer())
+                       back.DEPSTKACIK2 = "Ayşe'nin"
+                       Assert.True(back.UploadToServer())
+                       Assert.Empty(Messages)
+                       Assert.Equal("", srv.Errors)
+                       Const where = " FROM DEPSTKKART WHERE DEPSTKSTKKOD = 'S1' AND DEPSTKDEPOKOD = '01'"
+                       Assert.Equal(1, CInt(srv.Exec("SELECT COUNT(*)" & where)))
+                       Assert.Equal("O'Brien rafı", srv.Exec("SELECT DEPSTKACIK1" & where))
+                       Assert.Equal("R'1", srv.Exec("SELECT DEPSTKRAFKODU" & where))
+                       Assert.Equal("Ayşe'nin", srv.Exec("SELECT DEPSTKACIK2" & where))
+                       Assert.Equal(5.0, CDbl(srv.Exec("SELECT DEPSTKBAKIYE" & where)))
+                   End Using
+               End Sub)
+    End Sub
+
     ''' <summary>Job 15: a stock-out slip made on the handheld is sent (Send_tbSTKFIS, after the server procedures are
     ''' set up as Sis. Gönder does): header and line are on the server under the next HARREFNO reference and the number
     ''' EVRAKNO gives, the procedures take the quantity off the stock card and the depot stock, the slip is marked sent.</summary>
