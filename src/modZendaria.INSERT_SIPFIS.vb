@@ -147,13 +147,13 @@ Partial Module modZendaria
             With clsSF
                 .SIPFISREFNO = 1111999111
                 .SIPFISEVRAKNO1 = "4444155514"
-                SQL_Insert_Command = .InsertQuery()
+                SQL_Insert_Command = .InsertQuery(cmdSQL)
             End With
             ' The marker must not occur anywhere else in the generated INSERT, or that text would
-            ' be replaced too. The numeric marker has no quotes, while the text marker is matched
-            ' with its quotes so the literal becomes a variable reference.
+            ' be replaced too. The numeric marker has no quotes. The text values are parameters of
+            ' cmdSQL, and the document number's parameter is swapped for the batch variable.
             SQL_Insert_Command = SQL_Insert_Command.Replace("1111999111", "@MAX_SIPFISREFNO")
-            SQL_Insert_Command = SQL_Insert_Command.Replace("'4444155514'", "@SIPFISEVRAKNO1")
+            SQL_Insert_Command = SQL_Insert_Command.Replace("@pSIPFISEVRAKNO1", "@SIPFISEVRAKNO1")
             SQL_Text += SQL_Insert_Command & vbNewLine
             SQL_Text += " IF @@ERROR <> 0 GOTO FAILURE " & vbNewLine
 

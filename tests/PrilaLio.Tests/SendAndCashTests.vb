@@ -321,6 +321,27 @@ Public Class SendAndCashTests
                End Sub, 120)
     End Sub
 
+    ''' <summary>Job 15: an order whose account title, description and address hold an apostrophe is sent with these
+    ''' texts as typed.</summary>
+    <Fact>
+    Public Sub OrderWithAnApostropheInItsTextsIsSent()
+        Ui.Run(Sub()
+                   DocumentTests.StartWithData()
+                   Using srv As New ServerStandIn()
+                       srv.PointProgramAtIt()
+                       With New clsSIPFIS(True) : .SIPFISREFNO = 1 : .SIPFISTAR = Today : .SIPFISTIPI = 1 : .SIPFISKAYNAK = 17 : .SIPFISCARKOD = "C001"
+                           .SIPFISCARUNVAN = "O'Brien Gıda" : .SIPFISACIKLAMA1 = "Kapıya bırakın, Ali'ye" : .SIPFISADRES1 = "Çınar'ın yanı" : .Insert_Local() : End With
+                       With New clsSIPHAR(True) : .SIPHARREFNO = 1 : .SIPHARSIRANO = 1 : .SIPHARTAR = Today : .SIPHARSTKKOD = "S001" : .SIPHARMIKTAR = 2 : .Insert_Local() : End With
+                       Assert.True(Send_tbSIPFIS())
+                       Assert.Equal("", String.Join(" | ", Messages) & srv.Errors)
+                       Assert.Equal("O'Brien Gıda", CStr(srv.Exec("SELECT SIPFISCARUNVAN FROM SIPFIS")))
+                       Assert.Equal("Kapıya bırakın, Ali'ye", CStr(srv.Exec("SELECT SIPFISACIKLAMA1 FROM SIPFIS")))
+                       Assert.Equal("Çınar'ın yanı", CStr(srv.Exec("SELECT SIPFISADRES1 FROM SIPFIS")))
+                       Assert.Equal(1, CInt(srv.Exec("SELECT COUNT(*) FROM SIPHAR WHERE SIPHARSTKKOD = 'S001'")))
+                   End Using
+               End Sub, 120)
+    End Sub
+
     ''' <summary>Job 20: an order closing slip takes the account's open orders (or the one picked in frmSiparisSelect)
     ''' downloaded from the server stand-in, places their lines, is filled by scanning, saved and sent; the server's
     ''' order line is then delivered.</summary>
