@@ -187,8 +187,7 @@ Partial Public Class clsSIPFIS
         Dim SqlRead As SqlServerCe.SqlCeDataReader
         Dim dSelect_Local As Boolean = False
 
-        ' This is the only path that returns False. When the connection is not open, nothing is
-        ' queried and the fields are left untouched.
+        ' When the connection is not open, nothing is queried and the fields are left untouched.
         If dbConnCE.State <> ConnectionState.Open Then Return dSelect_Local
 
         With SqlCmd
@@ -440,6 +439,7 @@ Partial Public Class clsSIPFIS
             ' DateSerial placeholder. It is read here but never written by Update_Local.
             dteEditDate = IfDBNull(SqlRead("dteEditDate"), DateSerial(1899, 12, 30))
             bTransfer = SqlRead("bTransfer")          'transfer flag Number
+            dSelect_Local = True
 
         End If
 
@@ -449,11 +449,7 @@ Partial Public Class clsSIPFIS
         SqlRead.Dispose()
         SqlCmd.Dispose()
 
-        ' A True result means the query ran, not that a row was found. A missing order and a
-        ' loaded one both return True, so callers cannot tell them apart from this value. Only a
-        ' closed connection gives False.
-        dSelect_Local = True
-
+        ' True only when a row was read. A missing order, like a closed connection, gives False.
         Return dSelect_Local
 
     End Function
