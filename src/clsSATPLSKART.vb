@@ -381,9 +381,9 @@ ErrHandler:
         End If
         sqlDrOnline.Close()
 
-        ' This select has no dteEditDate or bTransfer, so each inserted row takes whatever values
-        ' those two fields already hold on this object.
-        sqlCmdOnline.CommandText = "SELECT SATPLSKOD, SATPLSUNVAN,SATPLSUNVAN2,SATPLSUNVAN3,SATPLSOZKOD1,SATPLSOZKOD2,SATPLSOZKOD3,SATPLSOZKOD4, SATPLSOZKOD5,SATPLSACIK1,SATPLSACIK2,SATPLSACIK3,SATPLSACIK4,SATPLSACIK5,SATPLSCALFLAG, SATPLSBOLUM,SATPLSPOZISYON,SATPLSPRMGRUP FROM SATPLSKART WHERE 1=1 " & OnlyModified & " "
+        ' This select has no bTransfer, so each inserted row takes whatever value that field
+        ' already holds on this object. It carries the server's dteEditDate onto the local row.
+        sqlCmdOnline.CommandText = "SELECT SATPLSKOD, SATPLSUNVAN,SATPLSUNVAN2,SATPLSUNVAN3,SATPLSOZKOD1,SATPLSOZKOD2,SATPLSOZKOD3,SATPLSOZKOD4, SATPLSOZKOD5,SATPLSACIK1,SATPLSACIK2,SATPLSACIK3,SATPLSACIK4,SATPLSACIK5,SATPLSCALFLAG, SATPLSBOLUM,SATPLSPOZISYON,SATPLSPRMGRUP,dteEditDate FROM SATPLSKART WHERE 1=1 " & OnlyModified & " "
         sqlDrOnline = sqlCmdOnline.ExecuteReader
 
         Do While sqlDrOnline.Read
@@ -406,6 +406,7 @@ ErrHandler:
             SATPLSBOLUM = Replace(IfDBNull(sqlDrOnline("SATPLSBOLUM"), ""), "'", " ")
             SATPLSPOZISYON = Replace(IfDBNull(sqlDrOnline("SATPLSPOZISYON"), ""), "'", " ")
             SATPLSPRMGRUP = Replace(IfDBNull(sqlDrOnline("SATPLSPRMGRUP"), ""), "'", " ")
+            dteEditDate = IfDBNull(sqlDrOnline("dteEditDate"), DateSerial(1899, 12, 30))
 
             ' Removes any local row with this code first, because the local table would otherwise
             ' accept a second row with the same code.

@@ -171,7 +171,8 @@ Partial Public Class clsSIPHAR
                 "SIPHAREKDOVTUT1," & _
                 "SIPHAREKDOVTUT2," & _
                 "SIPHAREKORAN1," & _
-                "SIPHAREKORAN2 " & _
+                "SIPHAREKORAN2," & _
+                "dteEditDate " & _
                 "FROM SIPHAR WHERE 1=1 " & SQLStr & " "
 
         ' The server reader stays open for the whole loop, while local commands run on the
@@ -314,8 +315,14 @@ Partial Public Class clsSIPHAR
             aCommandCE.Dispose()
 
             ' Runs after the delete and after every property has been set from this row. Moving it
-            ' above the delete would let the delete remove what it stores.
+            ' above the delete would let the delete remove what it stores. The server's edit stamp
+            ' is then stored on the new row.
             Insert_Local()
+            aCommandCE = New SqlServerCe.SqlCeCommand
+            aCommandCE.Connection = dbConnCE
+            aCommandCE.CommandText = "UPDATE tbSIPHAR SET dteEditDate = " & SQLDateTime(IfDBNull(aDataReader("dteEditDate"), DateSerial(1899, 12, 30))) & " WHERE SIPHARREFNO = " & SIPHARREFNO & " AND SIPHARSIRANO = " & SIPHARSIRANO
+            aCommandCE.ExecuteNonQuery()
+            aCommandCE.Dispose()
 
         End While
 

@@ -75,7 +75,7 @@ Public Class clsSTKBOYUT
                                                     "STKBOYGIREN,STKBOYCIKAN,STKBOYBAKIYE,STKBOYACIKLAMA,STKBOYOZELKOD," &
                                                     "STKBOYGIRSIPMIK,STKBOYCIKSIPMIK, " &
                                                     "STKBOYGIRURTMIK,STKBOYCIKURTMIK," &
-                                                    "bTransfer)" &
+                                                    "bTransfer,dteEditDate)" &
                                                     " VALUES (" & _
                                                     "@STKBOYSTOKKOD, " & _
                                                      "@STKBOYDEPOKOD," & _
@@ -94,7 +94,7 @@ Public Class clsSTKBOYUT
                                                      CommaToPoint(STKBOYCIKSIPMIK) & ", " & _
                                                      CommaToPoint(STKBOYGIRURTMIK) & "," & _
                                                      CommaToPoint(STKBOYCIKURTMIK) & "," & _
-                                                     bTransfer & ")"
+                                                     bTransfer & "," & SQLDateTime(dteEditDate) & ")"
             ' Text fields go through parameters and are trimmed before storing, so leading and
             ' trailing spaces never reach the table.
             .Parameters.AddWithValue("@STKBOYSTOKKOD", Trim(STKBOYSTOKKOD))
@@ -462,8 +462,8 @@ HataVar:
                                                     "STKBOYDEVIR, " &
                                                     "STKBOYGIREN,STKBOYCIKAN,STKBOYBAKIYE,STKBOYACIKLAMA,STKBOYOZELKOD," &
                                                     "STKBOYGIRSIPMIK,STKBOYCIKSIPMIK, " &
-                                                    "STKBOYGIRURTMIK,STKBOYCIKURTMIK" &
-                                                     " FROM STKBOYUT WHERE 1=1 " & strAdd & " "
+                                                    "STKBOYGIRURTMIK,STKBOYCIKURTMIK,tbCHANGE_STKKART.dteEditDate" &
+                                                     " FROM STKBOYUT LEFT OUTER JOIN tbCHANGE_STKKART ON tbCHANGE_STKKART.STKKOD = STKBOYUT.STKBOYSTOKKOD WHERE 1=1 " & strAdd & " "
         oDR = oCmd.ExecuteReader
         Do While oDR.Read
             STKBOYSTOKKOD = oDR.Item("STKBOYSTOKKOD")
@@ -488,6 +488,7 @@ HataVar:
             STKBOYCIKSIPMIK = oDR.Item("STKBOYCIKSIPMIK")
             STKBOYGIRURTMIK = oDR.Item("STKBOYGIRURTMIK")
             STKBOYCIKURTMIK = oDR.Item("STKBOYCIKURTMIK")
+            dteEditDate = IfDBNull(oDR.Item("dteEditDate"), DateSerial(1899, 12, 30))
 
             ' Rows are deleted by stock code and depot before the insert, so downloading again
             ' replaces a row instead of adding a duplicate.
@@ -501,8 +502,8 @@ HataVar:
 
             ' Insert_Local writes the object's current fields, so bTransfer on every downloaded
             ' row is whatever value the object held before the loop, because the server query
-            ' never reads it. dteEditDate is not in the insert list, so the column default
-            ' applies.
+            ' never reads it. dteEditDate is the stock code's stamp in tbCHANGE_STKKART, so the
+            ' next modified-only run starts from the newest one stored.
             Insert_Local()
             ' DoEvents lets the form repaint and read the progress counters between rows of a long
             ' download.

@@ -129,6 +129,38 @@ Public Class ServerTests
                End Sub)
     End Sub
 
+    ''' <summary>The modified-only download of the stock sizes (as Güncelle's Değişenleri İndir runs it, stamped in
+    ''' tbCHANGE_STKKART), the sales staff, the cash vouchers and their lines and the order lines: the rows keep the
+    ''' server's edit stamp the next run starts from.</summary>
+    <Fact>
+    Public Sub ModifiedOnlyCardAndMovementDownloadsKeepTheServerEditStamp()
+        Ui.Run(Sub()
+                   StartProgram()
+                   Using srv As New ServerStandIn()
+                       srv.PointProgramAtIt()
+                       srv.Exec("CREATE TABLE tbCHANGE_STKKART (STKKOD VARCHAR(40), dteEditDate DATETIME);" &
+                                "INSERT INTO tbCHANGE_STKKART (STKKOD, dteEditDate) VALUES ('S1', '2025-02-01');" &
+                                "INSERT INTO STKBOYUT (STKBOYSTOKKOD, STKBOYDEPOKOD) VALUES ('S1', '01');" &
+                                "INSERT INTO SATPLSKART (SATPLSKOD, dteEditDate) VALUES ('P1', '2025-02-02');" &
+                                "INSERT INTO KASAFIS (KASFISREFNO, dteEditDate) VALUES (5, '2025-02-03');" &
+                                "INSERT INTO KASAHAR (KASHARREFNO, dteEditDate) VALUES (5, '2025-02-04');" &
+                                "INSERT INTO SIPHAR (SIPHARREFNO, SIPHARSIRANO, dteEditDate) VALUES (6, 1, '2025-02-05')")
+                       Assert.True(New clsSTKBOYUT(False).Download_All_FromServer(True))
+                       Assert.True(New clsSATPLSKART(False).Download_All_FromServer(True))
+                       Assert.True(New clsKASAFIS(False).Download_All_FromServer(True))
+                       Assert.True(New clsKASAHAR(False).Download_All_FromServer(True))
+                       Assert.True(New clsSIPHAR(False).Download_All_FromServer(True))
+                       Assert.Empty(Messages)
+                       Assert.Equal("", srv.Errors)
+                       Assert.Equal(#2/1/2025#, LocalScalar("SELECT MAX(dteEditDate) FROM tbSTKBOYUT"))
+                       Assert.Equal(#2/2/2025#, LocalScalar("SELECT MAX(dteEditDate) FROM tbSATPLSKART"))
+                       Assert.Equal(#2/3/2025#, LocalScalar("SELECT MAX(dteEditDate) FROM tbKASAFIS"))
+                       Assert.Equal(#2/4/2025#, LocalScalar("SELECT MAX(dteEditDate) FROM tbKASAHAR"))
+                       Assert.Equal(#2/5/2025#, LocalScalar("SELECT MAX(dteEditDate) FROM tbSIPHAR"))
+                   End Using
+               End Sub)
+    End Sub
+
     ''' <summary>With online stock and cards, the card, its price and the account card are read from the server.</summary>
     <Fact>
     Public Sub OnlineLookupReadsTheServerRows()
