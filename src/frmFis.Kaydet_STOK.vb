@@ -70,18 +70,11 @@ Partial Public Class frmFis
 
         Kaydet_STOK = 0
 
-        'ONCE STOK FISI HAREKETLERI VE DEPO MIKTARLARI SILINIYOR
         If dbConnCE.State <> ConnectionState.Open Then
             MsgBox("Yerel veri tabanı bağlantısı yok!", MsgBoxStyle.Information)
             Exit Function
         End If
 
-        ' An existing slip is re-saved by deleting the old rows (Delete_STKFIS posts their stock
-        ' back), then inserting everything again under the same reference number.
-        If cSTKFIS.STKFISREFNO > 0 Then
-            Delete_STKFIS(cSTKFIS.STKFISREFNO)
-
-        End If
         ' This must run before the slip type fields are read in the checks and header below.
         LoadSTKFISTIPI(ModuleNumber.StokFisleri, _FTNO)
 
@@ -102,6 +95,13 @@ Partial Public Class frmFis
                 MsgBox("Lütfen Karşı depo seçiniz!", MsgBoxStyle.Information)
                 Exit Function
             End If
+        End If
+        'ONCE STOK FISI HAREKETLERI VE DEPO MIKTARLARI SILINIYOR
+        ' An existing slip is re-saved by deleting the old rows (Delete_STKFIS posts their stock
+        ' back), then inserting everything again under the same reference number.
+        If cSTKFIS.STKFISREFNO > 0 Then
+            Delete_STKFIS(cSTKFIS.STKFISREFNO)
+
         End If
         'Satırları
         For i = 1 To UBound(Satir)
