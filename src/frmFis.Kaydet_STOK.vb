@@ -312,12 +312,14 @@ Partial Public Class frmFis
                     cSTKHAR.STKHARPARTINO = .PARTIKOD
 
                     If chkKDVDahil.Checked = True Then
-                        cSTKHAR.STKHARFIYAT = .FIYAT * .KDVYUZ / 100
+                        ' The VAT-included price and amount are kept as entered, as on the invoice
+                        ' and dispatch note lines; the VAT share goes to the VAT fields below.
+                        cSTKHAR.STKHARFIYAT = .FIYAT
 
-                        cSTKHAR.STKHARTUTAR = .TUTAR * .KDVYUZ / 100
+                        cSTKHAR.STKHARTUTAR = .TUTAR
                         '(Genel tutar modunda farklı doviz ile giriş de yapıldığından bu koşul değişti)
-                        cSTKHAR.STKHARDOVFIYAT = .DOVIZLIFIYAT * .KDVYUZ / 100
-                        cSTKHAR.STKHARDOVTUTAR = .DOVIZLIFIYAT * .MIKTAR * .KDVYUZ / 100
+                        cSTKHAR.STKHARDOVFIYAT = .DOVIZLIFIYAT
+                        cSTKHAR.STKHARDOVTUTAR = .DOVIZLIFIYAT * .MIKTAR
                     Else
                         cSTKHAR.STKHARFIYAT = .FIYAT
                         cSTKHAR.STKHARTUTAR = .TUTAR
