@@ -605,7 +605,7 @@ Partial Public Class frmFis
 
         ' The text is checked with IsNumeric before the comparison with 0 converts it. With the
         ' setting on, each later general discount's base also subtracts the earlier discount
-        ' amounts.
+        ' amounts; an empty earlier box counts as 0.
         If IsNumeric(txtIndirimTutar1.Text) Then
             If txtIndirimTutar1.Text > 0 Then
                 With cIRSFISTOPLAM
@@ -633,7 +633,7 @@ Partial Public Class frmFis
                     If glb_bFislerdeGenelIndirimlerAraToplamlaraUygulansin = 1 Then
                         .IFTFORMUL = "FISF45"
                         .IFTKOSUL = "FISFGI022"
-                        .IFTMATRAH = cIRSFIS.IRSFISMALTOP - cIRSFIS.IRSFISKALINDYTOP - CDbl(txtIndirimTutar1.Text)
+                        .IFTMATRAH = cIRSFIS.IRSFISMALTOP - cIRSFIS.IRSFISKALINDYTOP - If(IsNumeric(txtIndirimTutar1.Text), CDbl(txtIndirimTutar1.Text), 0)
                     Else
                         .IFTMATRAH = 0.0
                     End If
@@ -653,7 +653,7 @@ Partial Public Class frmFis
                     If glb_bFislerdeGenelIndirimlerAraToplamlaraUygulansin = 1 Then
                         .IFTFORMUL = "FISF45"
                         .IFTKOSUL = "FISFGI032"
-                        .IFTMATRAH = cIRSFIS.IRSFISMALTOP - cIRSFIS.IRSFISKALINDYTOP - CDbl(txtIndirimTutar1.Text) - CDbl(txtIndirimTutar2.Text)
+                        .IFTMATRAH = cIRSFIS.IRSFISMALTOP - cIRSFIS.IRSFISKALINDYTOP - If(IsNumeric(txtIndirimTutar1.Text), CDbl(txtIndirimTutar1.Text), 0) - If(IsNumeric(txtIndirimTutar2.Text), CDbl(txtIndirimTutar2.Text), 0)
                     Else
                         .IFTMATRAH = 0.0
                     End If
