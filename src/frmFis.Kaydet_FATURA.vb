@@ -710,7 +710,7 @@ Partial Public Class frmFis
                         If glb_bFislerdeGenelIndirimlerAraToplamlaraUygulansin = 1 Then
                             .FFTFORMUL = "FISF45"
                             .FFTKOSUL = "FISFGI022"
-                            .FFTMATRAH = cFATFIS.FATFISMALTOP - cFATFIS.FATFISKALINDYTOP - txtIndirimTutar1.Text
+                            .FFTMATRAH = cFATFIS.FATFISMALTOP - cFATFIS.FATFISKALINDYTOP - If(IsNumeric(txtIndirimTutar1.Text), CDbl(txtIndirimTutar1.Text), 0)
                         Else
                             .FFTMATRAH = 0
                         End If
@@ -733,7 +733,7 @@ Partial Public Class frmFis
                         If glb_bFislerdeGenelIndirimlerAraToplamlaraUygulansin = 1 Then
                             .FFTFORMUL = "FISF45"
                             .FFTKOSUL = "FISFGI032"
-                            .FFTMATRAH = cFATFIS.FATFISMALTOP - cFATFIS.FATFISKALINDYTOP - txtIndirimTutar1.Text - txtIndirimTutar2.Text
+                            .FFTMATRAH = cFATFIS.FATFISMALTOP - cFATFIS.FATFISKALINDYTOP - If(IsNumeric(txtIndirimTutar1.Text), CDbl(txtIndirimTutar1.Text), 0) - If(IsNumeric(txtIndirimTutar2.Text), CDbl(txtIndirimTutar2.Text), 0)
                         Else
                             .FFTMATRAH = 0
                         End If

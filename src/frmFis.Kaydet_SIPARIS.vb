@@ -661,7 +661,7 @@ Partial Public Class frmFis
                     If glb_bFislerdeGenelIndirimlerAraToplamlaraUygulansin = 1 Then
                         .SPTFORMUL = "FISF45"
                         .SPTKOSUL = "FISFGI012"
-                        .SPTMATRAH = cFATFIS.FATFISMALTOP - cFATFIS.FATFISKALINDYTOP
+                        .SPTMATRAH = cSIPFIS.SIPFISMALTOP - cSIPFIS.SIPFISKALINDYTOP
                     Else
                         .SPTMATRAH = 0
                     End If
@@ -685,7 +685,7 @@ Partial Public Class frmFis
                     If glb_bFislerdeGenelIndirimlerAraToplamlaraUygulansin = 1 Then
                         .SPTFORMUL = "FISF45"
                         .SPTKOSUL = "FISFGI022"
-                        .SPTMATRAH = cFATFIS.FATFISMALTOP - cFATFIS.FATFISKALINDYTOP - CDbl(txtIndirimTutar1.Text)
+                        .SPTMATRAH = cSIPFIS.SIPFISMALTOP - cSIPFIS.SIPFISKALINDYTOP - If(IsNumeric(txtIndirimTutar1.Text), CDbl(txtIndirimTutar1.Text), 0)
                     Else
                         .SPTMATRAH = 0
                     End If
@@ -708,7 +708,7 @@ Partial Public Class frmFis
                     If glb_bFislerdeGenelIndirimlerAraToplamlaraUygulansin = 1 Then
                         .SPTFORMUL = "FISF45"
                         .SPTKOSUL = "FISFGI032"
-                        .SPTMATRAH = cFATFIS.FATFISMALTOP - cFATFIS.FATFISKALINDYTOP - CDbl(txtIndirimTutar1.Text) - CDbl(txtIndirimTutar2.Text)
+                        .SPTMATRAH = cSIPFIS.SIPFISMALTOP - cSIPFIS.SIPFISKALINDYTOP - If(IsNumeric(txtIndirimTutar1.Text), CDbl(txtIndirimTutar1.Text), 0) - If(IsNumeric(txtIndirimTutar2.Text), CDbl(txtIndirimTutar2.Text), 0)
                     Else
                         .SPTMATRAH = 0
                     End If
