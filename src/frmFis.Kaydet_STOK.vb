@@ -225,7 +225,12 @@ Partial Public Class frmFis
             'TOPLAM KDV TUTARI
             .STKFISTOPKDV = mG_KDVTutar
             'TOPLAM KDVLİ TUTAR
-            .STKFISTOPKTUT = .STKFISTOPNTUT + .STKFISTOPKDV
+            ' With VAT included, the net total already holds the VAT.
+            If chkKDVDahil.Checked Then
+                .STKFISTOPKTUT = .STKFISTOPNTUT
+            Else
+                .STKFISTOPKTUT = .STKFISTOPNTUT + .STKFISTOPKDV
+            End If
             ' OTV is not applied here, so the OTV total equals the net total, gross minus
             ' discount.
             .STKFISOTVFLAG = 0
