@@ -316,24 +316,15 @@ Partial Public Class frmFis
 
                     cSTKHAR.STKHARPARTINO = .PARTIKOD
 
-                    If chkKDVDahil.Checked = True Then
-                        ' The VAT-included price and amount are kept as entered, as on the invoice
-                        ' and dispatch note lines; the VAT share goes to the VAT fields below.
-                        cSTKHAR.STKHARFIYAT = .FIYAT
-
-                        cSTKHAR.STKHARTUTAR = .TUTAR
-                        '(Genel tutar modunda farklı doviz ile giriş de yapıldığından bu koşul değişti)
-                        cSTKHAR.STKHARDOVFIYAT = .DOVIZLIFIYAT
-                        cSTKHAR.STKHARDOVTUTAR = .DOVIZLIFIYAT * .MIKTAR
-                    Else
-                        cSTKHAR.STKHARFIYAT = .FIYAT
-                        cSTKHAR.STKHARTUTAR = .TUTAR
-                        '(Genel tutar modunda farklı doviz ile giriş de yapıldığından bu koşul değişti)
-                        cSTKHAR.STKHARDOVFIYAT = .DOVIZLIFIYAT
-                        ' The foreign-currency amount is unit price times quantity, not taken from
-                        ' TUTAR.
-                        cSTKHAR.STKHARDOVTUTAR = .DOVIZLIFIYAT * .MIKTAR
-                    End If
+                    ' A VAT-included price and amount are kept as entered too, as on the invoice and dispatch
+                    ' note lines; the VAT share goes to the VAT fields below.
+                    cSTKHAR.STKHARFIYAT = .FIYAT
+                    cSTKHAR.STKHARTUTAR = .TUTAR
+                    '(Genel tutar modunda farklı doviz ile giriş de yapıldığından bu koşul değişti)
+                    cSTKHAR.STKHARDOVFIYAT = .DOVIZLIFIYAT
+                    ' The foreign-currency amount is unit price times quantity, not taken from
+                    ' TUTAR.
+                    cSTKHAR.STKHARDOVTUTAR = .DOVIZLIFIYAT * .MIKTAR
 
                     cSTKHAR.STKHARDOVTUR = .DOVIZTURU 'DOVIZ TÜRÜ
                     cSTKHAR.STKHARDOVKOD = .DOVIZKODU 'DOVIZ KODU
