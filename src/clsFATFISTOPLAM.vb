@@ -528,7 +528,8 @@ SndErr:
                 selCE.Connection = dbConnCE
                 ' Deletes the local row with the same FFTREFNO and FFTKONU, so running the download
                 ' again replaces it instead of adding a second copy.
-                selCE.CommandText = "DELETE FROM tbFATFISTOPLAM WHERE FFTREFNO ='" & selRD("FFTREFNO") & "' AND FFTKONU = " & FFTKONU
+                selCE.CommandText = "DELETE FROM tbFATFISTOPLAM WHERE FFTREFNO ='" & selRD("FFTREFNO") & "' AND FFTKONU = @FFTKONU"
+                selCE.Parameters.AddWithValue("@FFTKONU", FFTKONU)
                 selCE.ExecuteNonQuery()
                 selCE.Dispose()
                 ' Insert_Local also writes this object's current bTransfer, so every downloaded

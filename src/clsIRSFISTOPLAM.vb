@@ -532,8 +532,10 @@ MyErrorHandler:
                 Insert_Local()
                 cmdLocal = New SqlServerCe.SqlCeCommand()
                 cmdLocal.Connection = dbConnCE
-                cmdLocal.CommandText = "UPDATE tbIRSFISTOPLAM SET dteEditDate = " & SQLDateTime(IfDBNull(drOnline.Item("dteEditDate"), DateSerial(1899, 12, 30))) & _
-                    " WHERE IFTREFNO = " & IFTREFNO & " AND IFTKONU = " & IFTKONU
+                cmdLocal.CommandText = "UPDATE tbIRSFISTOPLAM SET dteEditDate = @dteEditDate WHERE IFTREFNO = @IFTREFNO AND IFTKONU = @IFTKONU"
+                cmdLocal.Parameters.AddWithValue("@dteEditDate", IfDBNull(drOnline.Item("dteEditDate"), DateSerial(1899, 12, 30)))
+                cmdLocal.Parameters.AddWithValue("@IFTREFNO", IFTREFNO)
+                cmdLocal.Parameters.AddWithValue("@IFTKONU", IFTKONU)
                 cmdLocal.ExecuteNonQuery()
                 cmdLocal.Dispose()
             End While

@@ -607,7 +607,9 @@ hata:
             Call Insert_Local()
             SQLCE = New SqlServerCe.SqlCeCommand
             SQLCE.Connection = dbConnCE
-            SQLCE.CommandText = "UPDATE tbKASAFIS SET dteEditDate = " & SQLDateTime(IfDBNull(SQLDB_Reader("dteEditDate"), DateSerial(1899, 12, 30))) & " WHERE KASFISREFNO = " & KASFISREFNO
+            SQLCE.CommandText = "UPDATE tbKASAFIS SET dteEditDate = @dteEditDate WHERE KASFISREFNO = @KASFISREFNO"
+            SQLCE.Parameters.AddWithValue("@dteEditDate", IfDBNull(SQLDB_Reader("dteEditDate"), DateSerial(1899, 12, 30)))
+            SQLCE.Parameters.AddWithValue("@KASFISREFNO", KASFISREFNO)
             SQLCE.ExecuteNonQuery()
             SQLCE.Dispose()
 

@@ -320,7 +320,10 @@ Partial Public Class clsSIPHAR
             Insert_Local()
             aCommandCE = New SqlServerCe.SqlCeCommand
             aCommandCE.Connection = dbConnCE
-            aCommandCE.CommandText = "UPDATE tbSIPHAR SET dteEditDate = " & SQLDateTime(IfDBNull(aDataReader("dteEditDate"), DateSerial(1899, 12, 30))) & " WHERE SIPHARREFNO = " & SIPHARREFNO & " AND SIPHARSIRANO = " & SIPHARSIRANO
+            aCommandCE.CommandText = "UPDATE tbSIPHAR SET dteEditDate = @dteEditDate WHERE SIPHARREFNO = @SIPHARREFNO AND SIPHARSIRANO = @SIPHARSIRANO"
+            aCommandCE.Parameters.AddWithValue("@dteEditDate", IfDBNull(aDataReader("dteEditDate"), DateSerial(1899, 12, 30)))
+            aCommandCE.Parameters.AddWithValue("@SIPHARREFNO", SIPHARREFNO)
+            aCommandCE.Parameters.AddWithValue("@SIPHARSIRANO", SIPHARSIRANO)
             aCommandCE.ExecuteNonQuery()
             aCommandCE.Dispose()
 
