@@ -554,8 +554,8 @@ Partial Public Class frmFis
             cmdGENELKOMUT.Dispose()
 
             ' One object is inserted repeatedly below. Any field not assigned for a given row,
-            ' such as FFTFORMUL, FFTKOSUL, FFTORAN or FFTKDVORAN, keeps the value from the row
-            ' inserted before it.
+            ' such as FFTORAN or FFTKDVORAN, keeps the value from the row inserted before it.
+            ' FFTFORMUL and FFTKOSUL are cleared after the general discounts.
             With clsFatToplam
                 .FFTTAR = cFATFIS.FATFISTAR
                 .FFTREFNO = cFATFIS.FATFISREFNO
@@ -750,6 +750,9 @@ Partial Public Class frmFis
 
 
             'Masraflar
+            ' The expense and VAT rows carry no general-discount formula or condition.
+            clsFatToplam.FFTFORMUL = ""
+            clsFatToplam.FFTKOSUL = ""
 
             If IsNumeric(txtMasrafTutar1.Text) Then
                 If txtMasrafTutar1.Text > 0 Then

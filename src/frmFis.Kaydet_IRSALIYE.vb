@@ -486,7 +486,8 @@ Partial Public Class frmFis
         cmd.Dispose()
 
         ' One object is reused for every totals row. Any field a row does not set keeps the value
-        ' from the previous insert, for example IFTFORMUL, IFTKOSUL and IFTKDVORAN.
+        ' from the previous insert, for example IFTKDVORAN. IFTFORMUL and IFTKOSUL are cleared
+        ' after the general discounts.
         With cIRSFISTOPLAM
             .IFTTAR = cIRSFIS.IRSFISTAR
             .IFTREFNO = cIRSFIS.IRSFISREFNO
@@ -665,6 +666,10 @@ Partial Public Class frmFis
                 End With
             End If
         End If
+
+        ' The expense and VAT rows carry no general-discount formula or condition.
+        cIRSFISTOPLAM.IFTFORMUL = ""
+        cIRSFISTOPLAM.IFTKOSUL = ""
 
         If IsNumeric(txtMasrafTutar1.Text) Then
             If txtMasrafTutar1.Text > 0 Then

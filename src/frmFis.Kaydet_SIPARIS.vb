@@ -512,9 +512,10 @@ Partial Public Class frmFis
         End With
         Call mySqlCE.Dispose()
 
-        ' One SIPFISTP object is reused for every totals row. Properties such as SPTFORMUL,
-        ' SPTKOSUL, SPTORAN and SPTKDVORAN are not cleared between Insert_Local calls, so a row
-        ' that does not set one keeps the value left by an earlier row.
+        ' One SIPFISTP object is reused for every totals row. Properties such as SPTORAN and
+        ' SPTKDVORAN are not cleared between Insert_Local calls, so a row that does not set one
+        ' keeps the value left by an earlier row. SPTFORMUL and SPTKOSUL are cleared after the
+        ' general discounts.
         With SIPFISTP
 
             .SPTTAR = cSIPFIS.SIPFISTAR
@@ -723,6 +724,10 @@ Partial Public Class frmFis
                 End With
             End If
         End If
+
+        ' The expense and VAT rows carry no general-discount formula or condition.
+        SIPFISTP.SPTFORMUL = ""
+        SIPFISTP.SPTKOSUL = ""
 
         If IsNumeric(txtMasrafTutar1.Text) = True Then
             If CDbl(txtMasrafTutar1.Text) > 0 Then
